@@ -1,0 +1,54 @@
+using System;
+
+namespace SYSALIN.Controls.Grid.Data
+{
+    /// <summary>
+    /// The result of a hit test. The setters are internal, so only this assembly fills it in.
+    /// </summary>
+    public class HitTestData
+    {
+        private int colIndex;
+        private int rowIndex;
+        private TreeListElementType elementType;
+        private TreeListElement element;
+
+        public HitTestData()
+        {
+        }
+
+        public TreeListElement Element
+        {
+            get { return element; }
+            internal set { element = value; }
+        }
+
+        public TreeListElementType ElementType
+        {
+            get { return elementType; }
+            internal set { elementType = value; }
+        }
+
+        public int RowIndex
+        {
+            get { return rowIndex; }
+            internal set { rowIndex = value; }
+        }
+
+        public int ColIndex
+        {
+            get { return colIndex; }
+            internal set { colIndex = value; }
+        }
+
+        public override string ToString()
+        {
+            string res = "";
+            string nl = Environment.NewLine;
+            string strTemplate = "ElementType: {0}" + nl + "Element: {1}" + nl + "RowIndex: {2}" + nl + "ColIndex: {3}";
+            // Element must be set before this is called, because its ToString is called directly.
+            res = string.Format(strTemplate, ElementType.ToString(), this.Element.ToString(), RowIndex, ColIndex);
+            return res;
+        }
+
+    }
+}

@@ -1,0 +1,57 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents KFormManager1 As Draterio.Windows.Forms.v1.Common.KFormManager
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents ElLabel1 As Draterio.Windows.Forms.v1.EntryLib.ELLabel
+    Friend WithEvents ElTab1 As Draterio.Windows.Forms.v1.EntryLib.ELTab
+    Friend WithEvents ElTabPage1 As Draterio.Windows.Forms.v1.EntryLib.ELTabPage
+    Friend WithEvents ElTabPage2 As Draterio.Windows.Forms.v1.EntryLib.ELTabPage
+    Friend WithEvents ElTabPage3 As Draterio.Windows.Forms.v1.EntryLib.ELTabPage
+    Friend WithEvents btnCreateMasterDB As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents ElGroupBox1 As Draterio.Windows.Forms.v1.EntryLib.ELGroupBox
+    Friend WithEvents RichTextBox1 As System.Windows.Forms.RichTextBox
+    Friend WithEvents lbExistingDocumentDatabases As Draterio.Windows.Forms.v1.EntryLib.ELListBox
+    Friend WithEvents ElGroupBox2 As Draterio.Windows.Forms.v1.EntryLib.ELGroupBox
+    Friend WithEvents ElButton1 As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents RichTextBox2 As System.Windows.Forms.RichTextBox
+    Friend WithEvents btnGetExistingDBs As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents ElTabPage4 As Draterio.Windows.Forms.v1.EntryLib.ELTabPage
+    Friend WithEvents lbExistingUsers As Draterio.Windows.Forms.v1.EntryLib.ELListBox
+    Friend WithEvents ElGroupBox3 As Draterio.Windows.Forms.v1.EntryLib.ELGroupBox
+    Friend WithEvents lblAlreadyExists As Draterio.Windows.Forms.v1.EntryLib.ELLabel
+    Friend WithEvents btnSaveUserInfo As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents btnSaveDatabaseAccess As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents lbUserDatabaseAccess As Draterio.Windows.Forms.v1.EntryLib.ELListBox
+    Friend WithEvents lbExistingUsers2 As Draterio.Windows.Forms.v1.EntryLib.ELListBox
+    Friend WithEvents ElGroupBox4 As Draterio.Windows.Forms.v1.EntryLib.ELGroupBox
+    Friend WithEvents btnDeleteUser As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents ElProgress_Master As Draterio.Windows.Forms.v1.EntryLib.ELProgress
+    Friend WithEvents ElProgress_DocumentDB As Draterio.Windows.Forms.v1.EntryLib.ELProgress
+    Friend WithEvents ElGroupBox5 As Draterio.Windows.Forms.v1.EntryLib.ELGroupBox
+    Friend WithEvents btnGetUsers As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents btnAddUser As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents ElGroupBox6 As Draterio.Windows.Forms.v1.EntryLib.ELGroupBox
+    Friend WithEvents btnUserAccess As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents ElModalBox1 As Draterio.Windows.Forms.v1.EntryLib.ELModalBox
+    Friend WithEvents ElGroupBox7 As Draterio.Windows.Forms.v1.EntryLib.ELGroupBox
+    Friend WithEvents lblEncryptionInstructions As System.Windows.Forms.Label
+    Friend WithEvents btnTextcn As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents btnEncrypt As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents TabDatabaseBackup As Draterio.Windows.Forms.v1.EntryLib.ELTabPage
+    Friend WithEvents chkAdministrator As Draterio.Windows.Forms.v1.EntryLib.ELCheckBox
+    Friend WithEvents elBoxChangeOwnership As Draterio.Windows.Forms.v1.EntryLib.ELGroupBox
+    Friend WithEvents btnDeleteDatabase As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents lblDatabaseName As System.Windows.Forms.Label
+    Friend WithEvents ElGroupBox8 As Draterio.Windows.Forms.v1.EntryLib.ELGroupBox
+    Friend WithEvents btnGetAllDatabases As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents lbDatabasesForBackup As Draterio.Windows.Forms.v1.EntryLib.ELListBox
+    Friend WithEvents btnSelectBackupLocation As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents btnBackupDB As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents lblBackupProgress As Draterio.Windows.Forms.v1.EntryLib.ELLabel
+    Friend WithEvents lblBackupNotes As System.Windows.Forms.Label
+    Friend WithEvents tabDeleted As Draterio.Windows.Forms.v1.EntryLib.ELTabPage
+    Friend WithEvents ElGroupBox9 As Draterio.Windows.Forms.v1.EntryLib.ELGroupBox
+    Friend WithEvents btnPurge As Draterio.Windows.Forms.v1.EntryLib.ELButton
+    Friend WithEvents lbDBsToPurge As Draterio.Windows.Forms.v1.EntryLib.ELListBox
+End Class

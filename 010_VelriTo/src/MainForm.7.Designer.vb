@@ -1,0 +1,53 @@
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ElListBox1 As Draterio.Windows.Forms.v1.EntryLib.ELListBox
+    Friend WithEvents ElListBox2 As Draterio.Windows.Forms.v1.EntryLib.ELListBox
+    Friend WithEvents ElListBox3 As Draterio.Windows.Forms.v1.EntryLib.ELListBox
+    Friend WithEvents ElListBox4 As Draterio.Windows.Forms.v1.EntryLib.ELListBox
+    Friend WithEvents TreeViewContextMenuStrip As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ToolStripMenuItemAddFoder As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AddTopLevelNodeToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AddSubNodeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RenamelNodeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeleteNodeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ChangeToTopLevelNodeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RefreshTreeViewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SetNodeImageToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ExpandAllNodesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExpandNodeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContractNodesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CollapseSelectedFolderToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents DownloadFolderContentsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GridContextMenuStrip As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents GridFiles_ExportSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GridFiles_DeleteSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextMenuStrip_ArchiveGrid As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents GridArchive_ExportSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ArchiveGridDeleteSelectedFiles As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents KFormManager1 As Draterio.Windows.Forms.v1.Common.KFormManager
+    Friend WithEvents ElModalBox1 As Draterio.Windows.Forms.v1.EntryLib.ELModalBox
+    Friend WithEvents ImageList32 As System.Windows.Forms.ImageList
+    Friend WithEvents ImageListMenu As System.Windows.Forms.ImageList
+    Friend WithEvents GridFiles_OpenSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ContextMenuStrip_Help As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextMenuStripDBOptions As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents UseVersionControlToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BackupDBContextMenuStrip As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ChooseBackupLocationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BackupDatabaseToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RichTextBoxConverter As System.Windows.Forms.RichTextBox
+    Friend WithEvents ContextMenuStrip_SearchGrid As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents GridSearch_OpenSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GridSearch_ExportSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents GridSearch_DeleteSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents lblRegisteredTo As System.Windows.Forms.ToolStripStatusLabel
+End Class

@@ -1,0 +1,53 @@
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GridArchived_OpenSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents lblDatabaseLocation As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents lblDBSize As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents CopyDatabaseToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RestoreDatabaseFromBackupToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents KRichToolTip1 As Draterio.Windows.Forms.v1.Common.KRichToolTip
+    Friend WithEvents lblVersionControl As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents AllFilesContextMenuStrip As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents GridAllFiles_OpenSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GridAllFiles_ExportSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents GridAllFiles_DeleteSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImageListBig As System.Windows.Forms.ImageList
+    Friend WithEvents TreeView_ImageList As System.Windows.Forms.ImageList
+    Friend WithEvents NlAlert1 As Draterio.Windows.Forms.v1.NavigationLib.NLAlert
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SetMaximumFileSizeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GridFiles_SelectAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CheckForUpdatesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnAddEditTags As Draterio.Windows.Forms.v1.Common.HeaderButton
+    Friend WithEvents ContextMenuStrip_gridTagged As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents GridTagged_OpenSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GridTagged_ExportSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents GridTagged_DeleteSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImportTagsFromAnotherDatabaseToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExtractAllToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExtractAllEverythingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CaptureWebpageAsMHTFromInternetExplorerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CaptureWebpageAsMHTFromFirefoxToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AddImagesToDBToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EmailContextMenuStrip As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents GridEmail_OpenSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem12 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents GridEmailDeleteSelectedFiles As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuImageList16 As System.Windows.Forms.ImageList
+    Friend WithEvents MenuImageList24 As System.Windows.Forms.ImageList
+    Friend WithEvents ContextMenuStrip_GridTaggedEmails As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents gridTaggedEmails_OpenSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GridTaggedEmailExtractSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents gridTaggedEmailDeleteSelectedEmails As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AllEmailContextMenuStrip As System.Windows.Forms.ContextMenuStrip
+End Class
