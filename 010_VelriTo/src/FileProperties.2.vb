@@ -5,12 +5,20 @@ Partial Public Class FileProperties
 
 #Region "Events"
 
-    Friend Delegate Sub CloseClickedEventHandler()
-    Friend Delegate Sub DataChangedEventHandler()
-    Friend Delegate Sub OwnershipChangedEventHandler()
+    Public Delegate Sub CloseClickedEventHandler()
+    Public Delegate Sub DataChangedEventHandler()
+    Public Delegate Sub OwnershipChangedEventHandler()
 
 #End Region
 #Region "Fields"
+
+    Friend Property Title As String = ""
+    Friend Property Desription As String = ""
+    Friend Property FileName As String = ""
+    Friend Property FileSize As String = ""
+    Friend Property DateUploaded As String = ""
+    Friend Property FileDate As String = ""
+    Friend Property Version As String = ""
 
 #End Region
 

@@ -1,13 +1,10 @@
 Partial Public Class FolderProperties
     Inherits System.Windows.Forms.Form
 
-    Friend Delegate Sub CloseClickedEventHandler()
-    Friend Delegate Sub DataChangedEventHandler()
-    Friend Delegate Sub NodeImageSelectionChangedEventHandler()
-    Friend Delegate Sub NodeOwnershipChangedEventHandler()
-
-    Friend Property TreeViewNode As Draterio.Windows.Forms.v1.NavigationLib.NLTreeNode
-    Friend Property FolderID As Integer
+    Public Delegate Sub CloseClickedEventHandler()
+    Public Delegate Sub DataChangedEventHandler()
+    Public Delegate Sub NodeImageSelectionChangedEventHandler()
+    Public Delegate Sub NodeOwnershipChangedEventHandler()
 
     Private Sub btnDeleteUser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDeleteUser.Click
         ' Delete permissions for selected user on this folder and all nested subfolders

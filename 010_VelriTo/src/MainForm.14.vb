@@ -43,9 +43,9 @@ Partial Public Class MainForm
             ' An empty choice leaves the method here, inside the Try, so the tree reselect and
             ' grid reload at the end do not run. Any other value besides "Copy" or "Move" matches
             ' neither branch, yet still reaches the reselect and reload.
-            If fCopyOrMove.Form = "" Then Exit Sub
+            If fCopyOrMove.f = "" Then Exit Sub
             sp.StoredProcedureName = "sp_u_CopyOrMoveFilesToAnotherCategory"
-            If fCopyOrMove.Form = "Copy" Then
+            If fCopyOrMove.f = "Copy" Then
                 ' The progress maximum is the number of selected rows, set before the loop. With
                 ' no rows selected, neither loop runs.
                 fProgressStatus.ProgressMinorMax = GridFiles.SelectedRows.Count
@@ -153,7 +153,7 @@ Partial Public Class MainForm
                     sp.ExecuteNonQuery()
                 Next
             End If
-            If fCopyOrMove.Form = "Move" Then
+            If fCopyOrMove.f = "Move" Then
                 fProgressStatus.ProgressMinorMax = GridFiles.SelectedRows.Count
                 For loop2 = 0 To GridFiles.SelectedRows.Count - 1
                     sp.ClearParams()

@@ -4,10 +4,6 @@ Imports Draterio.Windows.Forms.v1.EntryLib
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Private Property fTreeViewImageSelection() As TreeViewImageSelection
-
-    Public Property SelectedNode() As Draterio.Windows.Forms.v1.NavigationLib.NLTreeNode
-
     ''' <summary>
     ''' Writes the icon chosen in fTreeViewImageSelection to the selected node and stores it through
     ''' sp_u_NodeImage, keyed by the node's integer key.

@@ -149,7 +149,7 @@ Partial Public Class MainForm
 
         ' Only "Copy" or "Move" starts the drop; any other value just closes the form. The event
         ' is raised before fCopyOrMove is released, so handlers can still read it.
-        If fCopyOrMove.operation = "Copy" Or fCopyOrMove.operation = "Move" Then
+        If fCopyOrMove.f = "Copy" Or fCopyOrMove.f = "Move" Then
             RaiseEvent GridDropOnTreeViewStarted()
         End If
 

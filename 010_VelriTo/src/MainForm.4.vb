@@ -197,6 +197,9 @@ Partial Public Class MainForm
         EMCImage
         EMLData
         Data
+        Files
+        Email
+        GridRow
     End Enum
 #Region "Datagrid and Treeview selections"
 

@@ -22,8 +22,6 @@ Imports Bytescout.Document
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Private Property oSQLServerBinary() As SQLServerDBBinary
-
     ''' <summary>
     ''' Re-imports changed copies of the files listed in oGrid. For each row it reads the stored
     ''' record and finds the file on disk, asking the user for it when the stored location is empty

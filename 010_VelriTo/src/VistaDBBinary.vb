@@ -1289,12 +1289,12 @@ Public Class VistaDBBinary
             End Set
         End Property
 
-        Private _ColumnDataType As VistaDB.VistaDBType = VistaDB.VistaDBType.BigInt
-        Property ColumnDataType() As VistaDB.VistaDBType
+        Private _ColumnDataType As Global.VistaDB.VistaDBType = Global.VistaDB.VistaDBType.BigInt
+        Property ColumnDataType() As Global.VistaDB.VistaDBType
             Get
                 Return _ColumnDataType
             End Get
-            Set(ByVal Value As VistaDB.VistaDBType)
+            Set(ByVal Value As Global.VistaDB.VistaDBType)
                 _ColumnDataType = Value
             End Set
         End Property

@@ -100,8 +100,8 @@ Public Class VistaDBSQLText
         Try
             Dim vdbConnectionStringBuilder As VistaDBConnectionStringBuilder = New VistaDBConnectionStringBuilder
             vdbConnectionStringBuilder.DataSource = m_strConnection
-            vdbConnectionStringBuilder.OpenMode = VistaDB.VistaDBDatabaseOpenMode.NonexclusiveReadWrite
-            vdbConnectionStringBuilder.TransactionMode = VistaDB.Provider.VistaDBTransaction.TransactionMode.Off
+            vdbConnectionStringBuilder.OpenMode = Global.VistaDB.VistaDBDatabaseOpenMode.NonexclusiveReadWrite
+            vdbConnectionStringBuilder.TransactionMode = Global.VistaDB.Provider.VistaDBTransaction.TransactionMode.Off
 
             Dim objDA As New VistaDBDataAdapter(strSelect, vdbConnectionStringBuilder.ConnectionString)
             Using objDA
@@ -133,8 +133,8 @@ Public Class VistaDBSQLText
         Try
             vdbConnectionStringBuilder = New VistaDBConnectionStringBuilder
             vdbConnectionStringBuilder.DataSource = m_strConnection
-            vdbConnectionStringBuilder.OpenMode = VistaDB.VistaDBDatabaseOpenMode.NonexclusiveReadWrite
-            vdbConnectionStringBuilder.TransactionMode = VistaDB.Provider.VistaDBTransaction.TransactionMode.Off
+            vdbConnectionStringBuilder.OpenMode = Global.VistaDB.VistaDBDatabaseOpenMode.NonexclusiveReadWrite
+            vdbConnectionStringBuilder.TransactionMode = Global.VistaDB.Provider.VistaDBTransaction.TransactionMode.Off
 
             Dim objDA As New VistaDBDataAdapter(vSQL, vdbConnectionStringBuilder.ConnectionString)
             Using objDA
@@ -156,8 +156,8 @@ Public Class VistaDBSQLText
         Try
             Dim vdbConnectionStringBuilder As VistaDBConnectionStringBuilder = New VistaDBConnectionStringBuilder
             vdbConnectionStringBuilder.DataSource = m_strConnection
-            vdbConnectionStringBuilder.OpenMode = VistaDB.VistaDBDatabaseOpenMode.NonexclusiveReadWrite
-            vdbConnectionStringBuilder.TransactionMode = VistaDB.Provider.VistaDBTransaction.TransactionMode.Off
+            vdbConnectionStringBuilder.OpenMode = Global.VistaDB.VistaDBDatabaseOpenMode.NonexclusiveReadWrite
+            vdbConnectionStringBuilder.TransactionMode = Global.VistaDB.Provider.VistaDBTransaction.TransactionMode.Off
 
             Dim objDA As New VistaDBDataAdapter(vSQL, vdbConnectionStringBuilder.ConnectionString)
             Using objDA
@@ -181,8 +181,8 @@ Public Class VistaDBSQLText
         Try
             Dim vdbConnectionStringBuilder As VistaDBConnectionStringBuilder = New VistaDBConnectionStringBuilder
             vdbConnectionStringBuilder.DataSource = m_strConnection
-            vdbConnectionStringBuilder.OpenMode = VistaDB.VistaDBDatabaseOpenMode.NonexclusiveReadWrite
-            vdbConnectionStringBuilder.TransactionMode = VistaDB.Provider.VistaDBTransaction.TransactionMode.Off
+            vdbConnectionStringBuilder.OpenMode = Global.VistaDB.VistaDBDatabaseOpenMode.NonexclusiveReadWrite
+            vdbConnectionStringBuilder.TransactionMode = Global.VistaDB.Provider.VistaDBTransaction.TransactionMode.Off
 
             Dim strSQL As String
             strSQL = vSQL
@@ -234,8 +234,8 @@ Public Class VistaDBSQLText
         Try
             Dim vdbConnectionStringBuilder As VistaDBConnectionStringBuilder = New VistaDBConnectionStringBuilder
             vdbConnectionStringBuilder.DataSource = m_strConnection
-            vdbConnectionStringBuilder.OpenMode = VistaDB.VistaDBDatabaseOpenMode.NonexclusiveReadWrite
-            vdbConnectionStringBuilder.TransactionMode = VistaDB.Provider.VistaDBTransaction.TransactionMode.Off
+            vdbConnectionStringBuilder.OpenMode = Global.VistaDB.VistaDBDatabaseOpenMode.NonexclusiveReadWrite
+            vdbConnectionStringBuilder.TransactionMode = Global.VistaDB.Provider.VistaDBTransaction.TransactionMode.Off
 
             Using objConn As New VistaDBConnection(vdbConnectionStringBuilder.ConnectionString)
                 Using objComm As New VistaDBCommand(vSQL, objConn)

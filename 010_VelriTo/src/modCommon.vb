@@ -677,9 +677,9 @@ Module modCommon
     ''' Appends the calling method and its source file name to TRACE_LOG. Frame 1 is the caller, and
     ''' StackTrace(True) is needed so the frame text carries the file path. Any failure is
     ''' swallowed, so tracing never interrupts the caller. If the c:\tempfiles folder is missing,
-    ''' CreateText fails and nothing is logged.
+    ''' CreateText fails and nothing is logged. sMessage is a text or the caller's MethodBase.
     ''' </summary>
-    Public Sub Tracer(Optional ByVal sMessage As String = Nothing)
+    Public Sub Tracer(Optional ByVal sMessage As Object = Nothing)
         Dim st As New System.Diagnostics.StackTrace(True)
         Dim ss() As String
         Dim ss2() As String
@@ -702,7 +702,7 @@ Module modCommon
             arraysize = ss2.GetUpperBound(0)
             sBuf = ss(0) & ": " & CStr(ss2(arraysize)).Substring(0, ss2(arraysize).Length - 2) 'get rid of misc stuff after code file name
 
-            If Not sMessage Is Nothing Then sBuf &= " --> " & sMessage & vbCr
+            If Not sMessage Is Nothing Then sBuf &= " --> " & sMessage.ToString & vbCr
 
             Dim str2 As StreamWriter = File.AppendText(TRACE_LOG)
             str2.WriteLine(sBuf)
