@@ -19,6 +19,8 @@ Partial Public Class MainForm
 
     Public Sub New()
         InitializeComponent()
+        ' Set here: a field initializer runs before InitializeComponent creates the grid.
+        _SelectedGrid = GridFiles
     End Sub
 
 #Region "Registration"
@@ -234,7 +236,7 @@ Partial Public Class MainForm
 #End Region
 #Region "Shared Functions"
 
-    Private _SelectedGrid As VistaDBGrid = GridFiles
+    Private _SelectedGrid As LLRichDataGridView
     Private _websiteversion As String = ""
 
 
