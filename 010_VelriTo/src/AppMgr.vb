@@ -17,7 +17,12 @@ Public Class AppMgr
 
         Dim app As New My.MyApplication
 
-        Dim startUpForm As Form = New MainForm()
+        ' The database saved last opens at start, unless an argument names another.
+        If My.Settings.ConnectionString <> "" Then modConnectionString._gCN = My.Settings.ConnectionString
+
+        ' The default instance, so the classes that reach the main window as MainForm or
+        ' My.Forms.MainForm reach this one.
+        Dim startUpForm As Form = My.Forms.MainForm
 
         ' Any argument naming an existing file becomes the connection string and is saved to
         ' settings; if several exist, the last one wins.
