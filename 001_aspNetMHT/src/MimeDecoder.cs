@@ -397,10 +397,10 @@ internal class MimeDecoder
         {
             MimePart oPart = (MimePart)Container[i];
 
-            string ContentId = oPart.ContentId();
-            string FileName = oPart.FileName();
-            string ContentBase = oPart.ContentBase();
-            string ContentType = oPart.ContentType();
+            string ContentId = oPart.ContentId;
+            string FileName = oPart.FileName;
+            string ContentBase = oPart.ContentBase;
+            string ContentType = oPart.ContentType;
 
             if (ContentId.Length == 0 && FileName.Length == 0 && ContentBase.Length == 0 && ContentType.ToLower(CultureInfo.CurrentCulture).IndexOf(Language) > 0)
             {

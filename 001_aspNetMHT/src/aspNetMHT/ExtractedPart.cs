@@ -56,13 +56,13 @@ namespace aspNetMHT
 			// The prefix is removed from both the id and the location so that an id written with
 			// or without it still compares equal. Replace removes every occurrence, not only the
 			// leading one.
-			if (sContentId.StartsWith(StringDecoder.ᐁ("ᓌᓒᓍᒣ")))
+			if (sContentId.StartsWith(StringDecoder.Decode("ᓌᓒᓍᒣ")))
 			{
-				sContentId = sContentId.Replace(StringDecoder.ᐁ("ᓌᓒᓍᒣ"), string.Empty);
+				sContentId = sContentId.Replace(StringDecoder.Decode("ᓌᓒᓍᒣ"), string.Empty);
 			}
-			if (location.StartsWith(StringDecoder.ᐁ("ᓌᓒᓍᒣ")))
+			if (location.StartsWith(StringDecoder.Decode("ᓌᓒᓍᒣ")))
 			{
-				location = location.Replace(StringDecoder.ᐁ("ᓌᓒᓍᒣ"), string.Empty);
+				location = location.Replace(StringDecoder.Decode("ᓌᓒᓍᒣ"), string.Empty);
 			}
 
 			if (sContentId == location)
@@ -91,7 +91,7 @@ namespace aspNetMHT
 			string loc = location.Trim().ToLower();
 			// The prefix test is on a trimmed, lowercased copy, but the original string is passed
 			// on. Both match methods do their own trimming and lowercasing.
-			if (loc.StartsWith(StringDecoder.ᐁ("ᓌᓒᓍᒣ")))
+			if (loc.StartsWith(StringDecoder.Decode("ᓌᓒᓍᒣ")))
 			{
 				return MatchIdToLocation(location);
 			}
@@ -115,7 +115,7 @@ namespace aspNetMHT
 		{
 			if (filePath == null || filePath.Trim().Length == 0)
 			{
-				throw new ArgumentNullException(StringDecoder.ᐁ("ᓏᓒᓕᓎᒹᓊᓝᓑ"), StringDecoder.ᐁ("ᓏᓒᓕᓎᒹᓊᓝᓑᒉᓌᓊᓗᓗᓘᓝᒉᓋᓎᒉᓗᓞᓕᓕᒉᓘᓛᒉᓊᒉᓣᓎᓛᓘᒉᓕᓎᓗᓐᓝᓑᒉᓜᓝᓛᓒᓗᓐᒗ"));
+				throw new ArgumentNullException(StringDecoder.Decode("ᓏᓒᓕᓎᒹᓊᓝᓑ"), StringDecoder.Decode("ᓏᓒᓕᓎᒹᓊᓝᓑᒉᓌᓊᓗᓗᓘᓝᒉᓋᓎᒉᓗᓞᓕᓕᒉᓘᓛᒉᓊᒉᓣᓎᓛᓘᒉᓕᓎᓗᓐᓝᓑᒉᓜᓝᓛᓒᓗᓐᒗ"));
 			}
 
 			// make sure that the directories exist to write out the file
@@ -154,19 +154,19 @@ namespace aspNetMHT
 				string content_type = ContentType.ToLower().Trim();
 				// The checks run in order and the first substring hit wins. A content type
 				// containing more than one token is classified by the earliest branch.
-				if (content_type.IndexOf(StringDecoder.ᐁ("ᓒᓖᓊᓐᓎᒘ")) > -1)
+				if (content_type.IndexOf(StringDecoder.Decode("ᓒᓖᓊᓐᓎᒘ")) > -1)
 				{
 					ctx = Category.IMG;
 				}
-				else if (content_type.IndexOf(StringDecoder.ᐁ("ᓜᓌᓛᓒᓙᓝ")) > -1)
+				else if (content_type.IndexOf(StringDecoder.Decode("ᓜᓌᓛᓒᓙᓝ")) > -1)
 				{
 					ctx = Category.Script;
 				}
-				else if (content_type.IndexOf(StringDecoder.ᐁ("ᓑᓝᓖᓕ")) > -1)
+				else if (content_type.IndexOf(StringDecoder.Decode("ᓑᓝᓖᓕ")) > -1)
 				{
 					ctx = Category.Html;
 				}
-				else if (content_type.IndexOf(StringDecoder.ᐁ("ᓌᓜᓜ")) > -1)
+				else if (content_type.IndexOf(StringDecoder.Decode("ᓌᓜᓜ")) > -1)
 				{
 					ctx = Category.Css;
 				}
@@ -195,13 +195,13 @@ namespace aspNetMHT
 			}
 
 			// Match up end caps
-			if (locationToMatch.EndsWith(StringDecoder.ᐁ("ᒘ")) && !extractedContentLocation.EndsWith(StringDecoder.ᐁ("ᒘ")))
+			if (locationToMatch.EndsWith(StringDecoder.Decode("ᒘ")) && !extractedContentLocation.EndsWith(StringDecoder.Decode("ᒘ")))
 			{
-				extractedContentLocation += StringDecoder.ᐁ("ᒘ");
+				extractedContentLocation += StringDecoder.Decode("ᒘ");
 			}
-			else if (extractedContentLocation.EndsWith(StringDecoder.ᐁ("ᒘ")) && !locationToMatch.EndsWith(StringDecoder.ᐁ("ᒘ")))
+			else if (extractedContentLocation.EndsWith(StringDecoder.Decode("ᒘ")) && !locationToMatch.EndsWith(StringDecoder.Decode("ᒘ")))
 			{
-				locationToMatch += StringDecoder.ᐁ("ᒘ");
+				locationToMatch += StringDecoder.Decode("ᒘ");
 			}
 
 			if (locationToMatch == extractedContentLocation)
@@ -364,9 +364,9 @@ namespace aspNetMHT
 			{
 				// Nothing is appended when the name already ends with this extension or with the
 				// longer form tested beside it.
-				if (ext == StringDecoder.ᐁ("ᒗᓑᓝᓖ"))
+				if (ext == StringDecoder.Decode("ᒗᓑᓝᓖ"))
 				{
-					if (fName.EndsWith(StringDecoder.ᐁ("ᒗᓑᓝᓖ")) || fName.EndsWith(StringDecoder.ᐁ("ᒗᓑᓝᓖᓕ")))
+					if (fName.EndsWith(StringDecoder.Decode("ᒗᓑᓝᓖ")) || fName.EndsWith(StringDecoder.Decode("ᒗᓑᓝᓖᓕ")))
 					{
 					}
 					else
@@ -374,7 +374,7 @@ namespace aspNetMHT
 						fName += ext;
 					}
 				}
-				else if (ext == StringDecoder.ᐁ("ᒗᓋᓒᓗ"))
+				else if (ext == StringDecoder.Decode("ᒗᓋᓒᓗ"))
 				{
 					// For this extension the name changes only when the bytes carry the GIF
 					// signature. Otherwise the name is left as it is and no extension is added.
@@ -383,11 +383,11 @@ namespace aspNetMHT
 						ext = System.IO.Path.GetExtension(fName);
 						if (ext != null && ext.Length > 0)
 						{
-							fName = fName.Replace(ext, StringDecoder.ᐁ("ᒗᓐᓒᓏ"));
+							fName = fName.Replace(ext, StringDecoder.Decode("ᒗᓐᓒᓏ"));
 						}
 						else
 						{
-							fName += StringDecoder.ᐁ("ᒗᓐᓒᓏ");
+							fName += StringDecoder.Decode("ᒗᓐᓒᓏ");
 						}
 					}
 				}
@@ -403,7 +403,7 @@ namespace aspNetMHT
 			{
 				// The name is a fresh GUID string on every call, so two parts that both lack a
 				// usable name never collide.
-				fName = System.Guid.NewGuid().ToString().Replace(StringDecoder.ᐁ("ᒖ"), string.Empty);
+				fName = System.Guid.NewGuid().ToString().Replace(StringDecoder.Decode("ᒖ"), string.Empty);
 				fName += ext;
 			}
 
@@ -423,20 +423,20 @@ namespace aspNetMHT
 		{
 			if (startPath == null)
 			{
-				throw new ArgumentNullException(StringDecoder.ᐁ("ᓍᓒᓛᓎᓌᓝᓘᓛᓢ"), StringDecoder.ᐁ("ᓍᓒᓛᓎᓌᓝᓘᓛᓢᒉᓌᓊᓗᓗᓘᓝᒉᓋᓎᒉᓗᓞᓕᓕᒗ"));
+				throw new ArgumentNullException(StringDecoder.Decode("ᓍᓒᓛᓎᓌᓝᓘᓛᓢ"), StringDecoder.Decode("ᓍᓒᓛᓎᓌᓝᓘᓛᓢᒉᓌᓊᓗᓗᓘᓝᒉᓋᓎᒉᓗᓞᓕᓕᒗ"));
 			}
 			// A null or blank file name is rejected because the result would be a bare directory
 			// path.
 			if (fileName == null || fileName.Trim().Length == 0)
 			{
-				throw new ArgumentNullException(StringDecoder.ᐁ("ᓏᓒᓕᓎᒷᓊᓖᓎ"), StringDecoder.ᐁ("ᓏᓒᓕᓎᒷᓊᓖᓎᒉᓌᓊᓗᓗᓘᓝᒉᓋᓎᒉᓗᓞᓕᓕᒉᓘᓛᒉᓊᒉᓣᓎᓛᓘᒉᓕᓎᓗᓐᓝᓑᒉᓜᓝᓛᓒᓗᓐᒗ"));
+				throw new ArgumentNullException(StringDecoder.Decode("ᓏᓒᓕᓎᒷᓊᓖᓎ"), StringDecoder.Decode("ᓏᓒᓕᓎᒷᓊᓖᓎᒉᓌᓊᓗᓗᓘᓝᒉᓋᓎᒉᓗᓞᓕᓕᒉᓘᓛᒉᓊᒉᓣᓎᓛᓘᒉᓕᓎᓗᓐᓝᓑᒉᓜᓝᓛᓒᓗᓐᒗ"));
 			}
 
 			// Get rid of any trailing whitespace
 			startPath = startPath.Trim();
 			if (startPath.Length == 0)
 			{
-				throw new ArgumentNullException(StringDecoder.ᐁ("ᓍᓒᓛᓎᓌᓝᓘᓛᓢ"), StringDecoder.ᐁ("ᓍᓒᓛᓎᓌᓝᓘᓛᓢᒉᓌᓊᓗᓗᓘᓝᒉᓋᓎᒉᓊᒉᓣᓎᓛᓘᒉᓕᓎᓗᓐᓝᓑᒉᓜᓝᓛᓒᓗᓐᒗ"));
+				throw new ArgumentNullException(StringDecoder.Decode("ᓍᓒᓛᓎᓌᓝᓘᓛᓢ"), StringDecoder.Decode("ᓍᓒᓛᓎᓌᓝᓘᓛᓢᒉᓌᓊᓗᓗᓘᓝᒉᓋᓎᒉᓊᒉᓣᓎᓛᓘᒉᓕᓎᓗᓐᓝᓑᒉᓜᓝᓛᓒᓗᓐᒗ"));
 			}
 
 			// Trim any and all '/' and '\' chars off the end
@@ -561,7 +561,7 @@ namespace aspNetMHT
 					// ClearAll sets empty strings instead, so defaults are not restored after it.
 					if (m_css == null)
 					{
-						m_css = StringDecoder.ᐁ("ᓌᓜᓜ");
+						m_css = StringDecoder.Decode("ᓌᓜᓜ");
 					}
 					return m_css;
 				}
@@ -573,7 +573,7 @@ namespace aspNetMHT
 				{
 					if (_Image == null)
 					{
-						_Image = StringDecoder.ᐁ("ᓒᓖᓊᓐᓎᓜ");
+						_Image = StringDecoder.Decode("ᓒᓖᓊᓐᓎᓜ");
 					}
 					return _Image;
 				}
@@ -585,7 +585,7 @@ namespace aspNetMHT
 				{
 					if (_Script == null)
 					{
-						_Script = StringDecoder.ᐁ("ᓜᓌᓛᓒᓙᓝᓜ");
+						_Script = StringDecoder.Decode("ᓜᓌᓛᓒᓙᓝᓜ");
 					}
 					return _Script;
 				}
@@ -643,14 +643,14 @@ namespace aspNetMHT
 				Unknown = string.Empty;
 			}
 
-			static string m_css = StringDecoder.ᐁ("ᓌᓜᓜ");
-			static string _Image = StringDecoder.ᐁ("ᓒᓖᓊᓐᓎᓜ");
-			static string _Script = StringDecoder.ᐁ("ᓜᓌᓛᓒᓙᓝᓜ");
-			static string _Frame = StringDecoder.ᐁ("ᓏᓛᓊᓖᓎᓜ");
-			static string _IFrame = StringDecoder.ᐁ("ᓒᓏᓛᓊᓖᓎᓜ");
-			static string _Embed = StringDecoder.ᐁ("ᓎᓖᓋᓎᓍᓍᓎᓍ");
-			static string _Html = StringDecoder.ᐁ("ᓑᓝᓖᓕᓌᓘᓗᓝᓎᓗᓝ");
-			static string _Unknown = StringDecoder.ᐁ("ᓞᓗᓔᓗᓘᓠᓗ");
+			static string m_css = StringDecoder.Decode("ᓌᓜᓜ");
+			static string _Image = StringDecoder.Decode("ᓒᓖᓊᓐᓎᓜ");
+			static string _Script = StringDecoder.Decode("ᓜᓌᓛᓒᓙᓝᓜ");
+			static string _Frame = StringDecoder.Decode("ᓏᓛᓊᓖᓎᓜ");
+			static string _IFrame = StringDecoder.Decode("ᓒᓏᓛᓊᓖᓎᓜ");
+			static string _Embed = StringDecoder.Decode("ᓎᓖᓋᓎᓍᓍᓎᓍ");
+			static string _Html = StringDecoder.Decode("ᓑᓝᓖᓕᓌᓘᓗᓝᓎᓗᓝ");
+			static string _Unknown = StringDecoder.Decode("ᓞᓗᓔᓗᓘᓠᓗ");
 
 
 		}
