@@ -61,7 +61,7 @@ namespace VistaDB.DDA
             string path = Dialect.FilePath(fileName), packed = path + ".pack";
             using (var cn = Dialect.Open(fileName))
             {
-                if (File.Exists(packed)) File.Delete(packed);
+                File.WriteAllBytes(packed, new byte[0]); // the connection may not create files, ATTACH neither
                 Report(Path.GetFileName(path), "Reading the schema", 0);
                 var objects = new List<(string Type, string Name, string Sql)>();
                 using (var c = new SqliteCommand("SELECT type, name, sql FROM sqlite_master WHERE sql IS NOT NULL AND name NOT LIKE 'sqlite_%' ORDER BY type <> 'table', rowid", cn))

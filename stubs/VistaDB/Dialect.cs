@@ -1,7 +1,7 @@
 // Stands in for the SQL engine of VistaDB 4: the one place where its SQL Server-like dialect is turned into SQLite's and
 // where T-SQL batches and stored procedures are carried out.
 //  - Names: [brackets] stay (SQLite reads them), a leading dbo. is dropped.
-//  - Expressions: + joins text (typeof decides when no literal shows it), @@IDENTITY -> last_insert_rowid(),
+//  - Expressions: + joins text (typeof decides when no literal shows it), @@IDENTITY and SCOPE_IDENTITY() -> last_insert_rowid(),
 //    GetDate() -> local datetime, ISNULL -> IFNULL, LEN -> LENGTH, @variables are bound as parameters,
 //    a text literal in the current culture's full date-time form ('" & Now & "') is stored as ISO text.
 //  - CREATE TABLE with SQL Server types (SmallDateTime -> DATETIME, text columns compare without case as in SQL Server),
@@ -273,9 +273,9 @@ namespace VistaDB.Provider
                     else if (up.StartsWith("@@", StringComparison.Ordinal)) throw Err("Unknown system variable " + k.Text + ".");
                     else { string v = Var(k.Text); used?.Add(v); ts.Add(new Tok(K.Raw, "@" + v)); }
                 }
-                else if (k.Up == "GETDATE" && i + 2 < toks.Count && toks[i + 1].Is("(") && toks[i + 2].Is(")"))
+                else if ((k.Up == "GETDATE" || k.Up == "SCOPE_IDENTITY") && i + 2 < toks.Count && toks[i + 1].Is("(") && toks[i + 2].Is(")"))
                 {
-                    ts.Add(new Tok(K.Raw, "datetime('now','localtime')"));
+                    ts.Add(new Tok(K.Raw, k.Up == "GETDATE" ? "datetime('now','localtime')" : "last_insert_rowid()"));
                     i += 2;
                 }
                 else if (k.Up == "ISNULL" || k.Up == "LEN") ts.Add(new Tok(K.Word, k.Up == "LEN" ? "LENGTH" : "IFNULL"));
@@ -439,7 +439,7 @@ namespace VistaDB.Provider
             int i = 1, n = it.Count;
             if (i < n && it[i].Kind == K.Word && !ColWords.Contains(it[i].Up))
             {
-                c.Type = it[i++].Text;
+                c.Type = it[i++].Name; // [int], [varchar](250): SQL Server scripts bracket their types
                 if (i < n && it[i].Is("(")) { int j = CloseOf(it, i); c.Type += "(" + string.Concat(it.GetRange(i + 1, j - i - 1).Select(x => x.Text)) + ")"; i = j + 1; }
             }
             while (i < n)
@@ -497,6 +497,7 @@ namespace VistaDB.Provider
             while (i < t.Count && t[i].Kind == K.Var)
             {
                 string name = Var(t[i++].Text);
+                if (i < t.Count && t[i].Is("AS")) i++; // @p AS type
                 List<Tok> def = null;
                 for (int d = 0; i < t.Count; i++)
                 {
@@ -562,8 +563,8 @@ namespace VistaDB.Provider
         DbDataReader Execute(VistaDBCommand cmd, bool wantReader, CommandBehavior behavior)
         {
             foreach (VistaDBParameter p in cmd.Parameters)
-                if (p.Direction != ParameterDirection.Output && p.Direction != ParameterDirection.ReturnValue)
-                    vars[Dialect.Var(p.ParameterName)] = Dialect.ToDb(p.Value);
+                if (p.Direction != ParameterDirection.ReturnValue)
+                    vars[Dialect.Var(p.ParameterName)] = p.Direction == ParameterDirection.Output ? DBNull.Value : Dialect.ToDb(p.Value);
             var t = Dialect.Lex(cmd.CommandText ?? "");
             if (cmd.CommandType == CommandType.StoredProcedure) Call(t.Count > 0 ? t[0].Name : "");
             else if (t.Count > 2 && (t[0].Is("CREATE") || t[0].Is("ALTER") || t[0].Is("DROP")) && (t[1].Is("PROCEDURE") || t[1].Is("PROC")))
