@@ -582,7 +582,7 @@ namespace Draterio.Windows.Forms.v1.Common
             if (PSmoothingMode == SmoothingModes.AntiAlias &&
                 PBorderType != BorderTypes.DoubleSolid)
             {
-                MyGraphics.SmoothingMode = SmoothingMode.AntiAlias;
+                MyGraphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias;
             }
             int MyBorderDistance;
             int MyHalfDistance1;
@@ -692,7 +692,7 @@ namespace Draterio.Windows.Forms.v1.Common
             // never turned on.
             if (PSmoothingMode == SmoothingModes.AntiAlias)
             {
-                MyGraphics.SmoothingMode = SmoothingMode.Default;
+                MyGraphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.Default;
             }
             MyPen.Dispose();
             MyGraphicsPath.Dispose();
@@ -1099,7 +1099,7 @@ namespace Draterio.Windows.Forms.v1.Common
             if (PSmoothingMode == SmoothingModes.AntiAlias &&
                 PBorderType != BorderTypes.DoubleSolid)
             {
-                MyGraphics.SmoothingMode = SmoothingMode.AntiAlias;
+                MyGraphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias;
             }
             switch (PBorderType)
             {
@@ -1145,7 +1145,7 @@ namespace Draterio.Windows.Forms.v1.Common
             }
             if (PSmoothingMode == SmoothingModes.AntiAlias)
             {
-                MyGraphics.SmoothingMode = SmoothingMode.Default;
+                MyGraphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.Default;
             }
             MyPen.Dispose();
             if (MyGradientBrush != null)
@@ -1223,7 +1223,7 @@ namespace Draterio.Windows.Forms.v1.Common
             if (PSmoothingMode == SmoothingModes.AntiAlias &&
                 PBorderType != BorderTypes.DoubleSolid)
             {
-                MyGraphics.SmoothingMode = SmoothingMode.AntiAlias;
+                MyGraphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias;
             }
             int MyBorderDistance;
             int MyHalfDistance1;
@@ -1313,7 +1313,7 @@ namespace Draterio.Windows.Forms.v1.Common
             }
             if (PSmoothingMode == SmoothingModes.AntiAlias)
             {
-                MyGraphics.SmoothingMode = SmoothingMode.Default;
+                MyGraphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.Default;
             }
             MyPen.Dispose();
             MyGraphicsPath.Dispose();
@@ -1332,7 +1332,7 @@ namespace Draterio.Windows.Forms.v1.Common
             if (PSmoothingMode == SmoothingModes.AntiAlias &&
                 PBorderType != BorderTypes.DoubleSolid)
             {
-                MyGraphics.SmoothingMode = SmoothingMode.AntiAlias;
+                MyGraphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias;
             }
             switch (PBorderType)
             {
@@ -1365,7 +1365,7 @@ namespace Draterio.Windows.Forms.v1.Common
             }
             if (PSmoothingMode == SmoothingModes.AntiAlias)
             {
-                MyGraphics.SmoothingMode = SmoothingMode.Default;
+                MyGraphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.Default;
             }
             MyPen.Dispose();
         }

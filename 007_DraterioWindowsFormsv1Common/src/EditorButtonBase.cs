@@ -8,7 +8,6 @@ using System.Security.Permissions;
 using System.ComponentModel;
 using System.ComponentModel.Design;
 using System.Collections.Generic;
-using Draterio.Windows.Forms.v1.Common.Base;
 using Draterio.Windows.Forms.v1.Common.Design;
 
 namespace Draterio.Windows.Forms.v1.Common

@@ -36,7 +36,7 @@ namespace Draterio.Windows.Forms.v1.Common
                 LstGradientTypes.SelectedIndexChanged += LstGradientTypes_SelectedIndexChanged;
                 LstGradientTypes.MeasureItem += LstGradientTypes_MeasureItem;
                 LstGradientTypes.DrawItem += LstGradientTypes_DrawItem;
-                LstGradientTypes.BorderStyle = BorderStyle.None;
+                LstGradientTypes.BorderStyle = System.Windows.Forms.BorderStyle.None;
                 LstGradientTypes.DrawMode = DrawMode.OwnerDrawVariable;
                 LstGradientTypes.Items.AddRange(new object[] { "0", "90", "45", "135" });
             }

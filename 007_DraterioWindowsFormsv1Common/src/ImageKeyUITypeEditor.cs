@@ -134,7 +134,7 @@ namespace Draterio.Windows.Forms.v1.Common
 
                 // Create a new list
                 LstImageList = new ListBox();
-                LstImageList.BorderStyle = BorderStyle.None;
+                LstImageList.BorderStyle = System.Windows.Forms.BorderStyle.None;
                 LstImageList.SelectedIndexChanged +=
                     new EventHandler(LstImageList_SelectedIndexChanged);
                 LstImageList.MeasureItem +=
@@ -142,7 +142,7 @@ namespace Draterio.Windows.Forms.v1.Common
                 LstImageList.DrawItem +=
                     new DrawItemEventHandler(LstImageList_DrawItem);
 
-                LstImageList.BorderStyle = BorderStyle.None;
+                LstImageList.BorderStyle = System.Windows.Forms.BorderStyle.None;
                 // With OwnerDrawVariable, the MeasureItem handler sets each row's height.
                 LstImageList.DrawMode = DrawMode.OwnerDrawVariable;
                 LstImageList.Items.Clear();

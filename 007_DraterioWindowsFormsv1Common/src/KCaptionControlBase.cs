@@ -1021,7 +1021,7 @@ namespace Draterio.Windows.Forms.v1.Common
                     {
                         // RtlTranslateLeftRight mirrors the image side under right-to-left, the
                         // same way the caption alignment is mirrored.
-                        if (this.RtlTranslateLeftRight(this.PCaptionStyle.SignImageStyle.ImagePosition) == System.Windows.Forms.HorizontalAlignment.Left)
+                        if (this.RtlTranslateLeftRight(this.PCaptionStyle.SignImageStyle.ImagePosition) == System.Windows.Forms.LeftRightAlignment.Left)
                         {
                             this.MySignImageRectangle = new Rectangle(this.MyEditBoxRectangle.Left, this.MyEditBoxRectangle.Top, this.MyEditBoxRectangle.Width, this.MyEditBoxRectangle.Width);
                             this.MyEditBoxRectangle = new Rectangle(this.MyEditBoxRectangle.Left + this.MySignImageRectangle.Width, this.MyEditBoxRectangle.Top, this.MyEditBoxRectangle.Width - this.MySignImageRectangle.Width, this.MyEditBoxRectangle.Height);
@@ -1034,7 +1034,7 @@ namespace Draterio.Windows.Forms.v1.Common
                     }
                     else
                     {
-                        if (this.RtlTranslateLeftRight(this.PCaptionStyle.SignImageStyle.ImagePosition) == System.Windows.Forms.HorizontalAlignment.Left)
+                        if (this.RtlTranslateLeftRight(this.PCaptionStyle.SignImageStyle.ImagePosition) == System.Windows.Forms.LeftRightAlignment.Left)
                         {
                             this.MySignImageRectangle = new Rectangle(this.MyEditBoxRectangle.Left, this.MyEditBoxRectangle.Top, this.MyEditBoxRectangle.Height, this.MyEditBoxRectangle.Height);
                             this.MyEditBoxRectangle = new Rectangle(this.MyEditBoxRectangle.Left + this.MySignImageRectangle.Width, this.MyEditBoxRectangle.Top, this.MyEditBoxRectangle.Width - this.MySignImageRectangle.Width, this.MyEditBoxRectangle.Height);

@@ -47,7 +47,7 @@ namespace Draterio.Windows.Forms.v1.Common
 		protected BorderStyle PBorderStyle = new BorderStyle();
 		protected BackgroundImageStyle PBackgroundImageStyle = new BackgroundImageStyle();
 		protected ForegroundImageStyle PForegroundImageStyle = new ForegroundImageStyle();
-		protected CaptionStateStyles PStateStyles = new CaptionStateStyles();
+		protected StateStyles PStateStyles = new StateStyles();
 		protected SignImageStyle PSignImageStyle = new SignImageStyle();
 		protected PaintStyle PFlashStyle = new PaintStyle();
 		/// <summary>
@@ -366,7 +366,7 @@ namespace Draterio.Windows.Forms.v1.Common
 		/// Indicates the StateStyles of the control.
 		/// </summary>
 		[Category ("Appearance") , DesignerSerializationVisibility (DesignerSerializationVisibility.Content) , Description ("Indicates the StateStyles of the control.")]
-		public CaptionStateStyles StateStyles
+		public StateStyles StateStyles
 		{
 			get
 			{

@@ -373,7 +373,7 @@ namespace Draterio.Windows.Forms.v1.Common
     {
       // Layout changes move docked children, which changes the background area, so the form is
       // repainted.
-      if (this.MyFormManager.ClientAreaDefinition == ClientAreaCalculation.MenuStripDockStyle)
+      if (this.MyFormManager.ClientAreaDefinition == FormClientAreaDefinitions.MenuStripDockStyle)
       {
         this.MyParentForm.Invalidate();
       }
@@ -394,7 +394,7 @@ namespace Draterio.Windows.Forms.v1.Common
 
         // In MenuStripDockStyle mode, the area covered by docked children is excluded. Otherwise
         // the manager's padding is applied.
-        if (this.MyFormManager.ClientAreaDefinition == ClientAreaCalculation.MenuStripDockStyle)
+        if (this.MyFormManager.ClientAreaDefinition == FormClientAreaDefinitions.MenuStripDockStyle)
         {
           clientArea = this.CalculateClientRectangle(clientArea);
         }

@@ -8,7 +8,6 @@ using System.Security;
 using System.Security.Permissions;
 using System.Collections.Generic;
 using System.Threading;
-using Draterio.Windows.Forms.v1.Collections;
 #endregion
 
 /// <summary>

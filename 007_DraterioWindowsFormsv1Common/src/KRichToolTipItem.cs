@@ -1129,7 +1129,7 @@ namespace Draterio.Windows.Forms.v1.Common
 	/// <summary>
 	/// Represents the TypeConverter class for KRichToolTipItem.
 	/// </summary>
-	class KRichToolTipItemConverter : ExpandableObjectConverter
+	partial class KRichToolTipItemConverter : ExpandableObjectConverter
 {
 		/// <summary>
 		/// Returns whether this object supports properties, using the specified context.

@@ -12,7 +12,7 @@ namespace Draterio.Windows.Forms.v1.Common
 	/// <summary>
 	/// Summary description for KRichToolTipItemConverter.
 	/// </summary>
-	internal class KRichToolTipItemConverter : ExpandableObjectConverter
+	internal partial class KRichToolTipItemConverter : ExpandableObjectConverter
 	{
 		/// <summary>
 		/// Lets the designer build a KRichToolTipItem from its parameterless constructor and then

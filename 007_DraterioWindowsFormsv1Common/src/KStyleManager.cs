@@ -9,7 +9,6 @@ using System.Collections;
 using System.Windows.Forms;
 using System.Resources;
 using System.Security.Cryptography;
-using Draterio.Windows.Forms.v1.Common.Base;
 using Draterio.Windows.Forms.v1.Common.Design;
 
 namespace Draterio.Windows.Forms.v1.Common

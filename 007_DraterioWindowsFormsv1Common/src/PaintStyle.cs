@@ -275,6 +275,11 @@ namespace Draterio.Windows.Forms.v1.Common
 			NoExit: ;
         }
 
+        internal void PaintOffice2003 ( Graphics MyGraphics , Rectangle MyRectangle , Office2003Schemes MyOffice2003Scheme )
+        {
+            this.PaintOffice2003( MyGraphics , MyRectangle , MyOffice2003Scheme , ControlStates.Default );
+        }
+
         internal void PaintOffice2003 ( Graphics MyGraphics , Rectangle MyRectangle , Office2003Schemes MyOffice2003Scheme , ControlStates MyControlState )
         {
             // Don't Draw anything, If the Current Values are invalid

@@ -10,7 +10,7 @@ namespace Draterio.Windows.Forms.v1.Common
     /// </summary>
     [TypeConverter(typeof(StateStylesConverter))]
     [Serializable()]
-    public class StateStyles : IRefreshable, IDefault
+    public class StateStyles : IRefreshable, IDisposable, IDefault
     {
         #region Properties
         internal IRefreshable Parent;
@@ -48,6 +48,14 @@ namespace Draterio.Windows.Forms.v1.Common
                 this.Parent.DoRefresh(RefreshRactangle);
         }
         #endregion
+
+        public void Dispose()
+        {
+            this.PHoverStyle.Dispose();
+            this.PPressedStyle.Dispose();
+            this.PDisabledStyle.Dispose();
+            this.PFocusStyle.Dispose();
+        }
 
         #region IDefault Members
         [BrowsableAttribute(false)]

@@ -6,7 +6,6 @@ using System.Windows.Forms;
 using System.Windows.Forms.Design;
 using System.Windows.Forms.Design.Behavior;
 using System.Drawing.Design;
-using Draterio.Windows.Forms.v1.Common.XmlSerialization;
 using System.Xml;
 using Draterio.Windows.Forms.v1.Common;
 
