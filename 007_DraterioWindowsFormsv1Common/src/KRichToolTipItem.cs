@@ -493,10 +493,9 @@ namespace Draterio.Windows.Forms.v1.Common
 				// Recursion into child controls happens only for non-container controls, or for
 				// UpDownBase even though it is a container, so hovering the inner parts of a
 				// composite control still raises enter and leave. UserControl children are never
-				// walked. GetStyle is protected on Control, so looking it up with Public binding
-				// finds it only on types that expose it publicly; on any other type GetMethod
-				// returns null and the Invoke call throws.
-				if (!(Convert.ToBoolean(MyControl.GetType().GetMethod("GetStyle", System.Reflection.BindingFlags.InvokeMethod | System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.Public, null, new Type[] { typeof(ControlStyles) }, null).Invoke(MyControl, new object[] { ControlStyles.ContainerControl }))) || (MyControl is UpDownBase))
+				// walked. GetStyle is protected on Control, so it is looked up with NonPublic
+				// binding.
+				if (!(Convert.ToBoolean(MyControl.GetType().GetMethod("GetStyle", System.Reflection.BindingFlags.InvokeMethod | System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic, null, new Type[] { typeof(ControlStyles) }, null).Invoke(MyControl, new object[] { ControlStyles.ContainerControl }))) || (MyControl is UpDownBase))
 				{
 					foreach (Control ctrl in MyControl.Controls)
 					{
@@ -521,7 +520,7 @@ namespace Draterio.Windows.Forms.v1.Common
 				// This must test the same conditions as the subscribe walk so that every handler
 				// added there is removed here; a new EventHandler over the same method compares
 				// equal, so -= finds the earlier delegate.
-				if (!(Convert.ToBoolean(MyControl.GetType().GetMethod("GetStyle", System.Reflection.BindingFlags.InvokeMethod | System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.Public, null, new Type[] { typeof(ControlStyles) }, null).Invoke(MyControl, new object[] { ControlStyles.ContainerControl }))) || (MyControl is UpDownBase))
+				if (!(Convert.ToBoolean(MyControl.GetType().GetMethod("GetStyle", System.Reflection.BindingFlags.InvokeMethod | System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic, null, new Type[] { typeof(ControlStyles) }, null).Invoke(MyControl, new object[] { ControlStyles.ContainerControl }))) || (MyControl is UpDownBase))
 				{
 					foreach (Control ctrl in MyControl.Controls)
 					{
