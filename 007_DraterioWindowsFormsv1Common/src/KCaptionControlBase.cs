@@ -116,6 +116,7 @@ namespace Draterio.Windows.Forms.v1.Common
             this.MyTextBox.Leave += new System.EventHandler(this.MyTextBox_Leave);
             this.MyTextBox.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.MyTextBox_KeyPress);
             this.MyTextBox.KeyUp += new System.Windows.Forms.KeyEventHandler(this.MyTextBox_KeyUp);
+            this.MyTextBox.PreviewKeyDown += new System.Windows.Forms.PreviewKeyDownEventHandler(this.MyTextBox_PreviewKeyDown);
             this.MyTextBox.MouseEnter += new System.EventHandler(this.MyTextBox_MouseEnter);
             this.MyTextBox.MouseLeave += new System.EventHandler(this.MyTextBox_MouseLeave);
             this.MyTextBox.TextChanged += new System.EventHandler(this.MyTextBox_TextChanged);

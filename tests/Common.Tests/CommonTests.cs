@@ -93,43 +93,50 @@ namespace Common.Tests
                 Application.DoEvents();
                 Assert.True(item.IsToolTipShowing);
                 toolTip.Hide(item);
-                Application.DoEvents();
+                for (int i = 0; i < 150 && item.IsToolTipShowing; i++)
+                {
+                    Application.DoEvents();
+                    System.Threading.Thread.Sleep(20);
+                }
+                Assert.False(item.IsToolTipShowing);
                 form.Close();
+            }
+        }
+
+        // The evaluation's first day, as the licence provider's RegistryEvaluationMonitor keeps it
+        // (a key is opened per access: under Mono, closing one handle of a key closes them all).
+        static object FirstUse(object value)
+        {
+            using (RegistryKey key = Registry.CurrentUser.CreateSubKey(@"Software\EvaluationMonitor\" + KWF1LicenseProvider.EvaluationName))
+            {
+                object old = key.GetValue("FirstUseDate");
+                if (value == null) key.DeleteValue("FirstUseDate", false);
+                else key.SetValue("FirstUseDate", value);
+                return old;
             }
         }
 
         [Fact]
         public void LicenseProviderRefusesOnceTheEvaluationIsOver()
         {
-            string keyPath = @"Software\EvaluationMonitor\" + KWF1LicenseProvider.EvaluationName;
-            using (RegistryKey key = Registry.CurrentUser.CreateSubKey(keyPath))
+            object saved = FirstUse(DateTime.Today.AddDays(-29).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture));
+            try
             {
-                object saved = key.GetValue("FirstUseDate");
-                try
-                {
-                    key.SetValue("FirstUseDate", DateTime.Today.AddDays(-29).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture));
-                    KWF1LicenseProvider.CheckLicense(typeof(Button), null);
+                KWF1LicenseProvider.CheckLicense(typeof(Button), null);
 
-                    key.SetValue("FirstUseDate", DateTime.Today.AddDays(-30).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture));
-                    Timer closer = new Timer();
+                FirstUse(DateTime.Today.AddDays(-30).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture));
+                using (Timer closer = new Timer())
+                {
                     closer.Interval = 200;
                     closer.Tick += delegate { foreach (Form f in Application.OpenForms) { f.Close(); break; } };
                     closer.Start();
-                    try
-                    {
-                        LicenseException refused = Assert.Throws<LicenseException>(() => KWF1LicenseProvider.CheckLicense(typeof(Button), null));
-                        Assert.Contains("evaluation", refused.Message);
-                    }
-                    finally
-                    {
-                        closer.Dispose();
-                    }
+                    LicenseException refused = Assert.Throws<LicenseException>(() => KWF1LicenseProvider.CheckLicense(typeof(Button), null));
+                    Assert.Contains("evaluation", refused.Message);
                 }
-                finally
-                {
-                    if (saved == null) key.DeleteValue("FirstUseDate", false);
-                    else key.SetValue("FirstUseDate", saved);
-                }
+            }
+            finally
+            {
+                FirstUse(saved);
             }
         }
 
