@@ -9,7 +9,7 @@ namespace SYSALIN.Controls.Common
 	}
 
 	/// <summary>
-	/// Custom is 999, apart from the preset render types 0 to 3.
+	/// Custom is 999, apart from the preset render types 0 to 6.
 	/// </summary>
 	public enum EnRenderType
 	{
@@ -17,6 +17,9 @@ namespace SYSALIN.Controls.Common
 		Office2010 = 1,
 		Office2010Light = 2,
 		Metro = 3,
+		Office2003 = 4,
+		Default = 5,
+		Standard = 6,
 		Custom = 999,
 	}
 }

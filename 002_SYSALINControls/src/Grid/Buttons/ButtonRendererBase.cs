@@ -2,7 +2,6 @@ using System.Drawing;
 using System.ComponentModel;
 using System.Drawing.Drawing2D;
 using System.Drawing.Text;
-using SYSALIN.Controls.Grid.Designer;
 using SYSALIN.Controls.Grid.Util;
 
 namespace SYSALIN.Controls.Grid.Buttons

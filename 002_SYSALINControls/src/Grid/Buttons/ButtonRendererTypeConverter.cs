@@ -1,7 +1,6 @@
 using System;
 using System.ComponentModel;
 using System.Globalization;
-using SYSALIN.Controls.Grid.Designer;
 
 namespace SYSALIN.Controls.Grid.Buttons
 {

@@ -22,6 +22,7 @@ namespace SYSALIN.Controls.Grid.Buttons
         public enum State
         {
             None,
+            Normal = None,
             Hover,
             HoverSplit,
             Pressed

@@ -6,7 +6,6 @@ using SYSALIN.Controls.Common;
 using System.ComponentModel;
 using SYSALIN.Controls.Grid.Events;
 using System.Drawing;
-using SYSALIN.Controls.Grid.Controls;
 using SYSALIN.Controls.Grid.Render;
 using SYSALIN.Controls.Grid.Buttons;
 

@@ -4,7 +4,6 @@ using SYSALIN.Controls.Grid.Buttons;
 using SYSALIN.Controls.Grid.Data;
 using SYSALIN.Controls.Grid.Editor;
 using SYSALIN.Controls.Grid.Events;
-using SYSALIN.Controls.Grid.Filters;
 using System.Windows.Forms;
 
 namespace SYSALIN.Controls.Grid.Columns

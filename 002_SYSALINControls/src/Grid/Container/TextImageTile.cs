@@ -1,6 +1,5 @@
 using System.Windows.Forms;
 using System.Drawing;
-using SYSALIN.Controls.Grid.Drawing.HTML;
 using System.ComponentModel;
 using System.Drawing.Design;
 

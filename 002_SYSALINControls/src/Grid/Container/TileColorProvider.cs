@@ -73,6 +73,22 @@ namespace SYSALIN.Controls.Grid.Container {
                     pair.Color1 = Color.FromArgb(80, 70, 166);
                     pair.Color2 = Color.FromArgb(100, 87, 185);
                     break;
+                case EnTileColor.OrangeGradient:
+                    pair.Color1 = Color.FromArgb(192, 64, 0);
+                    pair.Color2 = Color.FromArgb(255, 128, 0);
+                    break;
+                case EnTileColor.Black:
+                    pair.Color1 = Color.FromArgb(16, 16, 16);
+                    pair.Color2 = Color.FromArgb(48, 48, 48);
+                    break;
+                case EnTileColor.Burgundy:
+                    pair.Color1 = Color.FromArgb(112, 16, 40);
+                    pair.Color2 = Color.FromArgb(140, 28, 56);
+                    break;
+                case EnTileColor.Gold:
+                    pair.Color1 = Color.FromArgb(184, 134, 11);
+                    pair.Color2 = Color.FromArgb(218, 165, 32);
+                    break;
             }
             return pair;
         }

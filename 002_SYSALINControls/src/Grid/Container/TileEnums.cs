@@ -23,5 +23,9 @@ namespace SYSALIN.Controls.Grid.Container
 		Violet = 6,
 		Purple = 7,
 		Custom = 8,
+		OrangeGradient = 9,
+		Black = 10,
+		Burgundy = 11,
+		Gold = 12,
 	}
 }

@@ -1,9 +1,7 @@
 using System.Drawing;
 using System;
 using SYSALIN.Controls.Grid.Render;
-using SYSALIN.Controls.Grid.Manager;
 using System.Windows.Forms;
-using SYSALIN.Controls.Grid.Headers;
 using System.ComponentModel;
 
 namespace SYSALIN.Controls.Grid.Data

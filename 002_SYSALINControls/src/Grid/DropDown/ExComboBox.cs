@@ -4,8 +4,8 @@ using SYSALIN.Controls.Grid.Text;
 using SYSALIN.Controls.Grid.Util;
 using System.Drawing;
 using SYSALIN.Controls.Grid.Buttons;
-using SYSALIN.Controls.Grid.DropDown.List;
 using SYSALIN.Controls.Common;
+using SYSALIN.Controls.Grid.Render;
 
 namespace SYSALIN.Controls.Grid.DropDown {
     /// <summary>

@@ -2,6 +2,7 @@ using System.ComponentModel;
 using System.Windows.Forms;
 using System.Collections.Generic;
 using System.Drawing;
+using SYSALIN.Controls.Grid.Data;
 
 namespace SYSALIN.Controls.Grid.Editor
 {

@@ -22,7 +22,7 @@ namespace SYSALIN.Controls.Grid.Export
         public void ExportFile(TreeListView tree, string filePath, string sheetName)
         {
             currentWorkBook = new HSSFWorkbook();
-            HSSFSheet sheet = currentWorkBook.CreateSheet(sheetName);
+            HSSFSheet sheet = (HSSFSheet)currentWorkBook.CreateSheet(sheetName);
             SetColumnWidths(tree.Columns.SortedColumns, sheet);
             if(this.ShowColumnHeaders)
             {
@@ -63,9 +63,9 @@ namespace SYSALIN.Controls.Grid.Export
 
         private void ColumnsToExcel(TreeListColumn[] columns, HSSFSheet sheet)
         {
+            var row = sheet.CreateRow(0);
             foreach (TreeListColumn column in columns)
             {
-                var row = sheet.CreateRow(0);
                 var cell = row.CreateCell(column.VisibleIndex);
                 cell.SetCellValue(column.Text);
             }
@@ -114,11 +114,11 @@ namespace SYSALIN.Controls.Grid.Export
 
         private static void AddCellsForRow(TreeListView tree, HSSFSheet sheet, int indexRow, int offSetRow, TreeListRow row)
         {
+            var currRow = sheet.CreateRow(indexRow + offSetRow);
             foreach (TreeListColumn column in tree.Columns.SortedColumns)
             {
-                var currRow = sheet.CreateRow(indexRow + offSetRow);
                 var cell = currRow.CreateCell(column.VisibleIndex);
-                object value = row.GetCell(column.VisibleIndex).Value;
+                object value = row.GetCell(column).Value;
                 string cellValue = value == null ? "" : value.ToString();
                 cell.SetCellValue(cellValue);
             }

@@ -6,9 +6,6 @@ using System.Windows.Forms;
 using SYSALIN.Controls.Grid.ScrollBar;
 using SYSALIN.Controls.Grid.Summary;
 using SYSALIN.Controls.Grid.Properties;
-using SYSALIN.Controls.Grid.Sorting;
-using SYSALIN.Controls.Grid.Parsing;
-using SYSALIN.Controls.Grid.Filters;
 
 namespace SYSALIN.Controls.Grid.Render
 {

@@ -5,7 +5,6 @@ using System.Drawing.Drawing2D;
 using System.Windows.Forms;
 using SYSALIN.Controls.Grid.Data;
 using SYSALIN.Controls.Grid.Properties;
-using SYSALIN.Controls.Grid.Formatting;
 using SYSALIN.Controls.Grid.Util;
 using SYSALIN.Controls.Grid.Summary;
 

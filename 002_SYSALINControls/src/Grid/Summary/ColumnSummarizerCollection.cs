@@ -1,7 +1,6 @@
 using System.Collections.Generic;
 using SYSALIN.Controls.Grid.Data;
 using SYSALIN.Controls.Grid.Columns;
-using SYSALIN.Controls.Grid.Styles;
 
 namespace SYSALIN.Controls.Grid.Summary
 {

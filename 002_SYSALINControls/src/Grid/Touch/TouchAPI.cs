@@ -8,19 +8,6 @@ namespace SYSALIN.Controls.Grid.Touch
 
     #endregion
 
-    //
-    // Defines the gesture types used for Gesture.eid field
-    public enum GestureType
-    {
-        None = 0,
-        Begin = 1,
-        End = 2,
-        Zoom = 3,
-        Pan = 4,
-        Rotate = 5,
-        TwoInfinite = 6,
-        PressAndTap = 7
-    }
     /// <summary>
     /// Gesture Information structure
     /// </summary>
