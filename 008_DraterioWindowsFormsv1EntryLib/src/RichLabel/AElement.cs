@@ -26,8 +26,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
         public AElement()
 		{
             //Create Cursors
-            IntPtr _hCur = NativeWin32.LoadCursor(IntPtr.Zero, NativeWin32.IDC_HAND);
-            PHandCursor = new Cursor(_hCur);
+            PHandCursor = Cursors.Hand;
 		}
 
         //-------------------------------------

@@ -692,13 +692,13 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
       // BtnOk
       // 
       this.BtnOk.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Right)));
-      this.BtnOk.DialogResult = System.Windows.Forms.DialogResult.OK;
       this.BtnOk.Location = new System.Drawing.Point(273, 285);
       this.BtnOk.Name = "BtnOk";
       this.BtnOk.Size = new System.Drawing.Size(75, 23);
       this.BtnOk.TabIndex = 3;
       this.BtnOk.Text = "Ok";
       this.BtnOk.UseVisualStyleBackColor = true;
+      this.BtnOk.Click += new System.EventHandler(this.btnOK_Click);
       // 
       // FrmELRichLabelTextEditor
       // 

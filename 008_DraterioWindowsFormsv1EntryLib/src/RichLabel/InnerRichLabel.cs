@@ -352,8 +352,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
             {
                 // Finds where this control's origin sits in the parent's client coordinates, so
                 // the parent can paint its own background and foreground at the matching offset.
-                POINT p = new POINT(0, 0);
-                MapWindowPoints(Handle, Parent.Handle, p, 1);
+                Point pt = Parent.PointToClient(PointToScreen(Point.Empty));
+                POINT p = new POINT(pt.X, pt.Y);
                 MyRectangle.Offset(p.x, p.y);
                 PaintEventArgs pea = new PaintEventArgs(MyGraphics, MyRectangle);
                 // The state is saved and restored around each parent call so the negative
