@@ -1038,9 +1038,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		private void buttonNone_Click(object sender, EventArgs e)
 		{
-			// The parent must be an ELCalendar here; when its NullType is Today, None behaves like
+			// The parent must be an ELCalendar here; when its NullType is NoNulls, None behaves like
 			// Today.
-			if(((ELCalendar)this.Parent).NullType == NullTypes.Today)
+			if(((ELCalendar)this.Parent).NullType == NullTypes.NoNulls)
 			{
 				buttonToday_Click(sender, e);
 				return;

@@ -572,7 +572,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					{
 						MyCalendarControl.Value = null;
 					}
-					else if (this.PNullType == NullTypes.AllowNull)
+					else if (this.PNullType == NullTypes.AllowDBNull)
 					{
 						MyCalendarControl.Value = DBNull.Value;
 					}

@@ -2143,7 +2143,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			Rectangle TempRectangle = MyEditBoxRectangle;
 			// Room for the item image is reserved only when there is an ImageList and TextAndImage
 			// is chosen. Otherwise MyImageRectangle is empty, and OnPaint skips the image.
-			if(MyListBox.ImageList != null && PComboDisplayType == Common.DisplayTypes.TextAndImage)
+			if(MyListBox.ImageList != null && PComboDisplayType == DisplayTypes.TextAndImage)
 			{
 				if(RightToLeft == RightToLeft.Yes)
 				{
@@ -2229,7 +2229,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				// The plain text path covers TextOnly, Standard lists and missing images. The
 				// bitmap path below is reached only for Checked lists with images, where each
 				// checked item gets its own image.
-				if(ComboDisplayType == Common.DisplayTypes.TextOnly || (this.ComboBoxType == ListBoxTypes.Standard && ComboDisplayType == DisplayTypes.TextAndImage) || MyListBox.ImageList == null)
+				if(ComboDisplayType == DisplayTypes.Text || (this.ComboBoxType == ListBoxTypes.Standard && ComboDisplayType == DisplayTypes.TextAndImage) || MyListBox.ImageList == null)
 				{
 					string DisplayMember = "";
 					if(MyListBox.ListBoxType == ListBoxTypes.Standard)
@@ -2349,7 +2349,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		{
 			// The text box height grows to the image height when images are shown, so a 16-pixel
 			// icon is not clipped by an 8-point font.
-			if(MyListBox.ImageList == null || PComboDisplayType == Common.DisplayTypes.TextOnly)
+			if(MyListBox.ImageList == null || PComboDisplayType == DisplayTypes.Text)
 				return MyTextBox.Font.Height;
 			else
 			{

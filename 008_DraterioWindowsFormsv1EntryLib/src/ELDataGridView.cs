@@ -218,9 +218,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             {
                 // BeginInit and EndInit bracket deserialization so that the grid receives the
                 // property changes as one batch.
-                this.BeginInit();
+                ((ISupportInitialize)this).BeginInit();
                 Common.XmlSerializer.DeSerializeObjectFromXML(this, (XmlElement)NodeSet[0]);
-                this.EndInit();
+                ((ISupportInitialize)this).EndInit();
             }
         }
         #endregion
@@ -434,9 +434,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
         {
             base.OnPaint(e);
 
-            // The flat border is replaced only in non-Default styles with FixedSingle borders;
+            // The flat border is replaced only in non-Standard styles with FixedSingle borders;
             // other BorderStyle values keep the grid's own border.
-            if ((PVisualStyle != DataGridViewVisualStyles.Default) && (BorderStyle == BorderStyle.FixedSingle))
+            if ((PVisualStyle != DataGridViewVisualStyles.Standard) && (BorderStyle == BorderStyle.FixedSingle))
             {
                 Pen p = new Pen(PBorderColor);
 
@@ -465,7 +465,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
         protected override void PaintBackground(Graphics graphics, Rectangle clipBounds, Rectangle gridBounds)
         {
-            if (PVisualStyle != DataGridViewVisualStyles.Default)
+            if (PVisualStyle != DataGridViewVisualStyles.Standard)
             {
                 // Background style is painted first and the background image over it; both fill
                 // only gridBounds.
@@ -480,7 +480,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
         protected override void OnCellPainting(DataGridViewCellPaintingEventArgs e)
         {
-            if (PVisualStyle != DataGridViewVisualStyles.Default)
+            if (PVisualStyle != DataGridViewVisualStyles.Standard)
             {
                 // Row-header cells (column -1) are custom-drawn only while row headers are
                 // visible; every column-header cell (row -1) is custom-drawn, including the
@@ -571,7 +571,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
                     }
                     else
                     {
-                        // pStyle is set only in Custom style; Default never gets here because the
+                        // pStyle is set only in Custom style; Standard never gets here because the
                         // outer check excludes it, so this branch never sees a null pStyle.
                         pStyle.Paint(e.Graphics, e.CellBounds);
                     }
@@ -792,9 +792,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             XmlDocument MyXmlDocument = new XmlDocument();
             MyXmlDocument.LoadXml(styleXml);
 
-            this.BeginInit();
+            ((ISupportInitialize)this).BeginInit();
             Common.XmlSerializer.DeSerializeObjectFromXML(this, MyXmlDocument);
-            this.EndInit();
+            ((ISupportInitialize)this).EndInit();
 
             transaction.Commit();
         }
@@ -812,9 +812,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
             if (frm.ShowDialog() == DialogResult.Cancel)
             {
-                this.BeginInit();
+                ((ISupportInitialize)this).BeginInit();
                 Common.XmlSerializer.DeSerializeObjectFromXML(this, MyXmlDocument);
-                this.EndInit();
+                ((ISupportInitialize)this).EndInit();
             }
             else
             {
@@ -846,9 +846,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
                 MyXmlDocument.XmlResolver = null;
                 MyXmlDocument.Load(ofd.FileName);
 
-                this.BeginInit();
+                ((ISupportInitialize)this).BeginInit();
                 Common.XmlSerializer.DeSerializeObjectFromXML(this, MyXmlDocument);
-                this.EndInit();
+                ((ISupportInitialize)this).EndInit();
 
                 transaction.Commit();
             }

@@ -61,7 +61,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			// The selection style needs this control as its parent. Line 236 sets it again
 			// whenever the style object is replaced.
 			MyInnerListBox.ItemSelectionStyle.Parent = this;
-			MyInnerListBox.BorderStyle = BorderStyle.None;
+			MyInnerListBox.BorderStyle = System.Windows.Forms.BorderStyle.None;
 			// Starts with empty bounds. PositionListBox gives the real rectangle on the first size
 			// change or background paint.
 			MyInnerListBox.Bounds = Rectangle.Empty;
@@ -266,7 +266,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				MyInnerListBox.ItemSelectionStyle = value;
 				// The replacement style object has no link to this control until its Parent is set
 				// here. The Refresh then redraws with the new style.
-				MyInnerListBox.ItemSelectionStyle.Parent = (Control)this;
+				MyInnerListBox.ItemSelectionStyle.Parent = this;
 				this.Refresh();
 			}
 		}

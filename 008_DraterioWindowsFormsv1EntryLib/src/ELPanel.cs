@@ -549,10 +549,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				switch(PVisualStyle)
 				{
 					case ControlVisualStyles.Office2007 :
-						PBackgroundStyle.PaintOffice2007Background(e.Graphics,MyRectangle,POffice2007Scheme,Office2007BackgroundItem.ControlBackground);
+						PBackgroundStyle.PaintOffice2007Background(e.Graphics,MyRectangle,POffice2007Scheme,Office2007BackgroundItem.ControlBackground,ControlStates.Normal);
 						break;
 					case ControlVisualStyles.Office2003 :
-						PBackgroundStyle.PaintOffice2003(e.Graphics,MyRectangle,POffice2003Scheme);
+						PBackgroundStyle.PaintOffice2003(e.Graphics,MyRectangle,POffice2003Scheme,ControlStates.Normal);
 						break;
 					case ControlVisualStyles.Standard :
 						PBackgroundStyle.Paint(e.Graphics,MyRectangle);

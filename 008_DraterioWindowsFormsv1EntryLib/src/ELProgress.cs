@@ -580,7 +580,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
                     }
 
                     string MyPercString = string.Empty;
-                    if (PBarStyle.PercentageAlignment == HorizontalAlignment.Left)
+                    if (PBarStyle.PercentageAlignment == LeftRightAlignment.Left)
                     {
                         MyPercString = "% " + MyPercentage.ToString();
                     }

@@ -20,7 +20,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 	/// </summary>
 	[ToolboxItem(true)]
 	[DefaultBindingProperty("Value")]
-	[LicenseProvider(typeof(DORTENOR1LicenseProvider))]
+	[LicenseProvider(typeof(KWF1LicenseProvider))]
 	[Designer(typeof(ELRadioButtonDesigner))]
 	[ToolboxBitmap(typeof(ELRadioButton), "ELRadioButton.ico")]
 	public class ELRadioButton : ELButtonBase
@@ -66,12 +66,12 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		/// </summary>
 		public ELRadioButton()
 		{
-			//If the calling Assembly is a different assembly then DORTENOR1LibSA then make licensing Checks
+			//If the calling Assembly is a different assembly then this library then make licensing Checks
 			if (Assembly.GetCallingAssembly() != typeof(ELRadioButton).Assembly)
 			{
 				// The license check runs only when the constructor is called from another
 				// assembly. Instances created inside this assembly skip it.
-				DORTENOR1LicenseProvider.CheckLicense(typeof(ELRadioButton), this);
+				KWF1LicenseProvider.CheckLicense(typeof(ELRadioButton), this);
 			}
 
 			SetStyle(ControlStyles.DoubleBuffer, true);

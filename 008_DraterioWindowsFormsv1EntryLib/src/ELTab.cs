@@ -1852,7 +1852,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             MySize.Width += (DEF_TAB_OUTER_MARGIN * 2) + 1;
             // Plain-border shapes get three margins of extra height (9 pixels); Office and Chrome
             // get padding plus one (3 pixels).
-            if (PTabCaptionStyle.BorderStyle == TabCaptionBorderStyles.Square || 
+            if (PTabCaptionStyle.BorderStyle == TabCaptionBorderStyles.Rectangle || 
                 PTabCaptionStyle.BorderStyle == TabCaptionBorderStyles.Round || 
                 PTabCaptionStyle.BorderStyle == TabCaptionBorderStyles.Chamfer)
                 MySize.Height += (DEF_TAB_OUTER_MARGIN * 3);

@@ -360,12 +360,5 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 	#region Sub Classes
 
-	#region ELTabButtonStateStyleConverter Class
-
-	internal class ELTabButtonStateStyleConverter : System.ComponentModel.ExpandableObjectConverter
-	{ }
-
-	#endregion ELTabButtonStateStyleConverter Class
-
 	#endregion Sub Classes
 }

@@ -287,14 +287,12 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		#region New
 
 		/// <summary>
-		/// Draws one button. The System style draws nothing here.
+		/// Draws one button.
 		/// </summary>
 		internal void DrawButton(System.Drawing.Graphics MyGraphics, Rectangle MyRectangle, ControlStates MyControlState, TabVisualStyles MyVisualStyle, ELTabButtonTypes MyButtonType, TabAlignment MyTabAlignment)
 		{
 			switch (MyVisualStyle)
 			{
-				case TabVisualStyles.System:
-					break;
 				case TabVisualStyles.Custom:
 				case TabVisualStyles.Office2003:
 				case TabVisualStyles.Office2007:

@@ -43,7 +43,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib {
         /// <summary>
         /// Drawn by the KScrollBar control in the ToolBar style, regardless of the setting of the VisualStyle Property.
         /// </summary>
-        ToolBar
+        ToolBar,
+        /// <summary>
+        /// The default style, the same as Custom.
+        /// </summary>
+        Default = Custom
     }
 
     /// <summary>
@@ -388,7 +392,12 @@ namespace Draterio.Windows.Forms.v1.EntryLib {
         /// <summary>
         /// When multipe items are selected, a combobox is displayed. When a single item is selected or no items are selected, a checkbox is displayed.
         /// </summary>
-        Checked
+        Checked,
+        /// <summary>
+        /// Other names of Checked.
+        /// </summary>
+        CheckBox = Checked,
+        ListBoxCheckStyle = Checked
     };
 
     /// <summary>
@@ -478,7 +487,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib {
         /// <summary>
         /// The progress is displayed in circles.
         /// </summary>
-        Circle
+        Circle,
+        /// <summary>
+        /// An endless busy indicator: the same as Circle, which shows the animation when Animate is set.
+        /// </summary>
+        Marquee = Circle
     }
 
     /// <summary>
@@ -561,7 +574,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib {
         /// <summary>
         /// This option rounds the edges like the Chamfer Border Style, only instead of rounding all four corners, the top-right corner of the Selected Tab and Mouse Over Tab is not rounded.
         /// </summary>
-        Chrome
+        Chrome,
+        /// <summary>
+        /// Another name of Round.
+        /// </summary>
+        Rounded = Round
     }
 
     /// <summary>

@@ -7,7 +7,6 @@ namespace Draterio.Windows.Forms.v1.EntryLib.Design
     using System.ComponentModel.Design;
     using Draterio.Windows.Forms.v1.EntryLib;
     using Draterio.Windows.Forms.v1.Common;
-    using System.Windows.Forms.Design.Editors;
     using Draterio.Windows.Forms.v1.EntryLib.Properties;
     using Draterio.Windows.Forms.v1.EntryLib.Design;
     using Draterio.Windows.Forms.v1.Common.Design;

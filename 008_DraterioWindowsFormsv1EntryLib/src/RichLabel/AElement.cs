@@ -71,7 +71,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 
                 // An explicit colour wins. Otherwise the style's ForeColor is used, and failing
                 // that SystemColors.Highlight.
-                if (this.PForeColor == Color.Empty)
+                if (this._foreColor == Color.Empty)
                 {
                     ELRichLabelElementStyle _aStyle = GetStyle();
                     if (_aStyle != null && _aStyle.ForeColor != Color.Empty)
@@ -85,7 +85,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
                 }
                 else
                 {
-                    _result = PForeColor;
+                    _result = _foreColor;
                 }
 
                 return _result;

@@ -223,11 +223,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel {
 		public Draterio.Windows.Forms.v1.EntryLib.RichLabel.ElementAlignment VAlign {
 			get {
 				ElementAlignment retVal = _valign;
-				if (retVal == ElementAlignment.Undefined) {
-					// An Undefined alignment comes from the nearest ancestor that defines one.
+				if (retVal == ElementAlignment.None) {
+					// An unset (None) alignment comes from the nearest ancestor that defines one.
 					// Tables are skipped, so a cell inherits from outside the table. The cast
 					// assumes every ancestor is a BaseElement.
-					for (BaseElement parent = (BaseElement)this.Parent; parent != null && retVal == ElementAlignment.Undefined; parent = (BaseElement)parent.Parent) {
+					for (BaseElement parent = (BaseElement)this.Parent; parent != null && retVal == ElementAlignment.None; parent = (BaseElement)parent.Parent) {
 						if (!(parent is TableElement)) {
 							retVal = parent.VAlign;
 						}
@@ -247,8 +247,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel {
 		public Draterio.Windows.Forms.v1.EntryLib.RichLabel.ElementAlignment HAlign {
 			get {
 				ElementAlignment retVal = _halign;
-				if (retVal == ElementAlignment.Undefined) {
-					for (BaseElement parent = (BaseElement)this.Parent; parent != null && retVal == ElementAlignment.Undefined; parent = (BaseElement)parent.Parent) {
+				if (retVal == ElementAlignment.None) {
+					for (BaseElement parent = (BaseElement)this.Parent; parent != null && retVal == ElementAlignment.None; parent = (BaseElement)parent.Parent) {
 						if (!(parent is TableElement)) {
 							retVal = parent.HAlign;
 						}

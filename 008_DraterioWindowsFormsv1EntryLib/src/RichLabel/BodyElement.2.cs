@@ -28,7 +28,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
         {
             // Width is a percentage, and 1f here means the full host width.
             this.SizingMode = SizingMode.Percent;
-            PWidthAttribute = 1f;
+            _widthAttribute = 1f;
             BackColor = Color.White;
             Padding.Top = 4;
             Padding.Left = 4;
