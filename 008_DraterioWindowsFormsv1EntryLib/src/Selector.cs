@@ -264,11 +264,17 @@ namespace Draterio.Windows.Forms.v1.EntryLib
         private static extern bool ShowWindow(IntPtr hWnd, int nCmdShow);
         internal void ShowNA()
         {
+            // ShowWithoutActivation shows the window without activating it, so the owner keeps
+            // keyboard focus.
+            this.Show();
             // Capturing the mouse lets the form keep receiving moves and the mouse-up when the
             // pointer is outside its bounds, which drives auto-scroll.
             this.Capture = true;
-            // SW_SHOWNA shows the window without activating it, so the owner keeps keyboard focus.
-            ShowWindow(this.Handle, SW_SHOWNA);
+        }
+
+        protected override bool ShowWithoutActivation
+        {
+            get { return true; }
         }
 
     }
