@@ -10,6 +10,7 @@ using System.Drawing.Drawing2D;
 using System.Drawing.Design;
 using ContentAlignment = System.Drawing.ContentAlignment;
 using Draterio.Windows.Forms.v1.Common;
+using BorderStyle = Draterio.Windows.Forms.v1.Common.BorderStyle;
 using Draterio.Windows.Forms.v1.EntryLib.Design;
 
 #endregion

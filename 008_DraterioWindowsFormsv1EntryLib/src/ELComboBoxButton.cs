@@ -5,6 +5,7 @@ using System.Drawing.Design;
 using System.Windows.Forms;
 
 using Draterio.Windows.Forms.v1.Common;
+using BorderStyle = Draterio.Windows.Forms.v1.Common.BorderStyle;
 
 namespace Draterio.Windows.Forms.v1.EntryLib
 {

@@ -7,6 +7,7 @@ using System.ComponentModel.Design;
 using System.Drawing.Design;
 using System.Drawing.Drawing2D;
 using Draterio.Windows.Forms.v1.Common;
+using BorderStyle = Draterio.Windows.Forms.v1.Common.BorderStyle;
 using Draterio.Windows.Forms.v1.EntryLib.Design;
 using System.Reflection;
 

@@ -193,7 +193,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.Design
             Panel P = (Panel)this.Control;
             // A dashed outline is drawn only when the panel has no border, so it stays visible on
             // the design surface.
-            if (P.BorderStyle == BorderStyle.None)
+            if (P.BorderStyle == System.Windows.Forms.BorderStyle.None)
             {
                 //REM: Just to better see the control in design time
                 Pen PenBorder = new Pen(SystemColors.ControlDark);
