@@ -5,6 +5,7 @@ using System.Windows.Forms;
 using System.Drawing.Drawing2D;
 using Draterio.Windows.Forms.v1.EntryLib.Design;
 using Draterio.Windows.Forms.v1.Common;
+using BorderStyle = Draterio.Windows.Forms.v1.Common.BorderStyle;
 
 namespace Draterio.Windows.Forms.v1.EntryLib
 {
@@ -287,14 +288,12 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		#region New
 
 		/// <summary>
-		/// Draws one button. The System style draws nothing here.
+		/// Draws one button.
 		/// </summary>
 		internal void DrawButton(System.Drawing.Graphics MyGraphics, Rectangle MyRectangle, ControlStates MyControlState, TabVisualStyles MyVisualStyle, ELTabButtonTypes MyButtonType, TabAlignment MyTabAlignment)
 		{
 			switch (MyVisualStyle)
 			{
-				case TabVisualStyles.System:
-					break;
 				case TabVisualStyles.Custom:
 				case TabVisualStyles.Office2003:
 				case TabVisualStyles.Office2007:
