@@ -2,13 +2,6 @@ Imports System.IO
 Imports System.Windows.Forms
 Imports ExceptionHandlerLibrary
 Imports Infralution.Licensing
-Imports VelriTo.ApplicationCommon
-Imports VelriTo.CustomMsgBoxForm
-Imports VelriTo.DataNavigator
-Imports VelriTo.LicenseData
-Imports VelriTo.modDatabaseTasks
-Imports VelriTo.modUtility
-Imports VelriTo.SettingsManager
 
 Public Class AppMgr
 

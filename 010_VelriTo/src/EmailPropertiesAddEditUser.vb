@@ -1,4 +1,3 @@
-Imports TrackerFrameworkLibrary.Data
 Imports Draterio.Windows.Forms.v1.ListLib
 Public Class EmailPropertiesAddEditUser
 

@@ -1,11 +1,8 @@
 Imports NDde.Client
 Imports Bytescout.Document
 Imports VistaDB
-Imports VistaDB.Engine
 Imports VistaDB.DDA
 Imports Draterio.Windows.Forms.v1.ListLib
-Imports VelriTo.UpdateDocumentEventArgs
-Imports VelriTo.DataClasses
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class FileProperties

@@ -1,5 +1,4 @@
 Imports Draterio.Windows.Forms.v1.EntryLib
-Imports Draterio.Windows.Forms.v1.Images
 Imports System.Data.SqlClient
 Imports Draterio.Windows.Forms.v1.Common
 Imports Draterio.Windows.Forms.v1.NavigationLib

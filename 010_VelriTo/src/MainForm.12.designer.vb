@@ -1,6 +1,4 @@
 Imports Draterio.Windows.Forms.v1.Common
-Imports Draterio.Windows.Forms.v1.EditorLib
-Imports Draterio.Windows.Forms.v1.NavigatorLib
 Imports VistaDB.Provider
 
 

@@ -1,8 +1,5 @@
-Imports Draterio.Windows.Forms.EntryLib.V2
 Imports System.Data.SqlClient
-Imports VelriTo.ToolbarAlert
 Imports System.Windows.Forms.DragEventArgs
-Imports VelriTo.DataGridStyles
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
 Imports System.Drawing.Printing

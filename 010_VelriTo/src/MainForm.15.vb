@@ -2,11 +2,9 @@ Imports System.IO
 Imports System.Data
 Imports System.Windows.Forms
 Imports System.Collections
-Imports Draterio.Windows.Forms.Navigation
 Imports Microsoft.Win32
 Imports Bytescout.Document
 Imports VistaDB
-Imports VistaDB.Engine
 
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form

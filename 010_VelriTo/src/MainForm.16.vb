@@ -1,8 +1,5 @@
-Imports VelriTo.MyDataGridView
-Imports PDFLibNet
 Imports System.Security.Cryptography
 Imports System.IO
-Imports VelriTo.General
 Imports VB = Microsoft.VisualBasic
 
 Partial Public Class MainForm

@@ -1,9 +1,4 @@
 Imports Draterio.Windows.Forms.v1
-Imports Draterio.Security.v1
-Imports Draterio.Windows.Forms.ListBox.v1
-Imports Draterio.Windows.Forms.MassEntry.v2
-Imports Draterio.Windows.Forms.Navigator.v1
-Imports Draterio.IO.v1
 
 Imports System.Drawing.Printing
 Imports System.Runtime.InteropServices

@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Data.SqlClient
 Imports System.Windows.Forms.ListViewItem
-Imports ams.Dal
 Imports AxAcroPDFLib
 Imports System.IO.Path
 Imports System.Drawing.Imaging
@@ -13,10 +12,6 @@ Imports System.Data.OleDb
 Imports System.ComponentModel
 Imports VistaDB
 Imports ExceptionHandlerLibrary
-Imports cpw
-Imports VelriTo.SessionTask
-Imports OutlookData
-Imports MyGeneration.dOOdads
 
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form

@@ -1,9 +1,7 @@
 Option Strict On
 Option Explicit On
 Imports Draterio.Windows.Forms.v1
-Imports Draterio.Windows.Forms.v1.Common.Win32Api
 Imports System.IO
-Imports VelriTo.DocumentsDataSet
 Imports System.Windows.Forms
 Imports System.Text
 Imports Draterio.Windows.Forms.v1.EntryLib

@@ -1,13 +1,10 @@
 Imports System.Data.SqlClient
 Imports System.IO
 Imports VistaDB
-Imports VistaDB.Engine
-Imports VistaDB.DBEngine
 Imports VistaDB.Diagnostic
 Imports Bytescout.Document
 Imports VistaDB.Provider
 Imports System.Data.SqlClient.SqlConnection
-Imports WindowsClient.Win7Integration.JumpLists.NET20
 
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form

@@ -5,8 +5,6 @@ Imports Microsoft.Win32
 Imports System.Runtime.InteropServices
 Imports VistaDB
 Imports Bytescout.Document
-Imports OutlookData
-Imports BinaryFileInfo = OutlookData.BinaryFileInfo
 Imports ExceptionHandlerLibrary
 
 Partial Public Class MainForm

@@ -6,7 +6,6 @@ Imports Draterio.Windows.Forms.v1.Common
 Imports Draterio.Windows.Forms.v1.EntryLib
 Imports Draterio.Windows.Forms.v1.NavigationLib
 Imports Draterio.Windows.Forms.v1.ListLib
-Imports DynamicDotNetTWAIN
 Imports System.Data.Common
 Imports VistaDB
 Imports ExceptionHandlerLibrary

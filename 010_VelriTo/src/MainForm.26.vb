@@ -6,7 +6,6 @@ Imports System.IO
 Imports System.Xml.XPath
 Imports VistaDB
 Imports VistaDB.DDA
-Imports VistaDB.Core
 Imports System.ComponentModel
 Imports System.Drawing.Printing
 

@@ -1,4 +1,3 @@
-Imports DynamicDotNetTWAIN
 Imports System.Drawing.Drawing2D
 Imports SYSALIN.Controls.Grid
 

@@ -1,5 +1,4 @@
 Imports System
-Imports VelriTo.Base
 Imports System.IO
 Imports System.Security.Cryptography
 Imports System.Windows.Forms

@@ -7,13 +7,9 @@ Imports vb = Microsoft.VisualBasic
 Imports System.Text.RegularExpressions.Regex
 Imports System.Net.Mail
 Imports System.Net.Mime
-Imports DynamicDotNetTWAIN
 
 Imports System.Runtime.InteropServices
 Imports Windows7.DesktopIntegration
-Imports VelriTo.NDdeDocViewer
-Imports NDde.Server
-Imports afHOOKfunctions
 
 Imports Bytescout.Document
 Imports System

@@ -1,5 +1,3 @@
-Imports VelriTo.Common
-Imports VelriTo.Forms
 Imports System.Drawing
 Imports System.IO
 Imports System.Data
@@ -10,13 +8,10 @@ Imports System
 Imports System.Collections
 Imports System.Runtime.InteropServices
 Imports System.Environment
-Imports VelriTo.CustomComparers
 Imports Microsoft.Win32
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Printing
-Imports VelriTo.Classes
 
-Imports VelriTo.EmailColumnHandler
 
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form

@@ -1,10 +1,6 @@
 Imports System.IO
 Imports System.Data
-Imports Syncfusion.Windows.Forms.Grid
-Imports sdfImageLib
-Imports Syncfusion.Windows.Forms.Tools
 Imports SYSALIN.Controls.Grid
-Imports Wave.Native.SHFILEINFO
 Imports Bytescout.Document
 
 Partial Public Class MainForm

@@ -4,8 +4,6 @@ Imports Draterio.Windows.Forms.v1.EntryLib
 Imports System.Security.Permissions
 Imports System.IO
 Imports winForms = System.Windows.Forms
-Imports clsUtility.clsSQLDatabaseUtility
-Imports VistaDBStoredProcsNS
 Imports System.Drawing
 Imports System.Windows.Forms
 Imports ExceptionHandlerLibrary

@@ -1,13 +1,10 @@
 Imports System.Windows.Forms.TreeNode
 Imports NDde.Client
-Imports NDde.Server
 Imports System.Net.Mail
 Imports System.Text.RegularExpressions
 Imports Bytescout.Document
-Imports VelriTo.modSearchFunctions
 Imports Infralution.Licensing
 Imports VelriTo.modCommon
-Imports Draterio.Windows.Forms.v1.Common.Utility
 Imports Draterio.Windows.Forms.v1.NavigationLib
 Imports Draterio.Windows.Forms.v1.ListLib
 Imports System.Xml.XPath

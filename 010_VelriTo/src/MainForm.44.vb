@@ -8,9 +8,7 @@ Imports Draterio.Windows.Forms.v1.EntryLib
 Imports Draterio.Windows.Forms.v1.Common
 Imports Draterio.Windows.Forms.v1.ListLib
 Imports Draterio.Windows.Forms.v1.NavigationLib
-Imports Draterio.Windows.Forms.v1.TS
 
-Imports Draterio.Windows.Forms.v2.EntryLib
 
 Imports VistaDB
 Imports Image24Control

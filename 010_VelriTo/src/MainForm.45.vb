@@ -5,17 +5,9 @@ Imports System.Text
 Imports System.Drawing.Imaging
 Imports System.Drawing.Printing
 Imports System.Runtime.InteropServices
-Imports VelriTo.Controls
-Imports OutlookData.Outlook
-Imports DynamicDotNetTWAIN
-Imports Image24
-Imports TWAINWorkingGroup
-Imports Images72
 Imports System.Net.Mime
-Imports Draterio.Windows.Forms.v1.Entry
 Imports Draterio.Windows.Forms.v1.ListLib
 Imports ExceptionHandlerLibrary
-Imports Draterio.SystemManagement
 Imports Bytescout.Document
 
 

@@ -1,33 +1,16 @@
-Imports VelriTo.Constants
 Imports System.Data
 Imports System.Data.SqlClient
 Imports Draterio.Windows.Forms.v1.EntryLib
-Imports VelriTo.Utility
-Imports VelriTo.ApplicationLogging
-Imports VelriTo.SQLDatabase
-Imports VelriTo.BinaryData
 Imports VistaDB.Provider
 Imports VistaDB.DDA
 Imports System.IO
 Imports Microsoft.Win32
 Imports System.Security.Permissions
 Imports System.Runtime.InteropServices
-Imports VelriTo.BinaryData.BinaryDataWrapper
-Imports VelriTo.BinaryData.OldCheckInPro
-Imports VelriTo.BinaryData.BinaryDataArchives
-Imports VelriTo.SystemData.Security
 Imports ExceptionHandlerLibrary
-Imports VelriTo.MiscFunctions
 Imports System.Drawing.Color
-Imports VelriTo.BinaryData.BinaryDataExtensions
-Imports VelriTo.FlashMessageForm
 Imports System.Text.RegularExpressions.Regex
 Imports System.Globalization.CultureInfo
-Imports VelriTo.LocalizedMessageBox
-Imports VelriTo.MiscFunctions.DocumentHandling
-Imports VelriTo.FileConversions
-Imports VelriTo.FileConstants
-Imports VelriTo.BinaryData.ErrorWrapper
 
 
 

@@ -1,10 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports mshtml
 Imports SHDocVw
-Imports VelriTo.Utilities
-Imports VelriTo.Data
 Imports WinForms = System.Windows.Forms
 
 

@@ -1,6 +1,5 @@
 Imports System.IO.Path
 Imports VistaDB
-Imports VistaDB.Engine
 Imports VistaDB.DDA
 Imports VistaDB.Provider
 Imports System.ComponentModel
@@ -14,7 +13,6 @@ Imports ExceptionHandlerLibrary
 Imports Bytescout.Document
 Imports System.Runtime.InteropServices
 Imports Infralution.Licensing
-Imports VelriTo.Enums
 Imports System.Runtime.Serialization.Formatters.Binary
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _

@@ -1,6 +1,4 @@
 Imports Dynamsoft.DotNet.TWAIN
-Imports Dynamsoft.DotNet.TWAIN.Enums
-Imports DynamicDotNetTWAIN
 Imports System.Data.SqlClient
 Imports ExceptionHandlerLibrary
 Imports Draterio.Windows.Forms.v1.EntryLib

@@ -1,9 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports VistaDB.Engine.Core
 Imports VistaDB.Diagnostic
-Imports VistaDB.Engine.Core.SQL
 Imports VistaDB.DDA
 Imports VistaDB
 Imports VistaDB.Provider

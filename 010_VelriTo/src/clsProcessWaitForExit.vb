@@ -1,7 +1,5 @@
 Imports Bytescout.Document
 Imports ExceptionHandlerLibrary
-Imports VelriTo.ApplicationCommon
-Imports VelriTo.DataNavigator
 Imports System.Data.SqlClient
 Imports System.Diagnostics.Process
 Imports System.Text
