@@ -2471,6 +2471,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				MyDropDownContainer.DropDownClosed += new EventHandler(MyDropDownContainer_DropDownClosed);
 				// The container takes the list box out of this control's Controls while it is
 				// shown. DropDownClosed adds it back.
+				// The .NET control host shows the parked list box; Mono's host leaves it hidden.
+				MyListBox.Visible = true;
 				MyDropDownContainer.ShowDropDown(MyListBox, MyListBox.Location, 255);
 				MyListBox.MyInnerListBox.Focus();
 				// MyDropDownActive is set last, after the window is up. While it is true,
@@ -2564,7 +2566,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 							MyTextBox.SelectAll();
 						}
                     
-						// See if SelectedIndex not change and Dispatch event ourself
+						// See if SelectedIndex not change and Dispatch event ourself; the list's own
+						// event was held back while the drop-down was active.
+						MyDropDownActive = false;
 						if(MyListBox.SelectedIndex != MyLastSelectedIndex && this.MyListBox.ListBoxType == ListBoxTypes.Standard)
 							MyListBox_SelectedIndexChanged(this, new EventArgs());
 					
@@ -2603,6 +2607,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 				MyDropDownContainer.CloseDropDown();
 				MyDropDownActive = false;
+				if(MyListBox.SelectedIndex != MyLastSelectedIndex)
+					MyListBox_SelectedIndexChanged(this, e);
 
 				if(this.PDropDownStyle == DropDownStyles.DropDownList)
 					this.Select();
