@@ -1,5 +1,4 @@
 using System.Drawing;
-using System.Globalization;
 using System.Resources;
 
 namespace Draterio.Windows.Forms.v1.EntryLib.Properties
@@ -12,7 +11,6 @@ namespace Draterio.Windows.Forms.v1.EntryLib.Properties
 	internal class Resources
 	{
 		private static ResourceManager resourceMan;
-		private static CultureInfo resourceCulture;
 
 		internal static ResourceManager ResourceManager
 		{
@@ -24,271 +22,265 @@ namespace Draterio.Windows.Forms.v1.EntryLib.Properties
 			}
 		}
 
-		internal static CultureInfo Culture
-		{
-			get { return resourceCulture; }
-			set { resourceCulture = value; }
-		}
-
-		internal static Bitmap Add { get { return (Bitmap)ResourceManager.GetObject("Add", resourceCulture); } }
-		internal static string ELButton_BurningRed { get { return ResourceManager.GetString("ELButton_BurningRed", resourceCulture); } }
-		internal static string ELButton_CoolBlue { get { return ResourceManager.GetString("ELButton_CoolBlue", resourceCulture); } }
-		internal static string ELButton_IceBlue { get { return ResourceManager.GetString("ELButton_IceBlue", resourceCulture); } }
-		internal static string ELButton_LiveGreen { get { return ResourceManager.GetString("ELButton_LiveGreen", resourceCulture); } }
-		internal static string ELButton_Office2003 { get { return ResourceManager.GetString("ELButton_Office2003", resourceCulture); } }
-		internal static string ELButton_Office2007ClassicBlack { get { return ResourceManager.GetString("ELButton_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELButton_Office2007ClassicBlue { get { return ResourceManager.GetString("ELButton_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELButton_Office2007ClassicSilver { get { return ResourceManager.GetString("ELButton_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELButton_Office2007ModernBlack { get { return ResourceManager.GetString("ELButton_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELButton_Office2007ModernBlue { get { return ResourceManager.GetString("ELButton_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELButton_Office2007ModernSilver { get { return ResourceManager.GetString("ELButton_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELButton_SoftXP { get { return ResourceManager.GetString("ELButton_SoftXP", resourceCulture); } }
-		internal static string ELCalculator_BurningRed { get { return ResourceManager.GetString("ELCalculator_BurningRed", resourceCulture); } }
-		internal static string ELCalculator_CoolBlue { get { return ResourceManager.GetString("ELCalculator_CoolBlue", resourceCulture); } }
-		internal static string ELCalculator_IceBlue { get { return ResourceManager.GetString("ELCalculator_IceBlue", resourceCulture); } }
-		internal static string ELCalculator_LiveGreen { get { return ResourceManager.GetString("ELCalculator_LiveGreen", resourceCulture); } }
-		internal static string ELCalculator_Office2003 { get { return ResourceManager.GetString("ELCalculator_Office2003", resourceCulture); } }
-		internal static string ELCalculator_Office2007ClassicBlack { get { return ResourceManager.GetString("ELCalculator_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELCalculator_Office2007ClassicBlue { get { return ResourceManager.GetString("ELCalculator_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELCalculator_Office2007ClassicSilver { get { return ResourceManager.GetString("ELCalculator_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELCalculator_Office2007ModernBlack { get { return ResourceManager.GetString("ELCalculator_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELCalculator_Office2007ModernBlue { get { return ResourceManager.GetString("ELCalculator_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELCalculator_Office2007ModernSilver { get { return ResourceManager.GetString("ELCalculator_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELCalculator_SoftXP { get { return ResourceManager.GetString("ELCalculator_SoftXP", resourceCulture); } }
-		internal static string ELCalendar_BurningRed { get { return ResourceManager.GetString("ELCalendar_BurningRed", resourceCulture); } }
-		internal static string ELCalendar_CoolBlue { get { return ResourceManager.GetString("ELCalendar_CoolBlue", resourceCulture); } }
-		internal static string ELCalendar_IceBlue { get { return ResourceManager.GetString("ELCalendar_IceBlue", resourceCulture); } }
-		internal static string ELCalendar_LiveGreen { get { return ResourceManager.GetString("ELCalendar_LiveGreen", resourceCulture); } }
-		internal static string ELCalendar_Office2003 { get { return ResourceManager.GetString("ELCalendar_Office2003", resourceCulture); } }
-		internal static string ELCalendar_Office2007ClassicBlack { get { return ResourceManager.GetString("ELCalendar_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELCalendar_Office2007ClassicBlue { get { return ResourceManager.GetString("ELCalendar_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELCalendar_Office2007ClassicSilver { get { return ResourceManager.GetString("ELCalendar_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELCalendar_Office2007ModernBlack { get { return ResourceManager.GetString("ELCalendar_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELCalendar_Office2007ModernBlue { get { return ResourceManager.GetString("ELCalendar_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELCalendar_Office2007ModernSilver { get { return ResourceManager.GetString("ELCalendar_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELCalendar_SoftXP { get { return ResourceManager.GetString("ELCalendar_SoftXP", resourceCulture); } }
-		internal static string ELCheckBox_BurningRed { get { return ResourceManager.GetString("ELCheckBox_BurningRed", resourceCulture); } }
-		internal static string ELCheckBox_CoolBlue { get { return ResourceManager.GetString("ELCheckBox_CoolBlue", resourceCulture); } }
-		internal static string ELCheckBox_IceBlue { get { return ResourceManager.GetString("ELCheckBox_IceBlue", resourceCulture); } }
-		internal static string ELCheckBox_LiveGreen { get { return ResourceManager.GetString("ELCheckBox_LiveGreen", resourceCulture); } }
-		internal static string ELCheckBox_Office2003 { get { return ResourceManager.GetString("ELCheckBox_Office2003", resourceCulture); } }
-		internal static string ELCheckBox_Office2007ClassicBlack { get { return ResourceManager.GetString("ELCheckBox_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELCheckBox_Office2007ClassicBlue { get { return ResourceManager.GetString("ELCheckBox_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELCheckBox_Office2007ClassicSilver { get { return ResourceManager.GetString("ELCheckBox_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELCheckBox_Office2007ModernBlack { get { return ResourceManager.GetString("ELCheckBox_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELCheckBox_Office2007ModernBlue { get { return ResourceManager.GetString("ELCheckBox_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELCheckBox_Office2007ModernSilver { get { return ResourceManager.GetString("ELCheckBox_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELCheckBox_SoftXP { get { return ResourceManager.GetString("ELCheckBox_SoftXP", resourceCulture); } }
-		internal static string ELComboBox_BurningRed { get { return ResourceManager.GetString("ELComboBox_BurningRed", resourceCulture); } }
-		internal static string ELComboBox_CoolBlue { get { return ResourceManager.GetString("ELComboBox_CoolBlue", resourceCulture); } }
-		internal static string ELComboBox_IceBlue { get { return ResourceManager.GetString("ELComboBox_IceBlue", resourceCulture); } }
-		internal static string ELComboBox_LiveGreen { get { return ResourceManager.GetString("ELComboBox_LiveGreen", resourceCulture); } }
-		internal static string ELComboBox_Office2003 { get { return ResourceManager.GetString("ELComboBox_Office2003", resourceCulture); } }
-		internal static string ELComboBox_Office2007ClassicBlack { get { return ResourceManager.GetString("ELComboBox_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELComboBox_Office2007ClassicBlue { get { return ResourceManager.GetString("ELComboBox_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELComboBox_Office2007ClassicSilver { get { return ResourceManager.GetString("ELComboBox_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELComboBox_Office2007ModernBlack { get { return ResourceManager.GetString("ELComboBox_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELComboBox_Office2007ModernBlue { get { return ResourceManager.GetString("ELComboBox_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELComboBox_Office2007ModernSilver { get { return ResourceManager.GetString("ELComboBox_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELComboBox_SoftXP { get { return ResourceManager.GetString("ELComboBox_SoftXP", resourceCulture); } }
-		internal static string ELContainer_BurningRed { get { return ResourceManager.GetString("ELContainer_BurningRed", resourceCulture); } }
-		internal static string ELContainer_CoolBlue { get { return ResourceManager.GetString("ELContainer_CoolBlue", resourceCulture); } }
-		internal static string ELContainer_IceBlue { get { return ResourceManager.GetString("ELContainer_IceBlue", resourceCulture); } }
-		internal static string ELContainer_LiveGreen { get { return ResourceManager.GetString("ELContainer_LiveGreen", resourceCulture); } }
-		internal static string ELContainer_Office2003 { get { return ResourceManager.GetString("ELContainer_Office2003", resourceCulture); } }
-		internal static string ELContainer_Office2007ClassicBlack { get { return ResourceManager.GetString("ELContainer_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELContainer_Office2007ClassicBlue { get { return ResourceManager.GetString("ELContainer_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELContainer_Office2007ClassicSilver { get { return ResourceManager.GetString("ELContainer_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELContainer_Office2007ModernBlack { get { return ResourceManager.GetString("ELContainer_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELContainer_Office2007ModernBlue { get { return ResourceManager.GetString("ELContainer_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELContainer_Office2007ModernSilver { get { return ResourceManager.GetString("ELContainer_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELContainer_SoftXP { get { return ResourceManager.GetString("ELContainer_SoftXP", resourceCulture); } }
-		internal static string ELDataGridView_BurningRed { get { return ResourceManager.GetString("ELDataGridView_BurningRed", resourceCulture); } }
-		internal static string ELDataGridView_CoolBlue { get { return ResourceManager.GetString("ELDataGridView_CoolBlue", resourceCulture); } }
-		internal static string ELDataGridView_IceBlue { get { return ResourceManager.GetString("ELDataGridView_IceBlue", resourceCulture); } }
-		internal static string ELDataGridView_LiveGreen { get { return ResourceManager.GetString("ELDataGridView_LiveGreen", resourceCulture); } }
-		internal static string ELDataGridView_Office2003 { get { return ResourceManager.GetString("ELDataGridView_Office2003", resourceCulture); } }
-		internal static string ELDataGridView_Office2007ClassicBlack { get { return ResourceManager.GetString("ELDataGridView_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELDataGridView_Office2007ClassicBlue { get { return ResourceManager.GetString("ELDataGridView_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELDataGridView_Office2007ClassicSilver { get { return ResourceManager.GetString("ELDataGridView_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELDataGridView_Office2007ModernBlack { get { return ResourceManager.GetString("ELDataGridView_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELDataGridView_Office2007ModernBlue { get { return ResourceManager.GetString("ELDataGridView_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELDataGridView_Office2007ModernSilver { get { return ResourceManager.GetString("ELDataGridView_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELDataGridView_SoftXP { get { return ResourceManager.GetString("ELDataGridView_SoftXP", resourceCulture); } }
-		internal static string ELDivider_BurningRed { get { return ResourceManager.GetString("ELDivider_BurningRed", resourceCulture); } }
-		internal static string ELDivider_CoolBlue { get { return ResourceManager.GetString("ELDivider_CoolBlue", resourceCulture); } }
-		internal static string ELDivider_IceBlue { get { return ResourceManager.GetString("ELDivider_IceBlue", resourceCulture); } }
-		internal static string ELDivider_LiveGreen { get { return ResourceManager.GetString("ELDivider_LiveGreen", resourceCulture); } }
-		internal static string ELDivider_Office2003 { get { return ResourceManager.GetString("ELDivider_Office2003", resourceCulture); } }
-		internal static string ELDivider_Office2007ClassicBlack { get { return ResourceManager.GetString("ELDivider_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELDivider_Office2007ClassicBlue { get { return ResourceManager.GetString("ELDivider_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELDivider_Office2007ClassicSilver { get { return ResourceManager.GetString("ELDivider_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELDivider_Office2007ModernBlack { get { return ResourceManager.GetString("ELDivider_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELDivider_Office2007ModernBlue { get { return ResourceManager.GetString("ELDivider_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELDivider_Office2007ModernSilver { get { return ResourceManager.GetString("ELDivider_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELDivider_SoftXP { get { return ResourceManager.GetString("ELDivider_SoftXP", resourceCulture); } }
-		internal static string ELEntryBoxButton_BurningRed { get { return ResourceManager.GetString("ELEntryBoxButton_BurningRed", resourceCulture); } }
-		internal static string ELEntryBoxButton_CoolBlue { get { return ResourceManager.GetString("ELEntryBoxButton_CoolBlue", resourceCulture); } }
-		internal static string ELEntryBoxButton_IceBlue { get { return ResourceManager.GetString("ELEntryBoxButton_IceBlue", resourceCulture); } }
-		internal static string ELEntryBoxButton_LiveGreen { get { return ResourceManager.GetString("ELEntryBoxButton_LiveGreen", resourceCulture); } }
-		internal static string ELEntryBoxButton_Office2003 { get { return ResourceManager.GetString("ELEntryBoxButton_Office2003", resourceCulture); } }
-		internal static string ELEntryBoxButton_Office2007ClassicBlack { get { return ResourceManager.GetString("ELEntryBoxButton_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELEntryBoxButton_Office2007ClassicBlue { get { return ResourceManager.GetString("ELEntryBoxButton_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELEntryBoxButton_Office2007ClassicSilver { get { return ResourceManager.GetString("ELEntryBoxButton_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELEntryBoxButton_Office2007ModernBlack { get { return ResourceManager.GetString("ELEntryBoxButton_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELEntryBoxButton_Office2007ModernBlue { get { return ResourceManager.GetString("ELEntryBoxButton_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELEntryBoxButton_Office2007ModernSilver { get { return ResourceManager.GetString("ELEntryBoxButton_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELEntryBoxButton_SoftXP { get { return ResourceManager.GetString("ELEntryBoxButton_SoftXP", resourceCulture); } }
-		internal static string ELEntryBox_BurningRed { get { return ResourceManager.GetString("ELEntryBox_BurningRed", resourceCulture); } }
-		internal static string ELEntryBox_CoolBlue { get { return ResourceManager.GetString("ELEntryBox_CoolBlue", resourceCulture); } }
-		internal static string ELEntryBox_IceBlue { get { return ResourceManager.GetString("ELEntryBox_IceBlue", resourceCulture); } }
-		internal static string ELEntryBox_LiveGreen { get { return ResourceManager.GetString("ELEntryBox_LiveGreen", resourceCulture); } }
-		internal static string ELEntryBox_Office2003 { get { return ResourceManager.GetString("ELEntryBox_Office2003", resourceCulture); } }
-		internal static string ELEntryBox_Office2007ClassicBlack { get { return ResourceManager.GetString("ELEntryBox_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELEntryBox_Office2007ClassicBlue { get { return ResourceManager.GetString("ELEntryBox_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELEntryBox_Office2007ClassicSilver { get { return ResourceManager.GetString("ELEntryBox_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELEntryBox_Office2007ModernBlack { get { return ResourceManager.GetString("ELEntryBox_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELEntryBox_Office2007ModernBlue { get { return ResourceManager.GetString("ELEntryBox_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELEntryBox_Office2007ModernSilver { get { return ResourceManager.GetString("ELEntryBox_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELEntryBox_SoftXP { get { return ResourceManager.GetString("ELEntryBox_SoftXP", resourceCulture); } }
-		internal static string ELGroupBox_BurningRed { get { return ResourceManager.GetString("ELGroupBox_BurningRed", resourceCulture); } }
-		internal static string ELGroupBox_CoolBlue { get { return ResourceManager.GetString("ELGroupBox_CoolBlue", resourceCulture); } }
-		internal static string ELGroupBox_IceBlue { get { return ResourceManager.GetString("ELGroupBox_IceBlue", resourceCulture); } }
-		internal static string ELGroupBox_LiveGreen { get { return ResourceManager.GetString("ELGroupBox_LiveGreen", resourceCulture); } }
-		internal static string ELGroupBox_Office2003 { get { return ResourceManager.GetString("ELGroupBox_Office2003", resourceCulture); } }
-		internal static string ELGroupBox_Office2007ClassicBlack { get { return ResourceManager.GetString("ELGroupBox_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELGroupBox_Office2007ClassicBlue { get { return ResourceManager.GetString("ELGroupBox_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELGroupBox_Office2007ClassicSilver { get { return ResourceManager.GetString("ELGroupBox_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELGroupBox_Office2007ModernBlack { get { return ResourceManager.GetString("ELGroupBox_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELGroupBox_Office2007ModernBlue { get { return ResourceManager.GetString("ELGroupBox_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELGroupBox_Office2007ModernSilver { get { return ResourceManager.GetString("ELGroupBox_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELGroupBox_SoftXP { get { return ResourceManager.GetString("ELGroupBox_SoftXP", resourceCulture); } }
-		internal static string ELLabel_BurningRed { get { return ResourceManager.GetString("ELLabel_BurningRed", resourceCulture); } }
-		internal static string ELLabel_CoolBlue { get { return ResourceManager.GetString("ELLabel_CoolBlue", resourceCulture); } }
-		internal static string ELLabel_IceBlue { get { return ResourceManager.GetString("ELLabel_IceBlue", resourceCulture); } }
-		internal static string ELLabel_LiveGreen { get { return ResourceManager.GetString("ELLabel_LiveGreen", resourceCulture); } }
-		internal static string ELLabel_Office2003 { get { return ResourceManager.GetString("ELLabel_Office2003", resourceCulture); } }
-		internal static string ELLabel_Office2007ClassicBlack { get { return ResourceManager.GetString("ELLabel_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELLabel_Office2007ClassicBlue { get { return ResourceManager.GetString("ELLabel_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELLabel_Office2007ClassicSilver { get { return ResourceManager.GetString("ELLabel_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELLabel_Office2007ModernBlack { get { return ResourceManager.GetString("ELLabel_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELLabel_Office2007ModernBlue { get { return ResourceManager.GetString("ELLabel_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELLabel_Office2007ModernSilver { get { return ResourceManager.GetString("ELLabel_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELLabel_SoftXP { get { return ResourceManager.GetString("ELLabel_SoftXP", resourceCulture); } }
-		internal static string ELListBox_BurningRed { get { return ResourceManager.GetString("ELListBox_BurningRed", resourceCulture); } }
-		internal static string ELListBox_CoolBlue { get { return ResourceManager.GetString("ELListBox_CoolBlue", resourceCulture); } }
-		internal static string ELListBox_IceBlue { get { return ResourceManager.GetString("ELListBox_IceBlue", resourceCulture); } }
-		internal static string ELListBox_LiveGreen { get { return ResourceManager.GetString("ELListBox_LiveGreen", resourceCulture); } }
-		internal static string ELListBox_Office2003 { get { return ResourceManager.GetString("ELListBox_Office2003", resourceCulture); } }
-		internal static string ELListBox_Office2007ClassicBlack { get { return ResourceManager.GetString("ELListBox_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELListBox_Office2007ClassicBlue { get { return ResourceManager.GetString("ELListBox_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELListBox_Office2007ClassicSilver { get { return ResourceManager.GetString("ELListBox_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELListBox_Office2007ModernBlack { get { return ResourceManager.GetString("ELListBox_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELListBox_Office2007ModernBlue { get { return ResourceManager.GetString("ELListBox_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELListBox_Office2007ModernSilver { get { return ResourceManager.GetString("ELListBox_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELListBox_SoftXP { get { return ResourceManager.GetString("ELListBox_SoftXP", resourceCulture); } }
-		internal static string ELModalBox_BurningRed { get { return ResourceManager.GetString("ELModalBox_BurningRed", resourceCulture); } }
-		internal static string ELModalBox_CoolBlue { get { return ResourceManager.GetString("ELModalBox_CoolBlue", resourceCulture); } }
-		internal static string ELModalBox_IceBlue { get { return ResourceManager.GetString("ELModalBox_IceBlue", resourceCulture); } }
-		internal static string ELModalBox_LiveGreen { get { return ResourceManager.GetString("ELModalBox_LiveGreen", resourceCulture); } }
-		internal static string ELModalBox_Office2003 { get { return ResourceManager.GetString("ELModalBox_Office2003", resourceCulture); } }
-		internal static string ELModalBox_Office2007ClassicBlack { get { return ResourceManager.GetString("ELModalBox_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELModalBox_Office2007ClassicBlue { get { return ResourceManager.GetString("ELModalBox_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELModalBox_Office2007ClassicSilver { get { return ResourceManager.GetString("ELModalBox_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELModalBox_Office2007ModernBlack { get { return ResourceManager.GetString("ELModalBox_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELModalBox_Office2007ModernBlue { get { return ResourceManager.GetString("ELModalBox_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELModalBox_Office2007ModernSilver { get { return ResourceManager.GetString("ELModalBox_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELModalBox_SoftXP { get { return ResourceManager.GetString("ELModalBox_SoftXP", resourceCulture); } }
-		internal static string ELPanel_BurningRed { get { return ResourceManager.GetString("ELPanel_BurningRed", resourceCulture); } }
-		internal static string ELPanel_CoolBlue { get { return ResourceManager.GetString("ELPanel_CoolBlue", resourceCulture); } }
-		internal static string ELPanel_IceBlue { get { return ResourceManager.GetString("ELPanel_IceBlue", resourceCulture); } }
-		internal static string ELPanel_LiveGreen { get { return ResourceManager.GetString("ELPanel_LiveGreen", resourceCulture); } }
-		internal static string ELPanel_Office2003 { get { return ResourceManager.GetString("ELPanel_Office2003", resourceCulture); } }
-		internal static string ELPanel_Office2007ClassicBlack { get { return ResourceManager.GetString("ELPanel_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELPanel_Office2007ClassicBlue { get { return ResourceManager.GetString("ELPanel_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELPanel_Office2007ClassicSilver { get { return ResourceManager.GetString("ELPanel_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELPanel_Office2007ModernBlack { get { return ResourceManager.GetString("ELPanel_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELPanel_Office2007ModernBlue { get { return ResourceManager.GetString("ELPanel_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELPanel_Office2007ModernSilver { get { return ResourceManager.GetString("ELPanel_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELPanel_SoftXP { get { return ResourceManager.GetString("ELPanel_SoftXP", resourceCulture); } }
-		internal static string ELProgress_BurningRed { get { return ResourceManager.GetString("ELProgress_BurningRed", resourceCulture); } }
-		internal static string ELProgress_CoolBlue { get { return ResourceManager.GetString("ELProgress_CoolBlue", resourceCulture); } }
-		internal static string ELProgress_IceBlue { get { return ResourceManager.GetString("ELProgress_IceBlue", resourceCulture); } }
-		internal static string ELProgress_LiveGreen { get { return ResourceManager.GetString("ELProgress_LiveGreen", resourceCulture); } }
-		internal static string ELProgress_Office2003 { get { return ResourceManager.GetString("ELProgress_Office2003", resourceCulture); } }
-		internal static string ELProgress_Office2007ClassicBlack { get { return ResourceManager.GetString("ELProgress_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELProgress_Office2007ClassicBlue { get { return ResourceManager.GetString("ELProgress_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELProgress_Office2007ClassicSilver { get { return ResourceManager.GetString("ELProgress_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELProgress_Office2007ModernBlack { get { return ResourceManager.GetString("ELProgress_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELProgress_Office2007ModernBlue { get { return ResourceManager.GetString("ELProgress_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELProgress_Office2007ModernSilver { get { return ResourceManager.GetString("ELProgress_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELProgress_SoftXP { get { return ResourceManager.GetString("ELProgress_SoftXP", resourceCulture); } }
-		internal static string ELRadioButton_BurningRed { get { return ResourceManager.GetString("ELRadioButton_BurningRed", resourceCulture); } }
-		internal static string ELRadioButton_CoolBlue { get { return ResourceManager.GetString("ELRadioButton_CoolBlue", resourceCulture); } }
-		internal static string ELRadioButton_IceBlue { get { return ResourceManager.GetString("ELRadioButton_IceBlue", resourceCulture); } }
-		internal static string ELRadioButton_LiveGreen { get { return ResourceManager.GetString("ELRadioButton_LiveGreen", resourceCulture); } }
-		internal static string ELRadioButton_Office2003 { get { return ResourceManager.GetString("ELRadioButton_Office2003", resourceCulture); } }
-		internal static string ELRadioButton_Office2007ClassicBlack { get { return ResourceManager.GetString("ELRadioButton_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELRadioButton_Office2007ClassicBlue { get { return ResourceManager.GetString("ELRadioButton_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELRadioButton_Office2007ClassicSilver { get { return ResourceManager.GetString("ELRadioButton_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELRadioButton_Office2007ModernBlack { get { return ResourceManager.GetString("ELRadioButton_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELRadioButton_Office2007ModernBlue { get { return ResourceManager.GetString("ELRadioButton_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELRadioButton_Office2007ModernSilver { get { return ResourceManager.GetString("ELRadioButton_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELRadioButton_SoftXP { get { return ResourceManager.GetString("ELRadioButton_SoftXP", resourceCulture); } }
-		internal static string ELRichLabel_BurningRed { get { return ResourceManager.GetString("ELRichLabel_BurningRed", resourceCulture); } }
-		internal static string ELRichLabel_CoolBlue { get { return ResourceManager.GetString("ELRichLabel_CoolBlue", resourceCulture); } }
-		internal static string ELRichLabel_IceBlue { get { return ResourceManager.GetString("ELRichLabel_IceBlue", resourceCulture); } }
-		internal static string ELRichLabel_LiveGreen { get { return ResourceManager.GetString("ELRichLabel_LiveGreen", resourceCulture); } }
-		internal static string ELRichLabel_Office2003 { get { return ResourceManager.GetString("ELRichLabel_Office2003", resourceCulture); } }
-		internal static string ELRichLabel_Office2007ClassicBlack { get { return ResourceManager.GetString("ELRichLabel_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELRichLabel_Office2007ClassicBlue { get { return ResourceManager.GetString("ELRichLabel_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELRichLabel_Office2007ClassicSilver { get { return ResourceManager.GetString("ELRichLabel_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELRichLabel_Office2007ModernBlack { get { return ResourceManager.GetString("ELRichLabel_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELRichLabel_Office2007ModernBlue { get { return ResourceManager.GetString("ELRichLabel_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELRichLabel_Office2007ModernSilver { get { return ResourceManager.GetString("ELRichLabel_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELRichLabel_SoftXP { get { return ResourceManager.GetString("ELRichLabel_SoftXP", resourceCulture); } }
-		internal static string ELRichPanel_BurningRed { get { return ResourceManager.GetString("ELRichPanel_BurningRed", resourceCulture); } }
-		internal static string ELRichPanel_CoolBlue { get { return ResourceManager.GetString("ELRichPanel_CoolBlue", resourceCulture); } }
-		internal static string ELRichPanel_IceBlue { get { return ResourceManager.GetString("ELRichPanel_IceBlue", resourceCulture); } }
-		internal static string ELRichPanel_LiveGreen { get { return ResourceManager.GetString("ELRichPanel_LiveGreen", resourceCulture); } }
-		internal static string ELRichPanel_Office2003 { get { return ResourceManager.GetString("ELRichPanel_Office2003", resourceCulture); } }
-		internal static string ELRichPanel_Office2007ClassicBlack { get { return ResourceManager.GetString("ELRichPanel_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELRichPanel_Office2007ClassicBlue { get { return ResourceManager.GetString("ELRichPanel_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELRichPanel_Office2007ClassicSilver { get { return ResourceManager.GetString("ELRichPanel_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELRichPanel_Office2007ModernBlack { get { return ResourceManager.GetString("ELRichPanel_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELRichPanel_Office2007ModernBlue { get { return ResourceManager.GetString("ELRichPanel_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELRichPanel_Office2007ModernSilver { get { return ResourceManager.GetString("ELRichPanel_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELRichPanel_SoftXP { get { return ResourceManager.GetString("ELRichPanel_SoftXP", resourceCulture); } }
-		internal static string ELTabPage_BurningRed { get { return ResourceManager.GetString("ELTabPage_BurningRed", resourceCulture); } }
-		internal static string ELTabPage_CoolBlue { get { return ResourceManager.GetString("ELTabPage_CoolBlue", resourceCulture); } }
-		internal static string ELTabPage_IceBlue { get { return ResourceManager.GetString("ELTabPage_IceBlue", resourceCulture); } }
-		internal static string ELTabPage_LiveGreen { get { return ResourceManager.GetString("ELTabPage_LiveGreen", resourceCulture); } }
-		internal static string ELTabPage_Office2003 { get { return ResourceManager.GetString("ELTabPage_Office2003", resourceCulture); } }
-		internal static string ELTabPage_Office2007ClassicBlack { get { return ResourceManager.GetString("ELTabPage_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELTabPage_Office2007ClassicBlue { get { return ResourceManager.GetString("ELTabPage_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELTabPage_Office2007ClassicSilver { get { return ResourceManager.GetString("ELTabPage_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELTabPage_Office2007ModernBlack { get { return ResourceManager.GetString("ELTabPage_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELTabPage_Office2007ModernBlue { get { return ResourceManager.GetString("ELTabPage_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELTabPage_Office2007ModernSilver { get { return ResourceManager.GetString("ELTabPage_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELTabPage_SoftXP { get { return ResourceManager.GetString("ELTabPage_SoftXP", resourceCulture); } }
-		internal static string ELTab_BurningRed { get { return ResourceManager.GetString("ELTab_BurningRed", resourceCulture); } }
-		internal static string ELTab_CoolBlue { get { return ResourceManager.GetString("ELTab_CoolBlue", resourceCulture); } }
-		internal static string ELTab_IceBlue { get { return ResourceManager.GetString("ELTab_IceBlue", resourceCulture); } }
-		internal static string ELTab_LiveGreen { get { return ResourceManager.GetString("ELTab_LiveGreen", resourceCulture); } }
-		internal static string ELTab_Office2003 { get { return ResourceManager.GetString("ELTab_Office2003", resourceCulture); } }
-		internal static string ELTab_Office2007ClassicBlack { get { return ResourceManager.GetString("ELTab_Office2007ClassicBlack", resourceCulture); } }
-		internal static string ELTab_Office2007ClassicBlue { get { return ResourceManager.GetString("ELTab_Office2007ClassicBlue", resourceCulture); } }
-		internal static string ELTab_Office2007ClassicSilver { get { return ResourceManager.GetString("ELTab_Office2007ClassicSilver", resourceCulture); } }
-		internal static string ELTab_Office2007ModernBlack { get { return ResourceManager.GetString("ELTab_Office2007ModernBlack", resourceCulture); } }
-		internal static string ELTab_Office2007ModernBlue { get { return ResourceManager.GetString("ELTab_Office2007ModernBlue", resourceCulture); } }
-		internal static string ELTab_Office2007ModernSilver { get { return ResourceManager.GetString("ELTab_Office2007ModernSilver", resourceCulture); } }
-		internal static string ELTab_SoftXP { get { return ResourceManager.GetString("ELTab_SoftXP", resourceCulture); } }
-		internal static Bitmap Edit16 { get { return (Bitmap)ResourceManager.GetObject("Edit16", resourceCulture); } }
-		internal static Bitmap LargerText16 { get { return (Bitmap)ResourceManager.GetObject("LargerText16", resourceCulture); } }
-		internal static Bitmap MaskEditor128 { get { return (Bitmap)ResourceManager.GetObject("MaskEditor128", resourceCulture); } }
-		internal static Bitmap SingleStyle16 { get { return (Bitmap)ResourceManager.GetObject("SingleStyle16", resourceCulture); } }
-		internal static Bitmap SmallerText16 { get { return (Bitmap)ResourceManager.GetObject("SmallerText16", resourceCulture); } }
-		internal static Bitmap Style16 { get { return (Bitmap)ResourceManager.GetObject("Style16", resourceCulture); } }
-		internal static Bitmap Ziyaret128 { get { return (Bitmap)ResourceManager.GetObject("Ziyaret128", resourceCulture); } }
+		internal static Bitmap Add => (Bitmap)ResourceManager.GetObject("Add");
+		internal static string ELButton_BurningRed => ResourceManager.GetString("ELButton_BurningRed");
+		internal static string ELButton_CoolBlue => ResourceManager.GetString("ELButton_CoolBlue");
+		internal static string ELButton_IceBlue => ResourceManager.GetString("ELButton_IceBlue");
+		internal static string ELButton_LiveGreen => ResourceManager.GetString("ELButton_LiveGreen");
+		internal static string ELButton_Office2003 => ResourceManager.GetString("ELButton_Office2003");
+		internal static string ELButton_Office2007ClassicBlack => ResourceManager.GetString("ELButton_Office2007ClassicBlack");
+		internal static string ELButton_Office2007ClassicBlue => ResourceManager.GetString("ELButton_Office2007ClassicBlue");
+		internal static string ELButton_Office2007ClassicSilver => ResourceManager.GetString("ELButton_Office2007ClassicSilver");
+		internal static string ELButton_Office2007ModernBlack => ResourceManager.GetString("ELButton_Office2007ModernBlack");
+		internal static string ELButton_Office2007ModernBlue => ResourceManager.GetString("ELButton_Office2007ModernBlue");
+		internal static string ELButton_Office2007ModernSilver => ResourceManager.GetString("ELButton_Office2007ModernSilver");
+		internal static string ELButton_SoftXP => ResourceManager.GetString("ELButton_SoftXP");
+		internal static string ELCalculator_BurningRed => ResourceManager.GetString("ELCalculator_BurningRed");
+		internal static string ELCalculator_CoolBlue => ResourceManager.GetString("ELCalculator_CoolBlue");
+		internal static string ELCalculator_IceBlue => ResourceManager.GetString("ELCalculator_IceBlue");
+		internal static string ELCalculator_LiveGreen => ResourceManager.GetString("ELCalculator_LiveGreen");
+		internal static string ELCalculator_Office2003 => ResourceManager.GetString("ELCalculator_Office2003");
+		internal static string ELCalculator_Office2007ClassicBlack => ResourceManager.GetString("ELCalculator_Office2007ClassicBlack");
+		internal static string ELCalculator_Office2007ClassicBlue => ResourceManager.GetString("ELCalculator_Office2007ClassicBlue");
+		internal static string ELCalculator_Office2007ClassicSilver => ResourceManager.GetString("ELCalculator_Office2007ClassicSilver");
+		internal static string ELCalculator_Office2007ModernBlack => ResourceManager.GetString("ELCalculator_Office2007ModernBlack");
+		internal static string ELCalculator_Office2007ModernBlue => ResourceManager.GetString("ELCalculator_Office2007ModernBlue");
+		internal static string ELCalculator_Office2007ModernSilver => ResourceManager.GetString("ELCalculator_Office2007ModernSilver");
+		internal static string ELCalculator_SoftXP => ResourceManager.GetString("ELCalculator_SoftXP");
+		internal static string ELCalendar_BurningRed => ResourceManager.GetString("ELCalendar_BurningRed");
+		internal static string ELCalendar_CoolBlue => ResourceManager.GetString("ELCalendar_CoolBlue");
+		internal static string ELCalendar_IceBlue => ResourceManager.GetString("ELCalendar_IceBlue");
+		internal static string ELCalendar_LiveGreen => ResourceManager.GetString("ELCalendar_LiveGreen");
+		internal static string ELCalendar_Office2003 => ResourceManager.GetString("ELCalendar_Office2003");
+		internal static string ELCalendar_Office2007ClassicBlack => ResourceManager.GetString("ELCalendar_Office2007ClassicBlack");
+		internal static string ELCalendar_Office2007ClassicBlue => ResourceManager.GetString("ELCalendar_Office2007ClassicBlue");
+		internal static string ELCalendar_Office2007ClassicSilver => ResourceManager.GetString("ELCalendar_Office2007ClassicSilver");
+		internal static string ELCalendar_Office2007ModernBlack => ResourceManager.GetString("ELCalendar_Office2007ModernBlack");
+		internal static string ELCalendar_Office2007ModernBlue => ResourceManager.GetString("ELCalendar_Office2007ModernBlue");
+		internal static string ELCalendar_Office2007ModernSilver => ResourceManager.GetString("ELCalendar_Office2007ModernSilver");
+		internal static string ELCalendar_SoftXP => ResourceManager.GetString("ELCalendar_SoftXP");
+		internal static string ELCheckBox_BurningRed => ResourceManager.GetString("ELCheckBox_BurningRed");
+		internal static string ELCheckBox_CoolBlue => ResourceManager.GetString("ELCheckBox_CoolBlue");
+		internal static string ELCheckBox_IceBlue => ResourceManager.GetString("ELCheckBox_IceBlue");
+		internal static string ELCheckBox_LiveGreen => ResourceManager.GetString("ELCheckBox_LiveGreen");
+		internal static string ELCheckBox_Office2003 => ResourceManager.GetString("ELCheckBox_Office2003");
+		internal static string ELCheckBox_Office2007ClassicBlack => ResourceManager.GetString("ELCheckBox_Office2007ClassicBlack");
+		internal static string ELCheckBox_Office2007ClassicBlue => ResourceManager.GetString("ELCheckBox_Office2007ClassicBlue");
+		internal static string ELCheckBox_Office2007ClassicSilver => ResourceManager.GetString("ELCheckBox_Office2007ClassicSilver");
+		internal static string ELCheckBox_Office2007ModernBlack => ResourceManager.GetString("ELCheckBox_Office2007ModernBlack");
+		internal static string ELCheckBox_Office2007ModernBlue => ResourceManager.GetString("ELCheckBox_Office2007ModernBlue");
+		internal static string ELCheckBox_Office2007ModernSilver => ResourceManager.GetString("ELCheckBox_Office2007ModernSilver");
+		internal static string ELCheckBox_SoftXP => ResourceManager.GetString("ELCheckBox_SoftXP");
+		internal static string ELComboBox_BurningRed => ResourceManager.GetString("ELComboBox_BurningRed");
+		internal static string ELComboBox_CoolBlue => ResourceManager.GetString("ELComboBox_CoolBlue");
+		internal static string ELComboBox_IceBlue => ResourceManager.GetString("ELComboBox_IceBlue");
+		internal static string ELComboBox_LiveGreen => ResourceManager.GetString("ELComboBox_LiveGreen");
+		internal static string ELComboBox_Office2003 => ResourceManager.GetString("ELComboBox_Office2003");
+		internal static string ELComboBox_Office2007ClassicBlack => ResourceManager.GetString("ELComboBox_Office2007ClassicBlack");
+		internal static string ELComboBox_Office2007ClassicBlue => ResourceManager.GetString("ELComboBox_Office2007ClassicBlue");
+		internal static string ELComboBox_Office2007ClassicSilver => ResourceManager.GetString("ELComboBox_Office2007ClassicSilver");
+		internal static string ELComboBox_Office2007ModernBlack => ResourceManager.GetString("ELComboBox_Office2007ModernBlack");
+		internal static string ELComboBox_Office2007ModernBlue => ResourceManager.GetString("ELComboBox_Office2007ModernBlue");
+		internal static string ELComboBox_Office2007ModernSilver => ResourceManager.GetString("ELComboBox_Office2007ModernSilver");
+		internal static string ELComboBox_SoftXP => ResourceManager.GetString("ELComboBox_SoftXP");
+		internal static string ELContainer_BurningRed => ResourceManager.GetString("ELContainer_BurningRed");
+		internal static string ELContainer_CoolBlue => ResourceManager.GetString("ELContainer_CoolBlue");
+		internal static string ELContainer_IceBlue => ResourceManager.GetString("ELContainer_IceBlue");
+		internal static string ELContainer_LiveGreen => ResourceManager.GetString("ELContainer_LiveGreen");
+		internal static string ELContainer_Office2003 => ResourceManager.GetString("ELContainer_Office2003");
+		internal static string ELContainer_Office2007ClassicBlack => ResourceManager.GetString("ELContainer_Office2007ClassicBlack");
+		internal static string ELContainer_Office2007ClassicBlue => ResourceManager.GetString("ELContainer_Office2007ClassicBlue");
+		internal static string ELContainer_Office2007ClassicSilver => ResourceManager.GetString("ELContainer_Office2007ClassicSilver");
+		internal static string ELContainer_Office2007ModernBlack => ResourceManager.GetString("ELContainer_Office2007ModernBlack");
+		internal static string ELContainer_Office2007ModernBlue => ResourceManager.GetString("ELContainer_Office2007ModernBlue");
+		internal static string ELContainer_Office2007ModernSilver => ResourceManager.GetString("ELContainer_Office2007ModernSilver");
+		internal static string ELContainer_SoftXP => ResourceManager.GetString("ELContainer_SoftXP");
+		internal static string ELDataGridView_BurningRed => ResourceManager.GetString("ELDataGridView_BurningRed");
+		internal static string ELDataGridView_CoolBlue => ResourceManager.GetString("ELDataGridView_CoolBlue");
+		internal static string ELDataGridView_IceBlue => ResourceManager.GetString("ELDataGridView_IceBlue");
+		internal static string ELDataGridView_LiveGreen => ResourceManager.GetString("ELDataGridView_LiveGreen");
+		internal static string ELDataGridView_Office2003 => ResourceManager.GetString("ELDataGridView_Office2003");
+		internal static string ELDataGridView_Office2007ClassicBlack => ResourceManager.GetString("ELDataGridView_Office2007ClassicBlack");
+		internal static string ELDataGridView_Office2007ClassicBlue => ResourceManager.GetString("ELDataGridView_Office2007ClassicBlue");
+		internal static string ELDataGridView_Office2007ClassicSilver => ResourceManager.GetString("ELDataGridView_Office2007ClassicSilver");
+		internal static string ELDataGridView_Office2007ModernBlack => ResourceManager.GetString("ELDataGridView_Office2007ModernBlack");
+		internal static string ELDataGridView_Office2007ModernBlue => ResourceManager.GetString("ELDataGridView_Office2007ModernBlue");
+		internal static string ELDataGridView_Office2007ModernSilver => ResourceManager.GetString("ELDataGridView_Office2007ModernSilver");
+		internal static string ELDataGridView_SoftXP => ResourceManager.GetString("ELDataGridView_SoftXP");
+		internal static string ELDivider_BurningRed => ResourceManager.GetString("ELDivider_BurningRed");
+		internal static string ELDivider_CoolBlue => ResourceManager.GetString("ELDivider_CoolBlue");
+		internal static string ELDivider_IceBlue => ResourceManager.GetString("ELDivider_IceBlue");
+		internal static string ELDivider_LiveGreen => ResourceManager.GetString("ELDivider_LiveGreen");
+		internal static string ELDivider_Office2003 => ResourceManager.GetString("ELDivider_Office2003");
+		internal static string ELDivider_Office2007ClassicBlack => ResourceManager.GetString("ELDivider_Office2007ClassicBlack");
+		internal static string ELDivider_Office2007ClassicBlue => ResourceManager.GetString("ELDivider_Office2007ClassicBlue");
+		internal static string ELDivider_Office2007ClassicSilver => ResourceManager.GetString("ELDivider_Office2007ClassicSilver");
+		internal static string ELDivider_Office2007ModernBlack => ResourceManager.GetString("ELDivider_Office2007ModernBlack");
+		internal static string ELDivider_Office2007ModernBlue => ResourceManager.GetString("ELDivider_Office2007ModernBlue");
+		internal static string ELDivider_Office2007ModernSilver => ResourceManager.GetString("ELDivider_Office2007ModernSilver");
+		internal static string ELDivider_SoftXP => ResourceManager.GetString("ELDivider_SoftXP");
+		internal static string ELEntryBoxButton_BurningRed => ResourceManager.GetString("ELEntryBoxButton_BurningRed");
+		internal static string ELEntryBoxButton_CoolBlue => ResourceManager.GetString("ELEntryBoxButton_CoolBlue");
+		internal static string ELEntryBoxButton_IceBlue => ResourceManager.GetString("ELEntryBoxButton_IceBlue");
+		internal static string ELEntryBoxButton_LiveGreen => ResourceManager.GetString("ELEntryBoxButton_LiveGreen");
+		internal static string ELEntryBoxButton_Office2003 => ResourceManager.GetString("ELEntryBoxButton_Office2003");
+		internal static string ELEntryBoxButton_Office2007ClassicBlack => ResourceManager.GetString("ELEntryBoxButton_Office2007ClassicBlack");
+		internal static string ELEntryBoxButton_Office2007ClassicBlue => ResourceManager.GetString("ELEntryBoxButton_Office2007ClassicBlue");
+		internal static string ELEntryBoxButton_Office2007ClassicSilver => ResourceManager.GetString("ELEntryBoxButton_Office2007ClassicSilver");
+		internal static string ELEntryBoxButton_Office2007ModernBlack => ResourceManager.GetString("ELEntryBoxButton_Office2007ModernBlack");
+		internal static string ELEntryBoxButton_Office2007ModernBlue => ResourceManager.GetString("ELEntryBoxButton_Office2007ModernBlue");
+		internal static string ELEntryBoxButton_Office2007ModernSilver => ResourceManager.GetString("ELEntryBoxButton_Office2007ModernSilver");
+		internal static string ELEntryBoxButton_SoftXP => ResourceManager.GetString("ELEntryBoxButton_SoftXP");
+		internal static string ELEntryBox_BurningRed => ResourceManager.GetString("ELEntryBox_BurningRed");
+		internal static string ELEntryBox_CoolBlue => ResourceManager.GetString("ELEntryBox_CoolBlue");
+		internal static string ELEntryBox_IceBlue => ResourceManager.GetString("ELEntryBox_IceBlue");
+		internal static string ELEntryBox_LiveGreen => ResourceManager.GetString("ELEntryBox_LiveGreen");
+		internal static string ELEntryBox_Office2003 => ResourceManager.GetString("ELEntryBox_Office2003");
+		internal static string ELEntryBox_Office2007ClassicBlack => ResourceManager.GetString("ELEntryBox_Office2007ClassicBlack");
+		internal static string ELEntryBox_Office2007ClassicBlue => ResourceManager.GetString("ELEntryBox_Office2007ClassicBlue");
+		internal static string ELEntryBox_Office2007ClassicSilver => ResourceManager.GetString("ELEntryBox_Office2007ClassicSilver");
+		internal static string ELEntryBox_Office2007ModernBlack => ResourceManager.GetString("ELEntryBox_Office2007ModernBlack");
+		internal static string ELEntryBox_Office2007ModernBlue => ResourceManager.GetString("ELEntryBox_Office2007ModernBlue");
+		internal static string ELEntryBox_Office2007ModernSilver => ResourceManager.GetString("ELEntryBox_Office2007ModernSilver");
+		internal static string ELEntryBox_SoftXP => ResourceManager.GetString("ELEntryBox_SoftXP");
+		internal static string ELGroupBox_BurningRed => ResourceManager.GetString("ELGroupBox_BurningRed");
+		internal static string ELGroupBox_CoolBlue => ResourceManager.GetString("ELGroupBox_CoolBlue");
+		internal static string ELGroupBox_IceBlue => ResourceManager.GetString("ELGroupBox_IceBlue");
+		internal static string ELGroupBox_LiveGreen => ResourceManager.GetString("ELGroupBox_LiveGreen");
+		internal static string ELGroupBox_Office2003 => ResourceManager.GetString("ELGroupBox_Office2003");
+		internal static string ELGroupBox_Office2007ClassicBlack => ResourceManager.GetString("ELGroupBox_Office2007ClassicBlack");
+		internal static string ELGroupBox_Office2007ClassicBlue => ResourceManager.GetString("ELGroupBox_Office2007ClassicBlue");
+		internal static string ELGroupBox_Office2007ClassicSilver => ResourceManager.GetString("ELGroupBox_Office2007ClassicSilver");
+		internal static string ELGroupBox_Office2007ModernBlack => ResourceManager.GetString("ELGroupBox_Office2007ModernBlack");
+		internal static string ELGroupBox_Office2007ModernBlue => ResourceManager.GetString("ELGroupBox_Office2007ModernBlue");
+		internal static string ELGroupBox_Office2007ModernSilver => ResourceManager.GetString("ELGroupBox_Office2007ModernSilver");
+		internal static string ELGroupBox_SoftXP => ResourceManager.GetString("ELGroupBox_SoftXP");
+		internal static string ELLabel_BurningRed => ResourceManager.GetString("ELLabel_BurningRed");
+		internal static string ELLabel_CoolBlue => ResourceManager.GetString("ELLabel_CoolBlue");
+		internal static string ELLabel_IceBlue => ResourceManager.GetString("ELLabel_IceBlue");
+		internal static string ELLabel_LiveGreen => ResourceManager.GetString("ELLabel_LiveGreen");
+		internal static string ELLabel_Office2003 => ResourceManager.GetString("ELLabel_Office2003");
+		internal static string ELLabel_Office2007ClassicBlack => ResourceManager.GetString("ELLabel_Office2007ClassicBlack");
+		internal static string ELLabel_Office2007ClassicBlue => ResourceManager.GetString("ELLabel_Office2007ClassicBlue");
+		internal static string ELLabel_Office2007ClassicSilver => ResourceManager.GetString("ELLabel_Office2007ClassicSilver");
+		internal static string ELLabel_Office2007ModernBlack => ResourceManager.GetString("ELLabel_Office2007ModernBlack");
+		internal static string ELLabel_Office2007ModernBlue => ResourceManager.GetString("ELLabel_Office2007ModernBlue");
+		internal static string ELLabel_Office2007ModernSilver => ResourceManager.GetString("ELLabel_Office2007ModernSilver");
+		internal static string ELLabel_SoftXP => ResourceManager.GetString("ELLabel_SoftXP");
+		internal static string ELListBox_BurningRed => ResourceManager.GetString("ELListBox_BurningRed");
+		internal static string ELListBox_CoolBlue => ResourceManager.GetString("ELListBox_CoolBlue");
+		internal static string ELListBox_IceBlue => ResourceManager.GetString("ELListBox_IceBlue");
+		internal static string ELListBox_LiveGreen => ResourceManager.GetString("ELListBox_LiveGreen");
+		internal static string ELListBox_Office2003 => ResourceManager.GetString("ELListBox_Office2003");
+		internal static string ELListBox_Office2007ClassicBlack => ResourceManager.GetString("ELListBox_Office2007ClassicBlack");
+		internal static string ELListBox_Office2007ClassicBlue => ResourceManager.GetString("ELListBox_Office2007ClassicBlue");
+		internal static string ELListBox_Office2007ClassicSilver => ResourceManager.GetString("ELListBox_Office2007ClassicSilver");
+		internal static string ELListBox_Office2007ModernBlack => ResourceManager.GetString("ELListBox_Office2007ModernBlack");
+		internal static string ELListBox_Office2007ModernBlue => ResourceManager.GetString("ELListBox_Office2007ModernBlue");
+		internal static string ELListBox_Office2007ModernSilver => ResourceManager.GetString("ELListBox_Office2007ModernSilver");
+		internal static string ELListBox_SoftXP => ResourceManager.GetString("ELListBox_SoftXP");
+		internal static string ELModalBox_BurningRed => ResourceManager.GetString("ELModalBox_BurningRed");
+		internal static string ELModalBox_CoolBlue => ResourceManager.GetString("ELModalBox_CoolBlue");
+		internal static string ELModalBox_IceBlue => ResourceManager.GetString("ELModalBox_IceBlue");
+		internal static string ELModalBox_LiveGreen => ResourceManager.GetString("ELModalBox_LiveGreen");
+		internal static string ELModalBox_Office2003 => ResourceManager.GetString("ELModalBox_Office2003");
+		internal static string ELModalBox_Office2007ClassicBlack => ResourceManager.GetString("ELModalBox_Office2007ClassicBlack");
+		internal static string ELModalBox_Office2007ClassicBlue => ResourceManager.GetString("ELModalBox_Office2007ClassicBlue");
+		internal static string ELModalBox_Office2007ClassicSilver => ResourceManager.GetString("ELModalBox_Office2007ClassicSilver");
+		internal static string ELModalBox_Office2007ModernBlack => ResourceManager.GetString("ELModalBox_Office2007ModernBlack");
+		internal static string ELModalBox_Office2007ModernBlue => ResourceManager.GetString("ELModalBox_Office2007ModernBlue");
+		internal static string ELModalBox_Office2007ModernSilver => ResourceManager.GetString("ELModalBox_Office2007ModernSilver");
+		internal static string ELModalBox_SoftXP => ResourceManager.GetString("ELModalBox_SoftXP");
+		internal static string ELPanel_BurningRed => ResourceManager.GetString("ELPanel_BurningRed");
+		internal static string ELPanel_CoolBlue => ResourceManager.GetString("ELPanel_CoolBlue");
+		internal static string ELPanel_IceBlue => ResourceManager.GetString("ELPanel_IceBlue");
+		internal static string ELPanel_LiveGreen => ResourceManager.GetString("ELPanel_LiveGreen");
+		internal static string ELPanel_Office2003 => ResourceManager.GetString("ELPanel_Office2003");
+		internal static string ELPanel_Office2007ClassicBlack => ResourceManager.GetString("ELPanel_Office2007ClassicBlack");
+		internal static string ELPanel_Office2007ClassicBlue => ResourceManager.GetString("ELPanel_Office2007ClassicBlue");
+		internal static string ELPanel_Office2007ClassicSilver => ResourceManager.GetString("ELPanel_Office2007ClassicSilver");
+		internal static string ELPanel_Office2007ModernBlack => ResourceManager.GetString("ELPanel_Office2007ModernBlack");
+		internal static string ELPanel_Office2007ModernBlue => ResourceManager.GetString("ELPanel_Office2007ModernBlue");
+		internal static string ELPanel_Office2007ModernSilver => ResourceManager.GetString("ELPanel_Office2007ModernSilver");
+		internal static string ELPanel_SoftXP => ResourceManager.GetString("ELPanel_SoftXP");
+		internal static string ELProgress_BurningRed => ResourceManager.GetString("ELProgress_BurningRed");
+		internal static string ELProgress_CoolBlue => ResourceManager.GetString("ELProgress_CoolBlue");
+		internal static string ELProgress_IceBlue => ResourceManager.GetString("ELProgress_IceBlue");
+		internal static string ELProgress_LiveGreen => ResourceManager.GetString("ELProgress_LiveGreen");
+		internal static string ELProgress_Office2003 => ResourceManager.GetString("ELProgress_Office2003");
+		internal static string ELProgress_Office2007ClassicBlack => ResourceManager.GetString("ELProgress_Office2007ClassicBlack");
+		internal static string ELProgress_Office2007ClassicBlue => ResourceManager.GetString("ELProgress_Office2007ClassicBlue");
+		internal static string ELProgress_Office2007ClassicSilver => ResourceManager.GetString("ELProgress_Office2007ClassicSilver");
+		internal static string ELProgress_Office2007ModernBlack => ResourceManager.GetString("ELProgress_Office2007ModernBlack");
+		internal static string ELProgress_Office2007ModernBlue => ResourceManager.GetString("ELProgress_Office2007ModernBlue");
+		internal static string ELProgress_Office2007ModernSilver => ResourceManager.GetString("ELProgress_Office2007ModernSilver");
+		internal static string ELProgress_SoftXP => ResourceManager.GetString("ELProgress_SoftXP");
+		internal static string ELRadioButton_BurningRed => ResourceManager.GetString("ELRadioButton_BurningRed");
+		internal static string ELRadioButton_CoolBlue => ResourceManager.GetString("ELRadioButton_CoolBlue");
+		internal static string ELRadioButton_IceBlue => ResourceManager.GetString("ELRadioButton_IceBlue");
+		internal static string ELRadioButton_LiveGreen => ResourceManager.GetString("ELRadioButton_LiveGreen");
+		internal static string ELRadioButton_Office2003 => ResourceManager.GetString("ELRadioButton_Office2003");
+		internal static string ELRadioButton_Office2007ClassicBlack => ResourceManager.GetString("ELRadioButton_Office2007ClassicBlack");
+		internal static string ELRadioButton_Office2007ClassicBlue => ResourceManager.GetString("ELRadioButton_Office2007ClassicBlue");
+		internal static string ELRadioButton_Office2007ClassicSilver => ResourceManager.GetString("ELRadioButton_Office2007ClassicSilver");
+		internal static string ELRadioButton_Office2007ModernBlack => ResourceManager.GetString("ELRadioButton_Office2007ModernBlack");
+		internal static string ELRadioButton_Office2007ModernBlue => ResourceManager.GetString("ELRadioButton_Office2007ModernBlue");
+		internal static string ELRadioButton_Office2007ModernSilver => ResourceManager.GetString("ELRadioButton_Office2007ModernSilver");
+		internal static string ELRadioButton_SoftXP => ResourceManager.GetString("ELRadioButton_SoftXP");
+		internal static string ELRichLabel_BurningRed => ResourceManager.GetString("ELRichLabel_BurningRed");
+		internal static string ELRichLabel_CoolBlue => ResourceManager.GetString("ELRichLabel_CoolBlue");
+		internal static string ELRichLabel_IceBlue => ResourceManager.GetString("ELRichLabel_IceBlue");
+		internal static string ELRichLabel_LiveGreen => ResourceManager.GetString("ELRichLabel_LiveGreen");
+		internal static string ELRichLabel_Office2003 => ResourceManager.GetString("ELRichLabel_Office2003");
+		internal static string ELRichLabel_Office2007ClassicBlack => ResourceManager.GetString("ELRichLabel_Office2007ClassicBlack");
+		internal static string ELRichLabel_Office2007ClassicBlue => ResourceManager.GetString("ELRichLabel_Office2007ClassicBlue");
+		internal static string ELRichLabel_Office2007ClassicSilver => ResourceManager.GetString("ELRichLabel_Office2007ClassicSilver");
+		internal static string ELRichLabel_Office2007ModernBlack => ResourceManager.GetString("ELRichLabel_Office2007ModernBlack");
+		internal static string ELRichLabel_Office2007ModernBlue => ResourceManager.GetString("ELRichLabel_Office2007ModernBlue");
+		internal static string ELRichLabel_Office2007ModernSilver => ResourceManager.GetString("ELRichLabel_Office2007ModernSilver");
+		internal static string ELRichLabel_SoftXP => ResourceManager.GetString("ELRichLabel_SoftXP");
+		internal static string ELRichPanel_BurningRed => ResourceManager.GetString("ELRichPanel_BurningRed");
+		internal static string ELRichPanel_CoolBlue => ResourceManager.GetString("ELRichPanel_CoolBlue");
+		internal static string ELRichPanel_IceBlue => ResourceManager.GetString("ELRichPanel_IceBlue");
+		internal static string ELRichPanel_LiveGreen => ResourceManager.GetString("ELRichPanel_LiveGreen");
+		internal static string ELRichPanel_Office2003 => ResourceManager.GetString("ELRichPanel_Office2003");
+		internal static string ELRichPanel_Office2007ClassicBlack => ResourceManager.GetString("ELRichPanel_Office2007ClassicBlack");
+		internal static string ELRichPanel_Office2007ClassicBlue => ResourceManager.GetString("ELRichPanel_Office2007ClassicBlue");
+		internal static string ELRichPanel_Office2007ClassicSilver => ResourceManager.GetString("ELRichPanel_Office2007ClassicSilver");
+		internal static string ELRichPanel_Office2007ModernBlack => ResourceManager.GetString("ELRichPanel_Office2007ModernBlack");
+		internal static string ELRichPanel_Office2007ModernBlue => ResourceManager.GetString("ELRichPanel_Office2007ModernBlue");
+		internal static string ELRichPanel_Office2007ModernSilver => ResourceManager.GetString("ELRichPanel_Office2007ModernSilver");
+		internal static string ELRichPanel_SoftXP => ResourceManager.GetString("ELRichPanel_SoftXP");
+		internal static string ELTabPage_BurningRed => ResourceManager.GetString("ELTabPage_BurningRed");
+		internal static string ELTabPage_CoolBlue => ResourceManager.GetString("ELTabPage_CoolBlue");
+		internal static string ELTabPage_IceBlue => ResourceManager.GetString("ELTabPage_IceBlue");
+		internal static string ELTabPage_LiveGreen => ResourceManager.GetString("ELTabPage_LiveGreen");
+		internal static string ELTabPage_Office2003 => ResourceManager.GetString("ELTabPage_Office2003");
+		internal static string ELTabPage_Office2007ClassicBlack => ResourceManager.GetString("ELTabPage_Office2007ClassicBlack");
+		internal static string ELTabPage_Office2007ClassicBlue => ResourceManager.GetString("ELTabPage_Office2007ClassicBlue");
+		internal static string ELTabPage_Office2007ClassicSilver => ResourceManager.GetString("ELTabPage_Office2007ClassicSilver");
+		internal static string ELTabPage_Office2007ModernBlack => ResourceManager.GetString("ELTabPage_Office2007ModernBlack");
+		internal static string ELTabPage_Office2007ModernBlue => ResourceManager.GetString("ELTabPage_Office2007ModernBlue");
+		internal static string ELTabPage_Office2007ModernSilver => ResourceManager.GetString("ELTabPage_Office2007ModernSilver");
+		internal static string ELTabPage_SoftXP => ResourceManager.GetString("ELTabPage_SoftXP");
+		internal static string ELTab_BurningRed => ResourceManager.GetString("ELTab_BurningRed");
+		internal static string ELTab_CoolBlue => ResourceManager.GetString("ELTab_CoolBlue");
+		internal static string ELTab_IceBlue => ResourceManager.GetString("ELTab_IceBlue");
+		internal static string ELTab_LiveGreen => ResourceManager.GetString("ELTab_LiveGreen");
+		internal static string ELTab_Office2003 => ResourceManager.GetString("ELTab_Office2003");
+		internal static string ELTab_Office2007ClassicBlack => ResourceManager.GetString("ELTab_Office2007ClassicBlack");
+		internal static string ELTab_Office2007ClassicBlue => ResourceManager.GetString("ELTab_Office2007ClassicBlue");
+		internal static string ELTab_Office2007ClassicSilver => ResourceManager.GetString("ELTab_Office2007ClassicSilver");
+		internal static string ELTab_Office2007ModernBlack => ResourceManager.GetString("ELTab_Office2007ModernBlack");
+		internal static string ELTab_Office2007ModernBlue => ResourceManager.GetString("ELTab_Office2007ModernBlue");
+		internal static string ELTab_Office2007ModernSilver => ResourceManager.GetString("ELTab_Office2007ModernSilver");
+		internal static string ELTab_SoftXP => ResourceManager.GetString("ELTab_SoftXP");
+		internal static Bitmap Edit16 => (Bitmap)ResourceManager.GetObject("Edit16");
+		internal static Bitmap LargerText16 => (Bitmap)ResourceManager.GetObject("LargerText16");
+		internal static Bitmap MaskEditor128 => (Bitmap)ResourceManager.GetObject("MaskEditor128");
+		internal static Bitmap SingleStyle16 => (Bitmap)ResourceManager.GetObject("SingleStyle16");
+		internal static Bitmap SmallerText16 => (Bitmap)ResourceManager.GetObject("SmallerText16");
+		internal static Bitmap Style16 => (Bitmap)ResourceManager.GetObject("Style16");
+		internal static Bitmap Ziyaret128 => (Bitmap)ResourceManager.GetObject("Ziyaret128");
 	}
 }
