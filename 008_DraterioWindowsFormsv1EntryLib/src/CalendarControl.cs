@@ -109,7 +109,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			strWeekNumbers = new string[6];
 			FirstDayOfWeek = System.Windows.Forms.Day.Default;
 			
-			stringFormat = new StringFormat(StringFormatFlags.LineLimit); 
+			// NoWrap as in MatrixViewer: LineLimit leaves out headers a pixel taller than the row.
+			stringFormat = new StringFormat(StringFormatFlags.NoWrap); 
 			stringFormat.Alignment = StringAlignment.Center; 
 			stringFormat.LineAlignment = StringAlignment.Center; 
 			

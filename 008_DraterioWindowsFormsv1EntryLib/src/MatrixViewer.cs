@@ -96,7 +96,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             // is read from this control.
             SetMatrix(mat, 0, activeEnd);
             brush = SystemBrushes.ControlText;
-            stringFormat = new StringFormat(StringFormatFlags.LineLimit);
+            // NoWrap rather than LineLimit: with Mono's fonts a caption is a pixel taller than the
+            // row and LineLimit would leave it out.
+            stringFormat = new StringFormat(StringFormatFlags.NoWrap);
             stringFormat.Alignment = StringAlignment.Center;
             stringFormat.LineAlignment = StringAlignment.Center;
 
