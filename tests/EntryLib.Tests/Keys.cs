@@ -29,6 +29,11 @@ namespace EntryLib.Tests
             Send(control, 0x0101, (int)key, 0);
         }
 
+        public static void Move(Control control, Point p)
+        {
+            Send(control, 0x0200, 0, (p.Y << 16) | p.X);
+        }
+
         public static void Click(Control control, Point p)
         {
             Send(control, 0x0201, 1, (p.Y << 16) | p.X);
