@@ -122,6 +122,9 @@ Public Class DocumentViewer
         If UCase(sFileExt) = ".CS" Then
             isText = True
         End If
+        If UCase(sFileExt) = ".RTF" Then
+            isText = True
+        End If
         Dim iDoc As Boolean = False
         If UCase(sFileExt) = ".DOC" Then
             iDoc = True
