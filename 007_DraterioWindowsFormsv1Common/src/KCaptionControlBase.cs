@@ -116,6 +116,7 @@ namespace Draterio.Windows.Forms.v1.Common
             this.MyTextBox.Leave += new System.EventHandler(this.MyTextBox_Leave);
             this.MyTextBox.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.MyTextBox_KeyPress);
             this.MyTextBox.KeyUp += new System.Windows.Forms.KeyEventHandler(this.MyTextBox_KeyUp);
+            this.MyTextBox.PreviewKeyDown += new System.Windows.Forms.PreviewKeyDownEventHandler(this.MyTextBox_PreviewKeyDown);
             this.MyTextBox.MouseEnter += new System.EventHandler(this.MyTextBox_MouseEnter);
             this.MyTextBox.MouseLeave += new System.EventHandler(this.MyTextBox_MouseLeave);
             this.MyTextBox.TextChanged += new System.EventHandler(this.MyTextBox_TextChanged);
@@ -1021,7 +1022,7 @@ namespace Draterio.Windows.Forms.v1.Common
                     {
                         // RtlTranslateLeftRight mirrors the image side under right-to-left, the
                         // same way the caption alignment is mirrored.
-                        if (this.RtlTranslateLeftRight(this.PCaptionStyle.SignImageStyle.ImagePosition) == System.Windows.Forms.HorizontalAlignment.Left)
+                        if (this.RtlTranslateLeftRight(this.PCaptionStyle.SignImageStyle.ImagePosition) == System.Windows.Forms.LeftRightAlignment.Left)
                         {
                             this.MySignImageRectangle = new Rectangle(this.MyEditBoxRectangle.Left, this.MyEditBoxRectangle.Top, this.MyEditBoxRectangle.Width, this.MyEditBoxRectangle.Width);
                             this.MyEditBoxRectangle = new Rectangle(this.MyEditBoxRectangle.Left + this.MySignImageRectangle.Width, this.MyEditBoxRectangle.Top, this.MyEditBoxRectangle.Width - this.MySignImageRectangle.Width, this.MyEditBoxRectangle.Height);
@@ -1034,7 +1035,7 @@ namespace Draterio.Windows.Forms.v1.Common
                     }
                     else
                     {
-                        if (this.RtlTranslateLeftRight(this.PCaptionStyle.SignImageStyle.ImagePosition) == System.Windows.Forms.HorizontalAlignment.Left)
+                        if (this.RtlTranslateLeftRight(this.PCaptionStyle.SignImageStyle.ImagePosition) == System.Windows.Forms.LeftRightAlignment.Left)
                         {
                             this.MySignImageRectangle = new Rectangle(this.MyEditBoxRectangle.Left, this.MyEditBoxRectangle.Top, this.MyEditBoxRectangle.Height, this.MyEditBoxRectangle.Height);
                             this.MyEditBoxRectangle = new Rectangle(this.MyEditBoxRectangle.Left + this.MySignImageRectangle.Width, this.MyEditBoxRectangle.Top, this.MyEditBoxRectangle.Width - this.MySignImageRectangle.Width, this.MyEditBoxRectangle.Height);
