@@ -365,9 +365,12 @@ namespace SYSALIN.Controls.NavigationBar
         /// </summary>
         private void DrawSelectedPanel(Graphics g)
         {
+            // The shown panel is left visible: hiding and showing it again on every paint asks
+            // for another paint at once, without end.
             foreach (Control control in Controls)
             {
-                control.Visible = false;
+                if (control != SelectedPanel || !Expanded)
+                    control.Visible = false;
             }
 
             ExNavigationPanel panel = SelectedPanel;
