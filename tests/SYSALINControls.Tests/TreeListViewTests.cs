@@ -94,6 +94,30 @@ namespace SYSALINControls.Tests
                 editor.Text = "AR";
                 grid.ApplyEdit();
                 Assert.Equal(new[] { "carol" }, Shown(grid));
+                grid.ActiveElement = grid.FilterRow.Cells[0];
+                grid.BeginEdit(false);
+                ((TextBox)grid.Controls.OfType<EditorHost>().Single().Controls[0]).Text = "";
+                grid.ApplyEdit();
+                Assert.Equal(3, Shown(grid).Length);
+            }
+        }
+
+        [Fact]
+        public void CancelledBeforeCellValueChangeKeepsTheValue()
+        {
+            using (Form form = new Form())
+            {
+                ClickableTreeListView grid = BoundGrid(form);
+                grid.SelectionType = SelectionType.Cell;
+                bool after = false;
+                grid.BeforeCellValueChange += (s, e) => e.Cancel = true;
+                grid.AfterCellValueChange += (s, e) => after = true;
+                grid.ActiveElement = grid.Rows[0].Cells[0];
+                grid.BeginEdit(false);
+                ((TextBox)grid.Controls.OfType<EditorHost>().Single().Controls[0]).Text = "x";
+                grid.ApplyEdit();
+                Assert.Equal("carol", grid.Rows[0].Cells[0].Value);
+                Assert.False(after);
             }
         }
 
