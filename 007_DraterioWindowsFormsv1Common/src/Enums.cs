@@ -159,8 +159,8 @@ namespace Draterio.Windows.Forms.v1.Common
     {
         Button, Container, PanelHeader,
         ButtonScaled = Button, Standard = Button, Normal = Container, Panel = Container, ControlBackground = Container,
-        HotTracked = 10, Selected, Progress, Ribbon, TabItem, ToolStripDropDownBackground, Bar, Item,
-        ToolStripContainerAllBackground
+        HotTracked = PanelHeader, Selected = PanelHeader, Progress = PanelHeader, TabItem = PanelHeader, Item = PanelHeader,
+        Ribbon = Container, ToolStripDropDownBackground = Container, Bar = Container, ToolStripContainerAllBackground = Container
     }
 
     /// <summary>The colour theme of Office 2007 drawing.</summary>

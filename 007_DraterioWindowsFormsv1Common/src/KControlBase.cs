@@ -362,5 +362,25 @@ namespace Draterio.Windows.Forms.v1.Common
         protected static extern int MapWindowPoints(HandleRef hWndFrom, HandleRef hWndTo, [In, Out] POINT pt, int cPoints);
         
         #endregion
+
+        #region Right To Left
+
+        // Mono mirrors these while RightToLeft is still Inherit; mirror only when it is Yes, as .NET does.
+        protected new LeftRightAlignment RtlTranslateLeftRight(LeftRightAlignment align)
+        {
+            return RightToLeft == RightToLeft.Yes ? base.RtlTranslateLeftRight(align) : align;
+        }
+
+        protected new ContentAlignment RtlTranslateContent(ContentAlignment align)
+        {
+            return RightToLeft == RightToLeft.Yes ? base.RtlTranslateContent(align) : align;
+        }
+
+        protected new HorizontalAlignment RtlTranslateAlignment(HorizontalAlignment align)
+        {
+            return RightToLeft == RightToLeft.Yes ? base.RtlTranslateAlignment(align) : align;
+        }
+
+        #endregion
     }
 }
