@@ -26,6 +26,12 @@ Public Class SplashScreen1
         tmrClose.Enabled = Visible
     End Sub
 
+    ''' <summary>A splash closed with its window raises nothing later.</summary>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then tmrClose.Dispose()
+        MyBase.Dispose(disposing)
+    End Sub
+
     ''' <summary>The timer is stopped first, so CloseClicked is raised once.</summary>
     Private Sub Splash_Close(ByVal sender As Object, ByVal e As EventArgs) Handles lblTitle.Click, tmrClose.Tick
         tmrClose.Stop()

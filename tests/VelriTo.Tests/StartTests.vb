@@ -1,0 +1,98 @@
+Imports System.Reflection
+Imports VelriTo
+Imports VistaDB.Provider
+Imports Xunit
+
+Public Class StartTests
+
+    ''' <summary>Closes the main window as soon as it is up, so AppMgr.Main returns.</summary>
+    Private Shared Sub RunMain(ByVal ParamArray args As String())
+        Dim closing As EventHandler = Nothing
+        closing = Sub()
+                      Dim f As MainForm = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
+                      If f Is Nothing OrElse Not f.Visible Then Return
+                      RemoveHandler Application.Idle, closing
+                      f.Close()
+                  End Sub
+        AddHandler Application.Idle, closing
+        AppMgr.Main(args)
+    End Sub
+
+    Private Shared Sub ClickSplash(ByVal f As MainForm)
+        Dim label As Object = Member(Member(f, "fSplash"), "lblTitle")
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(label, New Object() {EventArgs.Empty})
+    End Sub
+
+    ' AppMgr.Main saves the database its argument names; the next start without arguments opens it.
+    <Fact>
+    Public Sub MainSavesTheDatabaseItIsGivenAndOpensItNextTime()
+        Dim sDB As String = NewDatabase()
+        Using answer As Timer = AnswerMessageBoxes()
+            RunMain(sDB)
+            Assert.Equal(sDB, VelriTo.My.MySettings.Default.ConnectionString)
+            modConnectionString._gCN = "none"
+            RunMain()
+        End Using
+        Assert.Equal(sDB, modConnectionString._gCN)
+    End Sub
+
+    ' The splash's CloseClicked runs the licence check: with no key, the trial's key form; its
+    ' Continue Trial opens the database given.
+    <Fact>
+    Public Sub SplashLeadsThroughTheTrialToTheDatabase()
+        Dim sDB As String = NewDatabase()
+        modConnectionString._gCN = sDB
+        Using answer As Timer = AnswerMessageBoxes(), f As New MainForm
+            f.Show()
+            Assert.True(RunUntil(Function() Member(f, "fSplash") IsNot Nothing))
+            ClickSplash(f)
+            Assert.True(RunUntil(Function() Member(f, "fLicenseKeyForm") IsNot Nothing))
+            Dim key As LicenseKeyForm = CType(Member(f, "fLicenseKeyForm"), LicenseKeyForm)
+            Assert.InRange(key.DaysInUse, 1, 30)
+            Assert.Equal("Trial Days " & key.DaysInUse & " of 30", key.lblDaysInUse.Text)
+            key.btnClose.PerformClick()
+            Assert.True(RunUntil(Function() f.lblDatabaseLocation.Text = sDB And Not f.ElModalBox1.IsShowing))
+            Assert.True(f.lblDBSize.Visible)
+        End Using
+    End Sub
+
+    ' Started from AppMgr.Main under Xvfb, the main window shows the open database's folders.
+    <Fact>
+    Public Sub MainWindowShowsTheFoldersOfTheDatabase()
+        Dim sDB As String = NewDatabase()
+        Using cn As New VistaDBConnection(New VistaDBConnectionStringBuilder With {.DataSource = sDB}.ConnectionString)
+            cn.Open()
+            For Each folder As String() In {New String() {"0", "Projects"}, New String() {"2", "Alpha"}}
+                Using cmd As New VistaDBCommand("INSERT INTO Categories (parent_id, node_text, node_image_index) VALUES (@parent, @text, 0)", cn)
+                    cmd.Parameters.AddWithValue("@parent", CInt(folder(0)))
+                    cmd.Parameters.AddWithValue("@text", folder(1))
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+        Dim shown As String = ""
+        Dim busy As Boolean = False
+        Dim user As New Timer With {.Interval = 300}
+        AddHandler user.Tick, Sub()
+                                  Dim f As MainForm = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
+                                  If busy OrElse f Is Nothing Then Return
+                                  busy = True
+                                  If Member(f, "fSplash") IsNot Nothing Then
+                                      ClickSplash(f)
+                                  ElseIf Member(f, "fLicenseKeyForm") IsNot Nothing Then
+                                      CType(Member(f, "fLicenseKeyForm"), LicenseKeyForm).btnClose.PerformClick()
+                                  ElseIf f.NlTreeView1.Nodes.Count > 0 And Not f.ElModalBox1.IsShowing Then
+                                      user.Stop()
+                                      shown = String.Join(",", From n In f.NlTreeView1.Nodes.Cast(Of Object)() Select CStr(n.Text) & "(" & String.Join(",", From c In CType(n.Nodes, IEnumerable).Cast(Of Object)() Select CStr(c.Text)) & ")")
+                                      f.Close()
+                                  End If
+                                  busy = False
+                              End Sub
+        Using answer As Timer = AnswerMessageBoxes()
+            user.Start()
+            AppMgr.Main(New String() {sDB})
+        End Using
+        Assert.Equal("Projects(Alpha),~ Unfiled Documents()", shown)
+    End Sub
+
+End Class
