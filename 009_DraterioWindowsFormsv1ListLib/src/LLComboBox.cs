@@ -1499,13 +1499,13 @@ namespace Draterio.Windows.Forms.v1.ListLib {
         MyDropDownContainer = new KDropDownContainer();
         switch (PDropDownShadowType) {
           case DropDownShadowTypes.None:
-            MyDropDownContainer.ShadowType = DropDownShadowType.None;
+            MyDropDownContainer.ShadowType = Common.DropDownShadowType.None;
             break;
           case DropDownShadowTypes.Thick:
-            MyDropDownContainer.ShadowType = DropDownShadowType.Thick;
+            MyDropDownContainer.ShadowType = Common.DropDownShadowType.Thick;
             break;
           case DropDownShadowTypes.Thin:
-            MyDropDownContainer.ShadowType = DropDownShadowType.Thin;
+            MyDropDownContainer.ShadowType = Common.DropDownShadowType.Thin;
             break;
         }
         // Binding on the inner list is suspended while the list is hosted in the popup container.

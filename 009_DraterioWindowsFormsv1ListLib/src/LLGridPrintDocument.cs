@@ -6,6 +6,7 @@ using System.Drawing.Printing;
 using System.Windows.Forms;
 
 using Draterio.Windows.Forms.v1.Common;
+using BorderStyle = Draterio.Windows.Forms.v1.Common.BorderStyle;
 using Draterio.Windows.Forms.v1.ListLib.Design;
 
 namespace Draterio.Windows.Forms.v1.ListLib

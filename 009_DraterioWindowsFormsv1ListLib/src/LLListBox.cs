@@ -133,7 +133,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			this.MyInnerListBox.ItemSelectionStyle.Parent = this;
 
 			//Configure the InnerListBox
-			this.MyInnerListBox.BorderStyle = BorderStyle.None;
+			this.MyInnerListBox.BorderStyle = System.Windows.Forms.BorderStyle.None;
 			// The bounds stay empty until PositionListBox sizes the inner list box on the first
 			// size change or background paint.
 			this.MyInnerListBox.Bounds = Rectangle.Empty;

@@ -338,7 +338,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 this.MyRichDropDown.DataGridView.Office2007Scheme = value;
             }
         }
-        [DefaultValue(ControlVisualStyles.Office2007), Category("DropDown Style"), Description("Indicates the VisualStyle of the Items in DropDown portion.")]
+        [DefaultValue(DataGridViewVisualStyles.Office2007), Category("DropDown Style"), Description("Indicates the VisualStyle of the Items in DropDown portion.")]
         public DataGridViewVisualStyles DropDownVisualStyle
         {
             get
@@ -1401,13 +1401,13 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 switch (this.PDropDownShadowType)
                 {
                     case DropDownShadowTypes.None:
-                        this.MyDropDownContainer.ShadowType = DropDownShadowType.None;
+                        this.MyDropDownContainer.ShadowType = Common.DropDownShadowType.None;
                         break;
                     case DropDownShadowTypes.Dropped:
-                        this.MyDropDownContainer.ShadowType = DropDownShadowType.Dropped;
+                        this.MyDropDownContainer.ShadowType = Common.DropDownShadowType.Dropped;
                         break;
                     case DropDownShadowTypes.System:
-                        this.MyDropDownContainer.ShadowType = DropDownShadowType.System;
+                        this.MyDropDownContainer.ShadowType = Common.DropDownShadowType.System;
                         break;
                 }
                 this.MyDropDownContainer.RegionPath = this.MyRichDropDown.RegionPath;

@@ -11,6 +11,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
     public enum LLRichDataGridViewCellButtonTypes
     {
         Standard,
+        // The standard text button; RichDataGridViewEntryCell widens it to fit its text.
+        Plain = Standard,
         DropDown,
         Spin
     }

@@ -11,6 +11,13 @@ namespace Draterio.Windows.Forms.v1.ListLib
     public enum ListBoxTypes
     {
         Standard,
-        Checked
+        Checked,
+        // Single-selection list behind a combo column; the combo column sets Standard.
+        Combo = Standard,
+        // Names the main program's forms use for the checked list (they read CheckedItems).
+        CheckBoxList = Checked,
+        CheckListBox = Checked,
+        CheckedList = Checked,
+        NoHeaderFooter = Checked
     }
 }

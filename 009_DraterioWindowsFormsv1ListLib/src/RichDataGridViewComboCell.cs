@@ -165,7 +165,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 {
                     LLListBox MyListBox = MyOwner.MyListBox;
 
-                    if (MyOwner.ComboBoxType == ComboBoxTypes.Single)
+                    if (MyOwner.ComboBoxType == ListBoxTypes.Standard)
                     {
                         // In Single mode the list always ends up holding exactly one entry, which
                         // may be null. Readers therefore check each entry for null rather than
@@ -710,7 +710,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                                     MyDropDownActive = false;
                                 }                                
                             }
-                            else if (MyOwner.ComboBoxType == ComboBoxTypes.Single)
+                            else if (MyOwner.ComboBoxType == ListBoxTypes.Standard)
                             {
                                 ChangeSelection(false);
                             }
@@ -773,7 +773,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             switch (MyOwner.ButtonStyle.ButtonVisibility)
             {
                 case CellButtonVisibility.EditingCell:
-                    if (MyOwner.DropDownStyle != DataGridViewComboBoxDropDownStyle.DropDownList)
+                    if (MyOwner.DropDownStyle != DropDownStyles.DropDownList)
                     {
                         MyDrawButtons = IsInEditMode;
                     }
@@ -1007,7 +1007,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 MyListBox.Location = MyPoint;
             }
             
-            if (MyOwner.ComboBoxType == ComboBoxTypes.Single)
+            if (MyOwner.ComboBoxType == ListBoxTypes.Standard)
             {
                 SetListBoxValue();
             }

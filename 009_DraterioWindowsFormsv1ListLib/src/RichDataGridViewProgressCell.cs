@@ -79,7 +79,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			
 			RichDataGridViewProgressEditingControl localProgressEditingControl = 
 				this.DataGridView.EditingControl as RichDataGridViewProgressEditingControl;
-			localProgressEditingControl.BorderStyle = BorderStyle.None;
+			localProgressEditingControl.BorderStyle = System.Windows.Forms.BorderStyle.None;
 			// Maximum is set before Minimum and both before Value, so the range is in place when
 			// the value arrives.
 			localProgressEditingControl.Maximum = localOwningProgressColumn.ProgressMaximum;
@@ -187,7 +187,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				(this.Value != null) && (this.Value != DBNull.Value))
 			{
 				string Text;
-				if (localColumn.PercentageAlignment == ProgressPercentageAlignment.Left)
+				if (localColumn.PercentageAlignment == LeftRightAlignment.Left)
 					Text = "% " + this.Value.ToString();
 				else Text = this.Value.ToString() + " %";
 				

@@ -481,7 +481,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             switch (MyOwningColumn.ButtonStyle.ButtonVisibility)
             {
                 case CellButtonVisibility.EditingCell:
-                    if (MyOwningColumn.DropDownStyle == LLDropDownStyle.Simple)
+                    if (MyOwningColumn.DropDownStyle == DropDownStyles.DropDown)
                     {
                         ReturnValue = IsInEditMode;
                     }

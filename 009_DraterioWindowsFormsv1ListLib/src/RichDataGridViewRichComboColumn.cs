@@ -516,7 +516,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
         }
         [Category("DropDown Style")]
         [Description("Indicates the VisualStyle of the Items in DropDown portion.")]
-        [DefaultValue(ControlVisualStyles.Office2000)]
+        [DefaultValue(DataGridViewVisualStyles.Office2007)]
         public DataGridViewVisualStyles DropDownVisualStyle
         {
             get

@@ -37,7 +37,7 @@ namespace Draterio.Windows.Forms.v1.Common
 				LstColumnList = new ListBox();
                 MyColumns.Clear();
                 
-                LstColumnList.BorderStyle = BorderStyle.None;
+                LstColumnList.BorderStyle = System.Windows.Forms.BorderStyle.None;
                 LstColumnList.Items.Clear();
                 LstColumnList.Items.Add("(none)");
                 // MyColumns is kept index-aligned with the list items, so slot 0 holds null for
