@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
-using System.Windows.Forms.VisualStyles;
 using Draterio.Windows.Forms.v1.Common;
 
 namespace Draterio.Windows.Forms.v1.ListLib
@@ -543,8 +542,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
             {
                 Rectangle box = new Rectangle(x, r.Y + (r.Height - 13) / 2, 13, 13);
                 if (PEnableThemes)
-                    CheckBoxRenderer.DrawCheckBox(g, box.Location, item.CheckState == CheckState.Checked ? CheckBoxState.CheckedNormal :
-                        item.CheckState == CheckState.Indeterminate ? CheckBoxState.MixedNormal : CheckBoxState.UncheckedNormal);
+                    CheckBoxRenderer.DrawCheckBox(g, box.Location, item.CheckState == CheckState.Checked ? System.Windows.Forms.VisualStyles.CheckBoxState.CheckedNormal :
+                        item.CheckState == CheckState.Indeterminate ? System.Windows.Forms.VisualStyles.CheckBoxState.MixedNormal : System.Windows.Forms.VisualStyles.CheckBoxState.UncheckedNormal);
                 else if (item.CheckState == CheckState.Indeterminate)
                     ControlPaint.DrawMixedCheckBox(g, box, ButtonState.Checked);
                 else

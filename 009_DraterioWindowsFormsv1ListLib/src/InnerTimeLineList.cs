@@ -637,10 +637,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
         {
             if ( base.Parent != null )
             {
-                POINT pt = new POINT( 0 , 0 );
                 // Maps this control's origin into the parent's client coordinates, so the parent
-                // can paint the area that lies under this control.
-                MapWindowPoints( base.Handle , this.Parent.Handle , pt , 1 );
+                // can paint the area that lies under this control. (The managed form of
+                // MapWindowPoints(Handle, Parent.Handle), which Mono does not have.)
+                Point MyOffset = this.Parent.PointToClient( this.PointToScreen( Point.Empty ) );
+                POINT pt = new POINT( MyOffset.X , MyOffset.Y );
                 // The clip rectangle is moved into parent coordinates because the parent paints in
                 // its own coordinate space.
                 MyRectangle.Offset( pt.x , pt.y );

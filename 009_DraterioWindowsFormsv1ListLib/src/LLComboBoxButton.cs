@@ -5,12 +5,13 @@ using System.Drawing.Design;
 using System.Windows.Forms;
 
 using Draterio.Windows.Forms.v1.Common;
+using BorderStyle = Draterio.Windows.Forms.v1.Common.BorderStyle;
 
 namespace Draterio.Windows.Forms.v1.ListLib
 {
 	/// <summary>
-	/// (Taken from EntryLib's ELComboBoxButton, the same button for ListLib's combos.)
 	/// Defines the additional buttons of the LLComboBox and LLRichComboBox.
+	/// (Taken from EntryLib's ELComboBoxButton, the same button for ListLib's combos.)
 	/// </summary>	
 	[Serializable()]
 	[TypeConverter(typeof(LLComboBoxButtonConverter))]

@@ -9,8 +9,6 @@ using System.Reflection;
 using System.Resources;
 using Draterio.Windows.Forms.v1;
 using Draterio.Windows.Forms.v1.Common;
-using Draterio.Windows.Forms.v1.Common.Drawing;
-using Draterio.Windows.Forms.v1.Common.Interfaces;
 using Draterio.Windows.Forms.v1.ListLib.Design;
 
 namespace Draterio.Windows.Forms.v1.ListLib

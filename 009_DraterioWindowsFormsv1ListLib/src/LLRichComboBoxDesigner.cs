@@ -6,7 +6,6 @@ using System.Drawing.Design;
 
 using Draterio.Windows.Forms.v1.Common;
 using Draterio.Windows.Forms.v1.Common.Design;
-using Draterio.Windows.Forms.v1.Common.MenuLib;
 using Draterio.Windows.Forms.v1.ListLib.Design;
 using Draterio.Windows.Forms.v1.ListLib.Properties;
 

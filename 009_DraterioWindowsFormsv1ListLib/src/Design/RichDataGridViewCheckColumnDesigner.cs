@@ -7,7 +7,6 @@ using System.Drawing.Design;
 
 using Draterio.Windows.Forms.v1.Common;
 using Draterio.Windows.Forms.v1.Common.Design;
-using Draterio.Windows.Forms.v1.Common.ColorSchemes;
 using Draterio.Windows.Forms.v1.ListLib.Properties;
 
 namespace Draterio.Windows.Forms.v1.ListLib.Design
