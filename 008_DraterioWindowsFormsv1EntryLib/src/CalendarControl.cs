@@ -109,7 +109,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			strWeekNumbers = new string[6];
 			FirstDayOfWeek = System.Windows.Forms.Day.Default;
 			
-			stringFormat = new StringFormat(StringFormatFlags.LineLimit); 
+			// NoWrap as in MatrixViewer: LineLimit leaves out headers a pixel taller than the row.
+			stringFormat = new StringFormat(StringFormatFlags.NoWrap); 
 			stringFormat.Alignment = StringAlignment.Center; 
 			stringFormat.LineAlignment = StringAlignment.Center; 
 			
@@ -1038,9 +1039,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		private void buttonNone_Click(object sender, EventArgs e)
 		{
-			// The parent must be an ELCalendar here; when its NullType is Today, None behaves like
+			// The parent must be an ELCalendar here; when its NullType is NoNulls, None behaves like
 			// Today.
-			if(((ELCalendar)this.Parent).NullType == NullTypes.Today)
+			if(((ELCalendar)this.Parent).NullType == NullTypes.NoNulls)
 			{
 				buttonToday_Click(sender, e);
 				return;
