@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Data.SqlClient
 Imports System.Windows.Forms.ListViewItem
-Imports AxAcroPDFLib
 Imports System.IO.Path
 Imports System.Drawing.Imaging
 Imports System.Runtime.InteropServices
