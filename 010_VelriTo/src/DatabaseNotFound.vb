@@ -645,7 +645,7 @@ Public Class DatabaseNotFound
         RichTextBox1.Visible = True
 
         _SQLEdition = SQLDatabaseType.VistaDB
-        _bUseSQLServer = True
+        _bUseSQLServer = False
         Me.btnClose.Enabled = True
 
         sMRU = ""

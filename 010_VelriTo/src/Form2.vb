@@ -102,10 +102,9 @@ Public Class Form2
         lblMessage.Text = operationCallback.ObjectName & vbCrLf & operationCallback.Message
         Try
             Dim m As Integer = operationCallback.Progress
-            ' Only positive progress moves the bar; zero leaves it unchanged.
+            ' Only positive progress moves the bar; zero leaves it unchanged. The pack's end is
+            ' reported once, by ThreadSafePackComplete.
             If operationCallback.Progress > 0 Then
-                RaiseEvent DatabaseOptimized()
-                RaiseEvent CloseClicked()
                 packProgressBar.Value = operationCallback.Progress
                 packProgressBar.Refresh()
                 ' DoEvents lets the window repaint while the pack runs on this thread.

@@ -224,6 +224,33 @@ Partial Public Class MainForm
     End Sub
 
 
+    ''' <summary>
+    ''' Counterpart of ShowDecryptionForm for the open database. No encryption prompt text exists.
+    ''' </summary>
+    Private Sub btnEncryptDB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEncryptDB.Click
+        fEncrypt = New frmEncrypt(True, _gCN)
+        If fEncrypt.isOK = False Then Exit Sub
+        fEncrypt.TopLevel = False
+        Me.ElModalBox1.Show(Me, fEncrypt)
+    End Sub
+
+    ''' <summary>
+    ''' The open file is about to be encrypted, and maybe deleted: nothing shows or uses it any more.
+    ''' </summary>
+    Private Sub fEncrypt_CloseDatabase() Handles fEncrypt.CloseDatabase
+        GridFiles.DataSource = Nothing
+        GridAllFiles.DataSource = Nothing
+        GridEmail.DataSource = Nothing
+        GridAllEmail.DataSource = Nothing
+        NlTreeView1.DataSource = Nothing
+        NlTreeView1.Nodes.Clear()
+        ClearBinaryFileInfo()
+        Me.NlTreeView1.Enabled = False
+        Me.GridFiles.Enabled = False
+        Me.ElTab2.Enabled = False
+        Me.btnBackupDB.Enabled = False
+    End Sub
+
     Private Sub fEncrypt_EncryptionCompleted() Handles fEncrypt.EncryptionCompleted
         If _traceIt = True Then
             Tracer(Nothing)

@@ -177,7 +177,9 @@ Partial Class MainForm
         Me.btnOpenDatabase.BorderStyle.BorderShape.BottomRight = Draterio.Windows.Forms.v1.Common.BorderShapes.Rounded
         Me.btnOpenDatabase.BorderStyle.BorderShape.TopLeft = Draterio.Windows.Forms.v1.Common.BorderShapes.Rounded
         Me.btnOpenDatabase.BorderStyle.BorderShape.TopRight = Draterio.Windows.Forms.v1.Common.BorderShapes.Rounded
+        Me.btnOpenDatabase.ButtonStyle = Draterio.Windows.Forms.v1.EntryLib.ButtonStyles.DropDownButton
         Me.btnOpenDatabase.Dock = System.Windows.Forms.DockStyle.Left
+        Me.btnOpenDatabase.DropDownContextMenuStrip = Me.ContextMenuStrip_OpenDB
         Me.btnOpenDatabase.ForegroundImageStyle.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.btnOpenDatabase.Location = New System.Drawing.Point(96, 0)
         Me.btnOpenDatabase.Margin = New System.Windows.Forms.Padding(0)

@@ -292,6 +292,43 @@ Partial Public Class MainForm
         End Try
     End Sub
 
+    Private Sub fForm2_CloseClicked() Handles fForm2.CloseClicked
+        If ElModalBox1.IsShowing Then ElModalBox1.Close()
+        fForm2 = Nothing
+        _dbCompacting = False
+        lblDBSize.Text = ConvertSize(GetFileSize(_gCN)) & " | "
+    End Sub
+
+    Private Sub fForm2_DatabaseOptimized() Handles fForm2.DatabaseOptimized
+        NlAlert1.Items(1).AutoCloseInterval = 3000
+        NlAlert1.Items(1).TitleText = "Database Optimized"
+        NlAlert1.Items(1).DescriptionText = "The current document database has been compacted."
+        NlAlert1.Show(NlAlert1.Items(1))
+        LoadDatabase()
+    End Sub
+
+    ''' <summary>
+    ''' sp_DeleteAllData (made by UpgradeDB) empties the documents, archive, e-mails, folders and
+    ''' tags and puts back the root folder; PurgeDB then packs the file.
+    ''' </summary>
+    Private Sub fForm2_PurgeClicked() Handles fForm2.PurgeClicked
+        If MsgBox("All documents, e-mails, folders and tags will be deleted from this database." & vbNewLine & vbNewLine & "Are you certain you want to purge this Database?", MsgBoxStyle.YesNo, "") <> MsgBoxResult.Yes Then
+            fForm2_CloseClicked()
+            Exit Sub
+        End If
+        Dim oSP As Object = Nothing
+        If _SQLEdition = SQLDatabaseType.VistaDB Then
+            oSP = New VistaDBStoredProcs
+            oSP.ConnectionString = _gCN
+        Else
+            oSP = New SQLStoredProcedures
+            oSP.ConnectionString = _cnSQLServer
+        End If
+        oSP.StoredProcedureName = "sp_DeleteAllData"
+        oSP.ExecuteNonQuery()
+        fForm2.PurgeDB()
+    End Sub
+
     Private Sub ChooseBackupLocationToolStripMenuItem_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChooseBackupLocationToolStripMenuItem.MouseLeave
         ' Dismisses alert item 1, the same item used by the clone and restore notices.
         NlAlert1.Close(NlAlert1.Items(1))
@@ -338,9 +375,11 @@ Partial Public Class MainForm
         If fRestoreFromBackup.PreviousDB.Length = 0 Then
             Exit Sub
         End If
+        If fProgressStatus Is Nothing Then fProgressStatus = New ProgressStatus
         HideFormProgress()
         ' The progress form is shown only when the modal box is free.
         If Not ElModalBox1.IsShowing Then
+            fProgressStatus.TopLevel = False
             fProgressStatus.ProgressMinorValue = 0
             fProgressStatus.HeaderText = "Document Database Restore In Progress..."
             fProgressStatus.FooterText = "..."

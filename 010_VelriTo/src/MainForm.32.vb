@@ -55,6 +55,7 @@ Partial Public Class MainForm
 
                     ' If another dialog is already showing in the modal box, the progress form is
                     ' not shown over it.
+                    If fProgressStatus Is Nothing Then fProgressStatus = New ProgressStatus
                     If Not ElModalBox1.IsShowing Then
                         'Initialize the Progress Status Dialog
                         fProgressStatus.ProgressMinorValue = 0

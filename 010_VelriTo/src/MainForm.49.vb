@@ -205,8 +205,8 @@ Partial Public Class MainForm
                     My.Settings.Save()
                 End If
             End If
-            ' ContextMenuStrip_OpenDB needs at least ten items, mapped in order to MRU1 through
-            ' MRU10.
+            ' ContextMenuStrip_OpenDB holds nine items, mapped in order to MRU1 through MRU9. MRU10
+            ' is kept in the settings only.
             Me.ContextMenuStrip_OpenDB.Items.Item(0).Text = My.Settings.MRU1
             Me.ContextMenuStrip_OpenDB.Items.Item(1).Text = My.Settings.MRU2
             Me.ContextMenuStrip_OpenDB.Items.Item(2).Text = My.Settings.MRU3
@@ -216,7 +216,6 @@ Partial Public Class MainForm
             Me.ContextMenuStrip_OpenDB.Items.Item(6).Text = My.Settings.MRU7
             Me.ContextMenuStrip_OpenDB.Items.Item(7).Text = My.Settings.MRU8
             Me.ContextMenuStrip_OpenDB.Items.Item(8).Text = My.Settings.MRU9
-            Me.ContextMenuStrip_OpenDB.Items.Item(9).Text = My.Settings.MRU10
             IIf(My.Settings.MRU1 = "", Me.ContextMenuStrip_OpenDB.Items.Item(0).Enabled, Not Me.ContextMenuStrip_OpenDB.Items.Item(0).Enabled)
             IIf(My.Settings.MRU2 = "", Me.ContextMenuStrip_OpenDB.Items.Item(1).Enabled, Not Me.ContextMenuStrip_OpenDB.Items.Item(1).Enabled)
             IIf(My.Settings.MRU3 = "", Me.ContextMenuStrip_OpenDB.Items.Item(2).Enabled, Not Me.ContextMenuStrip_OpenDB.Items.Item(2).Enabled)
@@ -226,7 +225,6 @@ Partial Public Class MainForm
             IIf(My.Settings.MRU7 = "", Me.ContextMenuStrip_OpenDB.Items.Item(6).Enabled, Not Me.ContextMenuStrip_OpenDB.Items.Item(6).Enabled)
             IIf(My.Settings.MRU8 = "", Me.ContextMenuStrip_OpenDB.Items.Item(7).Enabled, Not Me.ContextMenuStrip_OpenDB.Items.Item(7).Enabled)
             IIf(My.Settings.MRU9 = "", Me.ContextMenuStrip_OpenDB.Items.Item(8).Enabled, Not Me.ContextMenuStrip_OpenDB.Items.Item(8).Enabled)
-            IIf(My.Settings.MRU10 = "", Me.ContextMenuStrip_OpenDB.Items.Item(9).Enabled, Not Me.ContextMenuStrip_OpenDB.Items.Item(9).Enabled)
         Catch ex As Exception
         End Try
     End Sub
@@ -305,6 +303,29 @@ Partial Public Class MainForm
             Exit Sub
         End If
         _gCN = Me.MRUItem3.Text
+        My.Settings.ConnectionString = _gCN
+        My.Settings.Save()
+        OpenDBFromMRU()
+        SortMRUList()
+    End Sub
+    Private Sub MRUItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MRUItem4.Click, MRUItem5.Click, MRUItem6.Click, MRUItem7.Click, MRUItem8.Click, MRUItem9.Click
+        Dim oItem As ToolStripItem = CType(sender, ToolStripItem)
+        ' Item N of the menu shows slot N (MRUItem4 is the fourth item).
+        Dim nSlot As Integer = ContextMenuStrip_OpenDB.Items.IndexOf(oItem) + 1
+        If oItem.Text.Length = 0 Then
+            Exit Sub
+        End If
+        ' Same removal as item 2, starting at slot N.
+        If Not File.Exists(oItem.Text) Then
+            MsgBox("Unable to locate database at this location." & vbCrLf & "You may have moved this database to a different location since the last time it was opened." & vbCrLf & "This menu item will be removed", MsgBoxStyle.Information, "Database Not Found")
+            For n As Integer = nSlot To 9
+                My.Settings("MRU" & n) = My.Settings("MRU" & (n + 1))
+            Next
+            My.Settings.Save()
+            SortMRUList()
+            Exit Sub
+        End If
+        _gCN = oItem.Text
         My.Settings.ConnectionString = _gCN
         My.Settings.Save()
         OpenDBFromMRU()

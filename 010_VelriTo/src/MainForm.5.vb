@@ -370,13 +370,14 @@ Partial Public Class MainForm
                 End If
 
                 ' Only the exact string "True" enables version control. Any other value leaves
-                ' _UseVersionControl unchanged, and SetVersionControl is called either way.
+                ' _UseVersionControl unchanged. LoadDatabase has already shown the setting; the
+                ' Open DB menu lists the recent databases from here on.
                 Dim strData As String = oDatabase.DBLookup("VersionControl", "DatabaseInfo", "id=1", "")
                 If strData = "True" Then
                     _UseVersionControl = True
                 End If
 
-                SetVersionControl()
+                SortMRUList()
             Else
                 fDatabaseNotFound = New DatabaseNotFound
                 fDatabaseNotFound.ImageList16 = ImageListMenu

@@ -481,6 +481,70 @@ Partial Public Class MainForm
 
     End Sub
 
+    ''' <summary>
+    ''' The chooser has set the connection. Releasing it also detaches the second DatabaseChanged
+    ''' that its Browse branch raises. Both load routines read the version-control setting.
+    ''' </summary>
+    Private Sub fDatabaseNotFound_DatabaseChanged() Handles fDatabaseNotFound.DatabaseChanged
+        If _traceIt Then Tracer(Nothing)
+        If ElModalBox1.IsShowing = True Then ElModalBox1.Close()
+        fDatabaseNotFound.Close()
+        fDatabaseNotFound = Nothing
+        If _bUseSQLServer Then
+            LoadSQLDatabase()
+        Else
+            LoadDatabase()
+        End If
+        LoadTagsListBox()
+        SortMRUList()
+    End Sub
+
+    Private Sub fDatabaseNotFound_CloseClicked() Handles fDatabaseNotFound.CloseClicked
+        If ElModalBox1.IsShowing = True Then ElModalBox1.Close()
+        fDatabaseNotFound.Close()
+        fDatabaseNotFound = Nothing
+        CheckForConnection()
+    End Sub
+
+    ''' <summary>
+    ''' Check-out and owner show only for SQL Server in the Enterprise edition, as in MainForm_Load.
+    ''' </summary>
+    Private Sub fDatabaseNotFound_SetMenuOptions() Handles fDatabaseNotFound.SetVistaDBModeMenuOptions, fDatabaseNotFound.SetSQLServerMenuOptions
+        Dim bSQLServer As Boolean = Not (_SQLEdition = SQLDatabaseType.VistaDB) And _EnterpriseVersion
+        GridFiles_CheckOutSelected.Visible = bSQLServer
+        GridFiles_UndoCheckOut.Visible = bSQLServer
+        txtOwner.Visible = bSQLServer
+        lblOwner.Visible = bSQLServer
+    End Sub
+
+    Private Sub btnOpenDatabase_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOpenDatabase.Click
+        fDatabaseNotFound = New DatabaseNotFound
+        fDatabaseNotFound.ImageList16 = ImageListMenu
+        fDatabaseNotFound.TopLevel = False
+        ElModalBox1.Show(Me, fDatabaseNotFound)
+    End Sub
+
+    Private Sub btnCreateNewDB_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCreateNewDB.Click
+        fDialog1 = New Dialog1
+        fDialog1.TopLevel = False
+        ElModalBox1.Show(Me, fDialog1)
+    End Sub
+
+    ''' <summary>
+    ''' Dialog1 has already made the new file the connection (_gCN and My.Settings).
+    ''' </summary>
+    Private Sub fDialog1_DatabaseCreated() Handles fDialog1.DatabaseCreated
+        fDialog1_CloseClicked()
+        LoadDatabase()
+        LoadTagsListBox()
+        SortMRUList()
+    End Sub
+
+    Private Sub fDialog1_CloseClicked() Handles fDialog1.CloseClicked
+        If ElModalBox1.IsShowing Then ElModalBox1.Close()
+        fDialog1 = Nothing
+    End Sub
+
 
     Private Sub ElLabel1_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ElLabel1.DragEnter
 

@@ -224,6 +224,7 @@ Public Class frmEncrypt
                 ' The routines must be initialised with the password hash before TransformFile
                 ' starts.
                 routines.Initialise(routines.GenerateHash(tbPass.Text))
+                If isEncrypt Then RaiseEvent CloseDatabase()
                 RunTransform()
             End If
         Catch ex As Exception

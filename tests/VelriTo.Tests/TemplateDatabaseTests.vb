@@ -1,0 +1,74 @@
+Imports VelriTo
+Imports Xunit
+
+Public Class TemplateDatabaseTests
+
+    ''' <summary>Runs a stored procedure through the program's VistaDBStoredProcs; pairs of name and Int32 value.</summary>
+    Private Shared Function Proc(ByVal sDB As String, ByVal sName As String, ByVal ParamArray nameValue As Object()) As DataTable
+        Dim sp As New VistaDBStoredProcs With {.ConnectionString = sDB, .StoredProcedureName = sName}
+        For i As Integer = 0 To nameValue.Length - 1 Step 2
+            Dim p As Object = New VistaDBStoredProcs.VistadbParams
+            p.ColumnDataType = DbType.Int32
+            p.Direction = If(CStr(nameValue(i)) = "@ReturnID", ParameterDirection.Output, ParameterDirection.Input)
+            p.ParamName = nameValue(i)
+            p.ColumnDataValue = nameValue(i + 1)
+            sp.Add(p)
+        Next
+        Return sp.GetDataTable()
+    End Function
+
+    ''' <summary>A stored file's text; SaveBLOBToDB keeps one byte more than the file (a trailing zero).</summary>
+    Private Shared Function Blob(ByVal bytes As Object) As String
+        Return Text.Encoding.UTF8.GetString(CType(bytes, Byte())).TrimEnd(ChrW(0))
+    End Function
+
+    ' A database written from the template as Dialog1 does is at version 1.1; UpgradeDB takes it
+    ' to 2.20 with the settings' defaults.
+    <Fact>
+    Public Sub TemplateUpgradesTo220()
+        Dim sDB As String = NewDatabase()
+        modConnectionString._gCN = sDB
+        _SQLEdition = SQLDatabaseType.VistaDB
+        Dim sql As New VistaDBSQLText With {.ConnectionString = sDB}
+        sql.ExecuteNonQuery("Update DatabaseInfo Set DBGUID = '" & Guid.NewGuid().ToString & "' Where id = 1")
+        Assert.Equal("1.1", GetDBVersion())
+        Using answer As Timer = AnswerMessageBoxes()
+            UpgradeDB(GetDBVersion())
+        End Using
+        Assert.Equal("2.20", GetDBVersion())
+        Dim info As DataRow = Rows(sDB, "SELECT MaxFileSize, MaxFileSizeSetting, WarnOnParseFailure, MaxPDFSize, ShowEmailTabs FROM DatabaseInfo").Rows(0)
+        Assert.Equal("50,W,False,30,True", String.Join(",", info.ItemArray))
+    End Sub
+
+    ' A document goes through the program's procedures: added to a folder with its content,
+    ' read back, moved, versioned into the archive and deleted.
+    <Fact>
+    Public Sub DocumentRoundTrip()
+        Dim sDB As String = UpgradedDatabase()
+        Dim sFile As String = Path.Combine(NewFolder(), "note.txt")
+        File.WriteAllText(sFile, "first")
+        Dim f As MainForm = VelriTo.My.MyProject.Forms.MainForm
+        Dim id As Integer = f.InsertBinaryFile(sFile, Path.GetDirectoryName(sFile), "note", ".txt", 5, 1, Now, "first")
+        f.AssignBinaryFileToCategory(id, 1)
+        Dim binary As New VistaDBBinary With {.ConnectionString = sDB}
+        binary.SaveBLOBToDB(id, sFile)
+        Dim info As DataRow = Proc(sDB, "sp_s_GetBinaryFileInfo", "@FileID", id).Rows(0)
+        Assert.Equal("note .txt 1 first", String.Join(" ", info(eBinaryFileInfoField.File_Name), info(eBinaryFileInfoField.File_Ext), info(eBinaryFileInfoField.version), Blob(info(eBinaryFileInfoField.document_blob))))
+
+        AddFolder(sDB, "Moved")
+        Dim nMoved As Integer = CInt(Value(sDB, "SELECT MAX(id) FROM Categories"))
+        Proc(sDB, "sp_u_CopyOrMoveFilesToAnotherCategory", "@CopyFile", 0, "@BinaryFileID", id, "@CatID", nMoved, "@ReturnID", 0)
+        Assert.Equal(CStr(nMoved), Value(sDB, "SELECT CategoryID FROM BinaryFilesToCategories WHERE binary_file_id = " & id))
+
+        Assert.True(ArchiveBinaryFile(id))
+        File.WriteAllText(sFile, "second")
+        Assert.True(UpdateBinaryFile(sFile, IncrementVersionNumber("1"), 6, Now, id, nMoved, "second"))
+        binary.SaveBLOBToDB(id, sFile)
+        Assert.Equal("1.1 second", Value(sDB, "SELECT version FROM BinaryFileInfo") & " " & Value(sDB, "SELECT Contents FROM BinaryFileInfo"))
+        Assert.Equal("first", Blob(Rows(sDB, "SELECT document_blob FROM BinaryFilesArchive WHERE binary_file_id = " & id).Rows(0)(0)))
+
+        Proc(sDB, "sp_d_BinaryFile", "@ID", id)
+        Assert.Equal("0 0 0", String.Join(" ", From t In {"BinaryFileInfo", "BinaryFilesArchive", "BinaryFilesToCategories"} Select Value(sDB, "SELECT COUNT(*) FROM " & t)))
+    End Sub
+
+End Class
