@@ -146,7 +146,8 @@ Public Class frmEncrypt
     End Sub
 
     Private Sub RunTransform()
-        Dim fullDir As String = FolderFromFileName(filePath)
+        ' The folder comes without its closing separator, which the new name needs.
+        Dim fullDir As String = FolderFromFileName(filePath) & IO.Path.DirectorySeparatorChar
         Dim filename As String = GetFileName(filePath)
         Dim ext As String = FileExtensionOnlyFromFullPath(filePath)
 
