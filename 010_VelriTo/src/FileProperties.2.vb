@@ -165,11 +165,11 @@ Partial Public Class FileProperties
         End If
     End Sub
 
-    Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
         RaiseEvent CloseClicked()
     End Sub
 
-    Private Sub btnDeleteUser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDeleteUser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDeleteUser.Click
         If _SQLEdition <> SQLDatabaseType.VistaDB Then
             Dim dbSQL As Object = Nothing
             dbSQL = New SQLServer
@@ -191,29 +191,29 @@ Partial Public Class FileProperties
         End If
     End Sub
 
-    Private Sub fFilePropertiesAddEditUser_CloseClicked()
+    Private Sub fFilePropertiesAddEditUser_CloseClicked() Handles fFilePropertiesAddEditUser.CloseClicked
         ElModalBox1.Close()
         fFilePropertiesAddEditUser = Nothing
     End Sub
 
-    Private Sub fFilePropertiesAddEditUser_DataChanged()
+    Private Sub fFilePropertiesAddEditUser_DataChanged() Handles fFilePropertiesAddEditUser.DataChanged
         ElModalBox1.Close()
         fFilePropertiesAddEditUser = Nothing
         LoadCurrentUserPermissions()
     End Sub
 
-    Private Sub btnAddUsers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnAddUsers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddUsers.Click
         fFilePropertiesAddEditUser = New FilePropertiesAddEditUser
         fFilePropertiesAddEditUser.oGrid = Me.oGrid
         fFilePropertiesAddEditUser.TopLevel = False
         ElModalBox1.Show(Me, fFilePropertiesAddEditUser)
     End Sub
 
-    Private Sub btnClosePermissions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnClosePermissions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClosePermissions.Click
         RaiseEvent CloseClicked()
     End Sub
 
-    Private Sub btnSavePermissions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSavePermissions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSavePermissions.Click
         For x As Integer = 0 To dgvUsers.Rows.Count - 1
             Dim iUserID As Integer = dgvUsers.Rows(x).Cells(0).Value
             Dim bRead As Boolean = dgvUsers.Rows(x).Cells(2).Value
@@ -235,11 +235,11 @@ Partial Public Class FileProperties
         Next
     End Sub
 
-    Private Sub txtTitle_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtTitle_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtTitle.TextChanged
         CheckForChangedData()
     End Sub
 
-    Private Sub txtDescription_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtDescription_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtDescription.TextChanged
         CheckForChangedData()
     End Sub
 
@@ -262,7 +262,7 @@ Partial Public Class FileProperties
         End If
     End Sub
 
-    Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Dim strSql As String = ""
         Dim dbSQLText As Object = Nothing
         If _SQLEdition = SQLDatabaseType.VistaDB Then
@@ -279,7 +279,7 @@ Partial Public Class FileProperties
         RaiseEvent DataChanged()
     End Sub
 
-    Private Sub btnChangeOwnership_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnChangeOwnership_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChangeOwnership.Click
         Dim dbSQLText As Object = Nothing
         dbSQLText = New SQLServer
         dbSQLText.ConnectionString = _cnSQLServer
@@ -310,7 +310,7 @@ Partial Public Class FileProperties
         RaiseEvent OwnershipChanged()
     End Sub
 
-    Private Sub chkPublic_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkPublic_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkPublic.CheckedChanged
         If chkPublic.Checked Then
             cboUsers.Enabled = False
         Else

@@ -289,7 +289,7 @@ Partial Public Class MainForm
             TrackBar1.Maximum = 100
             sTempDBNameForTempFolder = (FileNameOnlyFromFullPath(_gCN))
             ' Replace removes every occurrence of the extension text. For example, "Archive.vdb"
-            ' with extension ".vdb" gives the folder C:\tempfiles\Archive\.
+            ' with extension ".vdb" gives the folder tempfiles\Archive\ in the system's temp folder.
             sTempDBNameForTempFolder = Replace(sTempDBNameForTempFolder, FileExtensionOnlyFromFullPath(sTempDBNameForTempFolder), "")
 
             GridFiles_CheckOutSelected.Visible = False
@@ -332,9 +332,9 @@ Partial Public Class MainForm
 
         End If
 
-        _tempPath = "C:\tempfiles\"
+        _tempPath = Path.Combine(Path.GetTempPath(), "tempfiles") & Path.DirectorySeparatorChar
         ' Each database gets its own temp folder, named after the database.
-        _tempPath = _tempPath & sTempDBNameForTempFolder & "\"
+        _tempPath = _tempPath & sTempDBNameForTempFolder & Path.DirectorySeparatorChar
         If Directory.Exists(_tempPath) = False Then
             Directory.CreateDirectory(_tempPath)
         End If

@@ -5,6 +5,10 @@ Imports SYSALIN.Controls.Grid
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
+    Private Sub btnDocumentViewer_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDocumentViewer.Click
+        LoadDocumentViewer(_SelectedGrid)
+    End Sub
+
     ''' <summary>
     ''' Picks a viewer from the extension in column 4 of the first selected row, so the grid must
     ''' have at least one selected row.

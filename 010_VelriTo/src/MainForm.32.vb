@@ -398,7 +398,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub btnSaveFileDetails_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSaveFileDetails_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveFileDetails.Click
         If _traceIt Then Tracer(Nothing)
         Dim intID As Integer
         Dim strSQL As String

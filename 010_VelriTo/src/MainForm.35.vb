@@ -334,7 +334,7 @@ Partial Public Class MainForm
 
 #End Region
 
-    Private Sub txtTitle_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtTitle_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTitle.TextChanged
         If _traceIt = True Then
             Tracer(Nothing)
         End If
@@ -352,7 +352,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub txtDescription_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDescription_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDescription.TextChanged
         If _traceIt = True Then
             Tracer(Nothing)
         End If

@@ -5,7 +5,7 @@ Partial Public Class MainForm
 
     'Contains a list of binary file IDs that have been checked for "tags"
 
-    Private Sub lbTags_HeaderButtonClick(ByVal sender As Object, ByVal e As Draterio.Windows.Forms.v1.Common.HeaderButtonClickEventArgs)
+    Private Sub lbTags_HeaderButtonClick(ByVal sender As Object, ByVal e As Draterio.Windows.Forms.v1.Common.HeaderButtonClickEventArgs) Handles lbTags.HeaderButtonClick
         If _traceIt Then
             Tracer(Nothing)
         End If

@@ -439,7 +439,7 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub fProcessStatus_CancelClicked()
+    Private Sub fProcessStatus_CancelClicked() Handles fProgressStatus.CancelClicked
         If _traceIt Then Tracer(Nothing)
         ' This only sets the flag. Any running upload must check _CancelUpload to stop.
         _CancelUpload = True

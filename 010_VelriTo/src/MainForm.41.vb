@@ -378,7 +378,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub lnkURL_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub lnkURL_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkURL.LinkClicked
         Process.Start(lnkURL.Text)
     End Sub
 

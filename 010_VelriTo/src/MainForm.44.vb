@@ -123,7 +123,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <remarks></remarks>
     ''' 
-    Private Sub fFolderProperties_DataChanged()
+    Private Sub fFolderProperties_DataChanged() Handles fFolderProperties.DataChanged
         ' The edited folder's ID is passed here, whereas an ownership change rebuilds the tree
         ' with 0.
         PopulateTreeView(fFolderProperties.FolderID)
@@ -134,7 +134,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <remarks></remarks>
     ''' 
-    Private Sub fFolderProperties_NodeImageSelectionChanged()
+    Private Sub fFolderProperties_NodeImageSelectionChanged() Handles fFolderProperties.NodeImageSelectionChanged
         ' The label, the tree background and the node all take the new image before DoRefresh
         ' repaints the tree once.
         ElLabel3.Text = NlTreeView1.SelectedNode.Text
@@ -152,7 +152,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <remarks></remarks>
     ''' 
-    Private Sub fFolderProperties_NodeOwnershipChanged()
+    Private Sub fFolderProperties_NodeOwnershipChanged() Handles fFolderProperties.NodeOwnershipChanged
         'enable context menu if the owner changes
         If fFolderProperties.FolderOwnerID = _UserID Or bIsAdministrator = True Then
             ' These items are only ever enabled here, never disabled, so a user who is neither
@@ -171,7 +171,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <remarks></remarks>
     ''' 
-    Private Sub fFolderProperties_CloseClicked()
+    Private Sub fFolderProperties_CloseClicked() Handles fFolderProperties.CloseClicked
         ' The box is closed before the reference is dropped, and DoEvents lets pending window
         ' messages run before control returns.
         ElModalBox1.Close()
@@ -184,7 +184,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <remarks></remarks>
     ''' 
-    Private Sub fFileProperties_CloseClicked()
+    Private Sub fFileProperties_CloseClicked() Handles fFileProperties.CloseClicked
         ElModalBox1.Close()
         fFileProperties = Nothing
     End Sub
@@ -194,7 +194,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <remarks></remarks>
     ''' 
-    Private Sub fFileProperties_OwnershipChanged()
+    Private Sub fFileProperties_OwnershipChanged() Handles fFileProperties.OwnershipChanged
         ' The box is closed before the reload so the dialog is not left on screen while every
         ' grid is rebuilt.
         ElModalBox1.Close()
@@ -209,7 +209,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <remarks></remarks>
     ''' 
-    Private Sub fFileProperties_DataChanged()
+    Private Sub fFileProperties_DataChanged() Handles fFileProperties.DataChanged
         ElModalBox1.Close()
         fFileProperties = Nothing
 
@@ -313,7 +313,7 @@ Partial Public Class MainForm
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     ''' 
-    Private Sub EmailPropertiesAccessToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EmailPropertiesAccessToolStripMenuItem.Click
+    Private Sub EmailPropertiesAccessToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EmailPropertiesAccessToolStripMenuItem.Click, EmailPropertiesAccessToolStripMenuItem1.Click, EmailPropertiesAccessToolStripMenuItem2.Click, EmailPropertiesAccessToolStripMenuItem3.Click
         ' The values come from the detail text boxes, so the dialog shows whatever the detail
         ' pane held at the moment of the click.
         fEmailProperties = New EmailProperties

@@ -206,7 +206,8 @@ Partial Public Class MainForm
         ShowFileProperties(GridSearchFiles)
     End Sub
 
-    Private Sub GridTagged_Properties_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GridTagged_Properties_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Handles GridTagged_Properties.Click
         ShowFileProperties(GridTaggedFiles)
     End Sub
 
@@ -408,6 +409,31 @@ Partial Public Class MainForm
     End Sub
 
 #Region " Email Context Menu "
+
+    Private Sub GridEmailDeleteSelectedFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Handles GridEmailDeleteSelectedFiles.Click
+        DeleteSelectedEmailFiles(GridEmail)
+    End Sub
+
+    Private Sub AllEmailDeleteSelectedFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Handles AllEmailDeleteSelectedFiles.Click
+        DeleteSelectedEmailFiles(GridAllEmail)
+    End Sub
+
+    Private Sub AllEmail_SelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Handles ToolStripMenuItem19.Click
+        SelectAllRowsInGrid(GridAllEmail)
+    End Sub
+
+    Private Sub FoundEmail_SelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Handles ToolStripMenuItem23.Click
+        SelectAllRowsInGrid(GridSearchEmail)
+    End Sub
+
+    Private Sub TaggedEmails_SelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Handles SelectAllToolStripMenuItem4.Click
+        SelectAllRowsInGrid(GridTaggedEmails)
+    End Sub
 
     Private Sub FoundEmailDeleteSelectedItems_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles FoundEmailDeleteSelectedItems.Click

@@ -161,7 +161,7 @@ Module modCommon
 
     Friend sURL As String = "http://www.softwarevendor.example/VelriTo/setup.exe"
 
-    Friend _tempPath As String = "C:\tempfiles\"
+    Friend _tempPath As String = Path.Combine(Path.GetTempPath(), "tempfiles") & Path.DirectorySeparatorChar
 
     Friend _password As String = ""
     Friend _UseScrolling As Boolean = False
