@@ -80,9 +80,9 @@ Partial Public Class MainForm
                 '-- Does This File Already Exist (But Only In The Active Folder)
                 iBinaryID = FileExistsInDatabase(iNodeID, sFileTitle & sFileExtension, Date.MinValue)
 
-                ' The checkout check runs only in the enterprise version and only for a file
-                ' already in this folder.
-                If (_EnterpriseVersion And iBinaryID > 0) Then
+                ' The checkout check runs only in the enterprise version on SQL Server (VistaDB has
+                ' no check-out columns) and only for a file already in this folder.
+                If (_EnterpriseVersion And _SQLEdition <> SQLDatabaseType.VistaDB And iBinaryID > 0) Then
                     Dim sCheckedOut As String = ""
                     Dim sCheckedOutBy As String = ""
                     ' The id is joined into the filter text, so it must stay a number.

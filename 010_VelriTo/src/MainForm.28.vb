@@ -68,7 +68,7 @@ Partial Public Class MainForm
         End If
         ' The lookup joins name and extension, so "report" and ".pdf" give "report.pdf".
         sFileName = oText.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & id, "")
-      ElseIf oGrid.Name = "GridSearch" Then
+      ElseIf oGrid.Name = "GridSearchFiles" Then
         If _SQLEdition = SQLDatabaseType.VistaDB Then
           lErr.RetrieveBLOBFromDBasByte(GridSearchFiles.SelectedRows(0).Cells(0).Value, imageData)
         Else

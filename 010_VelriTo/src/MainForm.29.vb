@@ -61,14 +61,14 @@ Partial Public Class MainForm
                     oDBBin.RetrieveBLOBFromDBasByte(PK_ID, imageBytes)
                 End If
                 sFileName = oDBText.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & PK_ID, "")
-            ElseIf oGrid.Name = "GridSearch" Then
+            ElseIf oGrid.Name = "GridSearchFiles" Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
                     oDBBin.RetrieveBLOBFromDBasByte(GridSearchFiles.SelectedRows(0).Cells(0).Value, imageBytes)
                 Else
                     oDBBin.RetrieveBLOBFromDBasByte(GridSearchFiles.SelectedRows(0).Cells(0).Value, imageBytes)
                 End If
                 sFileName = oDBText.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & GridSearchFiles.SelectedRows(0).Cells(0).Value, "")
-            ElseIf oGrid.Name = "gridAllFiles" Then
+            ElseIf oGrid.Name = "GridAllFiles" Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
                     oDBBin.RetrieveBLOBFromDBasByte(GridAllFiles.SelectedRows(0).Cells(0).Value, imageBytes)
                 Else

@@ -82,7 +82,7 @@ Partial Public Class MainForm
                     oSQLServerBinary.RetrieveBLOBFromDBasByte(iPKID, byteArray)
                 End If
                 sFileName = oSQLText.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & iPKID, "")
-            ElseIf oGrid.Name = "GridSearch" Then
+            ElseIf oGrid.Name = "GridSearchFiles" Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
                     ' These branches read the id from their own grid again rather than iPKID, so
                     ' the _GridPKID fallback applies only to GridFiles.
@@ -91,14 +91,14 @@ Partial Public Class MainForm
                     oSQLServerBinary.RetrieveBLOBFromDBasByte(GridSearchFiles.SelectedRows(0).Cells(0).Value, byteArray)
                 End If
                 sFileName = oSQLText.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & GridSearchFiles.SelectedRows(0).Cells(0).Value, "")
-            ElseIf oGrid.Name = "gridAllFiles" Then
+            ElseIf oGrid.Name = "GridAllFiles" Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
                     VistaDBbinary.RetrieveBLOBFromDBasByte(GridAllFiles.SelectedRows(0).Cells(0).Value, byteArray)
                 Else
                     oSQLServerBinary.RetrieveBLOBFromDBasByte(GridAllFiles.SelectedRows(0).Cells(0).Value, byteArray)
                 End If
                 sFileName = oSQLText.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & GridAllFiles.SelectedRows(0).Cells(0).Value, "")
-            ElseIf oGrid.Name = "gridTagged" Then
+            ElseIf oGrid.Name = "GridTaggedFiles" Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
                     VistaDBbinary.RetrieveBLOBFromDBasByte(GridTaggedFiles.SelectedRows(0).Cells(0).Value, byteArray)
                 Else
@@ -182,14 +182,14 @@ Partial Public Class MainForm
                     oSQLServerBinary.RetrieveBLOBFromDBasByte(iPKID, byteArray)
                 End If
                 sFileName = oSQLText.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & iPKID, "")
-            ElseIf oGrid.Name = "GridSearch" Then
+            ElseIf oGrid.Name = "GridSearchFiles" Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
                     VistaDBbinary.RetrieveBLOBFromDBasByte(GridSearchFiles.SelectedRows(0).Cells(0).Value, byteArray)
                 Else
                     oSQLServerBinary.RetrieveBLOBFromDBasByte(GridSearchFiles.SelectedRows(0).Cells(0).Value, byteArray)
                 End If
                 sFileName = oSQLText.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & GridSearchFiles.SelectedRows(0).Cells(0).Value, "")
-            ElseIf oGrid.Name = "gridAllFiles" Then
+            ElseIf oGrid.Name = "GridAllFiles" Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
                     VistaDBbinary.RetrieveBLOBFromDBasByte(GridAllFiles.SelectedRows(0).Cells(0).Value, byteArray)
                 Else
@@ -212,7 +212,7 @@ Partial Public Class MainForm
             Using oFileStream As New FileStream(sPath12, FileMode.Create)
                 oFileStream.Write(bytData, 0, bytData.Length)
             End Using
-            System.Diagnostics.Process.Start(Application.StartupPath & " " & sPath12)
+            System.Diagnostics.Process.Start(Application.StartupPath & "\" & "DocumentViewer.exe", sPath12)
 
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -57,15 +57,15 @@ Partial Public Class MainForm
             If oGrid.Name = "GridFiles" Then
                 oBinary.RetrieveBLOBFromDBasByte(id, bytBlob)
                 sFilename = DB.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & id, "")
-            ElseIf oGrid.Name = "GridSearch" Then
+            ElseIf oGrid.Name = "GridSearchFiles" Then
                 ' These branches read the row from the named grid field rather than from oGrid, so
                 ' that grid needs a selected row.
                 oBinary.RetrieveBLOBFromDBasByte(GridSearchFiles.SelectedRows(0).Cells(0).Value, bytBlob)
                 sFilename = DB.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & GridSearchFiles.SelectedRows(0).Cells(0).Value, "")
-            ElseIf oGrid.Name = "gridAllFiles" Then
+            ElseIf oGrid.Name = "GridAllFiles" Then
                 oBinary.RetrieveBLOBFromDBasByte(GridAllFiles.SelectedRows(0).Cells(0).Value, bytBlob)
                 sFilename = DB.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & GridAllFiles.SelectedRows(0).Cells(0).Value, "")
-            ElseIf oGrid.Name = "gridTagged" Then
+            ElseIf oGrid.Name = "GridTaggedFiles" Then
                 oBinary.RetrieveBLOBFromDBasByte(GridTaggedFiles.SelectedRows(0).Cells(0).Value, bytBlob)
                 sFilename = DB.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & GridTaggedFiles.SelectedRows(0).Cells(0).Value, "")
             Else

@@ -291,7 +291,7 @@ Partial Public Class MainForm
             ioldCount = ioldCount + oDS.Tables(0).Rows.Count
 
             ' fProgressStatus must already be assigned when this handler starts. It is used here
-            ' without a Nothing check, and the end of the method clears it.
+            ' without a Nothing check.
             fProgressStatus.FileInformation.Text = ioldCount.ToString & " files will be analyzed for changes."
             Me.Refresh()
             Application.DoEvents()
@@ -389,8 +389,6 @@ Partial Public Class MainForm
         LoadAllGrids()
 
         ElModalBox1.Close()
-        ' The progress form is released here. It must be assigned again before the next scan.
-        fProgressStatus = Nothing
     End Sub
 
     ''' <summary>

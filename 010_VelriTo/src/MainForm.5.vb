@@ -370,13 +370,15 @@ Partial Public Class MainForm
                 End If
 
                 ' Only the exact string "True" enables version control. Any other value leaves
-                ' _UseVersionControl unchanged, and SetVersionControl is called either way.
+                ' _UseVersionControl unchanged. LoadDatabase has already shown the stored state and
+                ' SetVersionControl toggles it, so it runs only when the menu still offers to turn on
+                ' what the database has on.
                 Dim strData As String = oDatabase.DBLookup("VersionControl", "DatabaseInfo", "id=1", "")
                 If strData = "True" Then
                     _UseVersionControl = True
                 End If
 
-                SetVersionControl()
+                If _UseVersionControl And UseVersionControlToolStripMenuItem.Text = "Turn Version Control On" Then SetVersionControl()
             Else
                 fDatabaseNotFound = New DatabaseNotFound
                 fDatabaseNotFound.ImageList16 = ImageListMenu
