@@ -246,7 +246,6 @@ Partial Public Class FolderProperties
             ' Only one picker exists at a time; a second click just brings it forward.
             If fTreeViewImageSelection Is Nothing Then
                 fTreeViewImageSelection = New TreeViewImageSelection
-                fTreeViewImageSelection.TopLevel = True
                 fTreeViewImageSelection.Image_List = FolderImageList
                 fTreeViewImageSelection.Show()
                 fTreeViewImageSelection.BringToFront()

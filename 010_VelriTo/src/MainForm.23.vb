@@ -471,8 +471,9 @@ Partial Public Class MainForm
         Try
 
             fTreeViewImageSelection = New TreeViewImageSelection
-            ' Unlike the delete dialog, this form is shown as its own window.
-            fTreeViewImageSelection.TopLevel = True
+            ' Unlike the delete dialog, this form is shown as its own window (a form is top-level
+            ' unless told otherwise; under Mono setting TopLevel again recreates the window and its
+            ' Load, which lists the images, never runs).
             fTreeViewImageSelection.Image_List = ImageListBig
             fTreeViewImageSelection.Show()
             fTreeViewImageSelection.BringToFront()

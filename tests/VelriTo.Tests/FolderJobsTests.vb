@@ -1,0 +1,123 @@
+Imports VelriTo
+Imports Xunit
+
+''' <summary>The folder tree's jobs and the imports by drag and drop, each run from AppMgr.Main.</summary>
+Public Class FolderJobsTests
+
+    Private Shared Function Folders() As String
+        Return Rows("SELECT id, parent_id, node_text, node_image_index, node_description FROM Categories ORDER BY id")
+    End Function
+
+    ' A top-level folder and a sub-folder from the menu, named in their properties or in place,
+    ' with a description and an image.
+    <Fact>
+    Public Sub FoldersAreAddedNamedAndGivenAnImage()
+        RunProgram(Sub(f)
+                       f.AddTopLevelNodeToolStripMenuItem1.PerformClick()
+                       Dim props As FolderProperties = CType(Member(f, "fFolderProperties"), FolderProperties)
+                       props.btnSetImage.PerformClick()
+                       Dim images As TreeViewImageSelection = CType(Member(props, "fTreeViewImageSelection"), TreeViewImageSelection)
+                       RunUntil(Function() images.ListView1.Items.Count > 0, 5000)
+                       images.ListView1.Items(5).Selected = True
+                       images.ElButton2.PerformClick()
+                       props.txtFolderTitle.Text = "Projects"
+                       props.txtNodeDescription.Text = "All projects"
+                       props.btnSaveFormProperties.PerformClick()
+                       Assert.False(f.ElModalBox1.IsShowing)
+
+                       ClickNode(f, Node(f, "Projects"))
+                       f.AddSubNodeToolStripMenuItem.PerformClick()
+                       CType(Member(f, "fFolderProperties"), FolderProperties).btnClose2.PerformClick()
+                       Assert.False(f.ElModalBox1.IsShowing)
+                       Dim sub1 As TreeNode = Node(f, "New Folder")
+                       ClickNode(f, sub1)
+                       Call1(Tree(f), "OnAfterLabelEdit", New NodeLabelEditEventArgs(sub1, "Alpha"))
+                       Assert.Equal("Alpha", f.ElLabel3.Text)
+                       Assert.Equal("1|0|~ Unfiled Documents|138|;2|0|Projects|5|All projects;3|2|Alpha|120|", Folders())
+                   End Sub)
+    End Sub
+
+    ' A sub-folder made top-level, dragged under another folder, the tree refreshed, expanded and
+    ' collapsed, and the folder deleted with its sub-folder's files.
+    <Fact>
+    Public Sub FoldersAreMovedAndDeletedWithTheirFiles()
+        Dim sDir As String = NewFolder("Outer", "o.txt", "outer")
+        File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(sDir, "Inner")).FullName, "i.txt"), "inner")
+        RunProgram(Sub(f)
+                       DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                       ClickNode(f, Node(f, "Inner"))
+                       f.ChangeToTopLevelNodeToolStripMenuItem.PerformClick()
+                       Assert.Equal("1|0|~ Unfiled Documents;2|0|Outer;3|0|Inner", Rows("SELECT id, parent_id, node_text FROM Categories"))
+
+                       ClickNode(f, Node(f, "Inner"))
+                       Assert.Equal(DragDropEffects.Move, DropOnNode(f, Node(f, "Outer"), Node(f, "Inner")))
+                       CType(Member(f, "fMoveNodeDialog"), MoveNodeDialog).btnMove.PerformClick()
+                       Assert.Equal("3|2", Rows("SELECT id, parent_id FROM Categories WHERE node_text = 'Inner'"))
+
+                       f.RefreshTreeViewToolStripMenuItem.PerformClick()
+                       f.ExpandAllNodesToolStripMenuItem.PerformClick()
+                       Assert.True(Node(f, "Outer").IsExpanded)
+                       f.ContractNodesToolStripMenuItem.PerformClick()
+                       Assert.False(Node(f, "Outer").IsExpanded)
+                       ClickNode(f, Node(f, "Outer"))
+                       f.ExpandNodeToolStripMenuItem.PerformClick()
+                       Assert.True(Node(f, "Outer").IsExpanded)
+                       f.CollapseSelectedFolderToolStripMenuItem.PerformClick()
+                       Assert.False(Node(f, "Outer").IsExpanded)
+
+                       f.DeleteNodeToolStripMenuItem.PerformClick()
+                       CType(Member(f, "fDeleteNodeDialog"), DeleteNodeDialog).btnPack.PerformClick()
+                       Assert.Equal("~ Unfiled Documents", String.Join(",", From n In Tree(f).Nodes.Cast(Of TreeNode)() Select n.Text))
+                       Assert.Equal("", Rows("SELECT id FROM BinaryFileInfo") & Rows("SELECT id FROM BinaryFilesToCategories"))
+                   End Sub)
+    End Sub
+
+    ' Folders dropped on the top-level drop box become top-level folders with their sub-folders;
+    ' a folder dropped on a folder becomes its sub-folder; files dropped on the grid go to the
+    ' selected folder. The text of each kind of document is kept for the search.
+    <Fact>
+    Public Sub DroppedFoldersAndFilesAreImportedWithTheirText()
+        Dim sDir As String = NewDocuments("Docs")
+        Dim sSub As String = Directory.CreateDirectory(Path.Combine(sDir, "Sub")).FullName
+        File.WriteAllText(Path.Combine(sSub, "s.txt"), "wordsub")
+        Dim loose As String = NewFolder("Loose", "l.txt", "wordloose")
+        RunProgram(Sub(f)
+                       DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                       DropOnNode(f, Node(f, "~ Unfiled Documents"), FileDrop(sSub))
+                       ClickNode(f, Node(f, "Docs"))
+                       DropOn(f.GridFiles, FileDrop(Path.Combine(loose, "l.txt")), New Point(50, 50))
+                       Assert.Equal("1|0|~ Unfiled Documents;2|0|Docs;3|2|Sub;4|1|Sub", Rows("SELECT id, parent_id, node_text FROM Categories ORDER BY id"))
+                       Assert.Equal("a.txt|2|wordtxt;b.htm|2|wordhtm;c.mht|2|wordmht;d.rtf|2|wordrtf;e.pdf|2|wordpdf;f.docx|2|worddocx;g.doc|2|worddoc;l.txt|2|wordloose;s.txt|3|wordsub;s.txt|4|wordsub",
+                                    Rows("SELECT f.file_name || f.file_ext, c.CategoryID, trim(f.contents, char(10, 13)) FROM BinaryFileInfo f JOIN BinaryFilesToCategories c ON c.binary_file_id = f.id ORDER BY 1, 2"))
+                       Assert.Equal(8, f.GridFiles.Rows.Count)
+                   End Sub)
+    End Sub
+
+    ' The checks of an import: files on the top-level drop box and a drop outside any folder are
+    ' refused with a message; a file over the maximum size is skipped, or imported when the user
+    ' agrees to the warning; a file dropped again on its folder is not added twice.
+    <Fact>
+    Public Sub IllegalDropsOversizeFilesAndDuplicatesAreNotAdded()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha")
+        File.WriteAllBytes(Path.Combine(sDir, "big.bin"), New Byte(1100000) {})
+        RunProgram(Sub(f)
+                       Dim a As String = Path.Combine(sDir, "a.txt"), big As String = Path.Combine(sDir, "big.bin")
+                       DropOn(f.ElLabel1, FileDrop(a), New Point(5, 5))
+                       Assert.Contains("not allowed", CType(Member(f, "fMessages"), Messages).RichTextBox1.Text)
+                       DropOn(Tree(f), FileDrop(a), New Point(5, Tree(f).Height - 5))
+                       Assert.True(f.ElModalBox1.IsShowing)
+                       CType(Member(f, "fMessages"), Messages).btnOK.PerformClick()
+                       Assert.Equal("1/0", Rows("SELECT count(*) FROM Categories") & "/" & Rows("SELECT count(*) FROM BinaryFileInfo"))
+
+                       f.TrackBar1.Value = 1
+                       ClickControl(f.rbPreventMaxFileSize)
+                       DropOnNode(f, Node(f, "~ Unfiled Documents"), FileDrop(big, a, a))
+                       Assert.Equal("a", Rows("SELECT file_name FROM BinaryFileInfo"))
+                       ClickControl(f.rbWarnMaxFileSize)
+                       DropOnNode(f, Node(f, "~ Unfiled Documents"), FileDrop(big))
+                       Assert.Contains(Messages, Function(m) m.StartsWith("Maximum File Size Warning"))
+                       Assert.Equal("a;big", Rows("SELECT file_name FROM BinaryFileInfo ORDER BY 1"))
+                   End Sub)
+    End Sub
+
+End Class
