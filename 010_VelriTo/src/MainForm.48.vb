@@ -410,31 +410,6 @@ Partial Public Class MainForm
 
 #Region " Email Context Menu "
 
-    Private Sub GridEmailDeleteSelectedFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
-    Handles GridEmailDeleteSelectedFiles.Click
-        DeleteSelectedEmailFiles(GridEmail)
-    End Sub
-
-    Private Sub AllEmailDeleteSelectedFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
-    Handles AllEmailDeleteSelectedFiles.Click
-        DeleteSelectedEmailFiles(GridAllEmail)
-    End Sub
-
-    Private Sub AllEmail_SelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
-    Handles ToolStripMenuItem19.Click
-        SelectAllRowsInGrid(GridAllEmail)
-    End Sub
-
-    Private Sub FoundEmail_SelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
-    Handles ToolStripMenuItem23.Click
-        SelectAllRowsInGrid(GridSearchEmail)
-    End Sub
-
-    Private Sub TaggedEmails_SelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
-    Handles SelectAllToolStripMenuItem4.Click
-        SelectAllRowsInGrid(GridTaggedEmails)
-    End Sub
-
     Private Sub FoundEmailDeleteSelectedItems_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles FoundEmailDeleteSelectedItems.Click
         DeleteSelectedEmailFiles(GridSearchEmail)

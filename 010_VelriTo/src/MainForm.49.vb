@@ -61,7 +61,7 @@ Partial Public Class MainForm
             ex)
         End Try
     End Sub
-    Private Sub GridEmailExtractSelected_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExportSelectedToolStripMenuItem.Click
+    Private Sub GridEmailExtractSelected_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         ExtractSelectedEmail(GridEmail)
     End Sub
     Private Sub AllEmailExtractSelected_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AllEmailExtractSelected.Click
