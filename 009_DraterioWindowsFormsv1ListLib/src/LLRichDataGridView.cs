@@ -50,6 +50,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 
         private readonly Dictionary<DataGridViewColumn, LLRichDataGridViewFilter> Filters = new Dictionary<DataGridViewColumn, LLRichDataGridViewFilter>();
         private KDropDownContainer MyFilterDropDown;
+        internal LLRichDataGridViewFilterControl MyFilterControl;
         private int HotRow = -1;
 
         public LLRichDataGridView()
@@ -303,6 +304,13 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 FilterColumns();
         }
 
+        protected override void OnSorted(EventArgs e)
+        {
+            base.OnSorted(e);
+            if (Filters.Count > 0)
+                FilterColumns();
+        }
+
         protected override void OnColumnRemoved(DataGridViewColumnEventArgs e)
         {
             Filters.Remove(e.Column);
@@ -328,11 +336,21 @@ namespace Draterio.Windows.Forms.v1.ListLib
             control.CancelClicked += new EventHandler(FilterControl_CancelClicked);
             if (MyFilterDropDown != null)
                 MyFilterDropDown.CloseDropDown();
+            MyFilterControl = control;
             MyFilterDropDown = new KDropDownContainer();
             MyFilterDropDown.ShadowType = style.DropDownShadowType == DropDownShadowTypes.System ? DropDownShadowType.System :
                 style.DropDownShadowType == DropDownShadowTypes.Office2007 ? DropDownShadowType.Office2007 : DropDownShadowType.None;
             MyFilterDropDown.RegionPath = style.BorderStyle.GetGraphicsPath(new Rectangle(Point.Empty, control.Size));
-            MyFilterDropDown.DropDownClosed += new EventHandler(MyFilterDropDown_DropDownClosed);
+            MyFilterDropDown.DropDownClosed += delegate(object sender, EventArgs e)
+            {
+                ((KDropDownContainer)sender).Dispose();
+                control.Dispose();
+                if (MyFilterControl == control)
+                {
+                    MyFilterControl = null;
+                    MyFilterDropDown = null;
+                }
+            };
             Rectangle header = GetCellDisplayRectangle(column.Index, -1, false);
             Point location = PointToScreen(new Point(style.DropDownAlignment == LeftRightAlignment.Left ? header.Left : header.Right - control.Width, header.Bottom));
             MyFilterDropDown.ShowDropDown(control, location, 255);
@@ -353,18 +371,6 @@ namespace Draterio.Windows.Forms.v1.ListLib
         {
             if (MyFilterDropDown != null)
                 MyFilterDropDown.CloseDropDown();
-        }
-
-        private void MyFilterDropDown_DropDownClosed(object sender, EventArgs e)
-        {
-            KDropDownContainer container = (KDropDownContainer)sender;
-            if (container.RealDropDown != null)
-                foreach (ToolStripItem item in container.RealDropDown.Items)
-                    if (item is ToolStripControlHost)
-                        ((ToolStripControlHost)item).Control.Dispose();
-            container.Dispose();
-            if (MyFilterDropDown == container)
-                MyFilterDropDown = null;
         }
 
         /// <summary>A click on the filter button of a header opens its filter instead of sorting.</summary>
