@@ -232,6 +232,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
         {
             
 
+            if (EditingPanelPlacement.PlaceWithoutPanel(DataGridView, EntryRectangle))
+            	return;
             Rectangle MyPanelLocation = PositionEditingPanel(EntryRectangle, cellClip, cellStyle, singleVerticalBorderAdded, singleHorizontalBorderAdded, isFirstDisplayedColumn, isFirstDisplayedRow);
 
             DataGridView.EditingControl.Bounds = new Rectangle(Point.Empty, MyPanelLocation.Size);

@@ -296,6 +296,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			//singleHorizontalBorderAdded = If cell has a border on top and bottom
 			//isFirstDisplayedColumn = If cell is located on the first visible column
 			//isFirstDisplayedRow = If cell is located on the first visible row
+			if (EditingPanelPlacement.PlaceWithoutPanel(DataGridView, EntryRectangle))
+				return;
 			Rectangle MyRectangle = PositionEditingPanel(EntryRectangle,cellClip,cellStyle,singleVerticalBorderAdded,singleHorizontalBorderAdded,isFirstDisplayedColumn,isFirstDisplayedRow);
 			
 			// The control sits at the panel origin first. If it refuses the height (a single-line

@@ -53,6 +53,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			bool singleVerticalBorderAdded, bool singleHorizontalBorderAdded, 
 			bool isFirstDisplayedColumn, bool isFirstDisplayedRow)
 		{
+			if (EditingPanelPlacement.PlaceWithoutPanel(DataGridView, cellBounds))
+				return;
 			Rectangle NewBounds = PositionEditingPanel(cellBounds, cellClip, cellStyle,
 				singleVerticalBorderAdded,singleHorizontalBorderAdded, isFirstDisplayedColumn,
 				isFirstDisplayedRow);

@@ -100,6 +100,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
         }
         public override void PositionEditingControl(bool setLocation, bool setSize, Rectangle cellBounds, Rectangle cellClip, DataGridViewCellStyle cellStyle, bool singleVerticalBorderAdded, bool singleHorizontalBorderAdded, bool isFirstDisplayedColumn, bool isFirstDisplayedRow)
         {
+            if (EditingPanelPlacement.PlaceWithoutPanel(DataGridView, EntryRectangle))
+            	return;
             Rectangle MyRectangle=this.PositionEditingPanel(EntryRectangle, cellClip, cellStyle, singleVerticalBorderAdded, singleHorizontalBorderAdded, isFirstDisplayedColumn, isFirstDisplayedRow);
 
             // The editor is placed at the panel's origin. If the control forces its own height, it

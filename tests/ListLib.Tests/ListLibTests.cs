@@ -54,5 +54,40 @@ namespace ListLib.Tests
                 Assert.Equal(new[] { "c", "b" }, VisibleNames(grid));
             }
         }
+    
+        class PressableGrid : LLRichDataGridView
+        {
+            public void Press(Point p) { OnMouseDown(new MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0)); }
+        }
+
+        [Fact]
+        public void PressingACellButtonRaisesTheGridsCellButtonClick()
+        {
+            using (Form form = new Form())
+            {
+                PressableGrid grid = new PressableGrid();
+                grid.Dock = DockStyle.Fill;
+                grid.AllowUserToAddRows = false;
+                RichDataGridViewEntryColumn column = new RichDataGridViewEntryColumn();
+                column.Width = 120;
+                LLRichDataGridViewCellButton button = new LLRichDataGridViewCellButton();
+                column.CellButtonStyle.Buttons.Add(button);
+                column.CellButtonStyle.ButtonVisibility = CellButtonVisibility.Always;
+                grid.Columns.Add(column);
+                grid.Rows.Add("value");
+                form.Controls.Add(grid);
+                form.Show();
+                grid.Refresh();
+
+                LLRichDataGridViewCellButtonClickEventArgs clicked = null;
+                grid.CellButtonClick += (s, e) => clicked = e;
+                Rectangle cell = grid.GetCellDisplayRectangle(0, 0, false);
+                grid.Press(new Point(cell.Right - 8, cell.Y + cell.Height / 2));
+
+                Assert.NotNull(clicked);
+                Assert.Same(button, clicked.CellButton);
+                Assert.Same(grid.Rows[0].Cells[0], clicked.Cell);
+            }
+        }
     }
 }
