@@ -700,7 +700,15 @@ namespace Draterio.Windows.Forms.v1.ListLib
 
             List<DataGridViewColumn> MyColumnListToPrint = new List<DataGridViewColumn>();
 
-            DataGridViewColumn MyColumn = PDataGridView.Columns.GetFirstColumn(DataGridViewElementStates.Visible);
+            // The visible columns in display order. (Mono's DataGridViewColumnCollection returns
+            // null from GetFirstColumn/GetNextColumn, so the columns are ordered here.)
+            List<DataGridViewColumn> MyVisibleColumns = new List<DataGridViewColumn>();
+            foreach (DataGridViewColumn MyGridColumn in PDataGridView.Columns)
+                if (MyGridColumn.Visible)
+                    MyVisibleColumns.Add(MyGridColumn);
+            MyVisibleColumns.Sort((a, b) => a.DisplayIndex.CompareTo(b.DisplayIndex));
+
+            DataGridViewColumn MyColumn = MyVisibleColumns.Count > 0 ? MyVisibleColumns[0] : null;
 
             while (MyColumn != null)
             {
@@ -718,9 +726,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 
                 MyColumnListToPrint.Add(MyColumn);
                 MyTotalColumnWidth += MyColumn.Width;
-                MyColumn = PDataGridView.Columns.GetNextColumn(MyColumn,
-                                                            DataGridViewElementStates.Visible,
-                                                            DataGridViewElementStates.None);
+                MyColumn = MyVisibleColumns.IndexOf(MyColumn) + 1 < MyVisibleColumns.Count ? MyVisibleColumns[MyVisibleColumns.IndexOf(MyColumn) + 1] : null;
 
                 // The last slice is added once the column walk ends. With no visible columns
                 // MyColumnList stays empty.

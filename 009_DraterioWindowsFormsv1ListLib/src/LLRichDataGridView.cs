@@ -449,8 +449,13 @@ namespace Draterio.Windows.Forms.v1.ListLib
             bool selected = (e.State & DataGridViewElementStates.Selected) == DataGridViewElementStates.Selected;
             if (PVisualStyle != DataGridViewVisualStyles.Standard && (selected || (PHotTrack && e.RowIndex == HotRow)))
             {
+                // The visible columns' width, summed here because Mono's GetColumnsWidth returns 0.
+                int width = 0;
+                foreach (DataGridViewColumn column in Columns)
+                    if (column.Visible)
+                        width += column.Width;
                 int left = e.RowBounds.X + (RowHeadersVisible ? RowHeadersWidth : 0);
-                Rectangle r = new Rectangle(left, e.RowBounds.Y, Math.Min(e.RowBounds.Right, Columns.GetColumnsWidth(DataGridViewElementStates.Visible) - HorizontalScrollingOffset + left) - left - 1, e.RowBounds.Height - 2);
+                Rectangle r = new Rectangle(left, e.RowBounds.Y, Math.Min(e.RowBounds.Right, width - HorizontalScrollingOffset + left) - left - 1, e.RowBounds.Height - 2);
                 PaintSelection(e.Graphics, r, selected ? PSelectionStyle.SelectedStyle : PSelectionStyle.HotTrackStyle, selected ? ControlStates.Selected : ControlStates.Hover);
                 e.PaintParts &= ~(DataGridViewPaintParts.Background | DataGridViewPaintParts.SelectionBackground);
             }

@@ -3,6 +3,7 @@ using System.Data;
 using System.Drawing;
 using System.Drawing.Printing;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using Draterio.Windows.Forms.v1.ListLib;
 using Xunit;
@@ -87,6 +88,122 @@ namespace ListLib.Tests
                 Assert.NotNull(clicked);
                 Assert.Same(button, clicked.CellButton);
                 Assert.Same(grid.Rows[0].Cells[0], clicked.Cell);
+            }
+        }
+    
+        [Fact]
+        public void CheckedListBoundLikeTheUserFormsReportsCheckedKeysAndSelection()
+        {
+            DataTable users = new DataTable();
+            users.Columns.Add("id", typeof(int));
+            users.Columns.Add("full_name");
+            users.Rows.Add(7, "Ann");
+            users.Rows.Add(9, "Bob");
+            users.Rows.Add(12, "Cid");
+            using (Form form = new Form())
+            {
+                LLListBox list = new LLListBox();
+                list.ListBoxType = ListBoxTypes.CheckBoxList;
+                list.CheckOnClick = true;
+                form.Controls.Add(list);
+                form.Show();
+                list.DataSource = users;
+                list.KeyMember = "id";
+                list.ValueMember = "full_name";
+                Application.DoEvents();
+                int checkedChanges = 0, selectionChanges = 0;
+                list.CheckedItemsChanged += (s, e) => checkedChanges++;
+                list.SelectedIndexChanged += (s, e) => selectionChanges++;
+
+                Assert.Equal(new object[] { "Ann", "Bob", "Cid" }, list.Items.Cast<LLListBoxItem>().Select(i => i.Value).ToArray());
+                list.Items[2].CheckState = CheckState.Checked;
+                // CheckOnClick: a click anywhere on the item checks it.
+                Rectangle ann = list.MyInnerListBox.GetItemRectangle(0);
+                typeof(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(list.MyInnerListBox,
+                    new object[] { new MouseEventArgs(MouseButtons.Left, 1, ann.X + 60, ann.Y + ann.Height / 2, 0) });
+                Assert.Equal(2, checkedChanges);
+                Assert.Equal(new object[] { 7, 12 }, list.CheckedItems.Cast<LLListBoxItem>().Select(i => i.Key).ToArray());
+
+                list.SelectedIndex = 1;
+                Assert.Equal("Bob", list.SelectedValue);
+                Assert.Equal(9, list.SelectedKey);
+                list.Items[2].Selected = true;
+                Assert.Equal(2, list.SelectedIndex);
+                Assert.False(list.Items[1].Selected);
+                Assert.Same(list.Items[2], list.SelectedItems.Cast<LLListBoxItem>().Single());
+                Assert.True(selectionChanges >= 2);
+            }
+        }
+
+        [Fact]
+        public void ComboShowsTheSelectedItemAndMovesItemsBetweenLists()
+        {
+            using (Form form = new Form())
+            {
+                LLComboBox combo = new LLComboBox();
+                form.Controls.Add(combo);
+                form.Show();
+                combo.Items.Add(new LLListBoxItem("one", 1, ""));
+                combo.Items.Add(new LLListBoxItem("two", 2, ""));
+                combo.SelectedKey = 2;
+                Assert.Equal(1, combo.SelectedIndex);
+                Assert.Equal("two", combo.Text);
+
+                // An item belongs to one list: adding it to another takes it out of the first.
+                LLComboBox other = new LLComboBox();
+                form.Controls.Add(other);
+                other.Items.Add(combo.Items[0]);
+                Assert.Equal(1, combo.Items.Count);
+                Assert.Equal("one", other.Items[0].Value);
+            }
+        }
+
+        /// <summary>Runs the document's print job onto a bitmap (Mono prints nothing without a printer).</summary>
+        class BitmapPrintDocument : LLGridPrintDocument
+        {
+            public int PrintPages(Rectangle margins)
+            {
+                using (Bitmap page = new Bitmap(margins.Right + margins.X, margins.Bottom + margins.Y))
+                using (Graphics g = Graphics.FromImage(page))
+                {
+                    OnBeginPrint(new PrintEventArgs());
+                    int pages = 0;
+                    PrintPageEventArgs e;
+                    do
+                    {
+                        e = new PrintPageEventArgs(g, margins, new Rectangle(Point.Empty, page.Size), null);
+                        OnPrintPage(e);
+                        pages++;
+                    }
+                    while (e.HasMorePages && pages < 100);
+                    return pages;
+                }
+            }
+        }
+
+        [Fact]
+        public void PrintDocumentSpreadsTheVisibleRowsOverPages()
+        {
+            using (Form form = new Form())
+            {
+                DataGridView grid = new DataGridView();
+                grid.AllowUserToAddRows = false;
+                grid.Columns.Add("Name", "Name");
+                for (int i = 0; i < 120; i++)
+                    grid.Rows.Add("row " + i);
+                form.Controls.Add(grid);
+                form.Show();
+                BitmapPrintDocument document = new BitmapPrintDocument();
+                document.DataGridView = grid;
+                Rectangle margins = new Rectangle(50, 50, 600, 800);
+                int rowsPerPage = (margins.Height - grid.ColumnHeadersHeight) / grid.Rows[0].Height;
+
+                Assert.Equal((120 + rowsPerPage - 1) / rowsPerPage, document.PrintPages(margins));
+
+                // Hidden (filtered) rows are not printed.
+                for (int i = 0; i < 120; i += 2)
+                    grid.Rows[i].Visible = false;
+                Assert.Equal((60 + rowsPerPage - 1) / rowsPerPage, document.PrintPages(margins));
             }
         }
     }
