@@ -530,7 +530,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             if (item.Selected)
             {
                 selection = PItemSelectionStyle.SelectedStyle;
-                state = ControlStates.Selected;
+                state = ControlStates.Pressed;
             }
             else if (PHotTrackItem && e.Index == HotIndex)
                 selection = PItemSelectionStyle.HotTrackStyle;
@@ -595,7 +595,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 switch (PVisualStyle)
                 {
                     case ControlVisualStyles.Office2007:
-                        style.BackgroundStyle.PaintOffice2007BackgroundPath(g, box, path, POffice2007Scheme, Office2007BackgroundItem.Item, state, true);
+                        style.BackgroundStyle.PaintOffice2007BackgroundPath(g, box, path, POffice2007Scheme, Office2007BackgroundItem.Button, state, true);
                         style.BorderStyle.PaintOffice2007WithGraphicsPath(g, path, POffice2007Scheme, state);
                         break;
                     case ControlVisualStyles.Office2003:

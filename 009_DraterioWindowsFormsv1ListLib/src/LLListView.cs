@@ -154,7 +154,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             using (SolidBrush back = new SolidBrush(e.Item.BackColor))
                 e.Graphics.FillRectangle(back, e.Bounds);
             if (e.Item.Selected)
-                PaintSelection(e.Graphics, e.Bounds, PSelectionStyle.SelectedStyle, ControlStates.Selected);
+                PaintSelection(e.Graphics, e.Bounds, PSelectionStyle.SelectedStyle, ControlStates.Pressed);
             else if (HotTracking && e.Item == HotItem)
                 PaintSelection(e.Graphics, e.Bounds, PSelectionStyle.HotTrackStyle, ControlStates.Hover);
             base.OnDrawItem(e);
@@ -210,7 +210,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             {
                 if (PVisualStyle == ListViewVisualStyles.Office2007)
                 {
-                    style.BackgroundStyle.PaintOffice2007BackgroundPath(g, r, path, POffice2007Scheme, Office2007BackgroundItem.Item, state, true);
+                    style.BackgroundStyle.PaintOffice2007BackgroundPath(g, r, path, POffice2007Scheme, Office2007BackgroundItem.Button, state, true);
                     style.BorderStyle.PaintOffice2007WithGraphicsPath(g, path, POffice2007Scheme, state);
                 }
                 else if (PVisualStyle == ListViewVisualStyles.Office2003)

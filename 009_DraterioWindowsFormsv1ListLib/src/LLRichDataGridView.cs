@@ -456,7 +456,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                         width += column.Width;
                 int left = e.RowBounds.X + (RowHeadersVisible ? RowHeadersWidth : 0);
                 Rectangle r = new Rectangle(left, e.RowBounds.Y, Math.Min(e.RowBounds.Right, width - HorizontalScrollingOffset + left) - left - 1, e.RowBounds.Height - 2);
-                PaintSelection(e.Graphics, r, selected ? PSelectionStyle.SelectedStyle : PSelectionStyle.HotTrackStyle, selected ? ControlStates.Selected : ControlStates.Hover);
+                PaintSelection(e.Graphics, r, selected ? PSelectionStyle.SelectedStyle : PSelectionStyle.HotTrackStyle, selected ? ControlStates.Pressed : ControlStates.Hover);
                 e.PaintParts &= ~(DataGridViewPaintParts.Background | DataGridViewPaintParts.SelectionBackground);
             }
             base.OnRowPrePaint(e);
@@ -470,7 +470,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             {
                 if (PVisualStyle == DataGridViewVisualStyles.Office2007)
                 {
-                    style.BackgroundStyle.PaintOffice2007BackgroundPath(g, r, path, POffice2007Scheme, Office2007BackgroundItem.Item, state, true);
+                    style.BackgroundStyle.PaintOffice2007BackgroundPath(g, r, path, POffice2007Scheme, Office2007BackgroundItem.Button, state, true);
                     style.BorderStyle.PaintOffice2007WithGraphicsPath(g, path, POffice2007Scheme, state);
                 }
                 else if (PVisualStyle == DataGridViewVisualStyles.Office2003)
