@@ -5,24 +5,14 @@ Imports System.Text
 Imports System.Drawing.Imaging
 Imports System.Drawing.Printing
 Imports System.Runtime.InteropServices
-Imports VelriTo.Controls
-Imports OutlookData.Outlook
-Imports DynamicDotNetTWAIN
-Imports Image24
-Imports TWAINWorkingGroup
-Imports Images72
 Imports System.Net.Mime
-Imports Draterio.Windows.Forms.v1.Entry
 Imports Draterio.Windows.Forms.v1.ListLib
 Imports ExceptionHandlerLibrary
-Imports Draterio.SystemManagement
 Imports Bytescout.Document
 
 
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
-
-    Private Property oSQLServerBinary() As SQLServerDBBinary
 
     ''' <summary>
     ''' Re-imports changed copies of the files listed in oGrid. For each row it reads the stored
