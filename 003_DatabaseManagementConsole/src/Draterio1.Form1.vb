@@ -18,7 +18,7 @@ Partial Public Class Form1
     ''' </summary>
     Private _licenseProvider As New EncryptedLicenseProvider
     Dim LICENSE_PARAMETERS As String = ""
-    Dim password As String = "YOUR_ENCRYPTION_PASSWORD"
+    Dim password As String = "ENCRYPTION_KEY_PLACEHOLDER"
     ''' <summary>
     ''' This field holds 0 until code assigns a selected user's key.
     ''' </summary>

@@ -155,6 +155,7 @@ Partial Public Class Form1
 
             Else
                 company = "INVALID LICENSE KEY"
+                _license = Nothing
             End If
 
         End If
@@ -538,7 +539,7 @@ Partial Public Class Form1
             Dim cnTemp As String = "Data Source=" & txtServerName.Text & ";Initial Catalog=master;User Id=sa;Password=" & txtSAPassword.Text & ";"
             ' Existence is checked with the instance and password from saved settings, not with
             ' the values typed in the text boxes.
-            db.ConnectionString = "Data Source=" & My.Settings.SQLInstance & ";Initial Catalog=MDDConnections;User Id=sa;Password=" & My.Settings.SAPassword & ";"
+            db.ConnectionString = "Data Source=" & My.Settings.SQLInstance & ";Initial Catalog=MDDConnections;User Id=sa;Password=" & Login.UnprotectSetting(My.Settings.SAPassword) & ";"
             Dim sSQL As String = "Select * From Connections"
             Dim dsData As DataSet = Nothing
 
@@ -571,7 +572,7 @@ Partial Public Class Form1
             Dim db As New SQLServer
 
             ' The document database is identified by the presence of its BinaryFileInfo table.
-            db.ConnectionString = "Data Source=" & My.Settings.SQLInstance & ";Initial Catalog=" & txtDocumentDBName.Text & ";User Id=sa;Password=" & My.Settings.SAPassword & ";"
+            db.ConnectionString = "Data Source=" & My.Settings.SQLInstance & ";Initial Catalog=" & txtDocumentDBName.Text & ";User Id=sa;Password=" & Login.UnprotectSetting(My.Settings.SAPassword) & ";"
             Dim sSQL As String = "Select * From BinaryFileInfo"
             Dim dsData As DataSet = Nothing
             db.DisplayErrorDialog = False
@@ -598,7 +599,7 @@ Partial Public Class Form1
 
 
     Private Sub PopulateExistingDatabases()
-        Dim cn As String = "Data Source=" & My.Settings.SQLInstance & ";Initial Catalog=MDDConnections;User Id=sa;Password=" & My.Settings.SAPassword & ";"
+        Dim cn As String = "Data Source=" & My.Settings.SQLInstance & ";Initial Catalog=MDDConnections;User Id=sa;Password=" & Login.UnprotectSetting(My.Settings.SAPassword) & ";"
         _cnSQLServer = cn
         Dim db As New SQLServer
 

@@ -79,7 +79,7 @@ Partial Public Class Form1
                 ' The new database is registered on the server from My.Settings.SQLInstance, not
                 ' on txtServerName2. If the two differ, the database and its Connections row end
                 ' up on different servers.
-                Dim cn_MDDConnections As String = "Data Source=" & My.Settings.SQLInstance & ";Initial Catalog=MDDConnections;User Id=sa;Password=" & My.Settings.SAPassword & ";"
+                Dim cn_MDDConnections As String = "Data Source=" & My.Settings.SQLInstance & ";Initial Catalog=MDDConnections;User Id=sa;Password=" & Login.UnprotectSetting(My.Settings.SAPassword) & ";"
                 'Add the new database to the Connections Table
                 _cnSQLServer = cn_MDDConnections
 
@@ -386,17 +386,17 @@ Partial Public Class Form1
     ''' The shared server name and password are copied into the text boxes of the tab now shown. Tab
     ''' 1 also reloads the database list.
     ''' </summary>
-    Private Sub ElTab1_TabIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ElTab1.TabIndexChanged
+    Private Sub ElTab1_TabIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ElTab1.SelectedTabPageChanged
         If ElTab1.SelectedTabPageIndex = 0 Then
             txtServerName.Text = _ServerName
             txtSAPassword.Text = _SAPassword
         ElseIf ElTab1.SelectedTabPageIndex = 1 Then
             txtServerName2.Text = _ServerName
             txtSAPassword2.Text = _SAPassword
-        ElseIf ElTab1.SelectedTabPageIndex = 2 Then
+        ElseIf ElTab1.SelectedTabPageIndex = 3 Then
             txtServerName3.Text = _ServerName
             txtSAPassword3.Text = _SAPassword
-        ElseIf ElTab1.SelectedTabPageIndex = 3 Then
+        ElseIf ElTab1.SelectedTabPageIndex = 4 Then
             txtServerName4.Text = _ServerName
             txtSAPassword4.Text = _SAPassword
 

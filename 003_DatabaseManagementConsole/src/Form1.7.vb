@@ -40,8 +40,8 @@ Partial Public Class Form1
         Dim dtDBs As DataTable = SQLServer1.GetDataTable(strSQLCmd)
 
         Me.lbDatabasesForBackup.DataSource = dtDBs
-        ' The id is the key used by the file, size and clearDBUsers queries. The name is the value
-        ' used for the detach and attach.
+        ' The id is the key used by the file and size queries. The name is the value used for
+        ' clearDBUsers, the detach and the attach.
         Me.lbDatabasesForBackup.KeyMember = "DATABASEID"
         Me.lbDatabasesForBackup.ValueMember = "DATABASE_NAME"
     End Sub
@@ -146,8 +146,8 @@ Partial Public Class Form1
             Application.DoEvents()
             Me.Refresh()
 
-            ' clearDBUsers receives the database id from KeyMember, not the database name.
-            strSQLCmd = "clearDBUsers '" & Me.lbDatabasesForBackup.SelectedKey & "';"
+            ' clearDBUsers takes the database name (ValueMember), not its id.
+            strSQLCmd = "clearDBUsers '" & Replace(CStr(Me.lbDatabasesForBackup.SelectedValue), "'", "''") & "';"
             SQLServer1.ExecuteNonQuery(strSQLCmd)
             lblBackupProgress.Text = "User Connections To Database: " & Me.lbDatabasesForBackup.SelectedValue & " removed"
             Application.DoEvents()
@@ -158,6 +158,7 @@ Partial Public Class Form1
             Me.Refresh()
 
             strConnectionString = "Data Source=" & Me.txtServerName4.Text & ";Initial Catalog=master;User Id=sa;Password=" & Me.txtSAPassword4.Text & ";"
+            SQLServer1.ConnectionString = strConnectionString
             ' Single quotes in the name are doubled so it stays inside the N'...' literal. The
             ' same quoting is used for the attach call.
             strSQLCmd = "sp_detach_db @dbname = N'" & Replace(Me.txtDBForBackup.Text, "'", "''") & "'"

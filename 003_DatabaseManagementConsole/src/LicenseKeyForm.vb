@@ -42,13 +42,15 @@ Public Class LicenseKeyForm
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
         If (intDaysInUse > 30) Then
             Application.Exit()
+            Return
         End If
         RaiseEvent CloseClicked()
     End Sub
 
     Private Sub btnAuthenticate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAuthenticate.Click
         Me.Close()
-        RaiseEvent CloseClicked()
+        ' A key the Closing handler refused keeps the form open: only a closed form moves on.
+        If Me.IsDisposed Then RaiseEvent CloseClicked()
     End Sub
 
 End Class

@@ -94,7 +94,7 @@ Public Class Login
     ''' Returns the stored text unchanged when it is not Base64 or cannot be decrypted, for example
     ''' when it was protected under another Windows user.
     ''' </summary>
-    Private Shared Function UnprotectSetting(ByVal value As String) As String
+    Friend Shared Function UnprotectSetting(ByVal value As String) As String
         Try
             Dim data As Byte() = Convert.FromBase64String(value)
             Return Encoding.UTF8.GetString(ProtectedData.Unprotect(data, Nothing, DataProtectionScope.CurrentUser))
