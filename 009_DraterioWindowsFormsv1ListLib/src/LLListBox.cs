@@ -9,8 +9,6 @@ using System.Reflection;
 using System.Resources;
 using Draterio.Windows.Forms.v1;
 using Draterio.Windows.Forms.v1.Common;
-using Draterio.Windows.Forms.v1.Common.Drawing;
-using Draterio.Windows.Forms.v1.Common.Interfaces;
 using Draterio.Windows.Forms.v1.ListLib.Design;
 
 namespace Draterio.Windows.Forms.v1.ListLib
@@ -133,7 +131,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			this.MyInnerListBox.ItemSelectionStyle.Parent = this;
 
 			//Configure the InnerListBox
-			this.MyInnerListBox.BorderStyle = BorderStyle.None;
+			this.MyInnerListBox.BorderStyle = System.Windows.Forms.BorderStyle.None;
 			// The bounds stay empty until PositionListBox sizes the inner list box on the first
 			// size change or background paint.
 			this.MyInnerListBox.Bounds = Rectangle.Empty;

@@ -7,13 +7,9 @@ Imports vb = Microsoft.VisualBasic
 Imports System.Text.RegularExpressions.Regex
 Imports System.Net.Mail
 Imports System.Net.Mime
-Imports DynamicDotNetTWAIN
 
 Imports System.Runtime.InteropServices
 Imports Windows7.DesktopIntegration
-Imports VelriTo.NDdeDocViewer
-Imports NDde.Server
-Imports afHOOKfunctions
 
 Imports Bytescout.Document
 Imports System
@@ -149,7 +145,7 @@ Partial Public Class MainForm
 
         ' Only "Copy" or "Move" starts the drop; any other value just closes the form. The event
         ' is raised before fCopyOrMove is released, so handlers can still read it.
-        If fCopyOrMove.operation = "Copy" Or fCopyOrMove.operation = "Move" Then
+        If fCopyOrMove.f = "Copy" Or fCopyOrMove.f = "Move" Then
             RaiseEvent GridDropOnTreeViewStarted()
         End If
 
