@@ -42,7 +42,6 @@ Public Class LicenseKeyForm
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
         If (intDaysInUse > 30) Then
             Application.Exit()
-            Return
         End If
         RaiseEvent CloseClicked()
     End Sub

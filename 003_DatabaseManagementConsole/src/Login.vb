@@ -63,7 +63,8 @@ Public Class Login
 
 
     Private Sub Login_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Both values must be non-empty to restore them. Setting the boxes' Text raises
+        ' Both values must be non-empty to restore them; otherwise the server box shows the instance
+        ' setting, "localhost" until a login saves another. Setting the boxes' Text raises
         ' TextChanged, which also fills ServerName and SAPassword.
         If My.Settings.SAPassword.Length > 0 And My.Settings.SQLInstance.Length > 0 Then
             txtSAPassword.Text = UnprotectSetting(My.Settings.SAPassword)
@@ -71,7 +72,7 @@ Public Class Login
             chkRememberSettings.Checked = True
         Else
             txtSAPassword.Text = ""
-            txtServerName.Text = ""
+            txtServerName.Text = My.Settings.SQLInstance
             chkRememberSettings.Checked = False
         End If
 
