@@ -1086,12 +1086,7 @@ namespace Draterio.Windows.Forms.v1.Common
                     }
                     catch
                     {
-                        MyGradientBrush.Blend = new Blend();
                     }
-                }
-                else
-                {
-                    MyGradientBrush.Blend = new Blend();
                 }
                 MyPen = new Pen(MyGradientBrush, 1);
             }
@@ -1485,12 +1480,7 @@ namespace Draterio.Windows.Forms.v1.Common
                     }
                     catch
                     {
-                        ((LinearGradientBrush)MyDrawBrush).Blend = new Blend();
                     }
-                }
-                else
-                {
-                    ((LinearGradientBrush)MyDrawBrush).Blend = new Blend();
                 }
             }
             return MyDrawBrush;

@@ -558,14 +558,8 @@ namespace Draterio.Windows.Forms.v1.Common
 						}
 						catch
 						{
-							MyLinearGradientBrush.Blend = new Blend();
                         }
 					}
-					else
-					{
-						// Set Default Blend for LinearGradientBrush
-						MyLinearGradientBrush.Blend = new Blend();
-                    }
                     MyModifiedRectangle.Y++;
                     MyModifiedRectangle.Height--;
                     return MyLinearGradientBrush;
