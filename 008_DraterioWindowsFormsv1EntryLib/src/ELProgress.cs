@@ -488,8 +488,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
                 if (PAnimate)
                 {
                     // Example: Min 0, Max 100, Value 40 gives 40. A zero range (Min equal to Max)
-                    // gives a float divide by zero, and Convert.ToInt32 then throws.
-                    MyPercentage = Convert.ToInt32(Convert.ToSingle(PValue - PMinimum) / Convert.ToSingle(PMaximum - PMinimum) * 100.0f);
+                    // counts as a range of 1, so it gives 0.
+                    MyPercentage = Convert.ToInt32(Convert.ToSingle(PValue - PMinimum) / Convert.ToSingle(Math.Max(1, PMaximum - PMinimum)) * 100.0f);
 
                     int MyAnimationSize = 0;
                     int MyMask = 0;
@@ -522,7 +522,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
                 }
                 else
                 {
-                    MyPercentage = Convert.ToInt32(Convert.ToSingle(PValue - PMinimum) / Convert.ToSingle(PMaximum - PMinimum) * 100.0f);
+                    MyPercentage = Convert.ToInt32(Convert.ToSingle(PValue - PMinimum) / Convert.ToSingle(Math.Max(1, PMaximum - PMinimum)) * 100.0f);
 
                     int MyBarSize = 0;
                     if (this.PBarLayout == ProgressBarLayout.Horizontal)
