@@ -206,7 +206,8 @@ Partial Public Class MainForm
         ShowFileProperties(GridSearchFiles)
     End Sub
 
-    Private Sub GridTagged_Properties_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GridTagged_Properties_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Handles GridTagged_Properties.Click
         ShowFileProperties(GridTaggedFiles)
     End Sub
 

@@ -370,13 +370,15 @@ Partial Public Class MainForm
                 End If
 
                 ' Only the exact string "True" enables version control. Any other value leaves
-                ' _UseVersionControl unchanged. LoadDatabase has already shown the setting; the
-                ' Open DB menu lists the recent databases from here on.
+                ' _UseVersionControl unchanged. LoadDatabase has already shown the stored state and
+                ' SetVersionControl toggles it, so it runs only when the menu still offers to turn on
+                ' what the database has on. The Open DB menu lists the recent databases from here on.
                 Dim strData As String = oDatabase.DBLookup("VersionControl", "DatabaseInfo", "id=1", "")
                 If strData = "True" Then
                     _UseVersionControl = True
                 End If
 
+                If _UseVersionControl And UseVersionControlToolStripMenuItem.Text = "Turn Version Control On" Then SetVersionControl()
                 SortMRUList()
             Else
                 fDatabaseNotFound = New DatabaseNotFound

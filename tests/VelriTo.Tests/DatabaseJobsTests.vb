@@ -19,12 +19,12 @@ Friend Module Jobs
         Using answer As Timer = AnswerMessageBoxes()
             UpgradeDB(GetDBVersion())
         End Using
-        Rows(sDB, "UPDATE DatabaseInfo SET DBGUID = @p0 WHERE id = 1", Guid.NewGuid().ToString())
+        RunSql(sDB, "UPDATE DatabaseInfo SET DBGUID = @p0 WHERE id = 1", Guid.NewGuid().ToString())
         Return sDB
     End Function
 
     ''' <summary>Runs SQL on a database file with @p0, @p1... as its values.</summary>
-    Friend Function Rows(ByVal sDB As String, ByVal sSQL As String, ByVal ParamArray values As Object()) As DataTable
+    Friend Function RunSql(ByVal sDB As String, ByVal sSQL As String, ByVal ParamArray values As Object()) As DataTable
         Dim t As New DataTable
         Using cn As New VistaDBConnection(New VistaDBConnectionStringBuilder With {.DataSource = sDB}.ConnectionString)
             Using cmd As New VistaDBCommand(sSQL, cn)
@@ -40,18 +40,18 @@ Friend Module Jobs
     End Function
 
     Friend Function Value(ByVal sDB As String, ByVal sSQL As String) As String
-        Return CStr(Rows(sDB, sSQL).Rows(0)(0))
+        Return CStr(RunSql(sDB, sSQL).Rows(0)(0))
     End Function
 
     Friend Sub AddFolder(ByVal sDB As String, ByVal sName As String)
-        Rows(sDB, "INSERT INTO Categories (parent_id, node_text, node_image_index) VALUES (0, @p0, 0)", sName)
+        RunSql(sDB, "INSERT INTO Categories (parent_id, node_text, node_image_index) VALUES (0, @p0, 0)", sName)
     End Sub
 
     Friend Function Folders(ByVal f As MainForm) As String
         Return String.Join(",", From n In f.NlTreeView1.Nodes.Cast(Of Object)() Select CStr(n.Text))
     End Function
 
-    Friend Function NewFolder() As String
+    Friend Function NewDirectory() As String
         Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "VelriTo" & Guid.NewGuid().ToString("N"))).FullName
     End Function
 
@@ -173,7 +173,7 @@ Public Class DatabaseJobsTests
     ' with its own DBGUID. Making it again under the same name asks before overwriting it.
     <Fact>
     Public Sub NewDatabaseIsMadeFromTheTemplateAndOpened()
-        Dim sFolder As String = NewFolder()
+        Dim sFolder As String = NewDirectory()
         Dim f As MainForm = Start(Path.Combine(sFolder, "gone.vdb4"))
         Dim chooser As DatabaseNotFound = CType(Member(f, "fDatabaseNotFound"), DatabaseNotFound)
         chooser.rbNew.PerformClick()
@@ -198,7 +198,7 @@ Public Class DatabaseJobsTests
     ' file there.
     <Fact>
     Public Sub BackupCopiesTheDatabaseToTheChosenFolder()
-        Dim sDB As String = UpgradedDatabase(), sFolder As String = NewFolder()
+        Dim sDB As String = UpgradedDatabase(), sFolder As String = NewDirectory()
         Dim f As MainForm = Start(sDB)
         Chosen = sFolder
         f.BackupDatabaseToolStripMenuItem.PerformClick()
@@ -234,7 +234,7 @@ Public Class DatabaseJobsTests
     ' Clone copies the open database with its folders under a new DBGUID and goes on with the copy.
     <Fact>
     Public Sub CloneCopiesTheDatabaseUnderANewGUID()
-        Dim sDB As String = UpgradedDatabase(), sFolder As String = NewFolder()
+        Dim sDB As String = UpgradedDatabase(), sFolder As String = NewDirectory()
         AddFolder(sDB, "Projects")
         Dim f As MainForm = Start(sDB)
         f.CopyDatabaseToolStripMenuItem.PerformClick()
@@ -254,9 +254,9 @@ Public Class DatabaseJobsTests
     <Fact>
     Public Sub CompactGivesBackTheSpaceOfDeletedRows()
         Dim sDB As String = UpgradedDatabase()
-        Rows(sDB, "INSERT INTO ExcludedWords (the_word_to_avoid) VALUES (@p0)", New String("x"c, 200))
-        Rows(sDB, "UPDATE ExcludedWords SET the_word_to_avoid = @p0", New String("y"c, 2000000))
-        Rows(sDB, "DELETE FROM ExcludedWords")
+        RunSql(sDB, "INSERT INTO ExcludedWords (the_word_to_avoid) VALUES (@p0)", New String("x"c, 200))
+        RunSql(sDB, "UPDATE ExcludedWords SET the_word_to_avoid = @p0", New String("y"c, 2000000))
+        RunSql(sDB, "DELETE FROM ExcludedWords")
         Dim lBefore As Long = New FileInfo(sDB).Length
         Dim f As MainForm = Start(sDB)
         f.CompactDatabaseToolStripMenuItem.PerformClick()
@@ -274,7 +274,7 @@ Public Class DatabaseJobsTests
     Public Sub PurgeLeavesOnlyTheRootFolder()
         Dim sDB As String = UpgradedDatabase()
         AddFolder(sDB, "Projects")
-        Rows(sDB, "INSERT INTO Tags (TagName) VALUES ('Alpha')")
+        RunSql(sDB, "INSERT INTO Tags (TagName) VALUES ('Alpha')")
         Dim f As MainForm = Start(sDB)
         f.PurgeDatabaseToolStripMenuItem.PerformClick()
         CType(Member(f, "fForm2"), Form2).btnPack.PerformClick()
@@ -353,9 +353,9 @@ Public Class DatabaseJobsTests
     <Fact>
     Public Sub ImportTagsAddsTheTagsTheOpenDatabaseLacks()
         Dim sDB As String = UpgradedDatabase(), sOther As String = UpgradedDatabase()
-        Rows(sDB, "INSERT INTO Tags (TagName) VALUES ('Alpha')")
-        Rows(sOther, "INSERT INTO Tags (TagName) VALUES ('Alpha')")
-        Rows(sOther, "INSERT INTO Tags (TagName) VALUES ('Beta')")
+        RunSql(sDB, "INSERT INTO Tags (TagName) VALUES ('Alpha')")
+        RunSql(sOther, "INSERT INTO Tags (TagName) VALUES ('Alpha')")
+        RunSql(sOther, "INSERT INTO Tags (TagName) VALUES ('Beta')")
         Dim f As MainForm = Start(sDB)
         Chosen = sOther
         f.ImportTagsFromAnotherDatabaseToolStripMenuItem.PerformClick()
@@ -363,7 +363,7 @@ Public Class DatabaseJobsTests
         Assert.True(RunUntil(Function() import.lbTags.Items.Count = 2))
         import.chkSelectAll.Checked = True
         import.btnImport.PerformClick()
-        Assert.Equal("Alpha,Beta", String.Join(",", From r In Rows(sDB, "SELECT TagName FROM Tags ORDER BY TagName").Rows.Cast(Of DataRow)() Select r(0)))
+        Assert.Equal("Alpha,Beta", String.Join(",", From r In RunSql(sDB, "SELECT TagName FROM Tags ORDER BY TagName").Rows.Cast(Of DataRow)() Select r(0)))
         Assert.Null(Member(f, "fImportTags"))
     End Sub
 

@@ -36,7 +36,7 @@ Public Class TemplateDatabaseTests
             UpgradeDB(GetDBVersion())
         End Using
         Assert.Equal("2.20", GetDBVersion())
-        Dim info As DataRow = Rows(sDB, "SELECT MaxFileSize, MaxFileSizeSetting, WarnOnParseFailure, MaxPDFSize, ShowEmailTabs FROM DatabaseInfo").Rows(0)
+        Dim info As DataRow = RunSql(sDB, "SELECT MaxFileSize, MaxFileSizeSetting, WarnOnParseFailure, MaxPDFSize, ShowEmailTabs FROM DatabaseInfo").Rows(0)
         Assert.Equal("50,W,False,30,True", String.Join(",", info.ItemArray))
     End Sub
 
@@ -45,7 +45,7 @@ Public Class TemplateDatabaseTests
     <Fact>
     Public Sub DocumentRoundTrip()
         Dim sDB As String = UpgradedDatabase()
-        Dim sFile As String = Path.Combine(NewFolder(), "note.txt")
+        Dim sFile As String = Path.Combine(NewDirectory(), "note.txt")
         File.WriteAllText(sFile, "first")
         Dim f As MainForm = VelriTo.My.MyProject.Forms.MainForm
         Dim id As Integer = f.InsertBinaryFile(sFile, Path.GetDirectoryName(sFile), "note", ".txt", 5, 1, Now, "first")
@@ -65,7 +65,7 @@ Public Class TemplateDatabaseTests
         Assert.True(UpdateBinaryFile(sFile, IncrementVersionNumber("1"), 6, Now, id, nMoved, "second"))
         binary.SaveBLOBToDB(id, sFile)
         Assert.Equal("1.1 second", Value(sDB, "SELECT version FROM BinaryFileInfo") & " " & Value(sDB, "SELECT Contents FROM BinaryFileInfo"))
-        Assert.Equal("first", Blob(Rows(sDB, "SELECT document_blob FROM BinaryFilesArchive WHERE binary_file_id = " & id).Rows(0)(0)))
+        Assert.Equal("first", Blob(RunSql(sDB, "SELECT document_blob FROM BinaryFilesArchive WHERE binary_file_id = " & id).Rows(0)(0)))
 
         Proc(sDB, "sp_d_BinaryFile", "@ID", id)
         Assert.Equal("0 0 0", String.Join(" ", From t In {"BinaryFileInfo", "BinaryFilesArchive", "BinaryFilesToCategories"} Select Value(sDB, "SELECT COUNT(*) FROM " & t)))
