@@ -26,6 +26,12 @@ Public Class EmailProperties
             oData = New SQLServer
             oData.ConnectionString = _cnSQLServer
         End If
+        ' As FileProperties: owners, users and permissions are SQL Server's; VistaDB has no Users table.
+        If modCommon._SQLEdition = SQLDatabaseType.VistaDB Then
+            ElTab1.TabPages(1).Visible = False
+            ElTab1.TabPages(2).Visible = False
+            Exit Sub
+        End If
 
         sFileOwner = oData.DBLookUp("added_by", "BinaryEmailInfo", "id=" & oGrid.SelectedRows(0).Cells(1).Value, "")
         oData.ConnectionString = _cnMaster

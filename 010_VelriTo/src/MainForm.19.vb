@@ -332,9 +332,9 @@ Partial Public Class MainForm
 
         End If
 
-        _tempPath = "C:\tempfiles\"
+        _tempPath = Path.Combine(Path.GetTempPath(), "tempfiles") & Path.DirectorySeparatorChar
         ' Each database gets its own temp folder, named after the database.
-        _tempPath = _tempPath & sTempDBNameForTempFolder & "\"
+        _tempPath = _tempPath & sTempDBNameForTempFolder & Path.DirectorySeparatorChar
         If Directory.Exists(_tempPath) = False Then
             Directory.CreateDirectory(_tempPath)
         End If

@@ -313,7 +313,7 @@ Partial Public Class MainForm
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     ''' 
-    Private Sub EmailPropertiesAccessToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EmailPropertiesAccessToolStripMenuItem.Click
+    Private Sub EmailPropertiesAccessToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EmailPropertiesAccessToolStripMenuItem.Click, EmailPropertiesAccessToolStripMenuItem1.Click, EmailPropertiesAccessToolStripMenuItem2.Click, EmailPropertiesAccessToolStripMenuItem3.Click
         ' The values come from the detail text boxes, so the dialog shows whatever the detail
         ' pane held at the moment of the click.
         fEmailProperties = New EmailProperties
@@ -321,7 +321,7 @@ Partial Public Class MainForm
 
 
         'pass control
-        fEmailProperties.oGrid = GridEmail
+        fEmailProperties.oGrid = If(sender Is EmailPropertiesAccessToolStripMenuItem1, GridAllEmail, If(sender Is EmailPropertiesAccessToolStripMenuItem2, GridSearchEmail, If(sender Is EmailPropertiesAccessToolStripMenuItem3, GridTaggedEmails, GridEmail)))
 
         'pass email data
         fEmailProperties.Title = txtTitle.Text

@@ -260,7 +260,7 @@ Partial Public Class MainForm
 
                 If _DownloadDirectory.Length > 0 Then
                     If _SQLEdition = SQLDatabaseType.VistaDB Then
-                        oBlob.RetrieveBLOBFromDB(oGrid.SelectedRows(i).Cells(1).Value, _DownloadDirectory & sFileName)
+                        oBlob.RetrieveEmailBLOBFromDB(oGrid.SelectedRows(i).Cells(1).Value, _DownloadDirectory & sFileName)
                     Else
                         oSQLServerBinary.RetrieveBLOBFromDB(oGrid.SelectedRows(i).Cells(1).Value, _DownloadDirectory & sFileName, "id", "BinaryEmailInfo", "document_blob")
                     End If
@@ -417,6 +417,21 @@ Partial Public Class MainForm
     Private Sub gridTaggedEmailDeleteSelectedEmails_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles gridTaggedEmailDeleteSelectedEmails.Click
         DeleteSelectedEmailFiles(GridTaggedEmails)
+    End Sub
+
+    Private Sub GridEmailDeleteSelectedFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Handles GridEmailDeleteSelectedFiles.Click
+        DeleteSelectedEmailFiles(GridEmail)
+    End Sub
+
+    Private Sub AllEmailDeleteSelectedFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Handles AllEmailDeleteSelectedFiles.Click
+        DeleteSelectedEmailFiles(GridAllEmail)
+    End Sub
+
+    Private Sub EmailGrids_SelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Handles ToolStripMenuItem19.Click, ToolStripMenuItem23.Click, SelectAllToolStripMenuItem4.Click
+        SelectAllRowsInGrid(If(sender Is ToolStripMenuItem19, GridAllEmail, If(sender Is ToolStripMenuItem23, GridSearchEmail, GridTaggedEmails)))
     End Sub
 
 #End Region

@@ -46,7 +46,9 @@ Partial Public Class MainForm
                 ' Cells(1) holds the row id. It is used both to look up the file name and to fetch
                 ' the blob, and the file is written as folder\File_Name+File_Ext.
                 Dim strFilename As String = sp.DBLookup("File_Name + File_Ext", "BinaryEmailInfo", "id=" & oGrid.SelectedRows(i).Cells(1).Value, "")
-                If _DownloadDirectory.Length > 0 Then
+                If _DownloadDirectory.Length > 0 And _SQLEdition = SQLDatabaseType.VistaDB Then
+                    sqlDBBLOB.RetrieveEmailBLOBFromDB(oGrid.SelectedRows(i).Cells(1).Value, _DownloadDirectory & "\" & strFilename)
+                ElseIf _DownloadDirectory.Length > 0 Then
                     sqlDBBLOB.RetrieveBLOBFromDB(oGrid.SelectedRows(i).Cells(1).Value, _DownloadDirectory & "\" & strFilename, "id", "BinaryEmailInfo", "document_blob")
                 End If
             Next
@@ -61,7 +63,7 @@ Partial Public Class MainForm
             ex)
         End Try
     End Sub
-    Private Sub GridEmailExtractSelected_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub GridEmailExtractSelected_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExportSelectedToolStripMenuItem.Click
         ExtractSelectedEmail(GridEmail)
     End Sub
     Private Sub AllEmailExtractSelected_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AllEmailExtractSelected.Click

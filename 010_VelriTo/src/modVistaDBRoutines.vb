@@ -569,6 +569,7 @@ Module modVistaDBRoutines
                 sScript &= ",[ReceivedOrSentDate] SmallDateTime NULL"
                 sScript &= ",[recipients] TEXT NULL"
                 sScript &= ",[hasAttachments] BIT NULL"
+                sScript &= ",[added_by] INT NULL"
                 sScript &= "); "
                 vdbSQL.ExecuteNonQuery(sScript)
 

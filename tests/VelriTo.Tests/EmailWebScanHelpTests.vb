@@ -1,0 +1,187 @@
+Imports System.Reflection
+Imports System.Text
+Imports OpenMcdf
+Imports VelriTo
+Imports VistaDB.Provider
+Imports Xunit
+
+Public Class EmailWebScanHelpTests
+
+    ''' <summary>Starts the program from AppMgr.Main on a new database with the folder "Inbox", and runs job in
+    ''' the running main window once the folder shows, with that folder selected; then closes the window.</summary>
+    Private Shared Sub RunProgram(ByVal job As Action(Of MainForm), Optional ByVal close As Boolean = True)
+        Dim sDB As String = NewDatabase()
+        Using cn As New VistaDBConnection(New VistaDBConnectionStringBuilder With {.DataSource = sDB}.ConnectionString)
+            cn.Open()
+            Using cmd As New VistaDBCommand("INSERT INTO Categories (parent_id, node_text, node_image_index) VALUES (0, 'Inbox', 0)", cn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim failure As Exception = Nothing
+        Dim busy As Boolean = False
+        Dim user As New Timer With {.Interval = 300}
+        AddHandler user.Tick, Sub()
+                                  Dim f As MainForm = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
+                                  If busy OrElse f Is Nothing Then Return
+                                  busy = True
+                                  If Member(f, "fSplash") IsNot Nothing Then
+                                      GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Member(Member(f, "fSplash"), "lblTitle"), New Object() {EventArgs.Empty})
+                                  ElseIf Member(f, "fLicenseKeyForm") IsNot Nothing Then
+                                      CType(Member(f, "fLicenseKeyForm"), LicenseKeyForm).btnClose.PerformClick()
+                                  ElseIf f.NlTreeView1.Nodes.Count > 0 And Not f.ElModalBox1.IsShowing Then
+                                      user.Stop()
+                                      f.NlTreeView1.SelectedNode = f.NlTreeView1.Nodes(0)
+                                      Try
+                                          job(f)
+                                      Catch ex As Exception
+                                          failure = ex
+                                      End Try
+                                      If close Or failure IsNot Nothing Then f.Close()
+                                  End If
+                                  busy = False
+                              End Sub
+        Using answer As Timer = AnswerMessageBoxes()
+            user.Start()
+            AppMgr.Main(New String() {sDB})
+        End Using
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    ''' <summary>A minimal Outlook message file: subject, body, sender, received time, a To and a CC recipient,
+    ''' and the attachments given (name, data).</summary>
+    Private Shared Function MakeMsg(ByVal subject As String, ByVal ParamArray attachments As String()) As Byte()
+        Using ms As New MemoryStream()
+            Using root As RootStorage = RootStorage.Create(ms, OpenMcdf.Version.V3, StorageModeFlags.LeaveOpen)
+                Text(root, "001A", "IPM.Note")
+                Text(root, "0037", subject)
+                Text(root, "1000", "Body of " & subject)
+                Text(root, "0C1A", "Ann Sender")
+                Text(root, "0C1F", "ann@example.org")
+                Text(root, "0C1E", "SMTP")
+                Props(root, 32, Prop(&HE060040, BitConverter.GetBytes(New DateTime(2020, 5, 4, 3, 2, 0, DateTimeKind.Utc).ToFileTimeUtc())))
+                For i As Integer = 0 To 1
+                    Dim r As Storage = root.CreateStorage("__recip_version1.0_#" & i.ToString("X8"))
+                    Text(r, "3001", If(i = 0, "Bob To", "Cy Copy"))
+                    Text(r, "3003", If(i = 0, "bob@example.org", "cy@example.org"))
+                    Props(r, 8, Prop(&HC150003, BitConverter.GetBytes(CLng(i + 1))))
+                Next
+                For i As Integer = 0 To attachments.Length - 1 Step 2
+                    Dim a As Storage = root.CreateStorage("__attach_version1.0_#" & (i \ 2).ToString("X8"))
+                    Text(a, "3707", attachments(i))
+                    Text(a, "3704", attachments(i))
+                    Using s As CfbStream = a.CreateStream("__substg1.0_37010102")
+                        Dim b As Byte() = Encoding.UTF8.GetBytes(attachments(i + 1))
+                        s.Write(b, 0, b.Length)
+                    End Using
+                    Props(a, 8, Prop(&H37050003, BitConverter.GetBytes(1L)))
+                Next
+            End Using
+            Return ms.ToArray()
+        End Using
+    End Function
+
+    Private Shared Sub Text(ByVal s As Storage, ByVal id As String, ByVal value As String)
+        Using st As CfbStream = s.CreateStream("__substg1.0_" & id & "001F")
+            Dim b As Byte() = Encoding.Unicode.GetBytes(value)
+            st.Write(b, 0, b.Length)
+        End Using
+    End Sub
+
+    Private Shared Function Prop(ByVal tag As Integer, ByVal value As Byte()) As Byte()
+        Return BitConverter.GetBytes(tag).Concat(BitConverter.GetBytes(6)).Concat(value).ToArray()
+    End Function
+
+    Private Shared Sub Props(ByVal s As Storage, ByVal header As Integer, ByVal ParamArray props As Byte()())
+        Using st As CfbStream = s.CreateStream("__properties_version1.0")
+            Dim b As Byte() = New Byte(header - 1) {}.Concat(props.SelectMany(Function(p) p)).ToArray()
+            st.Write(b, 0, b.Length)
+        End Using
+    End Sub
+
+    ''' <summary>Drops the message on the e-mail grid as Outlook drags it: a FileGroupDescriptor naming it and its FileContents.</summary>
+    ''' <summary>Drops the messages on the e-mail grid as Outlook drags them: a FileGroupDescriptor naming them and their FileContents.</summary>
+    Private Shared Sub DropOnEmailGrid(ByVal f As MainForm, ByVal names As String(), ByVal msgs As Byte()())
+        Dim descriptor(4 + 332 * names.Length - 1) As Byte
+        descriptor(0) = CByte(names.Length)
+        For i As Integer = 0 To names.Length - 1
+            Encoding.Default.GetBytes(names(i)).CopyTo(descriptor, 4 + 332 * i + 72)
+        Next
+        Dim data As New DataObject()
+        data.SetData("RenPrivateMessages", New MemoryStream())
+        data.SetData("FileGroupDescriptor", New MemoryStream(descriptor))
+        data.SetData("FileContents", msgs.Select(Function(m) New MemoryStream(m)).ToArray())
+        Dim e As New DragEventArgs(data, 0, 0, 0, DragDropEffects.All, DragDropEffects.None)
+        For Each ev As String In {"OnDragEnter", "OnDragDrop"}
+            GetType(Control).GetMethod(ev, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.GridEmail, New Object() {e})
+        Next
+    End Sub
+
+    ''' <summary>One value from the open database.</summary>
+    Private Shared Function Scalar(ByVal sql As String) As Object
+        Using cn As New VistaDBConnection(New VistaDBConnectionStringBuilder With {.DataSource = modConnectionString._gCN}.ConnectionString)
+            cn.Open()
+            Using cmd As New VistaDBCommand(sql, cn)
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>Answers the next folder dialog with the folder given.</summary>
+    Private Shared Function AnswerFolderDialog(ByVal folder As String) As Timer
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().Name = "DialogForm").ToList()
+                                   Dim tree As Control = f.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.Cast(Of Control).Concat({c})).OfType(Of TreeView).First()
+                                   CType(tree.GetType().GetField("parentDialog", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(tree), FolderBrowserDialog).SelectedPath = folder
+                                   f.DialogResult = DialogResult.OK
+                               Next
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ' Two messages dropped from Outlook on the e-mail grid are stored in the selected folder with sender,
+    ' recipients and the message file; the one without attachments is marked so.
+    <Fact>
+    Public Sub EmailsDroppedOnTheGridAreStored()
+        Dim msg As Byte() = MakeMsg("Quarterly report", "figures.txt", "1,2,3")
+        Dim shown As String = ""
+        RunProgram(Sub(f)
+                       DropOnEmailGrid(f, {"Quarterly report.msg", "Note.msg"}, {msg, MakeMsg("Note")})
+                       shown = String.Join("|", From r As DataGridViewRow In f.GridEmail.Rows Select s = CStr(r.Cells(4).Value) & ";" & CStr(r.Cells(3).Value) & ";" & CStr(r.Cells(5).Value) Order By s)
+                       Assert.Equal(True, Scalar("SELECT hasAttachments FROM BinaryEmailInfo WHERE Subject = 'Quarterly report'"))
+                       Assert.Equal(False, Scalar("SELECT hasAttachments FROM BinaryEmailInfo WHERE Subject = 'Note'"))
+                       Assert.Equal(msg, CType(Scalar("SELECT document_blob FROM BinaryEmailInfo WHERE Subject = 'Quarterly report'"), Byte()).Take(msg.Length))
+                   End Sub)
+        Assert.Equal("Note;ann@example.org;To: Bob To; CC: Cy Copy; |Quarterly report;ann@example.org;To: Bob To; CC: Cy Copy; ", shown)
+    End Sub
+
+    ' The e-mail grids' menus: open writes the message to the temp folder, export to the folder chosen,
+    ' properties shows it, select all selects it, delete removes it after the confirm.
+    <Fact>
+    Public Sub EmailGridMenusOpenExportShowSelectAndDelete()
+        Dim msg As Byte() = MakeMsg("Quarterly report", "figures.txt", "1,2,3")
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        RunProgram(Sub(f)
+                       DropOnEmailGrid(f, {"Quarterly report.msg"}, {msg})
+                       Dim sFile As String = CStr(f.GridAllEmail.Rows(0).Cells(7).Value) & ".msg"
+                       f.GridEmail.Rows(0).Selected = True
+                       f.GridEmail_OpenSelected.PerformClick()
+                       Assert.Equal(msg, File.ReadAllBytes(_tempPath & sFile))
+                       f.ToolStripMenuItem19.PerformClick()
+                       Assert.Equal(1, f.GridAllEmail.SelectedRows.Count)
+                       Using answer As Timer = AnswerFolderDialog(folder)
+                           f.AllEmailExtractSelected.PerformClick()
+                       End Using
+                       Assert.Equal(msg, File.ReadAllBytes(Path.Combine(folder, sFile)))
+                       f.EmailPropertiesAccessToolStripMenuItem1.PerformClick()
+                       Dim props As EmailProperties = CType(Member(f, "fEmailProperties"), EmailProperties)
+                       Assert.True(f.ElModalBox1.IsShowing And props.oGrid Is f.GridAllEmail)
+                       props.btnClose.PerformClick()
+                       f.AllEmailDeleteSelectedFiles.PerformClick()
+                       Assert.Equal(0, f.GridAllEmail.Rows.Count)
+                       Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM BinaryEmailInfo")))
+                   End Sub)
+    End Sub
+
+End Class
