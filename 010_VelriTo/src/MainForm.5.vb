@@ -230,6 +230,9 @@ Partial Public Class MainForm
         End If
 
     End Sub
+    Private Sub btnExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExit.Click
+        Me.Close()
+    End Sub
     Private Sub MainForm_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         If _traceIt Then Tracer(Nothing)
         ' The grid is reloaded on resize only while the first tab is selected.

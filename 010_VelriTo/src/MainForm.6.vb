@@ -166,7 +166,7 @@ Partial Public Class MainForm
             Me.fScannerForm = Nothing
         End Try
     End Sub
-    Private Sub CaptureWebpageAsMHTFromInternetExplorerToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CaptureWebpageAsMHTFromInternetExplorerToolStripMenuItem.Click
+    Private Sub CaptureWebpageAsMHTFromInternetExplorerToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CaptureWebpageAsMHTFromInternetExplorerToolStripMenuItem.Click, btnIEToMHT.Click
         If _traceIt = True Then Tracer(Nothing)
         LoadIEWebPageCapture()
     End Sub
@@ -528,7 +528,7 @@ Partial Public Class MainForm
         Application.DoEvents()
 
     End Sub
-    Private Sub CaptureWebpageAsMHTFromFirefoxToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CaptureWebpageAsMHTFromFirefoxToolStripMenuItem.Click
+    Private Sub CaptureWebpageAsMHTFromFirefoxToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CaptureWebpageAsMHTFromFirefoxToolStripMenuItem.Click, btnFirefoxToMHT.Click
         If _traceIt = True Then Tracer(Nothing)
         Dim strFireFoxPath As String = GetURLFromFireFox()
         Dim Comma As Integer = InStr(strFireFoxPath, """,")

@@ -184,4 +184,45 @@ Public Class EmailWebScanHelpTests
                    End Sub)
     End Sub
 
+    ''' <summary>Serves the page on 127.0.0.1 until the test ends; returns its address.</summary>
+    Private Shared Function Serve(ByVal html As String) As String
+        Dim port As Integer = New Random().Next(20000, 60000)
+        Dim listener As New Net.HttpListener()
+        listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
+        listener.Start()
+        Dim t As New Threading.Thread(Sub()
+                                          While True
+                                              Dim c As Net.HttpListenerContext = listener.GetContext()
+                                              Dim b As Byte() = Encoding.UTF8.GetBytes(html)
+                                              c.Response.ContentType = "text/html; charset=utf-8"
+                                              c.Response.OutputStream.Write(b, 0, b.Length)
+                                              c.Response.Close()
+                                          End While
+                                      End Sub) With {.IsBackground = True}
+        t.Start()
+        Return "http://127.0.0.1:" & port & "/page.html"
+    End Function
+
+    ' With no browser running, Firefox's empty answer ends the capture in an error (which the running
+    ' program reports as unexpected) and Internet Explorer's tab list is empty; a tab of a page served on 127.0.0.1, ticked there, is captured as an .mht document
+    ' in the selected folder, through aspNetMHT's evaluation copy.
+    <Fact>
+    Public Sub WebPageCapturedFromTheBrowserTabList()
+        Dim html As String = "<html><head><title>Capture me</title></head><body><p>Hello capture</p></body></html>"
+        Dim url As String = Serve(html)
+        RunProgram(Sub(f)
+                       Assert.Throws(Of ArgumentException)(AddressOf f.btnFirefoxToMHT.PerformClick)
+                       f.btnIEToMHT.PerformClick()
+                       Dim tabs As IEBrowserTabSelection = CType(Member(f, "fIEBrowserTabSelection"), IEBrowserTabSelection)
+                       Assert.True(f.ElModalBox1.IsShowing)
+                       Assert.Equal(0, tabs.lbIE.Items.Count)
+                       tabs.lbIE.Items.Add(New Draterio.Windows.Forms.v1.ListLib.LLListBoxItem With {.Value = "Capture me", .Description = url, .CheckState = CheckState.Checked})
+                       tabs.btnGo.PerformClick()
+                       Assert.Equal("Capture me", f.GridFiles.Rows(0).Cells(1).Value)
+                       Assert.Equal(".mht", f.GridFiles.Rows(0).Cells(4).Value)
+                       Assert.Equal(html, Scalar("SELECT Contents FROM BinaryFileInfo"))
+                       Assert.StartsWith("Subject: Capture me", Encoding.UTF8.GetString(CType(Scalar("SELECT document_blob FROM BinaryFileInfo"), Byte())))
+                   End Sub)
+    End Sub
+
 End Class
