@@ -225,4 +225,40 @@ Public Class EmailWebScanHelpTests
                    End Sub)
     End Sub
 
+    ' Scan opens the scanner form on the stand-in's one source; each format scans a page into the temp
+    ' folder and imports it into the selected folder. The last page is then turned, flipped and removed.
+    ' With no source listed, Scan says so.
+    <Fact>
+    Public Sub ScannedPagesAreImportedIntoTheSelectedFolder()
+        RunProgram(Sub(f)
+                       Dim sc As ScannerForm = Nothing
+                       For Each opt As String In {"optBMP", "optJPEG", "optPNG", "optTIFF", "optPDF"}
+                           f.btnScan.PerformClick()
+                           sc = CType(Member(f, "fScannerForm"), ScannerForm)
+                           Assert.Equal("Blank Page Scanner", String.Join(",", From i In sc.lbTwainDevices.Items.Cast(Of Object)() Select CStr(i.Value)))
+                           sc.txtFileName.Text = "page"
+                           Dim radio As Control = CType(Member(sc, opt), Control)
+                           radio.GetType().GetProperty("Checked").SetValue(radio, True)
+                           sc.btnBeginScan.PerformClick()
+                           Assert.False(f.ElModalBox1.IsShowing)
+                       Next
+                       Dim magic As String = String.Join(",", From r As DataGridViewRow In f.GridFiles.Rows Order By CStr(r.Cells(4).Value)
+                                                              Select CStr(r.Cells(4).Value) & Encoding.GetEncoding(28591).GetString(CType(Scalar("SELECT document_blob FROM BinaryFileInfo WHERE id = " & CStr(r.Cells(0).Value)), Byte()), 0, 2))
+                       Assert.Equal(".bmpBM,.jpg" & ChrW(&HFF) & ChrW(&HD8) & ",.pdf%P,.png" & ChrW(&H89) & "P,.tifII", magic)
+                       For Each b As Draterio.Windows.Forms.v1.EntryLib.ELButton In {sc.cmdRotateLeft, sc.cmdRotateRight, sc.btnFlip}
+                           b.PerformClick()
+                           Assert.Equal(1, sc.dynamicDotNetTwainView.HowManyImagesInBuffer)
+                       Next
+                       sc.btnRemoveCurrent.PerformClick()
+                       Assert.Equal(0, sc.DynamicDotNetTwain1.HowManyImagesInBuffer + sc.dynamicDotNetTwainView.HowManyImagesInBuffer)
+                       f.btnScan.PerformClick()
+                       sc = CType(Member(f, "fScannerForm"), ScannerForm)
+                       sc.lbTwainDevices.Items.Clear()
+                       sc.txtFileName.Text = "page"
+                       Messages.Clear()
+                       sc.btnBeginScan.PerformClick()
+                       Assert.Equal("No TWAIN Device: TWAIN Device not found", Messages.Single())
+                   End Sub)
+    End Sub
+
 End Class
