@@ -261,4 +261,47 @@ Public Class EmailWebScanHelpTests
                    End Sub)
     End Sub
 
+    ''' <summary>Closes the program's modal windows of the given names as they open, keeping their texts.</summary>
+    Private Shared Function CloseWindows(ByVal shown As List(Of String), ByVal ParamArray names As String()) As Timer
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) names.Contains(x.GetType().Name) And x.Modal).ToList()
+                                   shown.Add(f.GetType().Name & ": " & If(TypeOf f Is Updates, CType(f, Updates).Message, f.Text))
+                                   f.Close()
+                               Next
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ' About shows the version and the EULA; Version Information and, for a newer version on the
+    ' (127.0.0.1) version file, Updates open as windows; the same version gives the up-to-date notice;
+    ' a version file that does not answer, or a missing Help.chm, ends in an error.
+    <Fact>
+    Public Sub HelpMenuShowsAboutVersionsAndUpdates()
+        Dim shown As New List(Of String)
+        Dim newer As String = Serve("9.99"), same As String = Serve(_gVersion)
+        sVersionInfo = Serve("<html><body>What is new</body></html>")
+        RunProgram(Sub(f)
+                       f.AboutToolStripMenuItem.PerformClick()
+                       Dim about As AboutBox1 = CType(Member(f, "fAbout"), AboutBox1)
+                       Assert.True(RunUntil(Function() about.lblVersion.Text = "Version: " & _gVersion))
+                       Assert.StartsWith("End-User Licence Agreement", about.TextBoxDescription.Text)
+                       about.OKButton.PerformClick()
+                       Assert.False(f.ElModalBox1.IsShowing)
+                       Using closer As Timer = CloseWindows(shown, "VersionInfo", "Updates")
+                           f.VersionInformationToolStripMenuItem.PerformClick()
+                           sVersion = newer
+                           f.CheckForUpdatesToolStripMenuItem.PerformClick()
+                       End Using
+                       sVersion = same
+                       f.CheckForUpdatesToolStripMenuItem.PerformClick()
+                       Assert.Equal("Your version is the most recent version.", f.NlAlert1.Items(1).DescriptionText)
+                       sVersion = "http://127.0.0.1:9/CurrentVersion.txt"
+                       Assert.Throws(Of Net.WebException)(AddressOf f.CheckForUpdatesToolStripMenuItem.PerformClick)
+                       Assert.Throws(Of ComponentModel.Win32Exception)(AddressOf f.HelpToolStripMenuItem.PerformClick)
+                   End Sub)
+        Assert.Equal({"VersionInfo: Version Information", "Updates: A newer version than the one you currently have is available."}, shown)
+    End Sub
+
 End Class
