@@ -8,8 +8,8 @@ Imports Xunit
 Public Class EmailWebScanHelpTests
 
     ''' <summary>Starts the program from AppMgr.Main on a new database with the folder "Inbox", and runs job in
-    ''' the running main window once the folder shows, with that folder selected; then closes the window.</summary>
-    Private Shared Sub RunProgram(ByVal job As Action(Of MainForm), Optional ByVal close As Boolean = True)
+    ''' the running main window once the folder shows, with that folder selected; then closes the window if still open.</summary>
+    Private Shared Sub RunProgram(ByVal job As Action(Of MainForm))
         Dim sDB As String = NewDatabase()
         Using cn As New VistaDBConnection(New VistaDBConnectionStringBuilder With {.DataSource = sDB}.ConnectionString)
             cn.Open()
@@ -36,7 +36,7 @@ Public Class EmailWebScanHelpTests
                                       Catch ex As Exception
                                           failure = ex
                                       End Try
-                                      If close Or failure IsNot Nothing Then f.Close()
+                                      If Not f.IsDisposed Then f.Close()
                                   End If
                                   busy = False
                               End Sub
@@ -52,23 +52,21 @@ Public Class EmailWebScanHelpTests
     Private Shared Function MakeMsg(ByVal subject As String, ByVal ParamArray attachments As String()) As Byte()
         Using ms As New MemoryStream()
             Using root As RootStorage = RootStorage.Create(ms, OpenMcdf.Version.V3, StorageModeFlags.LeaveOpen)
-                Text(root, "001A", "IPM.Note")
-                Text(root, "0037", subject)
-                Text(root, "1000", "Body of " & subject)
-                Text(root, "0C1A", "Ann Sender")
-                Text(root, "0C1F", "ann@example.org")
-                Text(root, "0C1E", "SMTP")
+                Str(root, "001A", "IPM.Note")
+                Str(root, "0037", subject)
+                Str(root, "1000", "Body of " & subject)
+                Str(root, "0C1A", "Ann Sender")
+                Str(root, "0C1F", "ann@example.org")
                 Props(root, 32, Prop(&HE060040, BitConverter.GetBytes(New DateTime(2020, 5, 4, 3, 2, 0, DateTimeKind.Utc).ToFileTimeUtc())))
                 For i As Integer = 0 To 1
                     Dim r As Storage = root.CreateStorage("__recip_version1.0_#" & i.ToString("X8"))
-                    Text(r, "3001", If(i = 0, "Bob To", "Cy Copy"))
-                    Text(r, "3003", If(i = 0, "bob@example.org", "cy@example.org"))
+                    Str(r, "3001", If(i = 0, "Bob To", "Cy Copy"))
+                    Str(r, "3003", If(i = 0, "bob@example.org", "cy@example.org"))
                     Props(r, 8, Prop(&HC150003, BitConverter.GetBytes(CLng(i + 1))))
                 Next
                 For i As Integer = 0 To attachments.Length - 1 Step 2
                     Dim a As Storage = root.CreateStorage("__attach_version1.0_#" & (i \ 2).ToString("X8"))
-                    Text(a, "3707", attachments(i))
-                    Text(a, "3704", attachments(i))
+                    Str(a, "3707", attachments(i))
                     Using s As CfbStream = a.CreateStream("__substg1.0_37010102")
                         Dim b As Byte() = Encoding.UTF8.GetBytes(attachments(i + 1))
                         s.Write(b, 0, b.Length)
@@ -80,7 +78,7 @@ Public Class EmailWebScanHelpTests
         End Using
     End Function
 
-    Private Shared Sub Text(ByVal s As Storage, ByVal id As String, ByVal value As String)
+    Private Shared Sub Str(ByVal s As Storage, ByVal id As String, ByVal value As String)
         Using st As CfbStream = s.CreateStream("__substg1.0_" & id & "001F")
             Dim b As Byte() = Encoding.Unicode.GetBytes(value)
             st.Write(b, 0, b.Length)
@@ -98,7 +96,6 @@ Public Class EmailWebScanHelpTests
         End Using
     End Sub
 
-    ''' <summary>Drops the message on the e-mail grid as Outlook drags it: a FileGroupDescriptor naming it and its FileContents.</summary>
     ''' <summary>Drops the messages on the e-mail grid as Outlook drags them: a FileGroupDescriptor naming them and their FileContents.</summary>
     Private Shared Sub DropOnEmailGrid(ByVal f As MainForm, ByVal names As String(), ByVal msgs As Byte()())
         Dim descriptor(4 + 332 * names.Length - 1) As Byte
@@ -134,6 +131,38 @@ Public Class EmailWebScanHelpTests
                                    Dim tree As Control = f.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.Cast(Of Control).Concat({c})).OfType(Of TreeView).First()
                                    CType(tree.GetType().GetField("parentDialog", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(tree), FolderBrowserDialog).SelectedPath = folder
                                    f.DialogResult = DialogResult.OK
+                               Next
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>Serves the page on 127.0.0.1 until the test ends; returns its address.</summary>
+    Private Shared Function Serve(ByVal html As String) As String
+        Dim port As Integer = New Random().Next(20000, 60000)
+        Dim listener As New Net.HttpListener()
+        listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
+        listener.Start()
+        Dim t As New Threading.Thread(Sub()
+                                          While True
+                                              Dim c As Net.HttpListenerContext = listener.GetContext()
+                                              Dim b As Byte() = Encoding.UTF8.GetBytes(html)
+                                              c.Response.ContentType = "text/html; charset=utf-8"
+                                              c.Response.OutputStream.Write(b, 0, b.Length)
+                                              c.Response.Close()
+                                          End While
+                                      End Sub) With {.IsBackground = True}
+        t.Start()
+        Return "http://127.0.0.1:" & port & "/page.html"
+    End Function
+
+    ''' <summary>Closes the program's modal windows of the given names as they open, keeping their texts.</summary>
+    Private Shared Function CloseWindows(ByVal shown As List(Of String), ByVal ParamArray names As String()) As Timer
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) names.Contains(x.GetType().Name) And x.Modal).ToList()
+                                   shown.Add(f.GetType().Name & ": " & If(TypeOf f Is Updates, CType(f, Updates).Message, f.Text))
+                                   f.Close()
                                Next
                            End Sub
         t.Start()
@@ -184,28 +213,10 @@ Public Class EmailWebScanHelpTests
                    End Sub)
     End Sub
 
-    ''' <summary>Serves the page on 127.0.0.1 until the test ends; returns its address.</summary>
-    Private Shared Function Serve(ByVal html As String) As String
-        Dim port As Integer = New Random().Next(20000, 60000)
-        Dim listener As New Net.HttpListener()
-        listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
-        listener.Start()
-        Dim t As New Threading.Thread(Sub()
-                                          While True
-                                              Dim c As Net.HttpListenerContext = listener.GetContext()
-                                              Dim b As Byte() = Encoding.UTF8.GetBytes(html)
-                                              c.Response.ContentType = "text/html; charset=utf-8"
-                                              c.Response.OutputStream.Write(b, 0, b.Length)
-                                              c.Response.Close()
-                                          End While
-                                      End Sub) With {.IsBackground = True}
-        t.Start()
-        Return "http://127.0.0.1:" & port & "/page.html"
-    End Function
-
-    ' With no browser running, Firefox's empty answer ends the capture in an error (which the running
-    ' program reports as unexpected) and Internet Explorer's tab list is empty; a tab of a page served on 127.0.0.1, ticked there, is captured as an .mht document
-    ' in the selected folder, through aspNetMHT's evaluation copy.
+    ' With no browser running, Firefox's empty answer ends the capture in an error (the running program
+    ' reports it as unexpected) and Internet Explorer's tab list is empty; a tab of a page served on
+    ' 127.0.0.1, ticked there, is captured as an .mht document in the selected folder by aspNetMHT's
+    ' evaluation copy.
     <Fact>
     Public Sub WebPageCapturedFromTheBrowserTabList()
         Dim html As String = "<html><head><title>Capture me</title></head><body><p>Hello capture</p></body></html>"
@@ -261,19 +272,6 @@ Public Class EmailWebScanHelpTests
                    End Sub)
     End Sub
 
-    ''' <summary>Closes the program's modal windows of the given names as they open, keeping their texts.</summary>
-    Private Shared Function CloseWindows(ByVal shown As List(Of String), ByVal ParamArray names As String()) As Timer
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) names.Contains(x.GetType().Name) And x.Modal).ToList()
-                                   shown.Add(f.GetType().Name & ": " & If(TypeOf f Is Updates, CType(f, Updates).Message, f.Text))
-                                   f.Close()
-                               Next
-                           End Sub
-        t.Start()
-        Return t
-    End Function
-
     ' About shows the version and the EULA; Version Information and, for a newer version on the
     ' (127.0.0.1) version file, Updates open as windows; the same version gives the up-to-date notice;
     ' a version file that does not answer, or a missing Help.chm, ends in an error.
@@ -302,6 +300,20 @@ Public Class EmailWebScanHelpTests
                        Assert.Throws(Of ComponentModel.Win32Exception)(AddressOf f.HelpToolStripMenuItem.PerformClick)
                    End Sub)
         Assert.Equal({"VersionInfo: Version Information", "Updates: A newer version than the one you currently have is available."}, shown)
+    End Sub
+
+    ' Exit asks first; answered Yes, it removes the database's temp folder and the program ends.
+    <Fact>
+    Public Sub ExitConfirmsAndRemovesTheTempFolder()
+        Dim temp As String = Nothing
+        RunProgram(Sub(f)
+                       temp = _tempPath
+                       File.WriteAllText(temp & "opened.txt", "x")
+                       Messages.Clear()
+                       f.btnExit.PerformClick()
+                   End Sub)
+        Assert.Equal("Exit: Are you sure you want to close the application?", Messages.Single())
+        Assert.False(Directory.Exists(temp))
     End Sub
 
 End Class
