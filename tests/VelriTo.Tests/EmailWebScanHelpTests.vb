@@ -22,7 +22,8 @@ Public Class EmailWebScanHelpTests
         Dim user As New Timer With {.Interval = 300}
         AddHandler user.Tick, Sub()
                                   Dim f As MainForm = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
-                                  If busy OrElse f Is Nothing Then Return
+                                  ' Not while the window is still being shown (the splash's DoEvents): closing it there leaves no loop.
+                                  If busy OrElse f Is Nothing OrElse Not Application.MessageLoop Then Return
                                   busy = True
                                   If Member(f, "fSplash") IsNot Nothing Then
                                       GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Member(Member(f, "fSplash"), "lblTitle"), New Object() {EventArgs.Empty})
