@@ -289,7 +289,7 @@ Partial Public Class MainForm
             TrackBar1.Maximum = 100
             sTempDBNameForTempFolder = (FileNameOnlyFromFullPath(_gCN))
             ' Replace removes every occurrence of the extension text. For example, "Archive.vdb"
-            ' with extension ".vdb" gives the folder C:\tempfiles\Archive\.
+            ' with extension ".vdb" gives the folder tempfiles\Archive\ in the system's temp folder.
             sTempDBNameForTempFolder = Replace(sTempDBNameForTempFolder, FileExtensionOnlyFromFullPath(sTempDBNameForTempFolder), "")
 
             GridFiles_CheckOutSelected.Visible = False
