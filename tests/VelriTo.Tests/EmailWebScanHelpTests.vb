@@ -2,51 +2,9 @@ Imports System.Reflection
 Imports System.Text
 Imports OpenMcdf
 Imports VelriTo
-Imports VistaDB.Provider
 Imports Xunit
 
 Public Class EmailWebScanHelpTests
-
-    ''' <summary>Starts the program from AppMgr.Main on a new database with the folder "Inbox", and runs job in
-    ''' the running main window once the folder shows, with that folder selected; then closes the window if still open.</summary>
-    Private Shared Sub RunProgram(ByVal job As Action(Of MainForm))
-        Dim sDB As String = NewDatabase()
-        Using cn As New VistaDBConnection(New VistaDBConnectionStringBuilder With {.DataSource = sDB}.ConnectionString)
-            cn.Open()
-            Using cmd As New VistaDBCommand("INSERT INTO Categories (parent_id, node_text, node_image_index) VALUES (0, 'Inbox', 0)", cn)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
-        Dim failure As Exception = Nothing
-        Dim busy As Boolean = False
-        Dim user As New Timer With {.Interval = 300}
-        AddHandler user.Tick, Sub()
-                                  Dim f As MainForm = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
-                                  ' Not while the window is still being shown (the splash's DoEvents): closing it there leaves no loop.
-                                  If busy OrElse f Is Nothing OrElse Not Application.MessageLoop Then Return
-                                  busy = True
-                                  If Member(f, "fSplash") IsNot Nothing Then
-                                      GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Member(Member(f, "fSplash"), "lblTitle"), New Object() {EventArgs.Empty})
-                                  ElseIf Member(f, "fLicenseKeyForm") IsNot Nothing Then
-                                      CType(Member(f, "fLicenseKeyForm"), LicenseKeyForm).btnClose.PerformClick()
-                                  ElseIf f.NlTreeView1.Nodes.Count > 0 And Not f.ElModalBox1.IsShowing Then
-                                      user.Stop()
-                                      f.NlTreeView1.SelectedNode = f.NlTreeView1.Nodes(0)
-                                      Try
-                                          job(f)
-                                      Catch ex As Exception
-                                          failure = ex
-                                      End Try
-                                      If Not f.IsDisposed Then f.Close()
-                                  End If
-                                  busy = False
-                              End Sub
-        Using answer As Timer = AnswerMessageBoxes()
-            user.Start()
-            AppMgr.Main(New String() {sDB})
-        End Using
-        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
-    End Sub
 
     ''' <summary>A minimal Outlook message file: subject, body, sender, received time, a To and a CC recipient,
     ''' and the attachments given (name, data).</summary>
@@ -116,26 +74,12 @@ Public Class EmailWebScanHelpTests
 
     ''' <summary>One value from the open database.</summary>
     Private Shared Function Scalar(ByVal sql As String) As Object
-        Using cn As New VistaDBConnection(New VistaDBConnectionStringBuilder With {.DataSource = modConnectionString._gCN}.ConnectionString)
+        Using cn As New Global.VistaDB.Provider.VistaDBConnection(New Global.VistaDB.Provider.VistaDBConnectionStringBuilder With {.DataSource = modConnectionString._gCN}.ConnectionString)
             cn.Open()
-            Using cmd As New VistaDBCommand(sql, cn)
+            Using cmd As New Global.VistaDB.Provider.VistaDBCommand(sql, cn)
                 Return cmd.ExecuteScalar()
             End Using
         End Using
-    End Function
-
-    ''' <summary>Answers the next folder dialog with the folder given.</summary>
-    Private Shared Function AnswerFolderDialog(ByVal folder As String) As Timer
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().Name = "DialogForm").ToList()
-                                   Dim tree As Control = f.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.Cast(Of Control).Concat({c})).OfType(Of TreeView).First()
-                                   CType(tree.GetType().GetField("parentDialog", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(tree), FolderBrowserDialog).SelectedPath = folder
-                                   f.DialogResult = DialogResult.OK
-                               Next
-                           End Sub
-        t.Start()
-        Return t
     End Function
 
     ''' <summary>Serves the page on 127.0.0.1 until the test ends; returns its address.</summary>
@@ -177,6 +121,7 @@ Public Class EmailWebScanHelpTests
         Dim msg As Byte() = MakeMsg("Quarterly report", "figures.txt", "1,2,3")
         Dim shown As String = ""
         RunProgram(Sub(f)
+                       ClickNode(f, Node(f, "~ Unfiled Documents"))
                        DropOnEmailGrid(f, {"Quarterly report.msg", "Note.msg"}, {msg, MakeMsg("Note")})
                        shown = String.Join("|", From r As DataGridViewRow In f.GridEmail.Rows Select s = CStr(r.Cells(4).Value) & ";" & CStr(r.Cells(3).Value) & ";" & CStr(r.Cells(5).Value) Order By s)
                        Assert.Equal(True, Scalar("SELECT hasAttachments FROM BinaryEmailInfo WHERE Subject = 'Quarterly report'"))
@@ -193,6 +138,7 @@ Public Class EmailWebScanHelpTests
         Dim msg As Byte() = MakeMsg("Quarterly report", "figures.txt", "1,2,3")
         Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
         RunProgram(Sub(f)
+                       ClickNode(f, Node(f, "~ Unfiled Documents"))
                        DropOnEmailGrid(f, {"Quarterly report.msg"}, {msg})
                        Dim sFile As String = CStr(f.GridAllEmail.Rows(0).Cells(7).Value) & ".msg"
                        f.GridEmail.Rows(0).Selected = True
@@ -223,6 +169,7 @@ Public Class EmailWebScanHelpTests
         Dim html As String = "<html><head><title>Capture me</title></head><body><p>Hello capture</p></body></html>"
         Dim url As String = Serve(html)
         RunProgram(Sub(f)
+                       ClickNode(f, Node(f, "~ Unfiled Documents"))
                        Assert.Throws(Of ArgumentException)(AddressOf f.btnFirefoxToMHT.PerformClick)
                        f.btnIEToMHT.PerformClick()
                        Dim tabs As IEBrowserTabSelection = CType(Member(f, "fIEBrowserTabSelection"), IEBrowserTabSelection)
@@ -243,6 +190,7 @@ Public Class EmailWebScanHelpTests
     <Fact>
     Public Sub ScannedPagesAreImportedIntoTheSelectedFolder()
         RunProgram(Sub(f)
+                       ClickNode(f, Node(f, "~ Unfiled Documents"))
                        Dim sc As ScannerForm = Nothing
                        For Each opt As String In {"optBMP", "optJPEG", "optPNG", "optTIFF", "optPDF"}
                            f.btnScan.PerformClick()

@@ -17,7 +17,8 @@ Friend Module JobRunner
         Dim user As New Timer With {.Interval = 200}
         AddHandler user.Tick, Sub()
                                   Dim f As MainForm = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
-                                  If busy OrElse f Is Nothing Then Return
+                                  ' Not from the DoEvents of the window's OnShown: a window closed there leaves Application.Run waiting.
+                                  If busy OrElse f Is Nothing OrElse New StackTrace().GetFrames().Any(Function(fr) fr.GetMethod().Name = "OnShown") Then Return
                                   busy = True
                                   If Member(f, "fSplash") IsNot Nothing Then
                                       Call1(Member(f, "fSplash"), "Splash_Close", Nothing, EventArgs.Empty)
