@@ -19,7 +19,9 @@ Public Class Updates
 
 
     Private Sub Updates_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        WebBrowser1.Navigate(New Uri(sVersionInfo))
+        ' Mono has no browser engine: its WebBrowser throws on Navigate, and again when the window is
+        ' enabled after the error box, which leaves the message loop stuck. The page is left out there.
+        If Type.GetType("Mono.Runtime") Is Nothing Then WebBrowser1.Navigate(New Uri(sVersionInfo))
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click

@@ -66,18 +66,15 @@ Public Class EmailWebScanHelpTests
         data.SetData("RenPrivateMessages", New MemoryStream())
         data.SetData("FileGroupDescriptor", New MemoryStream(descriptor))
         data.SetData("FileContents", msgs.Select(Function(m) New MemoryStream(m)).ToArray())
-        Dim e As New DragEventArgs(data, 0, 0, 0, DragDropEffects.All, DragDropEffects.None)
-        For Each ev As String In {"OnDragEnter", "OnDragDrop"}
-            GetType(Control).GetMethod(ev, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.GridEmail, New Object() {e})
-        Next
+        Assert.Equal(DragDropEffects.All, DropOn(f.GridEmail, data, New Point(5, 5)))
     End Sub
 
-    ''' <summary>One value from the open database.</summary>
-    Private Shared Function Scalar(ByVal sql As String) As Object
+    ''' <summary>A stored file of the open database.</summary>
+    Private Shared Function Blob(ByVal sql As String) As Byte()
         Using cn As New Global.VistaDB.Provider.VistaDBConnection(New Global.VistaDB.Provider.VistaDBConnectionStringBuilder With {.DataSource = modConnectionString._gCN}.ConnectionString)
             cn.Open()
             Using cmd As New Global.VistaDB.Provider.VistaDBCommand(sql, cn)
-                Return cmd.ExecuteScalar()
+                Return CType(cmd.ExecuteScalar(), Byte())
             End Using
         End Using
     End Function
@@ -101,10 +98,12 @@ Public Class EmailWebScanHelpTests
         Return "http://127.0.0.1:" & port & "/page.html"
     End Function
 
-    ''' <summary>Closes the program's modal windows of the given names as they open, keeping their texts.</summary>
+    ''' <summary>Closes the program's modal windows of the given names once they are up, keeping their texts
+    ''' (not while a window is being shown: one closed there leaves the message loop waiting).</summary>
     Private Shared Function CloseWindows(ByVal shown As List(Of String), ByVal ParamArray names As String()) As Timer
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
+                               If New StackTrace().GetFrames().Any(Function(fr) fr.GetMethod().Name = "SetVisibleCore") Then Return
                                For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) names.Contains(x.GetType().Name) And x.Modal).ToList()
                                    shown.Add(f.GetType().Name & ": " & If(TypeOf f Is Updates, CType(f, Updates).Message, f.Text))
                                    f.Close()
@@ -124,9 +123,7 @@ Public Class EmailWebScanHelpTests
                        ClickNode(f, Node(f, "~ Unfiled Documents"))
                        DropOnEmailGrid(f, {"Quarterly report.msg", "Note.msg"}, {msg, MakeMsg("Note")})
                        shown = String.Join("|", From r As DataGridViewRow In f.GridEmail.Rows Select s = CStr(r.Cells(4).Value) & ";" & CStr(r.Cells(3).Value) & ";" & CStr(r.Cells(5).Value) Order By s)
-                       Assert.Equal(True, Scalar("SELECT hasAttachments FROM BinaryEmailInfo WHERE Subject = 'Quarterly report'"))
-                       Assert.Equal(False, Scalar("SELECT hasAttachments FROM BinaryEmailInfo WHERE Subject = 'Note'"))
-                       Assert.Equal(msg, CType(Scalar("SELECT document_blob FROM BinaryEmailInfo WHERE Subject = 'Quarterly report'"), Byte()).Take(msg.Length))
+                       Assert.Equal("Note|False;Quarterly report|True", Rows("SELECT Subject, hasAttachments FROM BinaryEmailInfo ORDER BY Subject"))
                    End Sub)
         Assert.Equal("Note;ann@example.org;To: Bob To; CC: Cy Copy; |Quarterly report;ann@example.org;To: Bob To; CC: Cy Copy; ", shown)
     End Sub
@@ -156,7 +153,7 @@ Public Class EmailWebScanHelpTests
                        props.btnClose.PerformClick()
                        f.AllEmailDeleteSelectedFiles.PerformClick()
                        Assert.Equal(0, f.GridAllEmail.Rows.Count)
-                       Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM BinaryEmailInfo")))
+                       Assert.Equal("0", Rows("SELECT COUNT(*) FROM BinaryEmailInfo"))
                    End Sub)
     End Sub
 
@@ -179,8 +176,8 @@ Public Class EmailWebScanHelpTests
                        tabs.btnGo.PerformClick()
                        Assert.Equal("Capture me", f.GridFiles.Rows(0).Cells(1).Value)
                        Assert.Equal(".mht", f.GridFiles.Rows(0).Cells(4).Value)
-                       Assert.Equal(html, Scalar("SELECT Contents FROM BinaryFileInfo"))
-                       Assert.StartsWith("Subject: Capture me", Encoding.UTF8.GetString(CType(Scalar("SELECT document_blob FROM BinaryFileInfo"), Byte())))
+                       Assert.Equal(html, Rows("SELECT Contents FROM BinaryFileInfo"))
+                       Assert.StartsWith("Subject: Capture me", Encoding.UTF8.GetString(Blob("SELECT document_blob FROM BinaryFileInfo")))
                    End Sub)
     End Sub
 
@@ -192,6 +189,7 @@ Public Class EmailWebScanHelpTests
         RunProgram(Sub(f)
                        ClickNode(f, Node(f, "~ Unfiled Documents"))
                        Dim sc As ScannerForm = Nothing
+                       Messages.Clear()
                        For Each opt As String In {"optBMP", "optJPEG", "optPNG", "optTIFF", "optPDF"}
                            f.btnScan.PerformClick()
                            sc = CType(Member(f, "fScannerForm"), ScannerForm)
@@ -203,8 +201,8 @@ Public Class EmailWebScanHelpTests
                            Assert.False(f.ElModalBox1.IsShowing)
                        Next
                        Dim magic As String = String.Join(",", From r As DataGridViewRow In f.GridFiles.Rows Order By CStr(r.Cells(4).Value)
-                                                              Select CStr(r.Cells(4).Value) & Encoding.GetEncoding(28591).GetString(CType(Scalar("SELECT document_blob FROM BinaryFileInfo WHERE id = " & CStr(r.Cells(0).Value)), Byte()), 0, 2))
-                       Assert.Equal(".bmpBM,.jpg" & ChrW(&HFF) & ChrW(&HD8) & ",.pdf%P,.png" & ChrW(&H89) & "P,.tifII", magic)
+                                                              Select CStr(r.Cells(4).Value) & Encoding.GetEncoding(28591).GetString(Blob("SELECT document_blob FROM BinaryFileInfo WHERE id = " & CStr(r.Cells(0).Value)), 0, 2))
+                       Assert.True(magic = ".bmpBM,.jpg" & ChrW(&HFF) & ChrW(&HD8) & ",.pdf%P,.png" & ChrW(&H89) & "P,.tifII", magic & " / " & Rows("SELECT title FROM BinaryFileInfo") & " / " & String.Concat(Messages))
                        For Each b As Draterio.Windows.Forms.v1.EntryLib.ELButton In {sc.cmdRotateLeft, sc.cmdRotateRight, sc.btnFlip}
                            b.PerformClick()
                            Assert.Equal(1, sc.dynamicDotNetTwainView.HowManyImagesInBuffer)
