@@ -96,17 +96,14 @@ Public Class ConsoleTests
         Dim sawKeyForm As Boolean = False, sawLogin As Boolean = False
         Try
             Using f As New Form1, user As Timer = PlayUser(f, messages, Sub(k)
+                                                                       If sawKeyForm Then Return
                                                                        sawKeyForm = True
                                                                        k.btnClose.PerformClick()
                                                                    End Sub)
                 AddHandler user.Tick, Sub() sawLogin = sawLogin Or (sawKeyForm And TypeOf Showing(f) Is Login)
-                Using deadline As New Timer With {.Interval = 30000, .Enabled = True}
-                    AddHandler deadline.Tick, Sub()
-                                                  messages.Add("still running")
-                                                  f.Close()
-                                              End Sub
-                    Application.Run(f)
-                End Using
+                ' The window's own loop: Application.Run under Mono can miss the quit that Application.Exit posts.
+                f.Show()
+                If Not RunUntil(Function() f.IsDisposed) Then messages.Add("still running")
             End Using
         Finally
             FirstUse(saved)
