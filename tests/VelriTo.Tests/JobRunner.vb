@@ -24,7 +24,7 @@ Friend Module JobRunner
                                       Call1(Member(f, "fSplash"), "Splash_Close", Nothing, EventArgs.Empty)
                                   ElseIf Member(f, "fLicenseKeyForm") IsNot Nothing Then
                                       CType(Member(f, "fLicenseKeyForm"), LicenseKeyForm).btnClose.PerformClick()
-                                  ElseIf f.lblDatabaseLocation.Text = sDB And Not f.ElModalBox1.IsShowing Then
+                                  ElseIf f.lblDatabaseLocation.Text = sDB And Not f.ElModalBox1.IsShowing And Not Nested() Then
                                       user.Stop()
                                       Try
                                           job(f)
@@ -32,6 +32,8 @@ Friend Module JobRunner
                                           failure = ex
                                       End Try
                                       f.Close()
+                                      ' Mono's loop can miss the quit the closed window posts (a loop inside the close takes it).
+                                      If f.IsDisposed Then Application.ExitThread()
                                   End If
                                   busy = False
                               End Sub
@@ -42,6 +44,13 @@ Friend Module JobRunner
         user.Dispose()
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
+
+    ''' <summary>Whether this runs inside a DoEvents or a dialog's loop rather than the window's own loop
+    ''' (a window closed there leaves Application.Run waiting).</summary>
+    Friend Function Nested() As Boolean
+        Dim names As String() = (From fr In New StackTrace().GetFrames() Select fr.GetMethod().Name).ToArray()
+        Return names.Contains("DoEvents") OrElse names.Count(Function(n) n = "RunLoop") > 1
+    End Function
 
     ''' <summary>Calls a method of the program's object by name.</summary>
     Friend Function Call1(ByVal o As Object, ByVal name As String, ByVal ParamArray args As Object()) As Object

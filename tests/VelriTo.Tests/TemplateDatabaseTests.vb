@@ -45,6 +45,7 @@ Public Class TemplateDatabaseTests
     <Fact>
     Public Sub DocumentRoundTrip()
         Dim sDB As String = UpgradedDatabase()
+        _UseVersionControl = False ' as the new database has it (another test may have left it on)
         Dim sFile As String = Path.Combine(NewDirectory(), "note.txt")
         File.WriteAllText(sFile, "first")
         Dim f As MainForm = VelriTo.My.MyProject.Forms.MainForm
