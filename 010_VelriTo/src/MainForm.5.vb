@@ -203,7 +203,8 @@ Partial Public Class MainForm
         ' Once the trial has expired on an unlicensed copy, the exit skips the confirmation prompt
         ' and the temporary folder cleanup.
         If intDaysInUse > 30 And isLicensed = False Then
-            Application.Exit()
+            ' Not again from an exit under way: Mono's Application.Exit raises FormClosing anew each call.
+            If e.CloseReason <> CloseReason.ApplicationExitCall Then Application.Exit()
         Else
             If MsgBox("Are you sure you want to close the application?", MsgBoxStyle.YesNo, "Exit") = MsgBoxResult.Yes Then
 

@@ -15,7 +15,15 @@ Friend Module JobRunner
         Dim failure As Exception = Nothing
         Dim busy As Boolean = False
         Dim user As New Timer With {.Interval = 200}
+        Dim waited As Stopwatch = Stopwatch.StartNew()
         AddHandler user.Tick, Sub()
+                                  If waited.Elapsed.TotalMinutes > 3 Then
+                                      ' The window never reached the database (an ended trial closes the program first).
+                                      user.Stop()
+                                      failure = New TimeoutException("The main window did not open " & sDB & ": " & String.Join(" | ", Messages))
+                                      Application.ExitThread()
+                                      Return
+                                  End If
                                   Dim f As MainForm = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
                                   ' Not from the DoEvents of the window's OnShown: a window closed there leaves Application.Run waiting.
                                   If busy OrElse f Is Nothing OrElse New StackTrace().GetFrames().Any(Function(fr) fr.GetMethod().Name = "OnShown") Then Return

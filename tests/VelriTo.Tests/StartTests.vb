@@ -10,9 +10,10 @@ Public Class StartTests
         Dim closing As EventHandler = Nothing
         closing = Sub()
                       Dim f As MainForm = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
-                      If f Is Nothing OrElse Not f.Visible Then Return
+                      If f Is Nothing OrElse Not f.Visible OrElse Nested() Then Return
                       RemoveHandler Application.Idle, closing
                       f.Close()
+                      If f.IsDisposed Then Application.ExitThread()
                   End Sub
         AddHandler Application.Idle, closing
         AppMgr.Main(args)
@@ -56,6 +57,41 @@ Public Class StartTests
         End Using
     End Sub
 
+    ' Past day 30 the trial has ended: the program says so, and Continue Trial closes it before the
+    ' database opens.
+    <Fact>
+    Public Sub PastTheTrialContinueTrialClosesTheProgram()
+        Dim sDB As String = NewDatabase()
+        modConnectionString._gCN = sDB
+        Dim saved As Object
+        Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\EvaluationMonitor\VelriToEnterpriseTalraDexLLC")
+            saved = key.GetValue("FirstUseDate")
+            key.SetValue("FirstUseDate", Date.Today.AddDays(-30).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture))
+        End Using
+        Messages.Clear()
+        ' Key forms left by earlier tests (their Closing refused the close) would refuse the exit too.
+        For Each left As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            left.Dispose()
+        Next
+        Try
+            ' The window's loop is the test's own: Mono's Application.Exit posts its quit to the closed window.
+            Using answer As Timer = AnswerMessageBoxes(), f As New MainForm
+                f.Show()
+                Assert.True(RunUntil(Function() Member(f, "fSplash") IsNot Nothing))
+                ClickSplash(f)
+                Assert.True(RunUntil(Function() Member(f, "fLicenseKeyForm") IsNot Nothing))
+                CType(Member(f, "fLicenseKeyForm"), LicenseKeyForm).btnClose.PerformClick()
+                Assert.True(RunUntil(Function() f.IsDisposed, 10000))
+                Assert.Contains(Messages, Function(m) m.StartsWith("Trial Period Ended: "))
+                Assert.NotEqual(sDB, f.lblDatabaseLocation.Text)
+            End Using
+        Finally
+            Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\EvaluationMonitor\VelriToEnterpriseTalraDexLLC")
+                If saved Is Nothing Then key.DeleteValue("FirstUseDate", False) Else key.SetValue("FirstUseDate", saved)
+            End Using
+        End Try
+    End Sub
+
     ' Started from AppMgr.Main under Xvfb, the main window shows the open database's folders.
     <Fact>
     Public Sub MainWindowShowsTheFoldersOfTheDatabase()
@@ -81,10 +117,11 @@ Public Class StartTests
                                       ClickSplash(f)
                                   ElseIf Member(f, "fLicenseKeyForm") IsNot Nothing Then
                                       CType(Member(f, "fLicenseKeyForm"), LicenseKeyForm).btnClose.PerformClick()
-                                  ElseIf f.NlTreeView1.Nodes.Count > 0 And Not f.ElModalBox1.IsShowing Then
+                                  ElseIf f.NlTreeView1.Nodes.Count > 0 And Not f.ElModalBox1.IsShowing And Not Nested() Then
                                       user.Stop()
                                       shown = String.Join(",", From n In f.NlTreeView1.Nodes.Cast(Of Object)() Select CStr(n.Text) & "(" & String.Join(",", From c In CType(n.Nodes, IEnumerable).Cast(Of Object)() Select CStr(c.Text)) & ")")
                                       f.Close()
+                                      If f.IsDisposed Then Application.ExitThread()
                                   End If
                                   busy = False
                               End Sub
