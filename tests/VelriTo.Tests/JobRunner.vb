@@ -40,8 +40,6 @@ Friend Module JobRunner
                                           failure = ex
                                       End Try
                                       f.Close()
-                                      ' Mono's loop can miss the quit the closed window posts (a loop inside the close takes it).
-                                      If f.IsDisposed Then Application.ExitThread()
                                   End If
                                   busy = False
                               End Sub

@@ -13,7 +13,6 @@ Public Class StartTests
                       If f Is Nothing OrElse Not f.Visible OrElse Nested() Then Return
                       RemoveHandler Application.Idle, closing
                       f.Close()
-                      If f.IsDisposed Then Application.ExitThread()
                   End Sub
         AddHandler Application.Idle, closing
         AppMgr.Main(args)
@@ -121,7 +120,6 @@ Public Class StartTests
                                       user.Stop()
                                       shown = String.Join(",", From n In f.NlTreeView1.Nodes.Cast(Of Object)() Select CStr(n.Text) & "(" & String.Join(",", From c In CType(n.Nodes, IEnumerable).Cast(Of Object)() Select CStr(c.Text)) & ")")
                                       f.Close()
-                                      If f.IsDisposed Then Application.ExitThread()
                                   End If
                                   busy = False
                               End Sub
