@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports VelriTo
 
 ''' <summary>
-''' Runs a job in the program started by AppMgr.Main on a new database: the splash and the trial's
+''' Runs a job in the program started by AppMgr.Main on a new database (or the one given): the splash and the trial's
 ''' key form are passed as a user would, then the job runs in the main window's message loop and
 ''' the window is closed.
 ''' </summary>
@@ -10,8 +10,8 @@ Friend Module JobRunner
 
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
 
-    Friend Sub RunProgram(ByVal job As Action(Of MainForm))
-        Dim sDB As String = NewDatabase()
+    Friend Sub RunProgram(ByVal job As Action(Of MainForm), Optional ByVal sDB As String = Nothing)
+        If sDB Is Nothing Then sDB = NewDatabase()
         Dim failure As Exception = Nothing
         Dim busy As Boolean = False
         Dim user As New Timer With {.Interval = 200}
@@ -168,20 +168,10 @@ Friend Module JobRunner
         Return sDir
     End Function
 
-    ''' <summary>Answers the next folder dialog (FolderBrowserDialog) with the given folder.</summary>
+    ''' <summary>Answers the folder dialogs with the given folder (AnswerDialogs with Chosen set).</summary>
     Friend Function AnswerFolderDialog(ByVal sFolder As String) As Timer
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If f.GetType().Name = "DialogForm" Then
-                                       t.Stop()
-                                       CType(f.GetType().GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), FolderBrowserDialog).SelectedPath = sFolder
-                                       CType(f.AcceptButton, Button).PerformClick()
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-        Return t
+        Chosen = sFolder
+        Return AnswerDialogs()
     End Function
 
     ''' <summary>Makes row i of a grid the current row, as a click on it does.</summary>

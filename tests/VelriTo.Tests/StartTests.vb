@@ -106,27 +106,7 @@ Public Class StartTests
             Next
         End Using
         Dim shown As String = ""
-        Dim busy As Boolean = False
-        Dim user As New Timer With {.Interval = 300}
-        AddHandler user.Tick, Sub()
-                                  Dim f As MainForm = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
-                                  If busy OrElse f Is Nothing Then Return
-                                  busy = True
-                                  If Member(f, "fSplash") IsNot Nothing Then
-                                      ClickSplash(f)
-                                  ElseIf Member(f, "fLicenseKeyForm") IsNot Nothing Then
-                                      CType(Member(f, "fLicenseKeyForm"), LicenseKeyForm).btnClose.PerformClick()
-                                  ElseIf f.NlTreeView1.Nodes.Count > 0 And Not f.ElModalBox1.IsShowing And Not Nested() Then
-                                      user.Stop()
-                                      shown = String.Join(",", From n In f.NlTreeView1.Nodes.Cast(Of Object)() Select CStr(n.Text) & "(" & String.Join(",", From c In CType(n.Nodes, IEnumerable).Cast(Of Object)() Select CStr(c.Text)) & ")")
-                                      f.Close()
-                                  End If
-                                  busy = False
-                              End Sub
-        Using answer As Timer = AnswerMessageBoxes()
-            user.Start()
-            AppMgr.Main(New String() {sDB})
-        End Using
+        RunProgram(Sub(f) shown = String.Join(",", From n In f.NlTreeView1.Nodes.Cast(Of Object)() Select CStr(n.Text) & "(" & String.Join(",", From c In CType(n.Nodes, IEnumerable).Cast(Of Object)() Select CStr(c.Text)) & ")"), sDB)
         Assert.Equal("Projects(Alpha),~ Unfiled Documents()", shown)
     End Sub
 
