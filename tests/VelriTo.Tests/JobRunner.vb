@@ -16,15 +16,17 @@ Friend Module JobRunner
         Dim busy As Boolean = False
         Dim user As New Timer With {.Interval = 200}
         Dim waited As Stopwatch = Stopwatch.StartNew()
+        Dim seen As Boolean = False
         AddHandler user.Tick, Sub()
-                                  If waited.Elapsed.TotalMinutes > 3 Then
+                                  Dim f As MainForm = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
+                                  seen = seen Or f IsNot Nothing
+                                  If waited.Elapsed.TotalMinutes > 3 OrElse (seen And f Is Nothing) Then
                                       ' The window never reached the database (an ended trial closes the program first).
                                       user.Stop()
                                       failure = New TimeoutException("The main window did not open " & sDB & ": " & String.Join(" | ", Messages))
-                                      Application.ExitThread()
+                                      EndLoop()
                                       Return
                                   End If
-                                  Dim f As MainForm = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
                                   ' Not from the DoEvents of the window's OnShown: a window closed there leaves Application.Run waiting.
                                   If busy OrElse f Is Nothing OrElse New StackTrace().GetFrames().Any(Function(fr) fr.GetMethod().Name = "OnShown") Then Return
                                   busy = True
@@ -49,6 +51,18 @@ Friend Module JobRunner
         End Using
         user.Dispose()
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    ''' <summary>Ends Application.Run. Mono posts the quit to the context's main window, where a window
+    ''' already closed loses it: the context lets go of that window first.</summary>
+    Friend Sub EndLoop()
+        Dim thread As Type = GetType(Application).GetNestedType("MWFThread", BindingFlags.NonPublic)
+        If thread IsNot Nothing Then
+            Dim current As Object = thread.GetProperty("Current", BindingFlags.Static Or Flags).GetValue(Nothing, Nothing)
+            Dim context As ApplicationContext = CType(thread.GetProperty("Context", Flags).GetValue(current, Nothing), ApplicationContext)
+            If context IsNot Nothing AndAlso context.MainForm IsNot Nothing AndAlso context.MainForm.IsDisposed Then context.MainForm = Nothing
+        End If
+        Application.ExitThread()
     End Sub
 
     ''' <summary>Whether this runs inside a DoEvents or a dialog's loop rather than the window's own loop
