@@ -90,6 +90,10 @@ Friend Module Jobs
                                    If f.GetType().Name <> "DialogForm" Then Continue For
                                    Dim owner As Object = f.GetType().GetField("owner", Hidden).GetValue(f)
                                    If TypeOf owner Is FileDialog Then
+                                       ' Not while Mono's thread still reads the folder: it fails on a dialog closed before it ends.
+                                       Dim vfs As Object = GetType(FileDialog).GetField("vfs", Hidden).GetValue(owner)
+                                       Dim reader As Threading.Thread = CType(vfs.GetType().GetField("worker", Hidden).GetValue(vfs), Threading.Thread)
+                                       If reader Is Nothing OrElse reader.IsAlive Then Continue For
                                        CType(GetType(FileDialog).GetField("fileNameComboBox", Hidden).GetValue(owner), Control).Text = Chosen
                                    Else
                                        CType(owner, FolderBrowserDialog).SelectedPath = Chosen
