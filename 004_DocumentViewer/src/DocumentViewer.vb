@@ -172,7 +172,7 @@ Public Class DocumentViewer
 
         If isText = True Then
             _DocumentType = MyDocType.RichTextFile
-            RichTextViewer.LoadFile(FileToOpen)
+            RichTextViewer.LoadFile(FileToOpen, If(UCase(sFileExt) = ".RTF", RichTextBoxStreamType.RichText, RichTextBoxStreamType.PlainText))
             RichTextViewer.Dock = DockStyle.Fill
             RichTextViewer.BringToFront()
 

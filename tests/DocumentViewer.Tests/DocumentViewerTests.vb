@@ -92,4 +92,15 @@ Public Class DocumentViewerTests
         End Using
     End Sub
 
+    ' Only .rtf is read as RTF: a plain text file shows its lines, braces and backslashes as they are.
+    <Fact>
+    Public Sub PlainTextIsNotReadAsRtf()
+        Dim lines = "one {two}" & vbLf & "C:\par three" & vbLf & "four"
+        Global.DocumentViewer.FileToOpen = MakeFile("lines.txt", Text.Encoding.ASCII.GetBytes(lines))
+        Using form As New Global.DocumentViewer.DocumentViewer
+            form.Show()
+            Assert.Equal(lines, form.RichTextViewer.Text.TrimEnd())
+        End Using
+    End Sub
+
 End Class
