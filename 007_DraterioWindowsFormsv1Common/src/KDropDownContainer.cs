@@ -350,6 +350,10 @@ namespace Draterio.Windows.Forms.v1.Common
                 this.MyRealDropDown.Padding = new Padding(0);
                 this.MyRealDropDown.Margin = new Padding(0);
                 this.MyRealDropDown.Items.Add(this.MyRealControlHost);
+                // Mono's ToolStripControlHost neither shows a hidden control nor moves it to the
+                // drop down's origin.
+                control.Location = Point.Empty;
+                control.Visible = true;
                 if ((this.PAnimationType == DropDownAnimationType.OnOpening) || (this.PAnimationType == DropDownAnimationType.OnOpeningAndClosing))
                 {
                     // When opening is animated, the drop down starts fully transparent and the

@@ -158,6 +158,36 @@ namespace ListLib.Tests
             }
         }
 
+        class PressableCombo : LLComboBox
+        {
+            public void Press(Point p) { OnMouseDown(new MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0)); }
+        }
+
+        [Fact]
+        public void CheckedComboOpensItsItemsInTheDropDown()
+        {
+            using (Form form = new Form())
+            {
+                PressableCombo combo = new PressableCombo();
+                combo.DropDownStyle = DropDownStyles.DropDownList;
+                combo.ComboBoxType = ListBoxTypes.Checked;
+                foreach (string colour in new[] { "Red", "Green", "Blue" })
+                    combo.Items.Add(colour);
+                form.Controls.Add(combo);
+                form.Show();
+                Application.DoEvents();
+                combo.Press(new Point(combo.Width - 8, combo.Height / 2));
+
+                InnerListBox list = combo.Items[0].POwner;
+                Control dropDown = list.Parent.Parent;
+                Assert.IsType<ToolStripDropDown>(dropDown);
+                Assert.True(list.Visible);
+                Assert.Equal(Point.Empty, list.Parent.Location);
+                Assert.Equal(new object[] { "Red", "Green", "Blue" }, list.Items.Cast<LLListBoxItem>().Select(i => i.Value).ToArray());
+                ((ToolStripDropDown)dropDown).Close();
+            }
+        }
+
         /// <summary>Runs the document's print job onto a bitmap (Mono prints nothing without a printer).</summary>
         class BitmapPrintDocument : LLGridPrintDocument
         {
