@@ -1299,6 +1299,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
         public RichDataGridViewProgressColumn() :
             base(new RichDataGridViewProgressCell())
         {
+            // The track differs from the bar's default gradient, so the filled share shows.
+            PProgressBackgroundStyle.PaintType = PaintTypes.Solid;
         }
 
         #endregion

@@ -188,6 +188,25 @@ namespace ListLib.Tests
             }
         }
 
+        [Fact]
+        public void ProgressCellFillsItsShareOfTheCell()
+        {
+            using (Form form = new Form())
+            using (Bitmap bitmap = new Bitmap(101, 20))
+            using (Graphics g = Graphics.FromImage(bitmap))
+            {
+                DataGridView grid = new DataGridView();
+                grid.Columns.Add(new RichDataGridViewProgressColumn());
+                grid.Rows.Add(30m);
+                form.Controls.Add(grid);
+                ((RichDataGridViewProgressCell)grid.Rows[0].Cells[0]).DrawCellForeground(g, new Rectangle(0, 0, 101, 20), false);
+
+                Color bar = bitmap.GetPixel(5, 10);
+                int filled = Enumerable.Range(0, 100).Count(x => bitmap.GetPixel(x, 10) == bar);
+                Assert.InRange(filled, 25, 35);
+            }
+        }
+
         /// <summary>Runs the document's print job onto a bitmap (Mono prints nothing without a printer).</summary>
         class BitmapPrintDocument : LLGridPrintDocument
         {
