@@ -30,7 +30,7 @@ namespace ListLibExample
             carousel.SelectionChanged += (s, e) => status.Text = "Carousel: " + carousel.SelectedItem.Text;
             carousel.DoubleClick += (s, e) => carousel.StepToNextItem();
 
-            LLTimeLineList timeLine = new LLTimeLineList { Dock = DockStyle.Fill, HeaderText = "Time line" };
+            LLTimeLineList timeLine = new LLTimeLineList { Dock = DockStyle.Fill, HeaderText = "Time line", Metric = TimeLineListMetric.Minute };
             timeLine.StartDate = DateTime.Today.AddHours(8);
             timeLine.EndDate = DateTime.Today.AddHours(9);
             timeLine.Items.Add(new LLTimeLineListItem("Build", TimeSpan.FromMinutes(2), TimeSpan.FromMinutes(20)));
@@ -57,7 +57,7 @@ namespace ListLibExample
             LLRichDataGridView grid = new LLRichDataGridView { Dock = DockStyle.Fill };
             RichDataGridViewEntryColumn entry = new RichDataGridViewEntryColumn { HeaderText = "Entry", Width = 140 };
             entry.CellButtonStyle.Buttons.Add(new LLRichDataGridViewCellButton());
-            RichDataGridViewComboColumn combo = new RichDataGridViewComboColumn { HeaderText = "Combo" };
+            RichDataGridViewComboColumn combo = new RichDataGridViewComboColumn { HeaderText = "Combo", ComboValueType = ComboValueTypes.SelectedIndex };
             combo.Items.Add("One");
             combo.Items.Add("Two");
             grid.Columns.AddRange(new DataGridViewColumn[] { entry, new RichDataGridViewCheckColumn { HeaderText = "Check" },
