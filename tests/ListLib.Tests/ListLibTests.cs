@@ -158,6 +158,55 @@ namespace ListLib.Tests
             }
         }
 
+        class PressableCombo : LLComboBox
+        {
+            public void Press(Point p) { OnMouseDown(new MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0)); }
+        }
+
+        [Fact]
+        public void CheckedComboOpensItsItemsInTheDropDown()
+        {
+            using (Form form = new Form())
+            {
+                PressableCombo combo = new PressableCombo();
+                combo.DropDownStyle = DropDownStyles.DropDownList;
+                combo.ComboBoxType = ListBoxTypes.Checked;
+                foreach (string colour in new[] { "Red", "Green", "Blue" })
+                    combo.Items.Add(colour);
+                form.Controls.Add(combo);
+                form.Show();
+                Application.DoEvents();
+                combo.Press(new Point(combo.Width - 8, combo.Height / 2));
+
+                InnerListBox list = combo.Items[0].POwner;
+                Control dropDown = list.Parent.Parent;
+                Assert.IsType<ToolStripDropDown>(dropDown);
+                Assert.True(list.Visible);
+                Assert.Equal(Point.Empty, list.Parent.Location);
+                Assert.Equal(new object[] { "Red", "Green", "Blue" }, list.Items.Cast<LLListBoxItem>().Select(i => i.Value).ToArray());
+                ((ToolStripDropDown)dropDown).Close();
+            }
+        }
+
+        [Fact]
+        public void ProgressCellFillsItsShareOfTheCell()
+        {
+            using (Form form = new Form())
+            using (Bitmap bitmap = new Bitmap(101, 20))
+            using (Graphics g = Graphics.FromImage(bitmap))
+            {
+                DataGridView grid = new DataGridView();
+                grid.Columns.Add(new RichDataGridViewProgressColumn());
+                grid.Rows.Add(30m);
+                form.Controls.Add(grid);
+                ((RichDataGridViewProgressCell)grid.Rows[0].Cells[0]).DrawCellForeground(g, new Rectangle(0, 0, 101, 20), false);
+
+                Color bar = bitmap.GetPixel(5, 10);
+                int filled = Enumerable.Range(0, 100).Count(x => bitmap.GetPixel(x, 10) == bar);
+                Assert.InRange(filled, 25, 35);
+            }
+        }
+
         /// <summary>Runs the document's print job onto a bitmap (Mono prints nothing without a printer).</summary>
         class BitmapPrintDocument : LLGridPrintDocument
         {
