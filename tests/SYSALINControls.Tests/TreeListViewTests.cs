@@ -1,5 +1,7 @@
+using System;
 using System.Data;
 using System.Linq;
+using System.Reflection;
 using System.Drawing;
 using System.Windows.Forms;
 using SYSALIN.Controls.Grid;
@@ -131,12 +133,17 @@ namespace SYSALINControls.Tests
                 TreeListCell cell = grid.Rows[2].Cells[0];
                 TreeListCell changed = null;
                 grid.AfterCellValueChange += (s, e) => changed = e.Cell;
-                grid.ActiveElement = cell;
-                grid.BeginEdit(false);
-                ((TextBox)grid.Controls.OfType<EditorHost>().Single().Controls[0]).Text = "robert";
+                grid.GetRenderContext();
+                Point p = new Point(Middle(cell.ParentColumn.Bounds).X, Middle(cell.ParentRow.Bounds).Y);
+                grid.Click(p);
+                grid.Click(p);
+                // The double-click's second press opens the editor; a typed key reaches it as WM_CHAR.
+                TextBox editor = (TextBox)grid.Controls.OfType<EditorHost>().Single().Controls[0];
+                object[] message = { Message.Create(editor.Handle, 0x0102, (IntPtr)'x', IntPtr.Zero) };
+                typeof(Control).GetMethod("WndProc", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(editor, message);
                 grid.ApplyEdit();
                 Assert.Same(cell, changed);
-                Assert.Equal("robert", cell.Value);
+                Assert.Equal("bobx", cell.Value);
                 Assert.False(grid.InEditMode);
             }
         }
