@@ -10,6 +10,12 @@
 //  - CREATE/ALTER/DROP PROCEDURE keep the text in the table StoredProcedures; a call runs the body: BEGIN/END,
 //    IF/ELSE, DECLARE, SET @x = expr | SELECT ..., SELECT @x = ..., RETURN, and any other statement through SQLite.
 //    Statements need no semicolons between them; output parameters are read back from the variables.
+//  - The T-SQL that the SQL Server stand-in (stubs/SqlServer) also runs: WHILE, PRINT, EXEC(@sql), EXEC or a bare call of a
+//    procedure with positional or named arguments (missing and extra ones are errors there), CREATE FUNCTION (kept, not run),
+//    alias = expr in a select list, CONVERT, TEXTPTR, DATALENGTH, READTEXT, UPDATETEXT, ALTER TABLE ADD DEFAULT ... FOR, 0x0,
+//    the leading-dot name .t.col, db..t; the server's own views and functions (sys.master_files, master..sysprocesses,
+//    DB_NAME, DB_ID, HAS_DBACCESS, @@SPID) read temp tables that its IHost fills, and USE, CREATE/DROP DATABASE and KILL
+//    are carried out by that host.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -51,7 +57,11 @@ namespace VistaDB.Provider
         internal static readonly CultureInfo Inv = CultureInfo.InvariantCulture;
 
         static readonly HashSet<string> Breakers = new HashSet<string> {
-            "SELECT", "INSERT", "UPDATE", "DELETE", "SET", "DECLARE", "IF", "ELSE", "BEGIN", "END", "ALTER", "CREATE", "DROP", "RETURN" };
+            "SELECT", "INSERT", "UPDATE", "DELETE", "SET", "DECLARE", "IF", "ELSE", "BEGIN", "END", "ALTER", "CREATE", "DROP", "RETURN",
+            "WHILE", "PRINT", "EXEC", "EXECUTE", "USE", "KILL" };
+
+        /// <summary>The words that start a statement; a batch that starts with another name calls that procedure.</summary>
+        internal static readonly HashSet<string> Starts = new HashSet<string>(Breakers) { "BLOCK", "READTEXT", "UPDATETEXT", "WITH", "TRUNCATE" };
 
         static readonly HashSet<string> Keywords = new HashSet<string> {
             "SELECT", "FROM", "WHERE", "AND", "OR", "NOT", "ON", "AS", "BY", "ORDER", "GROUP", "HAVING", "JOIN", "INNER", "LEFT",
@@ -59,7 +69,7 @@ namespace VistaDB.Provider
             "IS", "IN", "LIKE", "BETWEEN", "ESCAPE", "CASE", "WHEN", "THEN", "ELSE", "ASC", "DESC", "EXISTS", "TOP", "IF",
             "BEGIN", "RETURN", "DECLARE", "COLLATE", "WITH", "LIMIT", "OFFSET", "EXCEPT", "INTERSECT" };
 
-        internal static VistaDBException Err(string message) => new VistaDBException(message, 1);
+        internal static VistaDBException Err(string message, int number = 1) => new VistaDBException(message, number);
 
         /// <summary>Opens the .vdb4 file; VistaDB refuses a file that is not there, so does this.</summary>
         internal static SqliteConnection Open(string dataSource)
@@ -122,7 +132,8 @@ namespace VistaDB.Provider
                     {
                         i += 2;
                         while (i < n && Uri.IsHexDigit(s[i])) i++;
-                        ts.Add(new Tok(K.Raw, "X'" + s.Substring(st + 2, i - st - 2) + "'"));
+                        string hex = s.Substring(st + 2, i - st - 2);
+                        ts.Add(new Tok(K.Raw, "X'" + (hex.Length % 2 == 1 ? "0" : "") + hex + "'"));
                         continue;
                     }
                     while (i < n && (char.IsDigit(s[i]) || s[i] == '.')) i++;
@@ -131,6 +142,7 @@ namespace VistaDB.Provider
                     ts.Add(new Tok(K.Num, s.Substring(st, i - st)));
                     continue;
                 }
+                if (c == '.' && PartStart(At(s, i + 1))) { i++; continue; } // .Table.col: SQL Server reads the name without its dot
                 if (PartStart(c))
                 {
                     var parts = new List<string>();
@@ -157,6 +169,7 @@ namespace VistaDB.Provider
                         }
                         if (At(s, i) == '.' && At(s, i + 1) == '*') { parts.Add("*"); quoted.Add(false); i += 2; break; }
                         if (At(s, i) == '.' && PartStart(At(s, i + 1))) { i++; continue; }
+                        if (At(s, i) == '.' && At(s, i + 1) == '.' && PartStart(At(s, i + 2))) { i += 2; continue; } // db..table
                         break;
                     }
                     if (parts.Count > 1 && string.Equals(parts[0], "dbo", StringComparison.OrdinalIgnoreCase)) { parts.RemoveAt(0); quoted.RemoveAt(0); }
@@ -217,15 +230,15 @@ namespace VistaDB.Provider
         {
             string u = t[i].Up ?? "";
             if (u == "BEGIN") { i++; return new Stmt { Kind = "BLOCK", Body = ParseBlock(t, ref i, true) }; }
-            if (u == "IF")
+            if (u == "IF" || u == "WHILE")
             {
                 int s = ++i, d = 0;
                 for (; i < t.Count && !(d == 0 && t[i].Up != null && Breakers.Contains(t[i].Up)); i++)
                     d += t[i].Is("(") ? 1 : t[i].Is(")") ? -1 : 0;
-                if (i >= t.Count) throw Err("IF without a statement.");
-                var st = new Stmt { Kind = "IF", T = t.GetRange(s, i - s), Then = ParseStmt(t, ref i) };
+                if (i >= t.Count) throw Err(u + " without a statement.");
+                var st = new Stmt { Kind = u, T = t.GetRange(s, i - s), Then = ParseStmt(t, ref i) };
                 while (i < t.Count && t[i].Is(";")) i++;
-                if (i < t.Count && t[i].Is("ELSE")) { i++; st.Else = ParseStmt(t, ref i); }
+                if (u == "IF" && i < t.Count && t[i].Is("ELSE")) { i++; st.Else = ParseStmt(t, ref i); }
                 return st;
             }
             int start = i++, depth = 0, cases = 0;
@@ -247,6 +260,7 @@ namespace VistaDB.Provider
                     if (w == "SET" && u == "UPDATE" && !sawSet) { sawSet = true; continue; }
                     if (w == "SELECT" && (prev.Is("UNION") || prev.Is("ALL") || prev.Is("EXCEPT") || prev.Is("INTERSECT") || prev.Is("="))) continue;
                     if (w == "SELECT" && u == "INSERT" && !sawValues) { sawValues = true; continue; }
+                    if (w == "SELECT" && u == "CREATE" && prev.Is("AS")) continue; // CREATE VIEW v AS SELECT
                     if ((w == "ALTER" || w == "DROP") && u == "ALTER" && i == start + 3) continue;
                     break;
                 }
@@ -262,6 +276,7 @@ namespace VistaDB.Provider
         internal static string Translate(List<Tok> toks, ISet<string> used)
         {
             var ts = new List<Tok>();
+            toks = Aliases(toks);
             for (int i = 0; i < toks.Count; i++)
             {
                 var k = toks[i];
@@ -270,6 +285,7 @@ namespace VistaDB.Provider
                     string up = k.Text.ToUpperInvariant();
                     if (up == "@@IDENTITY") ts.Add(new Tok(K.Raw, "last_insert_rowid()"));
                     else if (up == "@@ROWCOUNT") ts.Add(new Tok(K.Raw, "changes()"));
+                    else if (up == "@@SPID") ts.Add(new Tok(K.Raw, "(SELECT spid FROM temp.sysprocesses WHERE current = 1)"));
                     else if (up.StartsWith("@@", StringComparison.Ordinal)) throw Err("Unknown system variable " + k.Text + ".");
                     else { string v = Var(k.Text); used?.Add(v); ts.Add(new Tok(K.Raw, "@" + v)); }
                 }
@@ -277,6 +293,26 @@ namespace VistaDB.Provider
                 {
                     ts.Add(new Tok(K.Raw, k.Up == "GETDATE" ? "datetime('now','localtime')" : "last_insert_rowid()"));
                     i += 2;
+                }
+                else if (k.Kind == K.Word && SysViews.TryGetValue(k.Text, out var view)) ts.Add(new Tok(K.Raw, view));
+                else if (k.Up != null && Functions.Contains(k.Up) && i + 1 < toks.Count && toks[i + 1].Is("("))
+                {
+                    int j = CloseOf(toks, i + 1);
+                    var inner = toks.GetRange(i + 2, Math.Min(j, toks.Count) - i - 2);
+                    string arg = inner.Count > 0 ? Translate(inner, used) : null;
+                    switch (k.Up)
+                    {
+                        case "DB_NAME": ts.Add(new Tok(K.Raw, "(SELECT name FROM temp.sys_databases WHERE " + (arg == null ? "current = 1)" : "database_id = (" + arg + "))"))); break;
+                        case "DB_ID": ts.Add(new Tok(K.Raw, "(SELECT database_id FROM temp.sys_databases WHERE " + (arg == null ? "current = 1)" : "name = (" + arg + "))"))); break;
+                        case "HAS_DBACCESS": ts.Add(new Tok(K.Raw, "(SELECT count(*) FROM temp.sys_databases WHERE name = (" + arg + "))")); break;
+                        case "TEXTPTR": ts.Add(new Tok(K.Raw, "CAST(printf('%016d', rowid) AS BLOB)")); break; // a pointer is the row's id
+                        case "DATALENGTH": ts.Add(new Tok(K.Raw, "length(CAST(" + arg + " AS BLOB))")); break;
+                        default: // CONVERT(type, expr [, style])
+                            var parts = Split(inner);
+                            ts.Add(new Tok(K.Raw, "CAST(" + Translate(parts[1], used) + " AS " + parts[0][0].Name + string.Concat(parts[0].Skip(1).Select(x => x.Text)) + ")"));
+                            break;
+                    }
+                    i = j;
                 }
                 else if (k.Up == "ISNULL" || k.Up == "LEN") ts.Add(new Tok(K.Word, k.Up == "LEN" ? "LENGTH" : "IFNULL"));
                 else if (k.Up == "CLUSTERED" || k.Up == "NONCLUSTERED") { }
@@ -288,6 +324,33 @@ namespace VistaDB.Provider
         }
 
         internal static string Var(string name) => name.TrimStart('@').ToLowerInvariant();
+
+        /// <summary>SQL Server's own views, as the temp tables that the server's IHost fills.</summary>
+        static readonly Dictionary<string, string> SysViews = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase) {
+            { "sys.master_files", "temp.sys_master_files" }, { "master.sysprocesses", "temp.sysprocesses" } };
+
+        static readonly HashSet<string> Functions = new HashSet<string> { "DB_NAME", "DB_ID", "HAS_DBACCESS", "TEXTPTR", "DATALENGTH", "CONVERT" };
+
+        /// <summary>SELECT name = expr, ...: the select list's items in SQL Server's other form, expr AS name.</summary>
+        static List<Tok> Aliases(List<Tok> t)
+        {
+            if (t.Count < 3 || !t[0].Is("SELECT")) return t;
+            var list = new List<Tok> { t[0] };
+            int i = 1, d = 0, item = 1;
+            for (; i <= t.Count; i++)
+            {
+                bool end = i == t.Count || d == 0 && (t[i].Is(",") || t[i].Is("FROM"));
+                if (i < t.Count && !end) { d += t[i].Is("(") ? 1 : t[i].Is(")") ? -1 : 0; continue; }
+                var it = t.GetRange(item, i - item);
+                if (it.Count > 2 && it[0].Kind == K.Word && Atom(it[0]) && it[1].Is("=")) list.AddRange(it.Skip(2).Concat(new[] { new Tok(K.Word, "AS"), it[0] }));
+                else list.AddRange(it);
+                if (i == t.Count || t[i].Is("FROM")) break;
+                list.Add(t[i]);
+                item = i + 1;
+            }
+            list.AddRange(t.Skip(i));
+            return list;
+        }
 
         /// <summary>Turns each parenthesised group into one token, inner groups first, and rewrites + in every group.</summary>
         static List<Tok> Fold(List<Tok> ts)
@@ -404,6 +467,7 @@ namespace VistaDB.Provider
             public bool NeedsRebuild => cols.Any(c => c.Identity || c.Key);
             public bool IsIdentity(string name) => Find(name)?.Identity == true;
             public void SetKey(List<string> columns) { key = columns; }
+            public void SetDefault(string name, string value) { (Find(name) ?? throw Err("Column " + name + " not found.")).Default = value; }
             public string ColumnSql(int index) => ColSql(cols[index]);
 
             public void Add(List<Tok> item)
@@ -534,18 +598,38 @@ namespace VistaDB.Provider
         }
     }
 
+    /// <summary>The server that runs a session (the SQL Server stand-in, stubs/SqlServer); VistaDB has none.</summary>
+    internal interface IHost
+    {
+        /// <summary>Carries out the server's own statements (USE, CREATE/DROP DATABASE, KILL); false for the others.</summary>
+        bool Statement(Session session, Stmt statement);
+        /// <summary>Runs a system procedure (sp_detach_db, sp_attach_db); false when there is none of that name.</summary>
+        bool Procedure(Session session, string name, List<(string Name, object Value)> args);
+        /// <summary>Fills the temp tables that stand for the server's views: sys_databases, sys_master_files, sysprocesses.</summary>
+        void Refresh(SqliteConnection connection);
+    }
+
     /// <summary>Runs one command on one open SQLite connection: its variables, its result sets, its count of changed rows.</summary>
     sealed class Session
     {
         const string ProcTable = "StoredProcedures";
-        readonly SqliteConnection cn;
-        readonly Dictionary<string, object> vars = new Dictionary<string, object>();
-        readonly List<DataTable> results = new List<DataTable>();
+        SqliteConnection cn;
+        readonly IHost host;
+        Dictionary<string, object> vars = new Dictionary<string, object>();
+        /// <summary>Result sets (DataTable) and the counts of rows changed by INSERT, UPDATE and DELETE (int; none under
+        /// SET NOCOUNT ON), in their order.</summary>
+        internal readonly List<object> Outputs = new List<object>();
+        internal bool NoCount;
+        internal object ReturnValue = DBNull.Value;
         int affected;
         bool returned;
-        object returnValue = DBNull.Value;
 
-        internal Session(SqliteConnection connection) { cn = connection; }
+        internal Session(SqliteConnection connection, IHost server = null) { cn = connection; host = server; }
+
+        internal Dictionary<string, object> Vars => vars;
+
+        /// <summary>USE: the rest of the batch runs on another database.</summary>
+        internal void Use(SqliteConnection connection) { cn = connection; }
 
         internal int NonQuery(VistaDBCommand cmd)
         {
@@ -555,33 +639,52 @@ namespace VistaDB.Provider
 
         internal DbDataReader Reader(VistaDBCommand cmd, CommandBehavior behavior)
         {
-            return Execute(cmd, true, behavior) ?? new VistaDBDataReader(new DataTableReader(results.Count > 0 ? results.ToArray() : new[] { new DataTable() }));
+            var reader = Execute(cmd, true, behavior);
+            var tables = Outputs.OfType<DataTable>().ToArray();
+            return reader ?? new VistaDBDataReader(new DataTableReader(tables.Length > 0 ? tables : new[] { new DataTable() }));
         }
 
-        /// <summary>A text command made of one plain SELECT comes back as SQLite's own reader (with key information for the
-        /// command builder); everything else is run here and its result sets are kept.</summary>
         DbDataReader Execute(VistaDBCommand cmd, bool wantReader, CommandBehavior behavior)
         {
+            var args = new List<(string, object)>();
             foreach (VistaDBParameter p in cmd.Parameters)
                 if (p.Direction != ParameterDirection.ReturnValue)
-                    vars[Dialect.Var(p.ParameterName)] = p.Direction == ParameterDirection.Output ? DBNull.Value : Dialect.ToDb(p.Value);
-            var t = Dialect.Lex(cmd.CommandText ?? "");
-            if (cmd.CommandType == CommandType.StoredProcedure) Call(t.Count > 0 ? t[0].Name : "");
-            else if (t.Count > 2 && (t[0].Is("CREATE") || t[0].Is("ALTER") || t[0].Is("DROP")) && (t[1].Is("PROCEDURE") || t[1].Is("PROC")))
-                ProcDdl(cmd.CommandText, t);
+                    args.Add((p.ParameterName, p.Direction == ParameterDirection.Output ? DBNull.Value : Dialect.ToDb(p.Value)));
+            if (cmd.CommandType == CommandType.StoredProcedure)
+            {
+                var t = Dialect.Lex(cmd.CommandText ?? "");
+                vars = Call(t.Count > 0 ? t[0].Name : "", args);
+            }
             else
             {
-                int i = 0;
-                var stmts = Dialect.ParseBlock(t, ref i, false);
-                if (wantReader && stmts.Count == 1 && stmts[0].Kind == "SELECT" && !Assigns(stmts[0].T))
-                    return new VistaDBDataReader(Command(stmts[0].T).ExecuteReader(behavior));
-                Run(stmts);
+                foreach (var (name, value) in args) vars[Dialect.Var(name)] = value;
+                var reader = Batch(cmd.CommandText, wantReader, behavior);
+                if (reader != null) return reader;
             }
             foreach (VistaDBParameter p in cmd.Parameters)
             {
-                if (p.Direction == ParameterDirection.ReturnValue) p.Value = returnValue;
+                if (p.Direction == ParameterDirection.ReturnValue) p.Value = ReturnValue;
                 else if (p.Direction != ParameterDirection.Input && vars.TryGetValue(Dialect.Var(p.ParameterName), out var v)) p.Value = v;
             }
+            return null;
+        }
+
+        /// <summary>Runs a batch. When a reader is wanted, a batch of one plain SELECT comes back as SQLite's own reader (with
+        /// key information for the command builder); everything else is run here and its result sets are kept.</summary>
+        internal DbDataReader Batch(string text, bool wantReader = false, CommandBehavior behavior = CommandBehavior.Default)
+        {
+            var t = Dialect.Lex(text ?? "");
+            if (t.Count > 2 && (t[0].Is("CREATE") || t[0].Is("ALTER") || t[0].Is("DROP")) && (t[1].Is("PROCEDURE") || t[1].Is("PROC") || t[1].Is("FUNCTION")))
+            {
+                ProcDdl(text, t);
+                return null;
+            }
+            int i = 0;
+            var stmts = Dialect.ParseBlock(t, ref i, false);
+            if (wantReader && stmts.Count == 1 && stmts[0].Kind == "SELECT" && !Assigns(stmts[0].T))
+                return new VistaDBDataReader(Command(stmts[0].T).ExecuteReader(behavior));
+            if (host != null && stmts.Count > 0 && t[0].Kind == K.Word && !Dialect.Starts.Contains(stmts[0].Kind)) stmts[0].Kind = "CALL";
+            Run(stmts);
             return null;
         }
 
@@ -594,15 +697,40 @@ namespace VistaDB.Provider
             }
         }
 
+        bool True(List<Tok> condition) => Convert.ToInt64(Scalar(Concat("SELECT CASE WHEN", condition, "THEN 1 ELSE 0 END")), Dialect.Inv) == 1;
+
         void Exec(Stmt s)
         {
             var t = s.T;
+            if (host != null && t != null && host.Statement(this, s)) return;
             switch (s.Kind)
             {
                 case "BLOCK": Run(s.Body); return;
                 case "IF":
-                    if (Convert.ToInt64(Scalar(Concat("SELECT CASE WHEN", t, "THEN 1 ELSE 0 END")), Dialect.Inv) == 1) Exec(s.Then);
+                    if (True(t)) Exec(s.Then);
                     else if (s.Else != null) Exec(s.Else);
+                    return;
+                case "WHILE":
+                    while (!returned && True(t)) Exec(s.Then);
+                    return;
+                case "PRINT": return; // messages are not sent
+                case "CALL": CallStatement(t, 0); return;
+                case "EXEC":
+                case "EXECUTE":
+                    if (t.Count > 1 && t[1].Is("(")) Dynamic(Convert.ToString(Scalar(Expr(t.Skip(1).ToList())), Dialect.Inv));
+                    else CallStatement(t, 1);
+                    return;
+                case "READTEXT": // READTEXT table.column @pointer @offset @size [HOLDLOCK]
+                    Outputs.Add(Query(Dialect.Lex("SELECT substr(" + t[1].Text + ", " + t[3].Text + " + 1, " + t[4].Text + ") AS " + Dialect.Bracket(t[1].Name) +
+                        " FROM " + TableOf(t[1]) + " WHERE rowid = " + RowOf(t[2]))));
+                    return;
+                case "UPDATETEXT": // UPDATETEXT table.column @pointer @offset @delete [WITH LOG] @data: the data replaces @delete bytes at @offset
+                    {
+                        string c = Dialect.Bracket(t[1].Name), off = t[3].Text;
+                        using (var u = Command(Dialect.Lex("UPDATE " + TableOf(t[1]) + " SET " + c + " = CAST(substr(" + c + ", 1, " + off + ") || " + t[t.Count - 1].Text +
+                            " || substr(" + c + ", " + off + " + " + t[4].Text + " + 1) AS BLOB) WHERE rowid = " + RowOf(t[2]))))
+                            u.ExecuteNonQuery();
+                    }
                     return;
                 case "DECLARE":
                     foreach (var item in Dialect.Split(t.GetRange(1, t.Count - 1)))
@@ -613,14 +741,15 @@ namespace VistaDB.Provider
                     return;
                 case "SET":
                     if (t.Count > 3 && t[1].Kind == K.Var && t[2].Is("=")) vars[Dialect.Var(t[1].Text)] = Scalar(Expr(t.GetRange(3, t.Count - 3)));
-                    return; // SET NOCOUNT ON and other options change nothing here
+                    else if (t.Count == 3 && t[1].Is("NOCOUNT")) NoCount = t[2].Is("ON");
+                    return; // other options change nothing here
                 case "RETURN":
-                    returnValue = t.Count > 1 ? Scalar(Expr(t.GetRange(1, t.Count - 1))) : 0L;
+                    ReturnValue = t.Count > 1 ? Scalar(Expr(t.GetRange(1, t.Count - 1))) : 0L;
                     returned = true;
                     return;
                 case "SELECT":
                     if (Assigns(t)) AssignSelect(t);
-                    else using (var c = Command(t)) using (var r = c.ExecuteReader()) results.Add(Load(new VistaDBDataReader(r)));
+                    else using (var c = Command(t)) using (var r = c.ExecuteReader()) Outputs.Add(Load(new VistaDBDataReader(r)));
                     return;
                 case "CREATE":
                     if (t.Count > 3 && t[1].Is("TABLE")) { CreateTable(t); return; }
@@ -629,7 +758,42 @@ namespace VistaDB.Provider
                     if (t.Count > 3 && t[1].Is("TABLE")) { AlterTable(t); return; }
                     break;
             }
-            using (var c = Command(t)) affected += Math.Max(0, c.ExecuteNonQuery());
+            using (var c = Command(t))
+            {
+                int n = Math.Max(0, c.ExecuteNonQuery());
+                affected += n;
+                if (!NoCount && (s.Kind == "INSERT" || s.Kind == "UPDATE" || s.Kind == "DELETE")) Outputs.Add(n);
+            }
+        }
+
+        static string TableOf(Tok column) => column.Text.Substring(0, Math.Max(0, column.Text.LastIndexOf('.')));
+        static string RowOf(Tok pointer) => "CAST(CAST(" + pointer.Text + " AS TEXT) AS INTEGER)";
+
+        /// <summary>EXEC name args: positional or @name = value arguments.</summary>
+        void CallStatement(List<Tok> t, int at)
+        {
+            var args = new List<(string, object)>();
+            if (t.Count > at + 1)
+                foreach (var item in Dialect.Split(t.GetRange(at + 1, t.Count - at - 1)))
+                {
+                    var value = item.Where(x => !x.Is("OUTPUT") && !x.Is("OUT")).ToList();
+                    bool named = value.Count > 2 && value[0].Kind == K.Var && value[1].Is("=");
+                    args.Add((named ? value[0].Text : null, Scalar(Expr(named ? value.Skip(2).ToList() : value))));
+                }
+            Call(t[at].Name, args);
+        }
+
+        /// <summary>EXEC (@sql): the text runs as a batch of its own, which does not see the caller's variables.</summary>
+        void Dynamic(string text)
+        {
+            var outer = vars;
+            vars = new Dictionary<string, object>();
+            try
+            {
+                int i = 0;
+                Run(Dialect.ParseBlock(Dialect.Lex(text), ref i, false));
+            }
+            finally { vars = outer; }
         }
 
         static List<Tok> Concat(string before, List<Tok> t, string after) =>
@@ -669,6 +833,7 @@ namespace VistaDB.Provider
         {
             var used = new HashSet<string>();
             var c = new SqliteCommand(Dialect.Translate(t, used), cn);
+            if (host != null && c.CommandText.IndexOf("temp.sys", StringComparison.Ordinal) >= 0) host.Refresh(cn);
             foreach (var v in used)
             {
                 if (!vars.TryGetValue(v, out var value)) { c.Dispose(); throw Dialect.Err("Must declare the variable @" + v + "."); }
@@ -698,7 +863,8 @@ namespace VistaDB.Provider
             {
                 string name = r.GetName(i), unique = name;
                 for (int k = 1; table.Columns.Contains(unique); k++) unique = name + k.ToString(Dialect.Inv);
-                table.Columns.Add(unique, string.IsNullOrEmpty(r.GetDataTypeName(i)) ? typeof(object) : r.GetFieldType(i) ?? typeof(object));
+                string type = r.GetDataTypeName(i);
+                table.Columns.Add(unique, string.IsNullOrEmpty(type) ? typeof(object) : r.GetFieldType(i) ?? typeof(object)).ExtendedProperties["type"] = type;
             }
             var values = new object[r.FieldCount];
             while (r.Read())
@@ -739,7 +905,13 @@ namespace VistaDB.Provider
         {
             string name = t[2].Name;
             string what = t[3].Up;
-            if (what == "ADD" && t.Count > 4 && (t[4].Is("CONSTRAINT") || t[4].Is("PRIMARY")))
+            int df = t.Count > 4 && t[4].Is("CONSTRAINT") ? 6 : 4, f = t.FindIndex(x => x.Is("FOR"));
+            if (what == "ADD" && t.Count > df && t[df].Is("DEFAULT") && f > df && f + 1 < t.Count)
+            {
+                string def = Dialect.Translate(t.GetRange(df + 1, f - df - 1), null);
+                Rebuild(name, m => m.SetDefault(t[f + 1].Name, def));
+            }
+            else if (what == "ADD" && t.Count > 4 && (t[4].Is("CONSTRAINT") || t[4].Is("PRIMARY")))
             {
                 var keys = Dialect.KeyColumns(t, 4);
                 Rebuild(name, m => m.SetKey(keys));
@@ -817,7 +989,7 @@ namespace VistaDB.Provider
                 return;
             }
             if (t[0].Is("CREATE") == exists) throw Dialect.Err(exists ? "Stored procedure " + name + " already exists." : "Stored procedure " + name + " not found.");
-            Dialect.ParseProc(t);
+            if (!t[1].Is("FUNCTION")) Dialect.ParseProc(t); // a function is kept, not run
             using (var c = new SqliteCommand("INSERT OR REPLACE INTO " + ProcTable + " (Name, Body) VALUES (@name, @body)", cn))
             {
                 c.Parameters.Add(new SqliteParameter("@name", name));
@@ -839,15 +1011,39 @@ namespace VistaDB.Provider
             catch (SqliteException) { return null; }
         }
 
-        void Call(string name)
+        /// <summary>Runs a stored procedure in a scope of its own and returns its variables, the output parameters among them.
+        /// Arguments are named or, without a name, taken in order; under a host a missing or an extra one is an error.</summary>
+        internal Dictionary<string, object> Call(string name, List<(string Name, object Value)> args)
         {
-            string text = ProcText(name) ?? throw Dialect.Err("Stored procedure " + name + " not found.");
-            var proc = Dialect.ParseProc(Dialect.Lex(text));
-            var given = new Dictionary<string, object>(vars);
-            vars.Clear();
-            foreach (var (param, def) in proc.Params)
-                vars[param] = given.TryGetValue(param, out var v) ? v : def != null ? Scalar(Expr(def)) : DBNull.Value;
-            Run(proc.Body);
+            var outer = vars;
+            bool noCount = NoCount;
+            vars = new Dictionary<string, object>();
+            try
+            {
+                if (host != null && host.Procedure(this, name, args)) return vars;
+                string text = ProcText(name) ?? throw Dialect.Err("Could not find stored procedure '" + name + "'.", 2812);
+                var proc = Dialect.ParseProc(Dialect.Lex(text));
+                var given = new Dictionary<string, object>();
+                for (int k = 0; k < args.Count; k++)
+                {
+                    string param = args[k].Name == null ? (k < proc.Params.Count ? proc.Params[k].Name : null) : Dialect.Var(args[k].Name);
+                    if (param != null && proc.Params.Any(p => p.Name == param)) given[param] = args[k].Value;
+                    else if (host != null)
+                        throw param == null ? Dialect.Err("Procedure or function " + name + " has too many arguments specified.", 8144)
+                            : Dialect.Err(args[k].Name + " is not a parameter for procedure " + name + ".", 8145);
+                }
+                foreach (var (param, def) in proc.Params)
+                    vars[param] = given.TryGetValue(param, out var v) ? v : def != null ? Scalar(Expr(def)) : host == null ? DBNull.Value
+                        : throw Dialect.Err("Procedure or function '" + name + "' expects parameter '@" + param + "', which was not supplied.", 201);
+                Run(proc.Body);
+                return vars;
+            }
+            finally
+            {
+                vars = outer;
+                returned = false;
+                NoCount = noCount;
+            }
         }
     }
 }
