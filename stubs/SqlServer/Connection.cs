@@ -191,6 +191,7 @@ namespace SqlServer
             string user = Field(40), password = Encoding.Unicode.GetString(pw), catalog = Field(68);
             if (!string.Equals(user, "sa", StringComparison.OrdinalIgnoreCase) || password != server.Password)
             {
+                Console.Error.WriteLine("login of '" + user + "' refused: wrong password");
                 Error(w, 18456, 14, "Login failed for user '" + user + "'.");
                 Token(w, Done, 2, 0, 0);
                 return false;
@@ -198,6 +199,7 @@ namespace SqlServer
             var db = server.Find(catalog.Length == 0 ? "master" : catalog);
             if (db == null)
             {
+                Console.Error.WriteLine("login of '" + user + "' refused: no database '" + catalog + "'");
                 Error(w, 4060, 11, "Cannot open database \"" + catalog + "\" requested by the login. The login failed.");
                 Error(w, 18456, 14, "Login failed for user '" + user + "'.");
                 Token(w, Done, 2, 0, 0);
