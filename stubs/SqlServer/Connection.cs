@@ -394,7 +394,7 @@ namespace SqlServer
                     server.Create(t[2].Name);
                     return true;
                 case "DROP" when t.Count > 2 && t[1].Is("DATABASE"):
-                    server.Drop(t[2].Name);
+                    server.Remove(t[2].Name, true);
                     return true;
             }
             return false;
@@ -403,7 +403,7 @@ namespace SqlServer
         bool IHost.Procedure(Session session, string name, List<(string Name, object Value)> args)
         {
             string Arg(int i) => Convert.ToString(args[i].Value, CultureInfo.InvariantCulture);
-            if (string.Equals(name, "sp_detach_db", StringComparison.OrdinalIgnoreCase)) server.Detach(Arg(0));
+            if (string.Equals(name, "sp_detach_db", StringComparison.OrdinalIgnoreCase)) server.Remove(Arg(0), false);
             else if (string.Equals(name, "sp_attach_db", StringComparison.OrdinalIgnoreCase) && args.Count >= 3) server.Attach(Arg(0), Arg(1), Arg(2));
             else return false;
             return true;

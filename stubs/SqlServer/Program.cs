@@ -130,27 +130,20 @@ namespace SqlServer
             }
         }
 
-        internal void Drop(string name)
+        /// <summary>DROP DATABASE takes the database off the list and deletes its files; sp_detach_db leaves them whole.</summary>
+        internal void Remove(string name, bool drop)
         {
             lock (this)
             {
-                var db = Find(name) ?? throw Error("Cannot drop the database '" + name + "', because it does not exist or you do not have permission.", 3701);
-                if (InUse(db)) throw Error("Cannot drop database \"" + db.Name + "\" because it is currently in use.", 3702);
+                var db = Find(name) ?? throw (drop ? Error("Cannot drop the database '" + name + "', because it does not exist or you do not have permission.", 3701)
+                    : Error("The database '" + name + "' does not exist. Supply a valid database name. To see available databases, use sys.databases.", 15010));
+                if (InUse(db)) throw drop ? Error("Cannot drop database \"" + db.Name + "\" because it is currently in use.", 3702)
+                    : Error("Cannot detach the database '" + db.Name + "' because it is currently in use.", 3703);
                 Registry("DELETE FROM sysdatabases WHERE database_id = @p0", db.Id);
                 SqliteConnection.ClearAllPools();
+                if (!drop) return;
                 File.Delete(db.Mdf);
                 File.Delete(db.Ldf);
-            }
-        }
-
-        internal void Detach(string name)
-        {
-            lock (this)
-            {
-                var db = Find(name) ?? throw Error("The database '" + name + "' does not exist. Supply a valid database name. To see available databases, use sys.databases.", 15010);
-                if (InUse(db)) throw Error("Cannot detach the database '" + db.Name + "' because it is currently in use.", 3703);
-                Registry("DELETE FROM sysdatabases WHERE database_id = @p0", db.Id);
-                SqliteConnection.ClearAllPools();
             }
         }
 
