@@ -66,6 +66,7 @@ namespace SqlServer
                 }
             }
             catch (Exception ex) when (ex is IOException || ex is ObjectDisposedException || ex is SocketException) { }
+            catch (Exception ex) { Console.Error.WriteLine("spid " + Spid.ToString(CultureInfo.InvariantCulture) + " ended: " + ex); }
             finally
             {
                 server.Logout(this);
@@ -267,24 +268,24 @@ namespace SqlServer
 
         void Rpc(byte[] m, BinaryWriter w)
         {
-            var r = new BinaryReader(new MemoryStream(m), Encoding.Unicode);
-            r.BaseStream.Position = BitConverter.ToInt32(m, 0);
-            int length = r.ReadUInt16();
-            string name = length == 0xFFFF ? (r.ReadUInt16() == 10 ? "sp_executesql" : "") : Encoding.Unicode.GetString(r.ReadBytes(length * 2));
-            r.ReadUInt16(); // option flags
             var ps = new List<Param>();
-            while (r.BaseStream.Position < m.Length)
-            {
-                var p = new Param { Name = Encoding.Unicode.GetString(r.ReadBytes(r.ReadByte() * 2)), Output = (r.ReadByte() & 1) != 0 };
-                p.Type = TdsType.Read(r);
-                p.Value = p.Type.ReadValue(r);
-                ps.Add(p);
-            }
             var s = new Session(cn, this) { NoCount = noCount };
             Dictionary<string, object> vars = null;
             Exception error = null;
             try
             {
+                var r = new BinaryReader(new MemoryStream(m), Encoding.Unicode);
+                r.BaseStream.Position = BitConverter.ToInt32(m, 0);
+                int length = r.ReadUInt16();
+                string name = length == 0xFFFF ? (r.ReadUInt16() == 10 ? "sp_executesql" : "") : Encoding.Unicode.GetString(r.ReadBytes(length * 2));
+                r.ReadUInt16(); // option flags
+                while (r.BaseStream.Position < m.Length)
+                {
+                    var p = new Param { Name = Encoding.Unicode.GetString(r.ReadBytes(r.ReadByte() * 2)), Output = (r.ReadByte() & 1) != 0 };
+                    p.Type = TdsType.Read(r);
+                    p.Value = p.Type.ReadValue(r);
+                    ps.Add(p);
+                }
                 var proc = Dialect.Lex(name);
                 if (proc.Count == 1 && string.Equals(proc[0].Name, "sp_executesql", StringComparison.OrdinalIgnoreCase))
                 {
