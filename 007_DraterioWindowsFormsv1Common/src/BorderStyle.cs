@@ -705,7 +705,7 @@ namespace Draterio.Windows.Forms.v1.Common
         /// The outline is built clockwise from the top-left: top-left, top-right, bottom-right,
         /// then bottom-left. Each corner adds its own segment, and the path joins them with
         /// straight edges. The right and bottom edges use Right-1 and Bottom-1, so a one-pixel pen
-        /// stays inside the rectangle.
+        /// stays inside the rectangle. A corner with no shape (None) is a square corner.
         /// </summary>
         internal GraphicsPath GetGraphicsPath(Rectangle MyRectangle,
             Rectangle MyDistanceRectangle)
@@ -715,6 +715,7 @@ namespace Draterio.Windows.Forms.v1.Common
             int MyDistance;
             switch (PBorderShape.TopLeft)
             {
+                case BorderShapes.None:
                 case BorderShapes.Rectangle:
                     // A square corner starts and ends at the middle of its two edges. The straight
                     // joins to the next corner then lie on the same line, so no extra point is
@@ -764,6 +765,7 @@ namespace Draterio.Windows.Forms.v1.Common
             }
             switch (PBorderShape.TopRight)
             {
+                case BorderShapes.None:
                 case BorderShapes.Rectangle:
                     MyGraphicsPath.AddLines(new Point[] {
                         new Point(MyRectangle.Left + MyRectangle.Width - 1,MyRectangle.Top),
@@ -805,6 +807,7 @@ namespace Draterio.Windows.Forms.v1.Common
 
             switch (PBorderShape.BottomRight)
             {
+                case BorderShapes.None:
                 case BorderShapes.Rectangle:
                     MyGraphicsPath.AddLines(new Point[] {
                         new Point(MyRectangle.Left + MyRectangle.Width - 1,
@@ -845,6 +848,7 @@ namespace Draterio.Windows.Forms.v1.Common
 
             switch (PBorderShape.BottomLeft)
             {
+                case BorderShapes.None:
                 case BorderShapes.Rectangle:
                     MyGraphicsPath.AddLines(new Point[] {
                         new Point(MyRectangle.Left,MyRectangle.Top + MyRectangle.Height - 1),
