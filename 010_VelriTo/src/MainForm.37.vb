@@ -219,7 +219,7 @@ Partial Public Class MainForm
         lbTagList.KeyMember = "id"
         lbTagList.ValueMember = "TagName"
         If lbTagList.Items.Count > 0 Then
-            lbTags.SelectedIndex = 0
+            lbTagList.SelectedIndex = 0
         End If
         'ADDED 3/22/2009 b3039
         _bLoadingTagListBox = False

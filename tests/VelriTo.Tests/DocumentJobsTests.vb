@@ -178,6 +178,12 @@ Public Class DocumentJobsTests
 
                        f.lbTagList.Items.Cast(Of Draterio.Windows.Forms.v1.EntryLib.ELListBoxItem)().First(Function(i) CStr(i.Value) = "Urgent").CheckState = CheckState.Checked
                        Assert.Equal("a", String.Join(",", From r In f.GridTaggedFiles.Rows.Cast(Of DataGridViewRow)() Select CStr(r.Cells(3).Value)))
+
+                       ' The editor closes also over a file with no tags.
+                       SelectRow(f.GridFiles, RowOf(f.GridFiles, "b"))
+                       Call1(f.lbTags, "OnHeaderButtonClick", New Draterio.Windows.Forms.v1.Common.HeaderButtonClickEventArgs(f.lbTags.HeaderStyle.ButtonStyle.Buttons(0)))
+                       CType(Member(f, "fTagMainenance"), TagMaintenance).btnClose.PerformClick()
+                       Assert.False(f.ElModalBox1.IsShowing)
                    End Sub)
     End Sub
 
