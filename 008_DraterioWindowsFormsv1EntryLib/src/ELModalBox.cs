@@ -188,7 +188,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             this.MyModalBox = new ELModalBoxInternalControl();
             this.MyModalBox.Visible = false;
             this.MyModalBox.MyImage = bmp;
-            this.MyModalBox.Size = parent.Size;
+            // The box covers the client area, where the content is aligned.
+            this.MyModalBox.Size = parent.ClientSize;
             // For a form, the snapshot includes the title bar and borders but the box sits in the
             // client area. MyDrawPosition holds the negative offset from the client origin to the
             // window corner, so the image can line up with the window.
@@ -222,6 +223,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             // recorded first so it can be restored.
             this.MyModalBox.Controls.Add(content);
             content.Visible = true;
+            // A form placed by its StartPosition on first showing would count CenterScreen from
+            // the parent's corner; it keeps the place set below instead.
+            if (content is Form) ((Form)content).StartPosition = FormStartPosition.Manual;
 
             // Offsets can be negative if the content is larger than the parent, and then it is
             // clipped. With any other alignment value, content stays at its old Location.
