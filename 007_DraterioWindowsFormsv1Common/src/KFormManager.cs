@@ -103,10 +103,33 @@ namespace Draterio.Windows.Forms.v1.Common
 
   public void EndInit()
   {
+   // The form's auto-scaling is still pending here. Mono scales the controls but not the absolute
+   // row and column sizes of table layouts, which .NET scales with them, so their last rows and
+   // columns were cut off; they are scaled here by the form's factor.
+   Form form = this.PMainContainer;
+   if (form != null && !form.AutoScaleDimensions.IsEmpty && Type.GetType("Mono.Runtime") != null)
+    ScaleTableLayouts(form, new SizeF(form.CurrentAutoScaleDimensions.Width / form.AutoScaleDimensions.Width,
+     form.CurrentAutoScaleDimensions.Height / form.AutoScaleDimensions.Height));
    // The window setup runs while Initializing is still true, so property setters and DoRefresh
    // stay silent until the final refresh at the end of OnFinishingInitialization.
    this.OnFinishingInitialization();
    this.Initializing = false;
+  }
+
+  static void ScaleTableLayouts(Control control, SizeF factor)
+  {
+   foreach (Control child in control.Controls)
+   {
+    TableLayoutPanel table = child as TableLayoutPanel;
+    if (table != null)
+    {
+     foreach (ColumnStyle column in table.ColumnStyles)
+      if (column.SizeType == SizeType.Absolute) column.Width *= factor.Width;
+     foreach (RowStyle row in table.RowStyles)
+      if (row.SizeType == SizeType.Absolute) row.Height *= factor.Height;
+    }
+    ScaleTableLayouts(child, factor);
+   }
   }
 
   protected virtual void OnFinishingInitialization()

@@ -113,6 +113,19 @@ Public Class ConsoleTests
         Assert.False(sawLogin)
     End Sub
 
+    ' The login, shown in the console's window as the console shows it, has its Login button
+    ' within its client area.
+    <Fact>
+    Public Sub LoginShowsItsLoginButton()
+        Using f As New Form1, login As New Login With {.TopLevel = False}
+            f.Show()
+            f.ElModalBox1.Show(f, login)
+            Application.DoEvents()
+            Dim button As Rectangle = login.RectangleToClient(login.btnLogin.Parent.RectangleToScreen(login.btnLogin.Bounds))
+            Assert.True(login.ClientRectangle.Contains(button), button.ToString() & " is outside " & login.ClientRectangle.ToString())
+        End Using
+    End Sub
+
     ' The connection string the console encrypts for SQL.cn is read back by 010 with the key
     ' 010's DatabaseNotFound decrypts it with.
     <Fact>
