@@ -37,10 +37,10 @@ Partial Public Class MainForm
         '
         '   setup an entry for the temp directory
         '
-        _tempPath = "C:\tempfiles\"
+        _tempPath = Path.Combine(Path.GetTempPath(), "tempfiles") & Path.DirectorySeparatorChar
         ' Each database gets its own temp folder, e.g. a database name of Docs gives
-        ' C:\tempfiles\Docs\.
-        _tempPath = _tempPath & _dbName & "\"
+        ' tempfiles\Docs\ in the system's temp folder.
+        _tempPath = _tempPath & _dbName & Path.DirectorySeparatorChar
         If System.IO.Directory.Exists(_tempPath) = False Then
             '
             '   if not create the temp directory
