@@ -1,5 +1,6 @@
 Imports System.Reflection
 Imports System.Text
+Imports Draterio.Windows.Forms.v1.ListLib
 Imports OpenMcdf
 Imports VelriTo
 Imports Xunit
@@ -79,9 +80,12 @@ Public Class EmailWebScanHelpTests
         End Using
     End Function
 
-    ''' <summary>Serves the page on 127.0.0.1 until the test ends; returns its address.</summary>
+    ''' <summary>Serves the page on 127.0.0.1 (a free port) until the test ends; returns its address.</summary>
     Private Shared Function Serve(ByVal html As String) As String
-        Dim port As Integer = New Random().Next(20000, 60000)
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
         Dim listener As New Net.HttpListener()
         listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
         listener.Start()
@@ -158,26 +162,34 @@ Public Class EmailWebScanHelpTests
     End Sub
 
     ' With no browser running, Firefox's empty answer ends the capture in an error (the running program
-    ' reports it as unexpected) and Internet Explorer's tab list is empty; a tab of a page served on
-    ' 127.0.0.1, ticked there, is captured as an .mht document in the selected folder by aspNetMHT's
-    ' evaluation copy.
+    ' reports it as unexpected) and Internet Explorer lists no page. With VELRITO_BROWSER_PAGES naming two
+    ' pages served on 127.0.0.1, Internet Explorer lists both and the ticked ones are captured as .mht
+    ' documents in the selected folder by aspNetMHT's evaluation copy; Firefox captures the first.
     <Fact>
-    Public Sub WebPageCapturedFromTheBrowserTabList()
-        Dim html As String = "<html><head><title>Capture me</title></head><body><p>Hello capture</p></body></html>"
-        Dim url As String = Serve(html)
+    Public Sub WebPagesCapturedFromTheBrowsers()
+        Dim first As String = Serve("<html><head><title>Capture me</title></head><body><p>Hello capture</p></body></html>")
+        Dim second As String = Serve("<html><head><title>Second page</title></head><body><p>Hello again</p></body></html>")
         RunProgram(Sub(f)
                        ClickNode(f, Node(f, "~ Unfiled Documents"))
                        Assert.Throws(Of ArgumentException)(AddressOf f.btnFirefoxToMHT.PerformClick)
                        f.btnIEToMHT.PerformClick()
                        Dim tabs As IEBrowserTabSelection = CType(Member(f, "fIEBrowserTabSelection"), IEBrowserTabSelection)
-                       Assert.True(f.ElModalBox1.IsShowing)
                        Assert.Equal(0, tabs.lbIE.Items.Count)
-                       tabs.lbIE.Items.Add(New Draterio.Windows.Forms.v1.ListLib.LLListBoxItem With {.Value = "Capture me", .Description = url, .CheckState = CheckState.Checked})
-                       tabs.btnGo.PerformClick()
-                       Assert.Equal("Capture me", f.GridFiles.Rows(0).Cells(1).Value)
-                       Assert.Equal(".mht", f.GridFiles.Rows(0).Cells(4).Value)
-                       Assert.Equal(html, Rows("SELECT Contents FROM BinaryFileInfo"))
-                       Assert.StartsWith("Subject: Capture me", Encoding.UTF8.GetString(Blob("SELECT document_blob FROM BinaryFileInfo")))
+                       tabs.btnCancel.PerformClick()
+                       Environment.SetEnvironmentVariable("VELRITO_BROWSER_PAGES", first & " Capture me" & vbLf & second & " Second page")
+                       Try
+                           f.btnIEToMHT.PerformClick()
+                           Assert.Equal({"Capture me", "Second page"}, From i As LLListBoxItem In tabs.lbIE.Items Select CStr(i.Value))
+                           For Each i As LLListBoxItem In tabs.lbIE.Items
+                               i.CheckState = CheckState.Checked
+                           Next
+                           tabs.btnGo.PerformClick()
+                           f.btnFirefoxToMHT.PerformClick()
+                       Finally
+                           Environment.SetEnvironmentVariable("VELRITO_BROWSER_PAGES", Nothing)
+                       End Try
+                       Assert.Equal("Capture me|.mht;Capture me|.mht;Second page|.mht", Rows("SELECT title, File_Ext FROM BinaryFileInfo ORDER BY title, id"))
+                       Assert.StartsWith("Subject: Capture me", Encoding.UTF8.GetString(Blob("SELECT document_blob FROM BinaryFileInfo ORDER BY id DESC")))
                    End Sub)
     End Sub
 
