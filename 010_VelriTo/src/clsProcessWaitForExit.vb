@@ -190,7 +190,7 @@ Public Class clsProcessWaitForExit
 
                     ' Without version control, every exit writes the file back without asking.
                     UpdateBinaryFile(_FileName, FileVersion, iLength, dCreated, PKID, _FolderID, contents)
-                    cmdInsert.SaveBLOBToDB(PKID, _FileName)
+                    If _SQLEdition = SQLDatabaseType.VistaDB Then cmdInsert.SaveBLOBToDB(PKID, _FileName) Else cmdInsert.SaveBLOBToDB(PKID, _FileName, "id", "BinaryFileInfo", "document_blob")
                     bRefreshCache = True
 
                 End If
