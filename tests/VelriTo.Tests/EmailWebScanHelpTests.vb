@@ -9,7 +9,7 @@ Public Class EmailWebScanHelpTests
 
     ''' <summary>A minimal Outlook message file: subject, body, sender, received time, a To and a CC recipient,
     ''' and the attachments given (name, data).</summary>
-    Private Shared Function MakeMsg(ByVal subject As String, ByVal ParamArray attachments As String()) As Byte()
+    Friend Shared Function MakeMsg(ByVal subject As String, ByVal ParamArray attachments As String()) As Byte()
         Using ms As New MemoryStream()
             Using root As RootStorage = RootStorage.Create(ms, OpenMcdf.Version.V3, StorageModeFlags.LeaveOpen)
                 Str(root, "001A", "IPM.Note")
@@ -57,7 +57,7 @@ Public Class EmailWebScanHelpTests
     End Sub
 
     ''' <summary>Drops the messages on the e-mail grid as Outlook drags them: a FileGroupDescriptor naming them and their FileContents.</summary>
-    Private Shared Sub DropOnEmailGrid(ByVal f As MainForm, ByVal names As String(), ByVal msgs As Byte()())
+    Friend Shared Sub DropOnEmailGrid(ByVal f As MainForm, ByVal names As String(), ByVal msgs As Byte()())
         Dim descriptor(4 + 332 * names.Length - 1) As Byte
         descriptor(0) = CByte(names.Length)
         For i As Integer = 0 To names.Length - 1

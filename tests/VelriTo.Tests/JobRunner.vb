@@ -10,7 +10,9 @@ Friend Module JobRunner
 
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
 
-    Friend Sub RunProgram(ByVal job As Action(Of MainForm), Optional ByVal sDB As String = Nothing)
+    ''' <param name="sDB">The database given to AppMgr.Main, or where none opens, the main window's database label that the job waits for.</param>
+    ''' <param name="choose">Plays the user at the chooser that shows when no database opens at start.</param>
+    Friend Sub RunProgram(ByVal job As Action(Of MainForm), Optional ByVal sDB As String = Nothing, Optional ByVal choose As Action(Of DatabaseNotFound) = Nothing)
         If sDB Is Nothing Then sDB = NewDatabase()
         Dim failure As Exception = Nothing
         Dim busy As Boolean = False
@@ -34,6 +36,8 @@ Friend Module JobRunner
                                       Call1(Member(f, "fSplash"), "Splash_Close", Nothing, EventArgs.Empty)
                                   ElseIf Member(f, "fLicenseKeyForm") IsNot Nothing Then
                                       CType(Member(f, "fLicenseKeyForm"), LicenseKeyForm).btnClose.PerformClick()
+                                  ElseIf choose IsNot Nothing AndAlso Member(f, "fDatabaseNotFound") IsNot Nothing Then
+                                      choose(CType(Member(f, "fDatabaseNotFound"), DatabaseNotFound))
                                   ElseIf f.lblDatabaseLocation.Text = sDB And Not f.ElModalBox1.IsShowing And Not Nested() Then
                                       user.Stop()
                                       Try
