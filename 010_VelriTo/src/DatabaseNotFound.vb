@@ -135,6 +135,7 @@ Public Class DatabaseNotFound
             If nStart > 0 Then
                 sUserID = Mid(sUserID, nStart + 1, Len(sUserID))
             End If
+            _WindowsLogin = sUserID
 
             ' Refresh and DoEvents let the status text paint before the blocking database calls
             ' that follow.
@@ -788,8 +789,8 @@ Public Class DatabaseNotFound
 
     End Sub
     ''' <summary>
-    ''' Records a log-off for _WindowsLogin through sp_RecordUserLogOff on _gCN. The provider used
-    ''' is the one matching _SQLEdition. Errors are swallowed.
+    ''' Records a log-off for _WindowsLogin through sp_RecordUserLogOff on the open database (_gCN, or
+    ''' _ServerCN on SQL Server). The provider used is the one matching _SQLEdition. Errors are swallowed.
     ''' </summary>
     Private Function DBConnectionChanged() As Boolean
         Dim OK As Boolean = False
@@ -812,7 +813,7 @@ Public Class DatabaseNotFound
                 objParams = New VistaDBStoredProcs.VistadbParams
             ElseIf _SQLEdition = SQLDatabaseType.SQLExpress Then
                 objSP = New SQLStoredProcedures
-                objSP.ConnectionString = _gCN
+                objSP.ConnectionString = _ServerCN
                 objParams = New SQLdbParams
             End If
 

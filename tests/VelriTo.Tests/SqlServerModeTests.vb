@@ -17,10 +17,11 @@ Public Class SqlServerModeTests
     End Sub
 
     ' The chooser lists the databases the user's login may open; the chosen one is taken from 2.2 to 2.20 as it
-    ' opens, its settings are shown and saved in it.
+    ' opens, its settings are shown and saved in it. Another chosen behind the Open DB button opens, and the user's
+    ' log-off is recorded in the first.
     <Fact>
     Public Sub ChooserOpensAServerDatabaseUpgradedWithItsSettings()
-        Dim db As String = server.NewDocumentDatabase(), other As String = server.NewDocumentDatabase(False)
+        Dim db As String = server.NewDocumentDatabase(), other As String = server.NewDocumentDatabase(False), second As String = server.NewDocumentDatabase()
         Dim listed As String() = server.RunProgram(db, Sub(f)
                                                             Assert.Equal("2.20|True|500|W|False", server.Rows(db, "SELECT DBVersion, VersionControl, MaxFileSize, MaxFileSizeSetting, WarnOnParseFailure FROM DatabaseInfo"))
                                                             Assert.Equal("Version Control: On", f.lblVersionControl.Text)
@@ -33,6 +34,12 @@ Public Class SqlServerModeTests
                                                             f.chkWarnOnParsingFailure.Checked = True
                                                             f.btnSaveExitMaxFileSize.PerformClick()
                                                             Assert.Equal("20|P|True|12", server.Rows(db, "SELECT MaxFileSize, MaxFileSizeSetting, WarnOnParseFailure, MaxPDFSize FROM DatabaseInfo"))
+                                                            f.btnOpenDatabase.PerformClick()
+                                                            Dim chooser As DatabaseNotFound = CType(Member(f, "fDatabaseNotFound"), DatabaseNotFound)
+                                                            chooser.lbSQLDatabases.SelectedIndex = chooser.lbSQLDatabases.Items.Cast(Of Draterio.Windows.Forms.v1.EntryLib.ELListBoxItem)().ToList().FindIndex(Function(i) CStr(i.Value) = second)
+                                                            chooser.btnClose.PerformClick()
+                                                            Assert.Equal("SQL Server: " & second & " | ", f.lblDatabaseLocation.Text)
+                                                            Assert.Equal(Security.Principal.WindowsIdentity.GetCurrent().Name.Split("\"c).Last() & "|True", server.Rows(db, "SELECT windows_login, logged_off FROM UserAccessLog"))
                                                         End Sub)
         Assert.Contains(db, listed)
         Assert.DoesNotContain(other, listed)
