@@ -39,7 +39,7 @@ Public Class SqlServerModeTests
                                                             chooser.lbSQLDatabases.SelectedIndex = chooser.lbSQLDatabases.Items.Cast(Of Draterio.Windows.Forms.v1.EntryLib.ELListBoxItem)().ToList().FindIndex(Function(i) CStr(i.Value) = second)
                                                             chooser.btnClose.PerformClick()
                                                             Assert.Equal("SQL Server: " & second & " | ", f.lblDatabaseLocation.Text)
-                                                            Assert.Equal(Security.Principal.WindowsIdentity.GetCurrent().Name.Split("\"c).Last() & "|True", server.Rows(db, "SELECT windows_login, logged_off FROM UserAccessLog"))
+                                                            Assert.Equal(SqlServerStandIn.Login & "|True", server.Rows(db, "SELECT windows_login, logged_off FROM UserAccessLog"))
                                                         End Sub)
         Assert.Contains(db, listed)
         Assert.DoesNotContain(other, listed)

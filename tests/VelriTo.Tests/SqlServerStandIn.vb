@@ -15,7 +15,7 @@ Public NotInheritable Class SqlServerStandIn
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "SqlServer" & Guid.NewGuid().ToString("N"))
     Private ReadOnly console As New DatabaseManagementConsole.Form1
     Private ReadOnly port As Integer
-    Private Shared ReadOnly Login As String = System.Security.Principal.WindowsIdentity.GetCurrent().Name.Split("\"c).Last()
+    Friend Shared ReadOnly Login As String = System.Security.Principal.WindowsIdentity.GetCurrent().Name.Split("\"c).Last()
 
     Public Sub New()
         Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
