@@ -17,16 +17,18 @@ Public Class SqlServerModeTests
     End Sub
 
     ' The chooser lists the databases the user's login may open; the chosen one is taken from 2.2 to 2.20 as it
-    ' opens, its settings are shown and saved in it. Another chosen behind the Open DB button opens, and the user's
+    ' opens, its settings and backup location are read, and its settings are saved in it. Another chosen behind the Open DB button opens, and the user's
     ' log-off is recorded in the first.
     <Fact>
     Public Sub ChooserOpensAServerDatabaseUpgradedWithItsSettings()
         Dim db As String = server.NewDocumentDatabase(), other As String = server.NewDocumentDatabase(False), second As String = server.NewDocumentDatabase()
+        server.Exec(db, "UPDATE DatabaseInfo SET BackupLocation = @p0", "/backups")
         Dim listed As String() = server.RunProgram(db, Sub(f)
                                                             Assert.Equal("2.20|True|500|W|False", server.Rows(db, "SELECT DBVersion, VersionControl, MaxFileSize, MaxFileSizeSetting, WarnOnParseFailure FROM DatabaseInfo"))
                                                             Assert.Equal("Version Control: On", f.lblVersionControl.Text)
                                                             Assert.True(f.rbWarnMaxFileSize.Checked)
                                                             Assert.Equal(500, f.TrackBar1.Value)
+                                                            Assert.Equal("/backups", VelriTo.My.MySettings.Default.VistaDBBackupLocation)
                                                             f.SetMaximumFileSizeToolStripMenuItem.PerformClick()
                                                             f.rbPreventMaxFileSize.PerformClick()
                                                             f.TrackBar1.Value = 20
