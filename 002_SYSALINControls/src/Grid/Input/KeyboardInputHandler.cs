@@ -149,7 +149,9 @@ namespace SYSALIN.Controls.Grid.Input
 						if (activeRow is TreeListFilterRow && this.treeListView.ShowFilterRow)
 						{
 							TreeListRow firstRow = this.treeListView.GetFirstVisibleRow();
-							DoUpDownSelection(firstRow, false);
+							// A filter that matches no row leaves none to go to.
+							if (firstRow != null)
+								DoUpDownSelection(firstRow, false);
 							this.treeListView.Invalidate();
 						}
 						return true;
