@@ -314,6 +314,8 @@ Partial Public Class MainForm
         If _traceIt Then Tracer(Nothing)
 
         Try
+            ' Under Mono a click on a row (the drag that MouseDown starts ends at once) enters with no data: nothing to drop.
+            If e.Data Is Nothing Then Exit Sub
 
             ' File lists are tested first, so a drag carrying several formats is handled as files.
             ' Plain text is also marked as Files.

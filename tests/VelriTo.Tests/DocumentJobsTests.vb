@@ -230,4 +230,32 @@ Public Class DocumentJobsTests
                    End Sub)
     End Sub
 
+    ' A click on a row of the file grid (the window messages of a mouse press and release, with the
+    ' pointer on the row) makes it the current row and shows its file in the detail pane, with no
+    ' error box.
+    <Fact>
+    Public Sub AClickOnAGridRowSelectsItsFile()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha", "b.txt", "beta")
+        RunProgram(Sub(f)
+                       DropOnNode(f, Node(f, "~ Unfiled Documents"), FileDrop(Directory.GetFiles(sDir)))
+                       ClickNode(f, Node(f, "~ Unfiled Documents"))
+                       Dim i As Integer = RowOf(f.GridFiles, "b")
+                       Dim r As Rectangle = f.GridFiles.GetCellDisplayRectangle(3, i, False)
+                       Dim pt As New Point(r.X + r.Width \ 2, r.Y + r.Height \ 2)
+                       Cursor.Position = f.GridFiles.PointToScreen(pt)
+                       f.GridFiles.Focus()
+                       Application.DoEvents()
+                       Dim msg As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg")
+                       Dim post As Reflection.MethodInfo = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethod("PostMessage", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic, Nothing, {GetType(IntPtr), msg, GetType(IntPtr), GetType(IntPtr)}, Nothing)
+                       Messages.Clear()
+                       For Each m As Integer In {&H201, &H202}
+                           post.Invoke(Nothing, {f.GridFiles.Handle, [Enum].ToObject(msg, m), New IntPtr(If(m = &H201, 1, 0)), New IntPtr(pt.Y << 16 Or pt.X)})
+                       Next
+                       Application.DoEvents()
+                       Assert.Empty(Messages)
+                       Assert.Equal(i, f.GridFiles.CurrentRow.Index)
+                       Assert.Equal("b.txt", f.txtTitle.Text)
+                   End Sub)
+    End Sub
+
 End Class
