@@ -37,11 +37,13 @@ Public Class TreeViewImageSelection
                 Me.ListView1.View = View.LargeIcon
                 Me.ListView1.LargeImageList = oImageList
                 Dim iImage As Integer
+                Me.ListView1.BeginUpdate()
                 For iImage = 0 To oImageList.Images.Count - 1
                     ' Items are added in image-list order, so an item's index equals its image
                     ' index (item 3 shows image 3) and ImageKey can be used directly.
                     Dim oLV As ListViewItem = Me.ListView1.Items.Add(iImage.ToString, iImage)
                 Next iImage
+                Me.ListView1.EndUpdate()
             End If
         End If
 
