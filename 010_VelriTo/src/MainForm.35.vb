@@ -245,6 +245,8 @@ Partial Public Class MainForm
         ' Load response stream into reader
         Dim sr As StreamReader = New StreamReader(respStream, System.Text.Encoding.ASCII)
         Dim sResponse As String = sr.ReadToEnd()
+        sr.Close()
+        resp.Close()
         _websiteversion = sResponse
         Try
             Try
@@ -314,6 +316,8 @@ Partial Public Class MainForm
             ' Load response stream into reader
             Dim sr As StreamReader = New StreamReader(respStream, System.Text.Encoding.ASCII)
             Dim sResponse As String = sr.ReadToEnd()
+            sr.Close()
+            resp.Close()
             _websiteversion = sResponse
             ' Only a strictly higher website version raises the alert. An equal or lower version
             ' shows nothing.

@@ -79,7 +79,7 @@ Public Class EmailWebScanHelpTests
         End Using
     End Function
 
-    ''' <summary>Serves the page on 127.0.0.1 until the test ends; returns its address.</summary>
+    ''' <summary>Serves the page on 127.0.0.1 until the test ends, with its length as a web server serves a file; returns its address.</summary>
     Private Shared Function Serve(ByVal html As String) As String
         Dim port As Integer = New Random().Next(20000, 60000)
         Dim listener As New Net.HttpListener()
@@ -90,6 +90,7 @@ Public Class EmailWebScanHelpTests
                                               Dim c As Net.HttpListenerContext = listener.GetContext()
                                               Dim b As Byte() = Encoding.UTF8.GetBytes(html)
                                               c.Response.ContentType = "text/html; charset=utf-8"
+                                              c.Response.ContentLength64 = b.Length
                                               c.Response.OutputStream.Write(b, 0, b.Length)
                                               c.Response.Close()
                                           End While
@@ -247,6 +248,20 @@ Public Class EmailWebScanHelpTests
                        Assert.Throws(Of ComponentModel.Win32Exception)(AddressOf f.HelpToolStripMenuItem.PerformClick)
                    End Sub)
         Assert.Equal({"VersionInfo: Version Information", "Updates: A newer version than the one you currently have is available."}, shown)
+    End Sub
+
+    ' Check for Updates runs again and again in one session: three checks in a row against the
+    ' same version file each give the up-to-date notice.
+    <Fact>
+    Public Sub UpdatesAreCheckedThreeTimesInARow()
+        sVersion = Serve(_gVersion)
+        RunProgram(Sub(f)
+                       For n As Integer = 1 To 3
+                           f.NlAlert1.Items(1).DescriptionText = ""
+                           f.CheckForUpdatesToolStripMenuItem.PerformClick()
+                           Assert.Equal("Your version is the most recent version.", f.NlAlert1.Items(1).DescriptionText)
+                       Next
+                   End Sub)
     End Sub
 
     ' Exit asks first; answered Yes, it removes the database's temp folder and the program ends.
