@@ -330,11 +330,9 @@ Public Class DatabaseNotFound
                     ofd = New OpenFileDialog
                     sConnection = My.Settings.ConnectionString
                     sCN = ""
-                    If sConnection.Length > 0 Then
-                        ' The file name is preset to the filter pattern. If it is still that
-                        ' pattern after the dialog, no file was chosen and nothing is opened.
-                        ofd.FileName = "*.vdb4;*.enc"
-                    End If
+                    ' The file name is preset to the filter pattern. If it is still that
+                    ' pattern after the dialog, no file was chosen and nothing is opened.
+                    ofd.FileName = "*.vdb4;*.enc"
 
                     If sConnection.Length > 0 Then
                         ofd.FileName = "*.vdb4;*.enc"
