@@ -54,6 +54,7 @@ namespace SYSALIN.Controls.Grid.Buttons {
     /// </summary>
     protected override void SetColors() {
       switch( this.renderType ) {
+        case Common.EnRenderType.Office2007:
         case Common.EnRenderType.Office2003:
           this.borderColor = Color.FromArgb(120, 148, 186);
           this.borderColorHover = Color.FromArgb(251, 192, 92);
