@@ -107,10 +107,10 @@ Public Class EmailProperties
                 cellName.Value = sName
                 Try
                     If dr("canRead") Then
-                        READ.Value = 1
+                        READ.Value = True
                     End If
                     If dr("canDelete") Then
-                        DELETE.Value = 1
+                        DELETE.Value = True
                     End If
                 Catch ex As Exception
 

@@ -116,13 +116,13 @@ Partial Public Class FileProperties
 
                 Try
                     If r("canRead") Then
-                        canReadCell.Value = 1
+                        canReadCell.Value = True
                     End If
                     If r("canDelete") Then
-                        canDeleteCell.Value = 1
+                        canDeleteCell.Value = True
                     End If
                     If r("canCheckInOut") Then
-                        canCheckInOutCell.Value = 1
+                        canCheckInOutCell.Value = True
                     End If
 
                 Catch ex As Exception

@@ -422,19 +422,19 @@ Partial Public Class FolderProperties
                 ' unchecked.
                 Try
                     If dr7.Item("canRead") Then
-                        dCB1.Value = 1
+                        dCB1.Value = True
                     End If
                     If dr7.Item("canEdit") Then
-                        dCB2.Value = 1
+                        dCB2.Value = True
                     End If
                     If dr7.Item("canDelete") Then
-                        dCB3.Value = 1
+                        dCB3.Value = True
                     End If
                     If dr7.Item("canAddSubFolders") Then
-                        dCB4.Value = 1
+                        dCB4.Value = True
                     End If
                     If dr7.Item("canAddFiles") Then
-                        dCB5.Value = 1
+                        dCB5.Value = True
                     End If
 
                 Catch ex As Exception

@@ -22,6 +22,7 @@ Partial Class MainForm
     Friend WithEvents PropertiesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator23 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents GridFiles_Properties As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ChangeOwnershipToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents lblLoginName As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ToolStripSeparator25 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents GridFiles_CheckOutSelected As System.Windows.Forms.ToolStripMenuItem

@@ -252,7 +252,7 @@ Partial Public Class MainForm
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     ''' 
-    Private Sub ChangeOwnershipToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ChangeOwnershipToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChangeOwnershipToolStripMenuItem.Click
         ' With no selected row nothing opens; the dialog receives the grid itself rather than
         ' a copy of its rows.
         If GridFiles.SelectedRows.Count > 0 Then

@@ -95,6 +95,7 @@ Partial Public Class MainForm
     Private Sub SetMenuOptionsForPersonalEdition()
         GridFiles_CheckOutSelected.Visible = False
         GridFiles_UndoCheckOut.Visible = False
+        ChangeOwnershipToolStripMenuItem.Visible = False
     End Sub
 
     ''' <summary>SQL Server, Professional: no check-out (as LoadDatabase sets it), properties.</summary>
@@ -106,7 +107,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' SQL Server, Enterprise: the file's owner, or a user with check-in/out rights, may check out
     ''' a file nobody holds; only the user holding it may undo that. Delete needs ownership or
-    ''' delete rights.
+    ''' delete rights; only the owner passes the file to another user.
     ''' </summary>
     Private Sub SetMenuOptionsForEnterpriseEdition(ByVal iPKID As Integer)
         Dim sAddedBy As String = "", sCheckedOutByID As String = "", sCanCheckInOut As String = "", sCanDelete As String = ""
@@ -133,6 +134,7 @@ Partial Public Class MainForm
         GridFiles_CheckOutSelected.Enabled = sCheckedOutByID = "" And (bOwner Or sCanCheckInOut = "True")
         GridFiles_UndoCheckOut.Enabled = sCheckedOutByID = CStr(_UserID)
         GridFiles_DeleteSelected.Enabled = bOwner Or sCanDelete = "True"
+        ChangeOwnershipToolStripMenuItem.Visible = bOwner
     End Sub
 #End Region
 

@@ -54,6 +54,7 @@ Partial Public Class MainForm
         Me.GridFiles_UndoCheckOut = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolStripSeparator25 = New System.Windows.Forms.ToolStripSeparator
         Me.GridFiles_Properties = New System.Windows.Forms.ToolStripMenuItem
+        Me.ChangeOwnershipToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.EmailContextMenuStrip = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.GridEmail_OpenSelected = New System.Windows.Forms.ToolStripMenuItem
         Me.ExportSelectedToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
@@ -669,7 +670,7 @@ Partial Public Class MainForm
         '
         'GridContextMenuStrip
         '
-        Me.GridContextMenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.GridFiles_OpenSelected, Me.GridFiles_ExportSelected, Me.ToolStripSeparator4, Me.GridFiles_SelectAll, Me.ToolStripSeparator9, Me.GridFiles_DeleteSelected, Me.ToolStripSeparator22, Me.GridFiles_ImportNewVersion, Me.ToolStripSeparator23, Me.GridFiles_CheckOutSelected, Me.GridFiles_UndoCheckOut, Me.ToolStripSeparator25, Me.GridFiles_Properties})
+        Me.GridContextMenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.GridFiles_OpenSelected, Me.GridFiles_ExportSelected, Me.ToolStripSeparator4, Me.GridFiles_SelectAll, Me.ToolStripSeparator9, Me.GridFiles_DeleteSelected, Me.ToolStripSeparator22, Me.GridFiles_ImportNewVersion, Me.ToolStripSeparator23, Me.GridFiles_CheckOutSelected, Me.GridFiles_UndoCheckOut, Me.ToolStripSeparator25, Me.GridFiles_Properties, Me.ChangeOwnershipToolStripMenuItem})
         Me.GridContextMenuStrip.Name = "GridContextMenuStrip"
         Me.GridContextMenuStrip.Size = New System.Drawing.Size(227, 226)
         '
@@ -754,6 +755,13 @@ Partial Public Class MainForm
         Me.GridFiles_Properties.Size = New System.Drawing.Size(226, 24)
         Me.GridFiles_Properties.Text = "&Properties"
         Me.GridFiles_Properties.Visible = False
+        '
+        'ChangeOwnershipToolStripMenuItem
+        '
+        Me.ChangeOwnershipToolStripMenuItem.Name = "ChangeOwnershipToolStripMenuItem"
+        Me.ChangeOwnershipToolStripMenuItem.Size = New System.Drawing.Size(226, 24)
+        Me.ChangeOwnershipToolStripMenuItem.Text = "Change &Ownership"
+        Me.ChangeOwnershipToolStripMenuItem.Visible = False
         '
         'EmailContextMenuStrip
         '

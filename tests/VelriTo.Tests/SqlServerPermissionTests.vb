@@ -1,0 +1,192 @@
+Imports VelriTo
+Imports Xunit
+
+''' <summary>The Enterprise jobs on a SQL Server database as two users of MDDConnections see them: Ann (id 1, the
+''' stand-in's user) and Bob (id 2). The program takes its user from the Windows login, so each run gives that login to
+''' the user it plays.</summary>
+Public Class SqlServerPermissionTests
+    Implements IClassFixture(Of SqlServerStandIn)
+
+    Private ReadOnly server As SqlServerStandIn
+
+    Public Sub New(ByVal server As SqlServerStandIn)
+        Me.server = server
+        server.Exec("MDDConnections", "INSERT INTO users (windows_login, first_name, last_name, isAdministrator) SELECT 'bob', 'Bob', 'Ray', 0 WHERE NOT EXISTS (SELECT id FROM users WHERE id = 2)")
+    End Sub
+
+    ''' <summary>A new document database that both users may open.</summary>
+    Private Function NewDatabase() As String
+        Dim db As String = server.NewDocumentDatabase()
+        server.Exec("MDDConnections", "INSERT INTO UsersToConnections (windows_login, user_id, connection_id) SELECT 'bob', 2, id FROM Connections WHERE Connection_Name = @p0", db)
+        Return db
+    End Function
+
+    ''' <summary>Runs the program on db as user 1 (Ann) or 2 (Bob): that user's rows in MDDConnections hold the login.</summary>
+    Private Sub RunAs(ByVal id As Integer, ByVal db As String, ByVal job As Action(Of MainForm))
+        server.Exec("MDDConnections", "UPDATE users SET windows_login = CASE WHEN id = @p0 THEN @p1 ELSE 'user' + CONVERT(varchar(9), id) END", id, SqlServerStandIn.Login)
+        server.Exec("MDDConnections", "UPDATE UsersToConnections SET windows_login = (SELECT windows_login FROM users WHERE users.id = UsersToConnections.user_id)")
+        bIsAdministrator = False
+        server.RunProgram(db, job)
+    End Sub
+
+    Private Shared Function Names(ByVal grid As DataGridView) As String
+        Return String.Join(",", From r In grid.Rows.Cast(Of DataGridViewRow)() Select CStr(r.Cells(3).Value))
+    End Function
+
+    ''' <summary>Ticks the other user (Bob) in an Add User list and saves.</summary>
+    Private Shared Sub AddBob(ByVal form As Object)
+        Member(form, "lbUsers").Items(0).CheckState = CheckState.Checked
+        CType(Member(form, "btnSave"), Draterio.Windows.Forms.v1.EntryLib.ELButton).PerformClick()
+    End Sub
+
+    ' Folder properties: Ann gives Bob two folders, changes his rights on one and takes the other away; Bob's tree shows
+    ' the one he keeps.
+    <Fact>
+    Public Sub FolderRightsAreGivenChangedAndTakenAndTheTreeFollows()
+        Dim db As String = NewDatabase()
+        Dim sShared As String = NewFolder("Shared", "s.txt", "s"), sOther As String = NewFolder("Other", "o.txt", "o"), sOwn As String = NewFolder("Own", "w.txt", "w")
+        RunAs(1, db, Sub(f)
+                         For Each sDir As String In {sShared, sOther, sOwn}
+                             DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                         Next
+                         For Each folder As String In {"Shared", "Other"}
+                             ClickNode(f, Node(f, folder))
+                             f.PropertiesToolStripMenuItem.PerformClick()
+                             Dim props As FolderProperties = CType(Member(f, "fFolderProperties"), FolderProperties)
+                             props.btnAddUsers.PerformClick()
+                             AddBob(Member(props, "fFolderPropertiesAddEditUsers"))
+                             Assert.Equal("Ray, Bob", props.dgvUsers.Rows(0).Cells(1).Value)
+                             Assert.Equal(True, props.dgvUsers.Rows(0).Cells(2).FormattedValue)
+                             If folder = "Shared" Then
+                                 props.dgvUsers.Rows(0).Cells(3).Value = True
+                                 props.btnSavePermissions.PerformClick()
+                             Else
+                                 props.btnDeleteUser.PerformClick()
+                                 Assert.Equal(0, props.dgvUsers.Rows.Count)
+                             End If
+                             props.btnClose2.PerformClick()
+                         Next
+                         Assert.Equal("Shared|2|True|True|False", server.Rows(db, "SELECT c.node_text, a.userid, a.canRead, a.canEdit, a.canDelete FROM Category_Access a JOIN Categories c ON c.id = a.categoryid"))
+                     End Sub)
+        RunAs(2, db, Sub(f) Assert.Equal("Shared", String.Join(",", From n As TreeNode In Tree(f).Nodes Select n.Text)))
+    End Sub
+
+    ' File and e-mail properties: Ann gives Bob two files and an e-mail, changes his rights on one file and the e-mail
+    ' and takes the other file away; Bob's grids of the folder show what he keeps.
+    <Fact>
+    Public Sub FileAndEmailRightsAreGivenChangedAndTakenAndTheGridsFollow()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha", "b.txt", "beta")
+        RunAs(1, db, Sub(f)
+                         DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                         ClickNode(f, Node(f, "Docs"))
+                         EmailWebScanHelpTests.DropOnEmailGrid(f, {"Note.msg"}, {EmailWebScanHelpTests.MakeMsg("Note")})
+                         For i As Integer = 0 To 1
+                             SelectRow(f.GridFiles, i)
+                             f.GridFiles_Properties.PerformClick()
+                             Dim props As FileProperties = CType(Member(f, "fFileProperties"), FileProperties)
+                             props.btnAddUsers.PerformClick()
+                             AddBob(Member(props, "fFilePropertiesAddEditUser"))
+                             Assert.Equal(True, props.dgvUsers.Rows(0).Cells(2).FormattedValue)
+                             If i = 0 Then
+                                 props.dgvUsers.Rows(0).Cells(4).Value = True
+                                 props.btnSavePermissions.PerformClick()
+                                 props.btnClose.PerformClick()
+                             Else
+                                 props.btnDeleteUser.PerformClick()
+                             End If
+                         Next
+                         f.GridEmail.Rows(0).Selected = True
+                         f.EmailPropertiesAccessToolStripMenuItem.PerformClick()
+                         Dim mail As EmailProperties = CType(Member(f, "fEmailProperties"), EmailProperties)
+                         mail.btnAddUsers.PerformClick()
+                         AddBob(Member(mail, "fEmailPropertiesAddEditUser"))
+                         Assert.Equal(True, mail.dgvUsers.Rows(0).Cells(2).FormattedValue)
+                         mail.dgvUsers.Rows(0).Cells(3).Value = True
+                         mail.btnSavePermissions.PerformClick()
+                         mail.btnClose.PerformClick()
+                         Assert.Equal("a|2|True|False|True", server.Rows(db, "SELECT f.file_name, a.UserID, a.canRead, a.canDelete, a.canCheckInOut FROM BinaryFileInfo_Access a JOIN BinaryFileInfo f ON f.id = a.binaryfileinfo_id"))
+                         Assert.Equal("Note|2|True|True", server.Rows(db, "SELECT e.Subject, a.UserID, a.canRead, a.canDelete FROM BinaryEmailInfo_Access a JOIN BinaryEmailInfo e ON e.id = a.BinaryEmailInfo_id"))
+                     End Sub)
+        server.Exec(db, "INSERT INTO Category_Access (categoryid, userid, canRead) VALUES (1, 2, 1)")
+        RunAs(2, db, Sub(f)
+                         ClickNode(f, Node(f, "Docs"))
+                         Assert.Equal("a", Names(f.GridFiles))
+                         Assert.Equal("Note", String.Join(",", From r In f.GridEmail.Rows.Cast(Of DataGridViewRow)() Select CStr(r.Cells(4).Value)))
+                     End Sub)
+    End Sub
+
+    ' Ownership: Ann passes a file to Bob from the file grid's Change Ownership; it leaves her folder's grid and shows in
+    ' Bob's.
+    <Fact>
+    Public Sub FileOwnershipPassesToAnotherUser()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha")
+        RunAs(1, db, Sub(f)
+                         DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                         ClickNode(f, Node(f, "Docs"))
+                         SelectRow(f.GridFiles, 0)
+                         f.ChangeOwnershipToolStripMenuItem.PerformClick()
+                         Dim change As FileOwnershipChange = CType(Member(f, "fFileOwnershipChange"), FileOwnershipChange)
+                         Assert.Equal("Lee, Ann", change.txtCurrentOwnerName.Text)
+                         change.cboUsers.SelectedIndex = 1
+                         change.btnChangeOwnership.PerformClick()
+                         Assert.Equal(0, f.GridFiles.Rows.Count)
+                     End Sub)
+        Assert.Equal("2", server.Rows(db, "SELECT added_by FROM BinaryFileInfo"))
+        server.Exec(db, "INSERT INTO Category_Access (categoryid, userid, canRead) VALUES (1, 2, 1)")
+        RunAs(2, db, Sub(f)
+                         ClickNode(f, Node(f, "Docs"))
+                         Assert.Equal("a", Names(f.GridFiles))
+                     End Sub)
+    End Sub
+
+    ' Check-out: Bob, who may check the file in and out, opens it to edit and it is checked out to him; when his editor
+    ' ends with the file changed, the new version is stored and the file checked in. Checked out to him again, Ann's grid
+    ' shows it so and a new version she drops is refused.
+    <Fact>
+    Public Sub OpeningToEditChecksOutAndTheEditorsEndChecksIn()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha"), out As String = NewFolder("Out")
+        RunAs(1, db, Sub(f) DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5)))
+        server.Exec(db, "INSERT INTO BinaryFileInfo_Access (UserID, binaryfileinfo_id, canRead, canCheckInOut) VALUES (2, 1, 1, 1)")
+        server.Exec(db, "INSERT INTO Category_Access (categoryid, userid, canRead) VALUES (1, 2, 1)")
+        RunAs(2, db, Sub(f)
+                         ClickNode(f, Node(f, "Docs"))
+                         SelectRow(f.GridFiles, 0)
+                         f.GridFiles_OpenSelected.PerformClick()
+                         Assert.Equal("True|2|Ray, Bob|1", server.Rows(db, "SELECT isCheckedOut, CheckedOutByID, CheckedOutBy, DateCheckedOut IS NOT NULL FROM BinaryFileInfo"))
+                         File.WriteAllText(modCommon._tempPath & "a.txt", "alpha two")
+                         Call1(Member(f, "oProcessWaitForExit"), "ProcessExited", New Process, EventArgs.Empty)
+                         Assert.Equal("False||1.1|alpha two", server.Rows(db, "SELECT isCheckedOut, CheckedOutByID, version, contents FROM BinaryFileInfo"))
+                         SelectRow(f.GridFiles, 0)
+                         Using answer As Timer = AnswerFolderDialog(out)
+                             f.GridFiles_CheckOutSelected.PerformClick()
+                         End Using
+                     End Sub)
+        File.WriteAllText(Path.Combine(sDir, "a.txt"), "alpha three")
+        RunAs(1, db, Sub(f)
+                         ClickNode(f, Node(f, "Docs"))
+                         Assert.Equal("Ray, Bob", f.GridFiles.Rows(0).Cells(10).Value)
+                         DropOnNode(f, Node(f, "Docs"), FileDrop(Path.Combine(sDir, "a.txt")))
+                         Assert.Contains(Messages, Function(m) m.StartsWith("File Is Currently Checked-Out: The File: a.txt is currently checked out by Ray, Bob"))
+                     End Sub)
+        Assert.Equal("1.1|alpha two", server.Rows(db, "SELECT version, contents FROM BinaryFileInfo"))
+    End Sub
+
+    ' The access log: each user who leaves the database for another has the log-off recorded in it, with its time.
+    <Fact>
+    Public Sub LeavingTheDatabaseRecordsEachUsersLogOff()
+        Dim db As String = NewDatabase(), other As String = NewDatabase()
+        For Each id As Integer In {1, 2}
+            RunAs(id, db, Sub(f)
+                              f.btnOpenDatabase.PerformClick()
+                              Dim chooser As DatabaseNotFound = CType(Member(f, "fDatabaseNotFound"), DatabaseNotFound)
+                              chooser.lbSQLDatabases.SelectedIndex = chooser.lbSQLDatabases.Items.Cast(Of Draterio.Windows.Forms.v1.EntryLib.ELListBoxItem)().ToList().FindIndex(Function(i) CStr(i.Value) = other)
+                              chooser.btnClose.PerformClick()
+                          End Sub)
+        Next
+        Assert.Equal(SqlServerStandIn.Login & "||True|1;" & SqlServerStandIn.Login & "||True|1", server.Rows(db, "SELECT windows_login, logged_on, logged_off, access_date IS NOT NULL FROM UserAccessLog"))
+    End Sub
+
+End Class
