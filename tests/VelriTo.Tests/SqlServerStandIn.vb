@@ -71,8 +71,8 @@ Public NotInheritable Class SqlServerStandIn
     End Function
 
     ''' <summary>Runs a job in the program started by AppMgr.Main in SQL Server mode: the chooser's SQL Server option
-    ''' lists the databases, the given one is chosen and opened with GO. Returns the names listed. The mode is put back
-    ''' to local afterwards.</summary>
+    ''' lists the databases, the given one is chosen and opened with GO. Returns the names listed. The mode and the server's
+    ''' connections are put back to local afterwards.</summary>
     Friend Function RunProgram(ByVal db As String, ByVal job As Action(Of MainForm)) As String()
         Dim listed As String() = Nothing
         VelriTo.My.MySettings.Default.ConnectionString = ""
@@ -87,6 +87,9 @@ Public NotInheritable Class SqlServerStandIn
             VelriTo.My.MySettings.Default.DBNotFoundOption = "VistaDB"
             _SQLEdition = SQLDatabaseType.VistaDB
             _bUseSQLServer = False
+            modConnectionString._cnSQLServer = ""
+            modConnectionString._cnMaster = ""
+            modConnectionString._ServerCN = ""
         End Try
         Return listed
     End Function
