@@ -259,7 +259,7 @@ Partial Public Class Form1
 
         LICENSE_PARAMETERS = GetLicenseParams()
 
-        ElTab1.TabPages(4).Visible = True
+        ElTab1.TabPages(5).Visible = True
         fLogin = New Login
         fLogin.TopLevel = False
         ElModalBox1.Show(Me, fLogin)
@@ -336,6 +336,16 @@ Partial Public Class Form1
     End Sub
 
     Private Sub fLogin_LoginClicked() Handles fLogin.LoginClicked
+
+        ' A login the server refuses shows its message and stays at Login.
+        Using cn As New SqlClient.SqlConnection("Data Source=" & fLogin.ServerName & ";Initial Catalog=master;User Id=sa;Password=" & fLogin.SAPassword & ";")
+            Try
+                cn.Open()
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical, "Login Failed")
+                Exit Sub
+            End Try
+        End Using
 
         ' The one login feeds the server and password boxes on all four tabs.
         txtServerName.Text = fLogin.ServerName

@@ -249,15 +249,31 @@ Partial Public Class Form1
     End Sub
 
     Private Sub btnCheckAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCheckAll.Click
-
+        For Each itmListItem As ListViewItem In llListView1.Items
+            itmListItem.Checked = True
+        Next
     End Sub
 
     Private Sub btnUnCheckAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUnCheckAll.Click
-
+        For Each itmListItem As ListViewItem In llListView1.Items
+            itmListItem.Checked = False
+        Next
     End Sub
 
+    ''' <summary>
+    ''' Each checked file leaves the database listed as VelriTo deletes a file: sp_d_BinaryFile removes its
+    ''' BinaryFileInfo row, its archived versions and its folder and tag links. The list is read again after.
+    ''' </summary>
     Private Sub btnPurge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPurge.Click
-
+        Dim sp As New SQLStoredProcedures
+        sp.ConnectionString = CStr(llListView1.Tag)
+        sp.StoredProcedureName = "sp_d_BinaryFile"
+        For Each itmListItem As ListViewItem In llListView1.CheckedItems
+            sp.ClearParams()
+            sp.Add(New SQLdbParams With {.ParamName = "@id", .ColumnDataType = SqlDbType.Int, .Direction = ParameterDirection.Input, .ColumnDataValue = CInt(itmListItem.Text)})
+            sp.ExecuteNonQuery()
+        Next
+        lbDBsToPurge_SelectedIndexChanged(sender, e)
     End Sub
 
     Private Sub lbDBsToPurge_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbDBsToPurge.SelectedIndexChanged
@@ -275,6 +291,7 @@ Partial Public Class Form1
         strServer = SQLServer1.DBLookup("Connection_String", "connections", "id=" & Me.lbDBsToPurge.SelectedKey, "", True)
 
         SQLServer1.ConnectionString = strServer
+        llListView1.Tag = strServer
         strSQLCmd = "Select * From BinaryFileInfo Where Deleted = 1"
         ds = SQLServer1.GetDataSet(strSQLCmd)
 
@@ -289,6 +306,7 @@ Partial Public Class Form1
             llListView1.Items.Add(itmListItem)
         Next
         llListView1.EndUpdate()
+        btnPurge.Enabled = llListView1.Items.Count > 0
     End Sub
 
     Private Sub lblAlreadyExists_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblAlreadyExists.Click
