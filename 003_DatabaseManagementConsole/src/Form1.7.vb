@@ -210,6 +210,9 @@ Partial Public Class Form1
             ' detach.
             strSQLCmd = "sp_attach_db '" & Replace(Me.txtDBForBackup.Text, "'", "''") & "', '" & Replace(Me.txtDBLocation.Text, "'", "''") & "','" & Replace(Me.txtLogLocation.Text, "'", "''") & "'"
             SQLServer1.ExecuteNonQuery(strSQLCmd)
+            ' The sessions clearDBUsers ended stay in this program's connection pool, and Mono's SqlClient does not
+            ' open them again: they are let go, so the next query on the database gets a new session.
+            SqlClient.SqlConnection.ClearAllPools()
 
             If Not bCopyFailure Then
                 sMessage = sMessage & "The selected database has been backed up." & vbCrLf & vbCrLf

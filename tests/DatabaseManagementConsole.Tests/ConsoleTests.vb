@@ -20,7 +20,7 @@ Public Class ConsoleTests
         Return Date.Today.AddDays(-days).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
     End Function
 
-    Private Shared Function RunUntil(ByVal done As Func(Of Boolean)) As Boolean
+    Friend Shared Function RunUntil(ByVal done As Func(Of Boolean)) As Boolean
         Dim sw As Stopwatch = Stopwatch.StartNew()
         While Not done()
             If sw.ElapsedMilliseconds > 30000 Then Return False
@@ -35,16 +35,25 @@ Public Class ConsoleTests
     End Function
 
     ''' <summary>The form Form1's modal box shows now, or Nothing.</summary>
-    Private Shared Function Showing(ByVal f As Form1) As Form
+    Friend Shared Function Showing(ByVal f As Form1) As Form
         Return (From box In f.Controls.Cast(Of Control)() From c In box.Controls.OfType(Of Form)() Where c.Visible Select c).FirstOrDefault()
     End Function
 
-    ''' <summary>Plays the user at start: clicks the splash, answers message boxes (keeping their text), presses a key form button.</summary>
-    Private Shared Function PlayUser(ByVal f As Form1, ByVal messages As List(Of String), ByVal onKeyForm As Action(Of LicenseKeyForm)) As Timer
+    ''' <summary>The folder the repository's parts are in.</summary>
+    Friend Shared Function Root() As String
+        Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While Not Directory.Exists(Path.Combine(dir.FullName, "010_VelriTo"))
+            dir = dir.Parent
+        End While
+        Return dir.FullName
+    End Function
+
+    ''' <summary>Plays the user at start: clicks the splash, answers message boxes (keeping "title: text"), presses a key form button.</summary>
+    Friend Shared Function PlayUser(ByVal f As Form1, ByVal messages As List(Of String), ByVal onKeyForm As Action(Of LicenseKeyForm)) As Timer
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each m As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
-                                   messages.Add(m.Text)
+                                   messages.Add(m.Text & ": " & CStr(m.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(m)))
                                    m.AcceptButton.PerformClick()
                                Next
                                ' Clicks come after the tick, so a message box they open is answered by the next one.
@@ -108,7 +117,7 @@ Public Class ConsoleTests
         Finally
             FirstUse(saved)
         End Try
-        Assert.Equal({"Trial Period Ended"}, messages)
+        Assert.StartsWith("Trial Period Ended: ", Assert.Single(messages))
         Assert.True(sawKeyForm)
         Assert.False(sawLogin)
     End Sub
@@ -123,30 +132,6 @@ Public Class ConsoleTests
             Application.DoEvents()
             Dim button As Rectangle = login.RectangleToClient(login.btnLogin.Parent.RectangleToScreen(login.btnLogin.Bounds))
             Assert.True(login.ClientRectangle.Contains(button), button.ToString() & " is outside " & login.ClientRectangle.ToString())
-        End Using
-    End Sub
-
-    ' The connection string the console encrypts for SQL.cn is read back by 010 with the key
-    ' 010's DatabaseNotFound decrypts it with.
-    <Fact>
-    Public Sub SqlCnWrittenByTheConsoleIsReadBy010()
-        Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While Not Directory.Exists(Path.Combine(dir.FullName, "010_VelriTo"))
-            dir = dir.Parent
-        End While
-        Dim source As String = File.ReadAllText(Path.Combine(dir.FullName, "010_VelriTo", "src", "DatabaseNotFound.vb"))
-        Dim key010 As String = Regex.Match(source, "New Simple3Des\(""([^""]*)""\)").Groups(1).Value
-        Using f As New Form1, closer As New Timer With {.Interval = 200}
-            AddHandler closer.Tick, Sub()
-                                        For Each d As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot f).ToList()
-                                            d.Close()
-                                        Next
-                                    End Sub
-            closer.Start()
-            f.btnEncrypt.Enabled = True ' as a successful connection test leaves it
-            f.TextBox1.Text = "Data Source=localhost;Initial Catalog=MDDConnections;User Id=sa;Password=p'w;"
-            f.btnEncrypt.PerformClick()
-            Assert.Equal(f.TextBox1.Text, New VelriTo.Simple3Des(key010).DecryptData(f.TextBox2.Text))
         End Using
     End Sub
 
