@@ -104,6 +104,7 @@ Public Class JobTests
         sql = server
     End Sub
 
+    ' A wrong sa password: the server's refusal is shown and the console stays at Login.
     <Fact>
     Public Sub RefusedLoginShowsTheServersMessageAndStaysAtLogin()
         Using u As New User(sql.Server, "wrong")
