@@ -272,10 +272,10 @@ Public Class EmailProperties
 
         For n As Integer = 0 To oGrid.SelectedRows.Count - 1
             If chkPublic.Checked = False Then
-                strSQL = "Update BinaryEMailInfo SET Added_By = " & cboUsers.SelectedKey.ToString & " Where id = " & oGrid.SelectedRows(n).Cells(0).Value
+                strSQL = "Update BinaryEMailInfo SET Added_By = " & cboUsers.SelectedKey.ToString & " Where id = " & oGrid.SelectedRows(n).Cells(1).Value
                 oData.ExecuteNonQuery(strSQL)
             Else
-                strSQL = "Update BinaryEMailInfo SET Added_By = NULL Where id = " & oGrid.SelectedRows(n).Cells(0).Value
+                strSQL = "Update BinaryEMailInfo SET Added_By = NULL Where id = " & oGrid.SelectedRows(n).Cells(1).Value
                 oData.ExecuteNonQuery(strSQL)
             End If
             ElProgress1.Value += 1

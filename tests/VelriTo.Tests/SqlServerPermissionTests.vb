@@ -117,14 +117,20 @@ Public Class SqlServerPermissionTests
     End Sub
 
     ' Ownership: Ann passes a file to Bob from the file grid's Change Ownership; it leaves her folder's grid and shows in
-    ' Bob's.
+    ' Bob's. She passes an e-mail to him from its Properties.
     <Fact>
-    Public Sub FileOwnershipPassesToAnotherUser()
+    Public Sub FileAndEmailOwnershipPassToAnotherUser()
         Dim db As String = NewDatabase()
         Dim sDir As String = NewFolder("Docs", "a.txt", "alpha")
         RunAs(1, db, Sub(f)
                          DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
                          ClickNode(f, Node(f, "Docs"))
+                         EmailWebScanHelpTests.DropOnEmailGrid(f, {"Note.msg"}, {EmailWebScanHelpTests.MakeMsg("Note")})
+                         f.GridEmail.Rows(0).Selected = True
+                         f.EmailPropertiesAccessToolStripMenuItem.PerformClick()
+                         Dim mail As EmailProperties = CType(Member(f, "fEmailProperties"), EmailProperties)
+                         mail.cboUsers.SelectedIndex = 1
+                         mail.btnChangeOwnership.PerformClick()
                          SelectRow(f.GridFiles, 0)
                          f.ChangeOwnershipToolStripMenuItem.PerformClick()
                          Dim change As FileOwnershipChange = CType(Member(f, "fFileOwnershipChange"), FileOwnershipChange)
@@ -134,6 +140,7 @@ Public Class SqlServerPermissionTests
                          Assert.Equal(0, f.GridFiles.Rows.Count)
                      End Sub)
         Assert.Equal("2", server.Rows(db, "SELECT added_by FROM BinaryFileInfo"))
+        Assert.Equal("2", server.Rows(db, "SELECT added_by FROM BinaryEmailInfo"))
         server.Exec(db, "INSERT INTO Category_Access (categoryid, userid, canRead) VALUES (1, 2, 1)")
         RunAs(2, db, Sub(f)
                          ClickNode(f, Node(f, "Docs"))
