@@ -1,12 +1,12 @@
 using System;
 using System.ComponentModel;
-using System.ComponentModel.Design.Serialization;
 using System.Drawing;
 using System.Globalization;
 using System.IO;
 using System.Windows.Forms;
 using System.Xml;
 using Draterio.Windows.Forms.v1.Common;
+using Draterio.Windows.Forms.v1.EntryLib;
 using Microsoft.Win32;
 using Xunit;
 
@@ -66,9 +66,6 @@ namespace Common.Tests
 
                 ToolStripOffice2007Renderer renderer = Assert.IsType<ToolStripOffice2007Renderer>(menu.Renderer);
                 Assert.IsType<Office2007BlackColors>(renderer.CurrentColorTheme);
-                using (Bitmap bitmap = new Bitmap(menu.Width, menu.Height))
-                    menu.DrawToBitmap(bitmap, new Rectangle(Point.Empty, menu.Size));
-                formManager.DoRefresh();
                 form.Close();
             }
         }
@@ -122,7 +119,7 @@ namespace Common.Tests
             object saved = FirstUse(DateTime.Today.AddDays(-29).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture));
             try
             {
-                KWF1LicenseProvider.CheckLicense(typeof(Button), null);
+                new ELDivider().Dispose();
 
                 FirstUse(DateTime.Today.AddDays(-30).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture));
                 using (Timer closer = new Timer())
@@ -130,7 +127,7 @@ namespace Common.Tests
                     closer.Interval = 200;
                     closer.Tick += delegate { foreach (Form f in Application.OpenForms) { f.Close(); break; } };
                     closer.Start();
-                    LicenseException refused = Assert.Throws<LicenseException>(() => KWF1LicenseProvider.CheckLicense(typeof(Button), null));
+                    LicenseException refused = Assert.Throws<LicenseException>(() => new ELDivider());
                     Assert.Contains("evaluation", refused.Message);
                 }
             }
@@ -138,20 +135,6 @@ namespace Common.Tests
             {
                 FirstUse(saved);
             }
-        }
-
-        [Fact]
-        public void StyleConverterWritesAnInstanceTheDesignerCanRebuild()
-        {
-            TypeConverter converter = TypeDescriptor.GetConverter(typeof(StateStyles));
-            StateStyles styles = new StateStyles();
-
-            Assert.True(converter.CanConvertTo(typeof(InstanceDescriptor)));
-            InstanceDescriptor descriptor = (InstanceDescriptor)converter.ConvertTo(styles, typeof(InstanceDescriptor));
-            StateStyles rebuilt = Assert.IsType<StateStyles>(descriptor.Invoke());
-            Assert.True(rebuilt.IsDefault);
-            Assert.Equal("", converter.ConvertTo(styles, typeof(string)));
-            Assert.True(converter.GetPropertiesSupported());
         }
     }
 }

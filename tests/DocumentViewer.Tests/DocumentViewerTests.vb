@@ -14,6 +14,7 @@ Public Class DocumentViewerTests
 
     Private Shared Function Png() As Byte()
         Using bmp As New Bitmap(4, 3), ms As New MemoryStream()
+            Graphics.FromImage(bmp).Clear(Color.Magenta)
             bmp.Save(ms, Imaging.ImageFormat.Png)
             Return ms.ToArray()
         End Using
@@ -25,16 +26,35 @@ Public Class DocumentViewerTests
         End Get
     End Property
 
+    ' The pixels of the screen that have the colour given.
+    Private Shared Function PixelsOnScreen(ByVal colour As Color) As Integer
+        Dim bounds = Screen.PrimaryScreen.Bounds
+        Using shot As New Bitmap(bounds.Width, bounds.Height)
+            Graphics.FromImage(shot).CopyFromScreen(bounds.Location, Point.Empty, bounds.Size)
+            Dim data = shot.LockBits(New Rectangle(Point.Empty, bounds.Size), Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format32bppArgb)
+            Dim pixels(bounds.Width * bounds.Height - 1) As Integer
+            Runtime.InteropServices.Marshal.Copy(data.Scan0, pixels, 0, pixels.Length)
+            shot.UnlockBits(data)
+            Return pixels.Count(Function(p) p = colour.ToArgb())
+        End Using
+    End Function
+
     ' Started as 010 starts it, with the quoted path of its text launcher (a backslash before the name, as 010
-    ' joins its temporary folder), the viewer loads the picture and stays open: a failed load would end it.
+    ' joins its temporary folder), the viewer shows the picture on the screen at its own size.
     <Fact>
-    Public Sub StartedAs010StartsItOpens()
+    Public Sub StartedAs010StartsItShowsThePicture()
         MakeFile("my pic.png", Png())
         Dim p = Process.Start(ViewerExe, """" & Folder & "\my pic.png""")
         Try
-            Assert.False(p.WaitForExit(5000))
+            Dim shown = 0
+            For i = 1 To 100
+                Threading.Thread.Sleep(200)
+                shown = PixelsOnScreen(Color.Magenta)
+                If shown > 0 OrElse p.HasExited Then Exit For
+            Next
+            Assert.Equal(4 * 3, shown)
         Finally
-            p.Kill()
+            If Not p.HasExited Then p.Kill()
         End Try
     End Sub
 

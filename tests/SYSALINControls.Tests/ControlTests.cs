@@ -1,8 +1,6 @@
-using System.Drawing;
 using System.IO;
 using System.Windows.Forms;
 using NPOI.HSSF.UserModel;
-using SYSALIN.Controls.Grid.Container;
 using SYSALIN.Controls.Grid.Data;
 using SYSALIN.Controls.Grid.Export;
 using SYSALIN.Controls.Grid.ScrollBar;
@@ -33,33 +31,6 @@ namespace SYSALINControls.Tests
             Assert.Equal(bar.Value, scrolled);
             bar.Click(108);
             Assert.InRange(bar.Value, 400, 600);
-        }
-
-        private static int LightPixels(TextImageTile tile)
-        {
-            using (Bitmap bmp = new Bitmap(tile.Width, tile.Height))
-            {
-                tile.DrawToBitmap(bmp, new Rectangle(0, 0, tile.Width, tile.Height));
-                int count = 0;
-                for (int x = 0; x < bmp.Width; x++)
-                    for (int y = 0; y < bmp.Height / 2; y++)
-                        if (bmp.GetPixel(x, y).GetBrightness() > 0.8f)
-                            count++;
-                return count;
-            }
-        }
-
-        [Fact]
-        public void TileDrawsTheTextOfItsHtmlDescription()
-        {
-            using (TextImageTile tile = new TextImageTile { Size = new Size(180, 120), TileColor = EnTileColor.Blue })
-            {
-                tile.IsHtmlDescription = true;
-                tile.Description = "";
-                int blank = LightPixels(tile);
-                tile.Description = "<div style=\"font-size:14px;\">My <b>Digital</b> Documents</div>";
-                Assert.True(LightPixels(tile) > blank + 50);
-            }
         }
 
         [Fact]

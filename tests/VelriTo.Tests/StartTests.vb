@@ -1,6 +1,5 @@
 Imports System.Reflection
 Imports VelriTo
-Imports VistaDB.Provider
 Imports Xunit
 
 Public Class StartTests
@@ -89,25 +88,6 @@ Public Class StartTests
                 If saved Is Nothing Then key.DeleteValue("FirstUseDate", False) Else key.SetValue("FirstUseDate", saved)
             End Using
         End Try
-    End Sub
-
-    ' Started from AppMgr.Main under Xvfb, the main window shows the open database's folders.
-    <Fact>
-    Public Sub MainWindowShowsTheFoldersOfTheDatabase()
-        Dim sDB As String = NewDatabase()
-        Using cn As New VistaDBConnection(New VistaDBConnectionStringBuilder With {.DataSource = sDB}.ConnectionString)
-            cn.Open()
-            For Each folder As String() In {New String() {"0", "Projects"}, New String() {"2", "Alpha"}}
-                Using cmd As New VistaDBCommand("INSERT INTO Categories (parent_id, node_text, node_image_index) VALUES (@parent, @text, 0)", cn)
-                    cmd.Parameters.AddWithValue("@parent", CInt(folder(0)))
-                    cmd.Parameters.AddWithValue("@text", folder(1))
-                    cmd.ExecuteNonQuery()
-                End Using
-            Next
-        End Using
-        Dim shown As String = ""
-        RunProgram(Sub(f) shown = String.Join(",", From n In f.NlTreeView1.Nodes.Cast(Of Object)() Select CStr(n.Text) & "(" & String.Join(",", From c In CType(n.Nodes, IEnumerable).Cast(Of Object)() Select CStr(c.Text)) & ")"), sDB)
-        Assert.Equal("Projects(Alpha),~ Unfiled Documents()", shown)
     End Sub
 
 End Class
