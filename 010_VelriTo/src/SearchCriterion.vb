@@ -5,7 +5,6 @@
 ''' SearchClicked; Close raises CloseClicked.
 ''' </summary>
 Public Class SearchCriterion
-    Inherits System.Windows.Forms.Form
 
     Public Event SearchClicked()
     Public Event CloseClicked()
@@ -25,41 +24,33 @@ Public Class SearchCriterion
     Public Property AndOr3 As String = "AND"
     Public Property AndOr4 As String = "AND"
 
-    Private ReadOnly txtSearch(4) As TextBox
-    Private ReadOnly cboLikeEquals(4) As ComboBox
-    Private ReadOnly cboAndOr(4) As ComboBox
-    Private WithEvents btnSearch As New Button With {.Text = "Search", .Location = New Point(330, 176)}
-    Private WithEvents btnClose As New Button With {.Text = "Close", .Location = New Point(415, 176)}
-
-    Public Sub New()
-        FormBorderStyle = Windows.Forms.FormBorderStyle.None
-        ClientSize = New System.Drawing.Size(500, 210)
-        For i As Integer = 0 To 4
-            Dim y As Integer = 12 + i * 32
-            If i > 0 Then cboAndOr(i) = AddList(New String() {"AND", "OR"}, 10, y, 60)
-            cboLikeEquals(i) = AddList(New String() {"LIKE", "NOT LIKE"}, 75, y, 90)
-            txtSearch(i) = New TextBox With {.Location = New Point(170, y), .Width = 320}
-            Controls.Add(txtSearch(i))
-        Next
-        Controls.Add(btnSearch)
-        Controls.Add(btnClose)
-        AcceptButton = btnSearch
+    Private Sub SearchCriterion_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        cboLikeEquals.SelectedIndex = 0
+        cboLikeEquals1.SelectedIndex = 0
+        cboLikeEquals2.SelectedIndex = 0
+        cboLikeEquals3.SelectedIndex = 0
+        cboLikeEquals4.SelectedIndex = 0
+        cboAndOr1.SelectedIndex = 0
+        cboAndOr2.SelectedIndex = 0
+        cboAndOr3.SelectedIndex = 0
+        cboAndOr4.SelectedIndex = 0
     End Sub
 
-    Private Function AddList(ByVal items As String(), ByVal x As Integer, ByVal y As Integer, ByVal width As Integer) As ComboBox
-        Dim cbo As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(x, y), .Width = width}
-        cbo.Items.AddRange(items)
-        cbo.SelectedIndex = 0
-        Controls.Add(cbo)
-        Return cbo
-    End Function
-
     Private Sub btnSearch_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSearch.Click
-        SearchText = txtSearch(0).Text : LikeEquals = cboLikeEquals(0).Text
-        SearchText1 = txtSearch(1).Text : LikeEquals1 = cboLikeEquals(1).Text : AndOr1 = cboAndOr(1).Text
-        SearchText2 = txtSearch(2).Text : LikeEquals2 = cboLikeEquals(2).Text : AndOr2 = cboAndOr(2).Text
-        SearchText3 = txtSearch(3).Text : LikeEquals3 = cboLikeEquals(3).Text : AndOr3 = cboAndOr(3).Text
-        SearchText4 = txtSearch(4).Text : LikeEquals4 = cboLikeEquals(4).Text : AndOr4 = cboAndOr(4).Text
+        SearchText = txtSearch.Text
+        LikeEquals = cboLikeEquals.Text
+        SearchText1 = txtSearch1.Text
+        LikeEquals1 = cboLikeEquals1.Text
+        AndOr1 = cboAndOr1.Text
+        SearchText2 = txtSearch2.Text
+        LikeEquals2 = cboLikeEquals2.Text
+        AndOr2 = cboAndOr2.Text
+        SearchText3 = txtSearch3.Text
+        LikeEquals3 = cboLikeEquals3.Text
+        AndOr3 = cboAndOr3.Text
+        SearchText4 = txtSearch4.Text
+        LikeEquals4 = cboLikeEquals4.Text
+        AndOr4 = cboAndOr4.Text
         RaiseEvent SearchClicked()
     End Sub
 
