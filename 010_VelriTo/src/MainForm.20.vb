@@ -228,6 +228,7 @@ Partial Public Class MainForm
     ''' Counterpart of ShowDecryptionForm for the open database. No encryption prompt text exists.
     ''' </summary>
     Private Sub btnEncryptDB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEncryptDB.Click
+        If _traceIt Then Tracer(Nothing)
         fEncrypt = New frmEncrypt(True, _gCN)
         If fEncrypt.isOK = False Then Exit Sub
         fEncrypt.TopLevel = False
@@ -238,6 +239,7 @@ Partial Public Class MainForm
     ''' The open file is about to be encrypted, and maybe deleted: nothing shows or uses it any more.
     ''' </summary>
     Private Sub fEncrypt_CloseDatabase() Handles fEncrypt.CloseDatabase
+        If _traceIt Then Tracer(Nothing)
         GridFiles.DataSource = Nothing
         GridAllFiles.DataSource = Nothing
         GridEmail.DataSource = Nothing

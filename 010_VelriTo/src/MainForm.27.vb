@@ -6,6 +6,7 @@ Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
     Private Sub btnDocumentViewer_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDocumentViewer.Click
+        If _traceIt Then Tracer(Nothing)
         LoadDocumentViewer(_SelectedGrid)
     End Sub
 

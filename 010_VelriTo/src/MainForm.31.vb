@@ -293,6 +293,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub fForm2_CloseClicked() Handles fForm2.CloseClicked
+        If _traceIt Then Tracer(Nothing)
         If ElModalBox1.IsShowing Then ElModalBox1.Close()
         fForm2 = Nothing
         _dbCompacting = False
@@ -300,6 +301,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub fForm2_DatabaseOptimized() Handles fForm2.DatabaseOptimized
+        If _traceIt Then Tracer(Nothing)
         NlAlert1.Items(1).AutoCloseInterval = 3000
         NlAlert1.Items(1).TitleText = "Database Optimized"
         NlAlert1.Items(1).DescriptionText = "The current document database has been compacted."
@@ -312,6 +314,7 @@ Partial Public Class MainForm
     ''' tags and puts back the root folder; PurgeDB then packs the file.
     ''' </summary>
     Private Sub fForm2_PurgeClicked() Handles fForm2.PurgeClicked
+        If _traceIt Then Tracer(Nothing)
         If MsgBox("All documents, e-mails, folders and tags will be deleted from this database." & vbNewLine & vbNewLine & "Are you certain you want to purge this Database?", MsgBoxStyle.YesNo, "") <> MsgBoxResult.Yes Then
             fForm2_CloseClicked()
             Exit Sub

@@ -321,7 +321,15 @@ Partial Public Class MainForm
 
 
         'pass control
-        fEmailProperties.oGrid = If(sender Is EmailPropertiesAccessToolStripMenuItem1, GridAllEmail, If(sender Is EmailPropertiesAccessToolStripMenuItem2, GridSearchEmail, If(sender Is EmailPropertiesAccessToolStripMenuItem3, GridTaggedEmails, GridEmail)))
+        If sender Is EmailPropertiesAccessToolStripMenuItem1 Then
+            fEmailProperties.oGrid = GridAllEmail
+        ElseIf sender Is EmailPropertiesAccessToolStripMenuItem2 Then
+            fEmailProperties.oGrid = GridSearchEmail
+        ElseIf sender Is EmailPropertiesAccessToolStripMenuItem3 Then
+            fEmailProperties.oGrid = GridTaggedEmails
+        Else
+            fEmailProperties.oGrid = GridEmail
+        End If
 
         'pass email data
         fEmailProperties.Title = txtTitle.Text

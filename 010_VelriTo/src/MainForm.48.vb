@@ -422,17 +422,32 @@ Partial Public Class MainForm
 
     Private Sub GridEmailDeleteSelectedFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles GridEmailDeleteSelectedFiles.Click
+        If _traceIt Then Tracer(Nothing)
         DeleteSelectedEmailFiles(GridEmail)
     End Sub
 
     Private Sub AllEmailDeleteSelectedFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles AllEmailDeleteSelectedFiles.Click
+        If _traceIt Then Tracer(Nothing)
         DeleteSelectedEmailFiles(GridAllEmail)
     End Sub
 
-    Private Sub EmailGrids_SelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
-    Handles ToolStripMenuItem19.Click, ToolStripMenuItem23.Click, SelectAllToolStripMenuItem4.Click
-        SelectAllRowsInGrid(If(sender Is ToolStripMenuItem19, GridAllEmail, If(sender Is ToolStripMenuItem23, GridSearchEmail, GridTaggedEmails)))
+    Private Sub ToolStripMenuItem19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Handles ToolStripMenuItem19.Click
+        If _traceIt Then Tracer(Nothing)
+        SelectAllRowsInGrid(GridAllEmail)
+    End Sub
+
+    Private Sub ToolStripMenuItem23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Handles ToolStripMenuItem23.Click
+        If _traceIt Then Tracer(Nothing)
+        SelectAllRowsInGrid(GridSearchEmail)
+    End Sub
+
+    Private Sub SelectAllToolStripMenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Handles SelectAllToolStripMenuItem4.Click
+        If _traceIt Then Tracer(Nothing)
+        SelectAllRowsInGrid(GridTaggedEmails)
     End Sub
 
 #End Region

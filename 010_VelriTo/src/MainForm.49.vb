@@ -311,6 +311,7 @@ Partial Public Class MainForm
         SortMRUList()
     End Sub
     Private Sub MRUItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MRUItem4.Click, MRUItem5.Click, MRUItem6.Click, MRUItem7.Click, MRUItem8.Click, MRUItem9.Click
+        If _traceIt Then Tracer(Nothing)
         Dim oItem As ToolStripItem = CType(sender, ToolStripItem)
         ' Item N of the menu shows slot N (MRUItem4 is the fourth item).
         Dim nSlot As Integer = ContextMenuStrip_OpenDB.Items.IndexOf(oItem) + 1

@@ -232,6 +232,7 @@ Partial Public Class MainForm
 
     End Sub
     Private Sub btnExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExit.Click
+        If _traceIt Then Tracer(Nothing)
         Me.Close()
     End Sub
     Private Sub MainForm_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged

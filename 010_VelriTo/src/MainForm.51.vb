@@ -121,11 +121,16 @@ Partial Public Class MainForm
                 cn.Open()
                 Using r As IDataReader = cmd.ExecuteReader()
                     If r.Read() Then
-                        sAddedBy = r(0).ToString : sCheckedOutByID = r(1).ToString : sCanCheckInOut = r(2).ToString : sCanDelete = r(3).ToString
+                        sAddedBy = r(0).ToString
+                        sCheckedOutByID = r(1).ToString
+                        sCanCheckInOut = r(2).ToString
+                        sCanDelete = r(3).ToString
                     End If
                 End Using
             End Using
         Catch ex As Exception
+            ExceptionHandlerLibrary.HandledExceptionManager.EmailError = False
+            ExceptionHandlerLibrary.HandledExceptionManager.ShowDialog("SetMenuOptionsForEnterpriseEdition()", "txtHowUserAffected.Text", "txtWhatUserCanDo.Text", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ExceptionHandlerLibrary.HandledExceptionManager.UserErrorDefaultButton.Button1)
         End Try
         Dim bOwner As Boolean = sAddedBy = CStr(_UserID)
         GridFiles_CheckOutSelected.Visible = True

@@ -500,6 +500,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub fDatabaseNotFound_CloseClicked() Handles fDatabaseNotFound.CloseClicked
+        If _traceIt Then Tracer(Nothing)
         If ElModalBox1.IsShowing = True Then ElModalBox1.Close()
         fDatabaseNotFound.Close()
         fDatabaseNotFound = Nothing
@@ -510,6 +511,7 @@ Partial Public Class MainForm
     ''' Check-out and owner show only for SQL Server in the Enterprise edition, as in MainForm_Load.
     ''' </summary>
     Private Sub fDatabaseNotFound_SetMenuOptions() Handles fDatabaseNotFound.SetVistaDBModeMenuOptions, fDatabaseNotFound.SetSQLServerMenuOptions
+        If _traceIt Then Tracer(Nothing)
         Dim bSQLServer As Boolean = Not (_SQLEdition = SQLDatabaseType.VistaDB) And _EnterpriseVersion
         GridFiles_CheckOutSelected.Visible = bSQLServer
         GridFiles_UndoCheckOut.Visible = bSQLServer
@@ -518,6 +520,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub btnOpenDatabase_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOpenDatabase.Click
+        If _traceIt Then Tracer(Nothing)
         fDatabaseNotFound = New DatabaseNotFound
         fDatabaseNotFound.ImageList16 = ImageListMenu
         fDatabaseNotFound.TopLevel = False
@@ -525,6 +528,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub btnCreateNewDB_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCreateNewDB.Click
+        If _traceIt Then Tracer(Nothing)
         fDialog1 = New Dialog1
         fDialog1.TopLevel = False
         ElModalBox1.Show(Me, fDialog1)
@@ -534,6 +538,7 @@ Partial Public Class MainForm
     ''' Dialog1 has already made the new file the connection (_gCN and My.Settings).
     ''' </summary>
     Private Sub fDialog1_DatabaseCreated() Handles fDialog1.DatabaseCreated
+        If _traceIt Then Tracer(Nothing)
         fDialog1_CloseClicked()
         LoadDatabase()
         LoadTagsListBox()
@@ -541,6 +546,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub fDialog1_CloseClicked() Handles fDialog1.CloseClicked
+        If _traceIt Then Tracer(Nothing)
         If ElModalBox1.IsShowing Then ElModalBox1.Close()
         fDialog1 = Nothing
     End Sub
