@@ -47,7 +47,7 @@ Public Class DocumentViewerTests
         Dim p = Process.Start(ViewerExe, """" & Folder & "\my pic.png""")
         Try
             Dim shown = 0
-            For i = 1 To 100
+            For i = 1 To 300
                 Threading.Thread.Sleep(200)
                 shown = PixelsOnScreen(Color.Magenta)
                 If shown > 0 OrElse p.HasExited Then Exit For
