@@ -235,7 +235,8 @@ Public Class DatabaseJobsTests
         Assert.False(f.ElModalBox1.IsShowing)
     End Sub
 
-    ' Clone copies the open database with its folders under a new DBGUID and goes on with the copy.
+    ' Clone refuses a name of 4 characters, then copies the open database with its folders under
+    ' the typed name and a new DBGUID and goes on with the copy.
     <Fact>
     Public Sub CloneCopiesTheDatabaseUnderANewGUID()
         Dim sDB As String = UpgradedDatabase(), sFolder As String = NewDirectory()
@@ -244,7 +245,11 @@ Public Class DatabaseJobsTests
         f.CopyDatabaseToolStripMenuItem.PerformClick()
         Dim clone As CloneDB = CType(Member(f, "fCloneDB"), CloneDB)
         clone.txtDatabaseFolder.Text = sFolder
-        clone.txtDatabaseName.Text = "Copy1"
+        clone.txtDatabaseName.GetTextBox().Text = "Abcd"
+        clone.ElButton1.PerformClick()
+        Assert.Contains(Messages, Function(m) m.StartsWith("Invalid Database Name: "))
+        Assert.Empty(Directory.GetFiles(sFolder))
+        clone.txtDatabaseName.GetTextBox().Text = "Copy1"
         clone.ElButton1.PerformClick()
         Dim sClone As String = Path.Combine(sFolder, "Copy1.vdb4")
         Assert.Equal(sClone, Path.GetFullPath(modConnectionString._gCN.Replace("\", "/")))

@@ -302,6 +302,14 @@ namespace SYSALIN.Controls.Grid.Text {
                 textbox.UseSystemPasswordChar = value;
             }
         }
+        public override string Text {
+            get {
+                return textbox.Text;
+            }
+            set {
+                textbox.Text = value;
+            }
+        }
         public HorizontalAlignment TextAlign {
             get {
                 return textbox.TextAlign;
