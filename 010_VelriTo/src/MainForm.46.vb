@@ -180,7 +180,7 @@ Partial Public Class MainForm
                                 If _ProVersion Then
 
                                     db.ExecuteNonQuery("DELETE FROM BinaryFileInfo Where ID = " & thisID)
-                                    db.ExecuteNonQuery("DELETE FROM BinaryFilesArchive Where ID = " & thisID)
+                                    db.ExecuteNonQuery("DELETE FROM BinaryFilesArchive Where binary_file_id = " & thisID)
                                     db.ExecuteNonQuery("Delete From BinaryFileInfo_Access Where binaryfileinfo_id = " & thisID)
                                 Else
                                     If Not _SQLEdition = SQLDatabaseType.VistaDB And _EnterpriseVersion Then
@@ -189,7 +189,7 @@ Partial Public Class MainForm
                                         ' the name cannot end the SQL literal, and a missing name
                                         ' is stored as empty.
                                         db.ExecuteNonQuery("UPDATE BinaryFileInfo Set deleted = 1, date_deleted = '" & Now & "', deleted_by = '" & If(_UserName, "").Replace("'", "''") & "' Where ID = " & thisID)
-                                        db.ExecuteNonQuery("UPDATE BinaryFilesArchive Set deleted = 1, date_deleted = '" & Now & "', deleted_by = '" & If(_UserName, "").Replace("'", "''") & "' Where ID = " & thisID)
+                                        db.ExecuteNonQuery("UPDATE BinaryFilesArchive Set deleted = 1, date_deleted = '" & Now & "', deleted_by = '" & If(_UserName, "").Replace("'", "''") & "' Where binary_file_id = " & thisID)
                                         ' Access rows are removed even though the file rows are
                                         ' only marked deleted.
                                         db.ExecuteNonQuery("Delete From BinaryFileInfo_Access Where binaryfileinfo_id = " & thisID)
@@ -231,9 +231,9 @@ Partial Public Class MainForm
                             sp.Add(spParams)
                             sp.ExecuteNonQuery()
 
-                            ' Archived copies with the same ID are removed after the stored
+                            ' The file's archived copies are removed after the stored
                             ' procedure runs.
-                            db.ExecuteNonQuery("Delete From BinaryFilesArchive Where ID = " & thisID)
+                            db.ExecuteNonQuery("Delete From BinaryFilesArchive Where binary_file_id = " & thisID)
 
                         Else
                             db.ExecuteNonQuery("Delete From BinaryFilesArchive Where ID = " & thisID)

@@ -499,7 +499,7 @@ Public Class TagMaintenance
             sqlParams.Direction = ParameterDirection.Input
             sqlParams.ParamName = "@TagName"
             sqlParams.SourceColumn = "TagName"
-            sqlParams.ColumnDataValue = Replace(txtTagName.Text, "'", "''")
+            sqlParams.ColumnDataValue = txtTagName.Text
             dbProcs.Add(sqlParams)
 
             'this one is for the NewPKID which is an output parameter:
@@ -548,7 +548,7 @@ Public Class TagMaintenance
             sqlParams.Direction = ParameterDirection.Input
             sqlParams.ParamName = "@TagName"
             sqlParams.SourceColumn = "TagName"
-            sqlParams.ColumnDataValue = Replace(txtTagName.Text, "'", "''")
+            sqlParams.ColumnDataValue = txtTagName.Text
             dbProcs.Add(sqlParams)
 
             If _SQLEdition = SQLDatabaseType.VistaDB Then

@@ -11,7 +11,8 @@ Public Class DocumentJobsTests
 
     ' With version control on, an unchanged file is not stored again; a changed one, whether
     ' dropped, re-imported from the grid or found by the folder's scan, becomes the next version
-    ' and the old one goes to the archive grid, from which it opens unchanged.
+    ' and the old one goes to the archive grid, from which it opens unchanged. A deleted file
+    ' takes its own archived versions with it and leaves those of other files.
     <Fact>
     Public Sub ChangedFilesBecomeNewVersionsAndOldOnesStayInTheArchive()
         Dim a As String = Path.Combine(NewFolder("Docs", "a.txt", "one"), "a.txt")
@@ -38,6 +39,14 @@ Public Class DocumentJobsTests
                        f.GridArchive.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(7).Value) = "1.1").Selected = True
                        f.GridArchived_OpenSelected.PerformClick()
                        Assert.Equal("two", File.ReadAllText(modCommon._tempPath & "a.txt"))
+
+                       DropOnNode(f, Node(f, "~ Unfiled Documents"), FileDrop(Path.Combine(NewFolder("Other", "b.txt", "beta"), "b.txt")))
+                       For Each name As String In {"b", "a"}
+                           ClickNode(f, Node(f, "~ Unfiled Documents"))
+                           SelectRow(f.GridFiles, RowOf(f.GridFiles, name))
+                           f.GridFiles_DeleteSelected.PerformClick()
+                           Assert.Equal(If(name = "b", "1|one;1.1|two;1.2|three;1.3|four", ""), Rows("SELECT version, contents FROM BinaryFilesArchive ORDER BY id"))
+                       Next
                    End Sub)
     End Sub
 
@@ -147,8 +156,9 @@ Public Class DocumentJobsTests
                    End Sub)
     End Sub
 
-    ' Tags are added, renamed and deleted in the tag editor and ticked on the selected file; the
-    ' tag filter lists the files with the ticked tag.
+    ' Tags are added, renamed and deleted in the tag editor (a name keeps its apostrophe) and
+    ' ticked on the selected file by a click on the tag's box; the tag filter lists the files with
+    ' the ticked tag.
     <Fact>
     Public Sub TagsAreMaintainedTickedAndFiltered()
         Dim sDir As String = NewFolder("Docs", "a.txt", "alpha", "b.txt", "beta")
@@ -160,20 +170,23 @@ Public Class DocumentJobsTests
                        Dim editor As TagMaintenance = CType(Member(f, "fTagMainenance"), TagMaintenance)
                        Dim button As Func(Of String, Object) = Function(name) New Draterio.Windows.Forms.v1.Common.HeaderButtonClickEventArgs(editor.lbTags.HeaderStyle.ButtonStyle.Buttons.Cast(Of Draterio.Windows.Forms.v1.Common.HeaderButton)().First(Function(b) b.Name = name))
                        Dim select1 As Action(Of String) = Sub(tag) editor.lbTags.SelectedIndex = editor.lbTags.Items.Cast(Of Object)().ToList().FindIndex(Function(i) CStr(i.Value) = tag)
-                       For Each tag As String In {"Urgent", "Later", "Gone"}
+                       For Each tag As String In {"Urgent", "O'Brien", "Gone"}
                            Call1(editor.lbTags, "OnHeaderButtonClick", button("btnAddNew"))
                            editor.txtTagName.Text = tag
                            editor.btnSaveTag.PerformClick()
                        Next
-                       select1("Later")
-                       editor.txtTagName.Text = "Soon"
+                       select1("O'Brien")
+                       editor.txtTagName.Text = "O'Neil"
                        editor.btnSaveTag.PerformClick()
                        select1("Gone")
                        Call1(editor.lbTags, "OnHeaderButtonClick", button("btnDelete"))
-                       select1("Urgent")
-                       editor.lbTags.Items(editor.lbTags.SelectedIndex).CheckState = CheckState.Checked
+                       ' The click selects the tag it ticks (O'Neil stays unticked).
+                       select1("O'Neil")
+                       Dim inner As Control = CType(Member(editor.lbTags, "MyInnerListBox"), Control)
+                       Dim box As Rectangle = CType(Call1(editor.lbTags.Items.Cast(Of Object)().First(Function(i) CStr(i.Value) = "Urgent"), "Bounds"), Rectangle)
+                       Call1(inner, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, box.X + 8, box.Y + box.Height \ 2, 0))
                        editor.btnClose.PerformClick()
-                       Assert.Equal("Soon;Urgent", Rows("SELECT TagName FROM Tags ORDER BY 1"))
+                       Assert.Equal("O'Neil;Urgent", Rows("SELECT TagName FROM Tags ORDER BY 1"))
                        Assert.Equal("a|Urgent", Rows("SELECT f.file_name, t.TagName FROM TagsToBinaryFiles x JOIN BinaryFileInfo f ON f.id = x.BinaryFileID JOIN Tags t ON t.id = x.TagID"))
 
                        f.lbTagList.Items.Cast(Of Draterio.Windows.Forms.v1.EntryLib.ELListBoxItem)().First(Function(i) CStr(i.Value) = "Urgent").CheckState = CheckState.Checked
