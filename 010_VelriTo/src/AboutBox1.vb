@@ -89,11 +89,11 @@ Partial Public Class AboutBox1
   Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
     ' On .NET Framework, Process.Start uses the shell by default, so the URL opens in the default
     ' browser.
-    Process.Start("http://www.samplevendor.example")
+    Process.Start(ShellStartInfo("http://www.samplevendor.example"))
   End Sub
 
   Private Sub PictureBox2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox2.Click
-    Process.Start("http://www.samplevendor.example")
+    Process.Start(ShellStartInfo("http://www.samplevendor.example"))
   End Sub
 
   Private Sub Button1_Click(ByVal sender As Object, ByVal e As EventArgs)
@@ -101,11 +101,11 @@ Partial Public Class AboutBox1
   End Sub
 
   Private Sub LinkLabel2_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel2.LinkClicked
-    Process.Start("http://www.sampleapps.example")
+    Process.Start(ShellStartInfo("http://www.sampleapps.example"))
   End Sub
 
   Private Sub PictureBox3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-    Process.Start("http://www.sampleapps.example")
+    Process.Start(ShellStartInfo("http://www.sampleapps.example"))
   End Sub
 
 End Class

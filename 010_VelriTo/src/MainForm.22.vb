@@ -80,7 +80,7 @@ Partial Public Class MainForm
                     ' The file is opened with its associated program only if retrieval actually
                     ' wrote it.
                     If IO.File.Exists(strTargetPath) Then
-                        Call System.Diagnostics.Process.Start(strTargetPath)
+                        Call System.Diagnostics.Process.Start(ShellStartInfo(strTargetPath))
                     End If
 
                 End If

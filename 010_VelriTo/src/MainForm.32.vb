@@ -341,7 +341,7 @@ Partial Public Class MainForm
         WebBrowser1.StartInfo.UseShellExecute = True
         Dim strFilePath As String
         strFilePath = Application.StartupPath & "\Help.chm"
-        WebBrowser1.StartInfo.FileName = strFilePath
+        WebBrowser1.StartInfo = ShellStartInfo(strFilePath)
         WebBrowser1.Start()
     End Sub
 

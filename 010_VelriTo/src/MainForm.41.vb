@@ -344,7 +344,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnlineHelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OnlineHelpToolStripMenuItem.Click
-        Process.Start("http://www.help-portal.example/DocumentationHelp.asp")
+        Process.Start(ShellStartInfo("http://www.help-portal.example/DocumentationHelp.asp"))
     End Sub
 
     ''' <summary>
@@ -379,7 +379,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub lnkURL_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkURL.LinkClicked
-        Process.Start(lnkURL.Text)
+        Process.Start(ShellStartInfo(lnkURL.Text))
     End Sub
 
 

@@ -214,7 +214,7 @@ Partial Public Class MainForm
                                             Using ofileProcess As New Process
                                                 ofileProcess.EnableRaisingEvents = True
                                                 AddHandler ofileProcess.Exited, AddressOf ProcessExited
-                                                ofileProcess.StartInfo.FileName = _DownloadDirectory & strFileName
+                                                ofileProcess.StartInfo = ShellStartInfo(_DownloadDirectory & strFileName)
                                                 ofileProcess.StartInfo.WindowStyle = ProcessWindowStyle.Normal
                                                 ofileProcess.Start()
                                             End Using
@@ -223,7 +223,7 @@ Partial Public Class MainForm
                                             Using ofileProcess As New Process
                                                 ofileProcess.EnableRaisingEvents = True
                                                 AddHandler ofileProcess.Exited, AddressOf ProcessExited
-                                                ofileProcess.StartInfo.FileName = _DownloadDirectory & strFileName
+                                                ofileProcess.StartInfo = ShellStartInfo(_DownloadDirectory & strFileName)
                                                 ofileProcess.StartInfo.WindowStyle = ProcessWindowStyle.Normal
                                                 ofileProcess.Start()
                                             End Using
@@ -234,7 +234,7 @@ Partial Public Class MainForm
                                             Using ofileProcess As New Process
                                                 ofileProcess.EnableRaisingEvents = True
                                                 AddHandler ofileProcess.Exited, AddressOf ProcessExited
-                                                ofileProcess.StartInfo.FileName = _DownloadDirectory & strFileName
+                                                ofileProcess.StartInfo = ShellStartInfo(_DownloadDirectory & strFileName)
                                                 ofileProcess.StartInfo.WindowStyle = ProcessWindowStyle.Normal
                                                 ofileProcess.Start()
                                             End Using
@@ -256,7 +256,7 @@ Partial Public Class MainForm
                                                 Using ofileProcess As New Process
                                                     ofileProcess.EnableRaisingEvents = True
                                                     AddHandler ofileProcess.Exited, AddressOf ProcessExited
-                                                    ofileProcess.StartInfo.FileName = _DownloadDirectory & strFileName
+                                                    ofileProcess.StartInfo = ShellStartInfo(_DownloadDirectory & strFileName)
                                                     ofileProcess.StartInfo.WindowStyle = ProcessWindowStyle.Normal
                                                     ofileProcess.Start()
                                                 End Using
@@ -267,7 +267,7 @@ Partial Public Class MainForm
                                     Using ofileProcess As New Process
                                         ofileProcess.EnableRaisingEvents = True
                                         AddHandler ofileProcess.Exited, AddressOf ProcessExited
-                                        ofileProcess.StartInfo.FileName = _DownloadDirectory & strFileName
+                                        ofileProcess.StartInfo = ShellStartInfo(_DownloadDirectory & strFileName)
                                         ofileProcess.StartInfo.WindowStyle = ProcessWindowStyle.Normal
                                         ofileProcess.Start()
                                     End Using

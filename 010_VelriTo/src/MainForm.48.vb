@@ -282,7 +282,7 @@ Partial Public Class MainForm
                         ' program registered for its extension.
                         Using oProcess As New Process
                             oProcess.EnableRaisingEvents = True
-                            oProcess.StartInfo.FileName = _DownloadDirectory & sFileName
+                            oProcess.StartInfo = ShellStartInfo(_DownloadDirectory & sFileName)
                             oProcess.StartInfo.WindowStyle = ProcessWindowStyle.Normal
                             oProcess.Start()
                         End Using

@@ -32,7 +32,7 @@ Public Class clsProcessWaitForExit
 
         Try
             Dim p As New Process
-            p.StartInfo.FileName = _FileName
+            p.StartInfo = ShellStartInfo(_FileName)
             p.StartInfo.WindowStyle = ProcessWindowStyle.Normal
             ' The handler is attached and EnableRaisingEvents set before Start. Without
             ' EnableRaisingEvents the Exited event is never raised.

@@ -574,7 +574,7 @@ Module modCommon
         Try
             Dim proc As Process = New System.Diagnostics.Process()
 
-            proc.StartInfo.FileName = ProcessPath
+            proc.StartInfo = ShellStartInfo(ProcessPath)
             proc.StartInfo.WindowStyle = ProcessWindowStyle.Normal
             proc.Start()
             If _UseVersionControl Then
@@ -647,7 +647,7 @@ Module modCommon
         Try
             Dim proc As Process = New System.Diagnostics.Process()
 
-            proc.StartInfo.FileName = ProcessPath
+            proc.StartInfo = ShellStartInfo(ProcessPath)
             proc.StartInfo.WindowStyle = ProcessWindowStyle.Normal
             proc.Start()
             proc.Close()
@@ -669,9 +669,18 @@ Module modCommon
         ' Shell execute is needed so the .chm opens in its associated viewer.
         proc2.StartInfo.UseShellExecute = True
         Dim ProcessPath As String = Application.StartupPath & "\Help\MyDocumentManagerHelp.chm"
-        proc2.StartInfo.FileName = ProcessPath
+        proc2.StartInfo = ShellStartInfo(ProcessPath)
         proc2.Start()
     End Sub
+
+    ''' <summary>
+    ''' How a file or an address is handed to the shell: on Windows itself, elsewhere as the argument of xdg-open (Mono's
+    ''' shell execute does not reach the desktop's opener), with the backslashes of paths built for Windows as slashes.
+    ''' </summary>
+    Friend Function ShellStartInfo(ByVal sTarget As String) As ProcessStartInfo
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then Return New ProcessStartInfo(sTarget)
+        Return New ProcessStartInfo("xdg-open", """" & sTarget.Replace("\", "/") & """") With {.UseShellExecute = False}
+    End Function
 
     ''' <summary>
     ''' Appends the calling method and its source file name to TRACE_LOG. Frame 1 is the caller, and
