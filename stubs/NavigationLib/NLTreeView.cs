@@ -20,7 +20,10 @@ namespace Draterio.Windows.Forms.v1.NavigationLib
         readonly Dictionary<Tuple<object, int>, int> _shownIndex = new Dictionary<Tuple<object, int>, int>();
         ImageList _imageList, _signImageList, _checkImages;
         object _dataSource;
-        bool _showChecks, _showSignImages;
+        bool _showChecks, _showSignImages, _wasSelected, _moving;
+        // The node pressed with the left button, until the mouse is released or a drag starts, and where it was pressed.
+        NLTreeNode _pressed;
+        Point _pressedAt;
 
         public event EventHandler<NLTreeViewCancelEventArgs> NodeSelectionChanging;
         public event EventHandler<NLTreeViewEventArgs> NodeSelectionChanged;
@@ -37,20 +40,23 @@ namespace Draterio.Windows.Forms.v1.NavigationLib
             Controls.Add(_tree);
             _tree.BeforeSelect += (s, e) =>
             {
+                if (_moving)
+                    return;
                 NLTreeViewCancelEventArgs a = new NLTreeViewCancelEventArgs((NLTreeNode)e.Node);
                 NodeSelectionChanging?.Invoke(this, a);
                 e.Cancel = a.Cancel;
             };
-            _tree.AfterSelect += (s, e) => NodeSelectionChanged?.Invoke(this, new NLTreeViewEventArgs((NLTreeNode)e.Node));
+            _tree.AfterSelect += (s, e) => { if (!_moving) NodeSelectionChanged?.Invoke(this, new NLTreeViewEventArgs((NLTreeNode)e.Node)); };
             _tree.MouseDown += TreeMouseDown;
+            _tree.MouseMove += TreeMouseMove;
+            _tree.MouseUp += TreeMouseUp;
             _tree.MouseEnter += (s, e) => OnMouseEnter(e);
             _tree.KeyDown += (s, e) =>
             {
-                if (e.KeyCode == Keys.F2 && AllowEdit && _tree.SelectedNode != null)
-                    _tree.SelectedNode.BeginEdit();
+                if (e.KeyCode == Keys.F2 && _tree.SelectedNode != null)
+                    BeginEdit((NLTreeNode)_tree.SelectedNode);
             };
             _tree.AfterLabelEdit += TreeAfterLabelEdit;
-            _tree.ItemDrag += (s, e) => _tree.DoDragDrop(e.Item, DragDropEffects.Move);
             _tree.DragEnter += (s, e) => { TreeDragOver(s, e); OnDragEnter(e); };
             _tree.DragOver += TreeDragOver;
             _tree.DragDrop += TreeDragDrop;
@@ -75,11 +81,7 @@ namespace Draterio.Windows.Forms.v1.NavigationLib
         }
 
         /// <summary>Lets the user rename a node in place (click the selected node, or F2); NodeEdited follows.</summary>
-        public bool AllowEdit
-        {
-            get => _tree.LabelEdit;
-            set => _tree.LabelEdit = value;
-        }
+        public bool AllowEdit { get; set; }
 
         protected override void OnContextMenuStripChanged(EventArgs e)
         {
@@ -313,13 +315,23 @@ namespace Draterio.Windows.Forms.v1.NavigationLib
 
         #region Mouse, rename, drag and drop
 
-        /// <summary>A press on a node selects it first (so NodeSelectionChanged comes before NodeClick) and toggles its check.</summary>
+        /// <summary>
+        /// A press on a node selects it first (so NodeSelectionChanged comes before NodeClick) and toggles its check.
+        /// The tree's own label editing stays off, as WinForms under Mono would begin the edit at the press.
+        /// </summary>
         void TreeMouseDown(object sender, MouseEventArgs e)
         {
             TreeViewHitTestInfo hit = _tree.HitTest(e.Location);
             NLTreeNode node = hit.Node as NLTreeNode;
+            _pressed = null;
             if (node == null || (hit.Location & (TreeViewHitTestLocations.Image | TreeViewHitTestLocations.Label | TreeViewHitTestLocations.StateImage)) == 0)
                 return;
+            if (e.Button == MouseButtons.Left)
+            {
+                _pressed = node;
+                _pressedAt = e.Location;
+                _wasSelected = node == _tree.SelectedNode;
+            }
             if (hit.Location == TreeViewHitTestLocations.StateImage)
             {
                 if (node.CheckType == NLTreeNodeCheckTypes.RadioButton)
@@ -332,9 +344,37 @@ namespace Draterio.Windows.Forms.v1.NavigationLib
             NodeClick?.Invoke(this, new NLTreeViewMouseEventArgs(node, e));
         }
 
+        /// <summary>Moving the pressed node by more than the drag size drags it, whatever lies under the mouse then.</summary>
+        void TreeMouseMove(object sender, MouseEventArgs e)
+        {
+            Size drag = SystemInformation.DragSize;
+            if (_pressed == null || e.Button != MouseButtons.Left || (Math.Abs(e.X - _pressedAt.X) <= drag.Width / 2 && Math.Abs(e.Y - _pressedAt.Y) <= drag.Height / 2))
+                return;
+            NLTreeNode node = _pressed;
+            _pressed = null;
+            _tree.DoDragDrop(node, DragDropEffects.Move);
+        }
+
+        /// <summary>A click (no drag) on the node that was already selected renames it.</summary>
+        void TreeMouseUp(object sender, MouseEventArgs e)
+        {
+            if (_pressed != null && _wasSelected && _tree.GetNodeAt(e.Location) == _pressed)
+                BeginEdit(_pressed);
+            _pressed = null;
+        }
+
+        void BeginEdit(NLTreeNode node)
+        {
+            if (!AllowEdit)
+                return;
+            _tree.LabelEdit = true;
+            node.BeginEdit();
+        }
+
         /// <summary>The node takes the new text before NodeEdited is raised; an edit left with Esc raises nothing.</summary>
         void TreeAfterLabelEdit(object sender, NodeLabelEditEventArgs e)
         {
+            _tree.LabelEdit = false;
             if (e.Label == null)
                 return;
             e.CancelEdit = true;
@@ -370,7 +410,10 @@ namespace Draterio.Windows.Forms.v1.NavigationLib
             e.Effect = a.Effect;
         }
 
-        /// <summary>Raises Dropping; unless cancelled, a dragged node moves under the target (or to the top level).</summary>
+        /// <summary>
+        /// Raises Dropping; unless cancelled, a dragged node moves under the target (or to the top level). The move
+        /// keeps the dragged node selected and raises no selection events, so the drop target stays what Dropping saw.
+        /// </summary>
         void TreeDragDrop(object sender, DragEventArgs e)
         {
             NLTreeNode target = NodeAt(e), dragged = DraggedNode(e);
@@ -378,8 +421,11 @@ namespace Draterio.Windows.Forms.v1.NavigationLib
             Dropping?.Invoke(this, a);
             if (a.Cancel || dragged == null || IsWithin(target, dragged))
                 return;
+            _moving = true;
             dragged.Remove();
             (target == null ? _tree.Nodes : ((TreeNode)target).Nodes).Add(dragged);
+            _tree.SelectedNode = dragged;
+            _moving = false;
         }
 
         #endregion
