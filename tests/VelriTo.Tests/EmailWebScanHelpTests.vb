@@ -133,12 +133,18 @@ Public Class EmailWebScanHelpTests
         Assert.Equal("Note;ann@example.org;To: Bob To; CC: Cy Copy; |Quarterly report;ann@example.org;To: Bob To; CC: Cy Copy; ", shown)
     End Sub
 
-    ' The e-mail grids' menus: open writes the message to the temp folder, export to the folder chosen,
-    ' properties shows it, select all selects it, delete removes it after the confirm.
+    ' The e-mail grids' menus: open writes the message to the temp folder and hands it to xdg-open (the
+    ' test's own, first in PATH, records it), export to the folder chosen, properties shows it, select all
+    ' selects it, delete removes it after the confirm.
     <Fact>
     Public Sub EmailGridMenusOpenExportShowSelectAndDelete()
         Dim msg As Byte() = MakeMsg("Quarterly report", "figures.txt", "1,2,3")
         Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        Dim opener As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        File.WriteAllText(Path.Combine(opener, "xdg-open"), "#!/bin/sh" & vbLf & "printf %s ""$1"" > """ & opener & "/opened""" & vbLf)
+        Process.Start("chmod", "+x " & opener & "/xdg-open").WaitForExit()
+        Dim sPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", opener & ":" & sPath)
         RunProgram(Sub(f)
                        ClickNode(f, Node(f, "~ Unfiled Documents"))
                        DropOnEmailGrid(f, {"Quarterly report.msg"}, {msg})
@@ -146,6 +152,8 @@ Public Class EmailWebScanHelpTests
                        f.GridEmail.Rows(0).Selected = True
                        f.GridEmail_OpenSelected.PerformClick()
                        Assert.Equal(msg, File.ReadAllBytes(_tempPath & sFile))
+                       Assert.True(RunUntil(Function() File.Exists(opener & "/opened"), 10000))
+                       Assert.Equal(_tempPath & sFile, File.ReadAllText(opener & "/opened"))
                        f.ToolStripMenuItem19.PerformClick()
                        Assert.Equal(1, f.GridAllEmail.SelectedRows.Count)
                        Using answer As Timer = AnswerFolderDialog(folder)
@@ -160,6 +168,7 @@ Public Class EmailWebScanHelpTests
                        Assert.Equal(0, f.GridAllEmail.Rows.Count)
                        Assert.Equal("0", Rows("SELECT COUNT(*) FROM BinaryEmailInfo"))
                    End Sub)
+        Environment.SetEnvironmentVariable("PATH", sPath)
     End Sub
 
     ' With no browser running, Firefox's empty answer ends the capture in an error (the running program

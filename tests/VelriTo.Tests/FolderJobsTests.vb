@@ -37,33 +37,34 @@ Public Class FolderJobsTests
                    End Sub)
     End Sub
 
-    ' A sub-folder made top-level, dragged under another folder, the tree refreshed, expanded and
-    ' collapsed, and the folder deleted with its sub-folder's files.
+    ' A sub-folder made top-level, dragged under another folder (it lands there, though the folder
+    ' after it in the tree is ~ Unfiled Documents), the tree refreshed, expanded and collapsed, and
+    ' the folder deleted with its sub-folder's files.
     <Fact>
     Public Sub FoldersAreMovedAndDeletedWithTheirFiles()
-        Dim sDir As String = NewFolder("Outer", "o.txt", "outer")
+        Dim sDir As String = NewFolder("Archive", "o.txt", "outer")
         File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(sDir, "Inner")).FullName, "i.txt"), "inner")
         RunProgram(Sub(f)
                        DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
                        ClickNode(f, Node(f, "Inner"))
                        f.ChangeToTopLevelNodeToolStripMenuItem.PerformClick()
-                       Assert.Equal("1|0|~ Unfiled Documents;2|0|Outer;3|0|Inner", Rows("SELECT id, parent_id, node_text FROM Categories"))
+                       Assert.Equal("1|0|~ Unfiled Documents;2|0|Archive;3|0|Inner", Rows("SELECT id, parent_id, node_text FROM Categories"))
 
                        ClickNode(f, Node(f, "Inner"))
-                       Assert.Equal(DragDropEffects.Move, DropOnNode(f, Node(f, "Outer"), Node(f, "Inner")))
+                       Assert.Equal(DragDropEffects.Move, DropOnNode(f, Node(f, "Archive"), Node(f, "Inner")))
                        CType(Member(f, "fMoveNodeDialog"), MoveNodeDialog).btnMove.PerformClick()
                        Assert.Equal("3|2", Rows("SELECT id, parent_id FROM Categories WHERE node_text = 'Inner'"))
 
                        f.RefreshTreeViewToolStripMenuItem.PerformClick()
                        f.ExpandAllNodesToolStripMenuItem.PerformClick()
-                       Assert.True(Node(f, "Outer").IsExpanded)
+                       Assert.True(Node(f, "Archive").IsExpanded)
                        f.ContractNodesToolStripMenuItem.PerformClick()
-                       Assert.False(Node(f, "Outer").IsExpanded)
-                       ClickNode(f, Node(f, "Outer"))
+                       Assert.False(Node(f, "Archive").IsExpanded)
+                       ClickNode(f, Node(f, "Archive"))
                        f.ExpandNodeToolStripMenuItem.PerformClick()
-                       Assert.True(Node(f, "Outer").IsExpanded)
+                       Assert.True(Node(f, "Archive").IsExpanded)
                        f.CollapseSelectedFolderToolStripMenuItem.PerformClick()
-                       Assert.False(Node(f, "Outer").IsExpanded)
+                       Assert.False(Node(f, "Archive").IsExpanded)
 
                        f.DeleteNodeToolStripMenuItem.PerformClick()
                        CType(Member(f, "fDeleteNodeDialog"), DeleteNodeDialog).btnPack.PerformClick()
