@@ -143,9 +143,10 @@ Public Class EmailWebScanHelpTests
         Dim opener As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
         File.WriteAllText(Path.Combine(opener, "xdg-open"), "#!/bin/sh" & vbLf & "printf %s ""$1"" > """ & opener & "/opened""" & vbLf)
         Process.Start("chmod", "+x " & opener & "/xdg-open").WaitForExit()
-        Dim sPath As String = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", opener & ":" & sPath)
+        Dim sPath As String = Nothing
         RunProgram(Sub(f)
+                       sPath = Environment.GetEnvironmentVariable("PATH")
+                       Environment.SetEnvironmentVariable("PATH", opener & ":" & sPath)
                        ClickNode(f, Node(f, "~ Unfiled Documents"))
                        DropOnEmailGrid(f, {"Quarterly report.msg"}, {msg})
                        Dim sFile As String = CStr(f.GridAllEmail.Rows(0).Cells(7).Value) & ".msg"

@@ -7,6 +7,14 @@ Imports VelriTo
 ''' </summary>
 Friend Module Program
 
+    ''' <summary>The tests' own xdg-open, first in PATH: a file or address the program opens waits there, unseen, until the tests end.</summary>
+    Sub New()
+        Dim sDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "VelriToOpener" & Guid.NewGuid().ToString("N"))).FullName
+        File.WriteAllText(Path.Combine(sDir, "xdg-open"), "#!/bin/sh" & vbLf & "while kill -0 $PPID 2>/dev/null; do sleep 1; done" & vbLf)
+        Process.Start("chmod", "+x " & sDir & "/xdg-open").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", sDir & ":" & Environment.GetEnvironmentVariable("PATH"))
+    End Sub
+
     ''' <summary>A copy of the blank template database, the way Dialog1 makes a new one.</summary>
     Friend Function NewDatabase() As String
         Dim sFile As String = Path.Combine(Path.GetTempPath(), "VelriTo" & Guid.NewGuid().ToString("N") & ".vdb4")
