@@ -48,6 +48,7 @@ Public Class LicenseKeyForm
 
     Private Sub btnAuthenticate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAuthenticate.Click
         Me.Close()
-        RaiseEvent CloseClicked()
+        ' A key the Closing handler refused keeps the form open: only a closed form moves on.
+        If Me.IsDisposed Then RaiseEvent CloseClicked()
     End Sub
 End Class

@@ -355,8 +355,9 @@ Partial Public Class MainForm
                 End If
             End If
 
-            ' The database step runs after the key check whatever its outcome. The
+            ' A refused key keeps the key form up; Continue Trial hides it first and goes on. The
             ' DatabaseNotFound form is shown when the file at _gCN does not exist.
+            If e.Cancel And licenseForm.Visible Then Exit Sub
             Dim bExist = File.Exists(_gCN)
             If bExist = True Then
                 LoadDatabase()

@@ -18,6 +18,18 @@ Public Class StartTests
         AppMgr.Main(args)
     End Sub
 
+    ''' <summary>Authenticate License with a made-up key: the key form stays over the window, no database opens.</summary>
+    Private Shared Sub AuthenticateMadeUpKey(ByVal f As MainForm)
+        Dim key As LicenseKeyForm = CType(Member(f, "fLicenseKeyForm"), LicenseKeyForm)
+        key.LicensedTo = "Made Up"
+        key.LicenseKey = "MADE-UP-KEY"
+        key.btnAuthenticate.PerformClick()
+        RunUntil(Function() False, 1000)
+        Assert.Same(key, Member(f, "fLicenseKeyForm"))
+        Assert.True(f.ElModalBox1.IsShowing And key.Visible)
+        Assert.NotEqual(modConnectionString._gCN, f.lblDatabaseLocation.Text)
+    End Sub
+
     Private Shared Sub ClickSplash(ByVal f As MainForm)
         Dim label As Object = Member(Member(f, "fSplash"), "lblTitle")
         GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(label, New Object() {EventArgs.Empty})
@@ -36,8 +48,8 @@ Public Class StartTests
         Assert.Equal(sDB, modConnectionString._gCN)
     End Sub
 
-    ' The splash's CloseClicked runs the licence check: with no key, the trial's key form; its
-    ' Continue Trial opens the database given.
+    ' The splash's CloseClicked runs the licence check: with no key, the trial's key form; a made-up
+    ' key stays on it, and Continue Trial opens the database given.
     <Fact>
     Public Sub SplashLeadsThroughTheTrialToTheDatabase()
         Dim sDB As String = NewDatabase()
@@ -50,14 +62,15 @@ Public Class StartTests
             Dim key As LicenseKeyForm = CType(Member(f, "fLicenseKeyForm"), LicenseKeyForm)
             Assert.InRange(key.DaysInUse, 1, 30)
             Assert.Equal("Trial Days " & key.DaysInUse & " of 30", key.lblDaysInUse.Text)
+            AuthenticateMadeUpKey(f)
             key.btnClose.PerformClick()
             Assert.True(RunUntil(Function() f.lblDatabaseLocation.Text = sDB And Not f.ElModalBox1.IsShowing))
             Assert.True(f.lblDBSize.Visible)
         End Using
     End Sub
 
-    ' Past day 30 the trial has ended: the program says so, and Continue Trial closes it before the
-    ' database opens.
+    ' Past day 30 the trial has ended: the program says so, a made-up key stays on the key form, and
+    ' Continue Trial closes the program before the database opens.
     <Fact>
     Public Sub PastTheTrialContinueTrialClosesTheProgram()
         Dim sDB As String = NewDatabase()
@@ -79,6 +92,7 @@ Public Class StartTests
                 Assert.True(RunUntil(Function() Member(f, "fSplash") IsNot Nothing))
                 ClickSplash(f)
                 Assert.True(RunUntil(Function() Member(f, "fLicenseKeyForm") IsNot Nothing))
+                AuthenticateMadeUpKey(f)
                 CType(Member(f, "fLicenseKeyForm"), LicenseKeyForm).btnClose.PerformClick()
                 Assert.True(RunUntil(Function() f.IsDisposed, 10000))
                 Assert.Contains(Messages, Function(m) m.StartsWith("Trial Period Ended: "))
