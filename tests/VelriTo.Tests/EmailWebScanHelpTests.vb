@@ -244,7 +244,7 @@ Public Class EmailWebScanHelpTests
 
     ' About shows the version and the EULA; Version Information and, for a newer version on the
     ' (127.0.0.1) version file, Updates open as windows; the same version gives the up-to-date notice;
-    ' a version file that does not answer, or a missing Help.chm, ends in an error.
+    ' a version file that does not answer ends in an error; Help hands Help.chm to xdg-open.
     <Fact>
     Public Sub HelpMenuShowsAboutVersionsAndUpdates()
         Dim shown As New List(Of String)
@@ -267,7 +267,7 @@ Public Class EmailWebScanHelpTests
                        Assert.Equal("Your version is the most recent version.", f.NlAlert1.Items(1).DescriptionText)
                        sVersion = "http://127.0.0.1:9/CurrentVersion.txt"
                        Assert.Throws(Of Net.WebException)(AddressOf f.CheckForUpdatesToolStripMenuItem.PerformClick)
-                       Assert.Throws(Of ComponentModel.Win32Exception)(AddressOf f.HelpToolStripMenuItem.PerformClick)
+                       f.HelpToolStripMenuItem.PerformClick()
                    End Sub)
         Assert.Equal({"VersionInfo: Version Information", "Updates: A newer version than the one you currently have is available."}, shown)
     End Sub
