@@ -10,10 +10,14 @@ internal enum ReadSource
 	HTML
 }
 
+/// <summary>
+/// A pool of the part's hidden strings (MimePart reads Text07 as the name of the header that
+/// gives a part's type). Its value is absent from the part, so the member holds its own name as a
+/// placeholder, as Constants.container does: what rests on it does not give the real result.
+/// </summary>
 internal static class Texts
 {
-	/// <summary>Name of the Content-Type header.</summary>
-	internal const string Text07 = "Content-Type";
+	internal const string Text07 = "Text07";
 }
 
 internal static class Limits
@@ -34,16 +38,17 @@ internal static class MHTUtility
 	}
 }
 
+/// <summary>
+/// The part's hidden regular expressions, read by MimeTextUtility: header parameters (Pattern06),
+/// regions cut out before the link search (Pattern15, Pattern28), linked resources (Pattern20)
+/// and meta tags (Pattern22). Their text is absent from the part, so each holds its own name as a
+/// placeholder, as Constants.container does: none finds what it is meant to find.
+/// </summary>
 internal static class Patterns
 {
-	/// <summary>The parameters of a header value: everything after the first ';'.</summary>
-	internal static readonly Regex Pattern06 = new Regex(@";\s*(?<parameters>.*)$", RegexOptions.Singleline);
-	/// <summary>Style and script comments, cut out before the link search.</summary>
-	internal static readonly Regex Pattern15 = new Regex(@"/\*.*?\*/", RegexOptions.Singleline);
-	/// <summary>Linked resources: src and background attributes, link hrefs and CSS url().</summary>
-	internal static readonly Regex Pattern20 = new Regex(@"(?:\b(?:src|background)\s*=\s*|<link\b[^>]*?\bhref\s*=\s*|url\(\s*)[""']?(?<link>[^""'\s>)]+)", RegexOptions.IgnoreCase);
-	/// <summary>Meta tags, each attribute name paired with its value.</summary>
-	internal static readonly Regex Pattern22 = new Regex(@"<meta(?:\s+(?<attName>[\w-]+)\s*=\s*(?<attValue>""[^""]*""|'[^']*'|[^\s>]*))+\s*/?>", RegexOptions.IgnoreCase);
-	/// <summary>HTML comments, cut out before the link search.</summary>
-	internal static readonly Regex Pattern28 = new Regex(@"<!--.*?-->", RegexOptions.Singleline);
+	internal static readonly Regex Pattern06 = new Regex("Pattern06");
+	internal static readonly Regex Pattern15 = new Regex("Pattern15");
+	internal static readonly Regex Pattern20 = new Regex("Pattern20");
+	internal static readonly Regex Pattern22 = new Regex("Pattern22");
+	internal static readonly Regex Pattern28 = new Regex("Pattern28");
 }

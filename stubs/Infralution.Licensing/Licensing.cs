@@ -1,4 +1,4 @@
-// Stand-in for Infralution.Licensing (the outside licensing library that 010, 003 and the
+// Stand-in for Infralution.Licensing (the outside licensing library that 010, 003, 001's MHT and the
 // controls of 007 use). No licence key exists for this program and none is made here: every key
 // is refused, so the programs run as their trial, which RegistryEvaluationMonitor counts.
 using System;

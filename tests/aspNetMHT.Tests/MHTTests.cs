@@ -1,19 +1,23 @@
 using System;
+using System.ComponentModel;
+using System.Globalization;
 using System.IO;
 using System.Net;
 using System.Net.Sockets;
 using System.Text;
 using System.Threading;
 using aspNetMHT;
+using Microsoft.Win32;
 using Xunit;
 
 /// <summary>
 /// Serves a page on 127.0.0.1 and captures it the way 010 does: licence check, settings, LoadUrl,
-/// Parse, SaveToFile. Any other address answers 404.
+/// Parse, SaveToFile. Any other address answers 404. The page's links are not found: the link
+/// pattern is a placeholder.
 /// </summary>
 public class MHTTests : IDisposable
 {
-	const string Page = "<html><head><title>Test &amp; page</title></head><body><img src=\"pic.gif\"></body></html>";
+	const string Page = "<html><head><title>Test &amp; page</title></head><body><p>Hello</p></body></html>";
 	readonly HttpListener listener = new HttpListener();
 	readonly string root;
 	readonly string file = Path.GetTempFileName();
@@ -56,28 +60,54 @@ public class MHTTests : IDisposable
 		File.Delete(file);
 	}
 
-	[Fact]
-	public void PageIsCapturedAndSaved()
+	// The evaluation's first day, as RegistryEvaluationMonitor keeps it under MHT's name.
+	static object FirstUse(object value)
 	{
-		MHT.LoadLicenseResource("aspNetMHT_xml");
-		MHT mht = new MHT();
-		mht.AllowFileScheme = true;
-		mht.ThrowException = false;
-		mht.Ignore404 = true;
-		mht.StreamEncoding = Encoding.UTF8;
-		mht.LoadUrl(root + "page.html");
-		mht.Parse();
-		Assert.Equal(Page, mht.RawText);
-		Assert.Equal("Test & page", mht.HtmlTitle);
-		mht.SaveToFile(file);
-		Assert.Empty(mht.Exceptions);
-		Assert.Contains("Content-Location: " + root + "page.html", File.ReadAllText(file));
+		using (RegistryKey key = Registry.CurrentUser.CreateSubKey(@"Software\EvaluationMonitor\" + MHT.EvaluationName))
+		{
+			object old = key.GetValue("FirstUseDate");
+			if (value == null) key.DeleteValue("FirstUseDate", false);
+			else key.SetValue("FirstUseDate", value);
+			return old;
+		}
+	}
+
+	[Fact]
+	public void PageIsCapturedWithinTheEvaluationAndRefusedPastDay30()
+	{
+		object saved = FirstUse(DateTime.Today.AddDays(-29).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture));
+		try
+		{
+			Assert.Null(Record.Exception(() => MHT.LoadLicenseResource("aspNetMHT_xml")));
+			MHT mht = new MHT();
+			mht.AllowFileScheme = true;
+			mht.ThrowException = false;
+			mht.Ignore404 = true;
+			mht.StreamEncoding = Encoding.UTF8;
+			mht.LoadUrl(root + "page.html");
+			mht.Parse();
+			Assert.Equal(Page, mht.RawText);
+			Assert.Equal("Test & page", mht.HtmlTitle);
+			mht.SaveToFile(file);
+			Assert.Empty(mht.Exceptions);
+			Assert.Contains("Content-Location: " + root + "page.html", File.ReadAllText(file));
+
+			File.Delete(file);
+			FirstUse(DateTime.Today.AddDays(-30).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture));
+			Assert.Contains("evaluation", Assert.Throws<LicenseException>(() => MHT.LoadLicenseResource("aspNetMHT_xml")).Message);
+			Assert.Throws<LicenseException>(() => mht.LoadUrl(root + "page.html"));
+			Assert.Throws<LicenseException>(() => mht.SaveToFile(file));
+			Assert.False(File.Exists(file));
+		}
+		finally
+		{
+			FirstUse(saved);
+		}
 	}
 
 	[Fact]
 	public void MissingPageIsThrownOrCollected()
 	{
-		MHT.LoadLicenseResource("aspNetMHT_xml");
 		MHT mht = new MHT(root + "missing.html");
 		Assert.Throws<WebException>(() => mht.Parse());
 		Assert.Single(mht.Exceptions);

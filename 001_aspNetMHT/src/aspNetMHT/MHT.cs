@@ -1,11 +1,13 @@
 using System;
 using System.Collections;
 using System.Collections.Generic;
+using System.ComponentModel;
 using System.IO;
 using System.Net;
 using System.Reflection;
 using System.Text;
 using System.Text.RegularExpressions;
+using Infralution.Licensing;
 
 namespace aspNetMHT {
 	/// <summary>
@@ -18,6 +20,9 @@ namespace aspNetMHT {
 		/// Characters that may not stand in a file name. SanitizeFileName replaces all but the last.
 		/// </summary>
 		public static readonly char[] InvalidPathChars = { '\\', '/', ':', '*', '?', '"', '<', '>', '|' };
+
+		internal const string EvaluationName = "aspNetMHT";
+		internal const int EvaluationDays = 30;
 
 		private static readonly Regex titlePattern = new Regex(@"<title[^>]*>(.*?)</title>", RegexOptions.IgnoreCase | RegexOptions.Singleline);
 
@@ -39,7 +44,7 @@ namespace aspNetMHT {
 
 		/// <summary>
 		/// Loads the licence from the embedded resource of that name in the calling program or the
-		/// program that started. With none the component runs as an evaluation copy. A licence
+		/// program that started. With none the component runs as an evaluation copy (CheckEvaluation). A licence
 		/// has to be verified against the maker's key, which this build does not hold, so a
 		/// licence resource that is found is refused.
 		/// </summary>
@@ -49,9 +54,21 @@ namespace aspNetMHT {
 				if (owner == null) continue;
 				foreach (string name in owner.GetManifestResourceNames()) {
 					if (name == resourceName || name.EndsWith("." + resourceName)) {
-						throw new MHTParseException("The licence in resource " + name + " cannot be verified.");
+						throw new LicenseException(typeof(MHT), null, "The licence in resource " + name + " cannot be verified.");
 					}
 				}
+			}
+			CheckEvaluation();
+		}
+
+		/// <summary>
+		/// The evaluation lasts 30 days from the first day the component was used by this user (kept
+		/// in the user's registry under EvaluationName); past it a LicenseException is thrown,
+		/// whatever ThrowException says.
+		/// </summary>
+		private static void CheckEvaluation() {
+			if (new RegistryEvaluationMonitor(EvaluationName, true, true).DaysInUse > EvaluationDays) {
+				throw new LicenseException(typeof(MHT), null, "The evaluation period of aspNetMHT has expired. A licence is needed to load or save a page.");
 			}
 		}
 
@@ -109,6 +126,7 @@ namespace aspNetMHT {
 		/// HtmlTitle.
 		/// </summary>
 		public void LoadUrl(string url) {
+			CheckEvaluation();
 			this.url = url;
 			loaded = true;
 			RawText = null;
@@ -155,7 +173,7 @@ namespace aspNetMHT {
 						contentType = MimeTextUtility.GetContentType(Path.GetExtension(uri.AbsolutePath));
 					}
 					MHTPart part = new MHTPart();
-					part.Headers.Add(new MHTHeader(Texts.Text07, contentType));
+					part.Headers.Add(new MHTHeader(MHTPart.TypeHeader, contentType));
 					part.Headers.Add(new MHTHeader("Content-Transfer-Encoding", "base64"));
 					part.Headers.Add(new MHTHeader(MHTPart.LocationHeader, uri.AbsoluteUri));
 					part.Data = data;
@@ -174,6 +192,7 @@ namespace aspNetMHT {
 		/// Writes the page and its resources as one multipart/related file.
 		/// </summary>
 		public void SaveToFile(string path) {
+			CheckEvaluation();
 			try {
 				if (RawText == null && parts.Count == 0) {
 					throw new MHTParseException("There is no page to save.");
@@ -187,10 +206,10 @@ namespace aspNetMHT {
 				foreach (MHTHeader header in headers) {
 					sb.Append(header.ToString() + "\r\n");
 				}
-				sb.Append(Texts.Text07 + ": multipart/related; boundary=\"" + boundary + "\"; type=\"text/html\"\r\n");
+				sb.Append(MHTPart.TypeHeader + ": multipart/related; boundary=\"" + boundary + "\"; type=\"text/html\"\r\n");
 				if (RawText != null) {
 					sb.Append("\r\n--" + boundary + "\r\n");
-					sb.Append(Texts.Text07 + ": text/html; charset=\"" + charset + "\"\r\n");
+					sb.Append(MHTPart.TypeHeader + ": text/html; charset=\"" + charset + "\"\r\n");
 					sb.Append("Content-Transfer-Encoding: quoted-printable\r\n");
 					if (url != null) sb.Append(MHTPart.LocationHeader + ": " + url + "\r\n");
 					sb.Append("\r\n" + MimeTextUtility.QuotedPrintableEncodeText(RawText, MHTUtility.GetEncoding(charset)) + "\r\n");

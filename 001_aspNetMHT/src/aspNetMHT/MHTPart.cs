@@ -10,6 +10,7 @@ namespace aspNetMHT {
 	[CLSCompliant(true)]
 	public class MHTPart {
 		internal const string LocationHeader = "Content-Location";
+		internal const string TypeHeader = "Content-Type";
 
 		private ArrayList headers = new ArrayList();
 		private byte[] data;
@@ -35,7 +36,7 @@ namespace aspNetMHT {
 		}
 
 		public MHTHeader ContentType {
-			get { return FindHeader(Texts.Text07); }
+			get { return FindHeader(TypeHeader); }
 		}
 
 		/// <summary>
