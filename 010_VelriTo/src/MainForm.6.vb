@@ -253,6 +253,9 @@ Partial Public Class MainForm
     Private Sub SaveWebPageToMHT(ByVal sURL As String)
         If _traceIt = True Then Tracer(Nothing)
 
+        ' The licence is checked before the progress box opens: once aspNetMHT's evaluation is over it
+        ' throws, and the box, which only this routine closes, would stay open.
+        aspNetMHT.MHT.LoadLicenseResource("aspNetMHT_xml")
         Dim sParsedString As String = ""
         ShowFormProgress()
         Me.UpdateFormProgressMessage("Capturing Web Page...", "Accessing web site...", sURL, "Please Wait...", My.Resources.ImportingWebPage)
@@ -275,7 +278,6 @@ Partial Public Class MainForm
         Else
         End If
         Me.UpdateFormProgressMessage("Capturing Web Page...", "Accessing web site...", sURL, "Saving web page as: " & sTempMHTDocPath.ToString, My.Resources.ImportingWebPage)
-        aspNetMHT.MHT.LoadLicenseResource("aspNetMHT_xml")
         If _CancelUpload = True Then
             Me.ElModalBox1.Close()
             Exit Sub
