@@ -24,6 +24,10 @@ namespace Draterio.Windows.Forms.v1.NavigationLib
         // The node pressed with the left button, until the mouse is released or a drag starts, and where it was pressed.
         NLTreeNode _pressed;
         Point _pressedAt;
+        // The rename box over the node being renamed (Mono's own label editing runs DoEvents when the box loses the
+        // focus, inside the mouse press that takes it, and that press's click is then lost).
+        TextBox _editBox;
+        NLTreeNode _editing;
 
         public event EventHandler<NLTreeViewCancelEventArgs> NodeSelectionChanging;
         public event EventHandler<NLTreeViewEventArgs> NodeSelectionChanged;
@@ -56,7 +60,6 @@ namespace Draterio.Windows.Forms.v1.NavigationLib
                 if (e.KeyCode == Keys.F2 && _tree.SelectedNode != null)
                     BeginEdit((NLTreeNode)_tree.SelectedNode);
             };
-            _tree.AfterLabelEdit += TreeAfterLabelEdit;
             _tree.DragEnter += (s, e) => { TreeDragOver(s, e); OnDragEnter(e); };
             _tree.DragOver += TreeDragOver;
             _tree.DragDrop += TreeDragDrop;
@@ -367,19 +370,42 @@ namespace Draterio.Windows.Forms.v1.NavigationLib
         {
             if (!AllowEdit)
                 return;
-            _tree.LabelEdit = true;
-            node.BeginEdit();
+            if (_editBox == null)
+            {
+                _editBox = new TextBox { BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle, Visible = false };
+                _editBox.KeyDown += (s, e) =>
+                {
+                    if (e.KeyCode != Keys.Enter && e.KeyCode != Keys.Escape)
+                        return;
+                    e.SuppressKeyPress = true;
+                    EndEdit(e.KeyCode == Keys.Escape);
+                    _tree.Focus();
+                };
+                _editBox.LostFocus += (s, e) => EndEdit(false);
+                _tree.Controls.Add(_editBox);
+            }
+            node.EnsureVisible();
+            Rectangle r = node.Bounds;
+            _editBox.SetBounds(r.X, r.Y, Math.Max(r.Width + 24, 80), _editBox.PreferredHeight);
+            _editBox.Text = node.Text;
+            _editing = node;
+            _editBox.Visible = true;
+            _editBox.Focus();
+            _editBox.SelectAll();
         }
 
         /// <summary>The node takes the new text before NodeEdited is raised; an edit left with Esc raises nothing.</summary>
-        void TreeAfterLabelEdit(object sender, NodeLabelEditEventArgs e)
+        void EndEdit(bool cancel)
         {
-            _tree.LabelEdit = false;
-            if (e.Label == null)
+            NLTreeNode node = _editing;
+            if (node == null)
                 return;
-            e.CancelEdit = true;
-            e.Node.Text = e.Label;
-            NodeEdited?.Invoke(this, new NLTreeViewEventArgs((NLTreeNode)e.Node));
+            _editing = null;
+            _editBox.Visible = false;
+            if (cancel)
+                return;
+            node.Text = _editBox.Text;
+            NodeEdited?.Invoke(this, new NLTreeViewEventArgs(node));
         }
 
         NLTreeNode NodeAt(DragEventArgs e) => _tree.GetNodeAt(_tree.PointToClient(new Point(e.X, e.Y))) as NLTreeNode;

@@ -32,7 +32,9 @@ Public Class FolderJobsTests
                        Dim sub1 As TreeNode = Node(f, "New Folder")
                        ClickNode(f, sub1)
                        Call1(Tree(f), "OnKeyDown", New KeyEventArgs(Keys.F2))
-                       Call1(Tree(f), "OnAfterLabelEdit", New NodeLabelEditEventArgs(sub1, "Alpha"))
+                       Dim box As TextBox = Tree(f).Controls.OfType(Of TextBox)().Single()
+                       box.Text = "Alpha"
+                       Call1(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
                        Assert.Equal("Alpha", f.ElLabel3.Text)
                        Assert.Equal("1|0|~ Unfiled Documents|138|;2|0|Projects|5|All projects;3|2|Alpha|120|", Folders())
                    End Sub)

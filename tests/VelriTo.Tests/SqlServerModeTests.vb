@@ -67,7 +67,9 @@ Public Class SqlServerModeTests
                                   CType(Member(f, "fFolderProperties"), FolderProperties).btnClose2.PerformClick()
                                   ClickNode(f, Node(f, "New Folder"))
                                   Call1(Tree(f), "OnKeyDown", New KeyEventArgs(Keys.F2))
-                                  Call1(Tree(f), "OnAfterLabelEdit", New NodeLabelEditEventArgs(Node(f, "New Folder"), "Alpha"))
+                                  Dim box As TextBox = Tree(f).Controls.OfType(Of TextBox)().Single()
+                                  box.Text = "Alpha"
+                                  Call1(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
                                   Assert.Equal("1|0|Projects|5;2|1|Alpha|120", server.Rows(db, "SELECT id, parent_id, node_text, node_image_index FROM Categories ORDER BY id"))
                                   ClickNode(f, Node(f, "Alpha"))
                                   f.ChangeToTopLevelNodeToolStripMenuItem.PerformClick()
