@@ -140,13 +140,9 @@ Public Class EmailWebScanHelpTests
     Public Sub EmailGridMenusOpenExportShowSelectAndDelete()
         Dim msg As Byte() = MakeMsg("Quarterly report", "figures.txt", "1,2,3")
         Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
-        Dim opener As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
-        File.WriteAllText(Path.Combine(opener, "xdg-open"), "#!/bin/sh" & vbLf & "printf %s ""$1"" > """ & opener & "/opened""" & vbLf)
-        Process.Start("chmod", "+x " & opener & "/xdg-open").WaitForExit()
-        Dim sPath As String = Nothing
+        Dim sPath As String = Environment.GetEnvironmentVariable("PATH")
+        Dim opener As String = PutOpenerFirst("printf %s ""$1"" > ""$(dirname ""$0"")/opened""")
         RunProgram(Sub(f)
-                       sPath = Environment.GetEnvironmentVariable("PATH")
-                       Environment.SetEnvironmentVariable("PATH", opener & ":" & sPath)
                        ClickNode(f, Node(f, "~ Unfiled Documents"))
                        DropOnEmailGrid(f, {"Quarterly report.msg"}, {msg})
                        Dim sFile As String = CStr(f.GridAllEmail.Rows(0).Cells(7).Value) & ".msg"

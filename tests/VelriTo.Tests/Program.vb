@@ -9,11 +9,17 @@ Friend Module Program
 
     ''' <summary>The tests' own xdg-open, first in PATH: a file or address the program opens waits there, unseen, until the tests end.</summary>
     Sub New()
+        PutOpenerFirst("while kill -0 $PPID 2>/dev/null; do sleep 1; done")
+    End Sub
+
+    ''' <summary>Writes an xdg-open that runs the given shell lines into a folder of its own and puts that folder first in PATH; returns the folder.</summary>
+    Friend Function PutOpenerFirst(ByVal sBody As String) As String
         Dim sDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "VelriToOpener" & Guid.NewGuid().ToString("N"))).FullName
-        File.WriteAllText(Path.Combine(sDir, "xdg-open"), "#!/bin/sh" & vbLf & "while kill -0 $PPID 2>/dev/null; do sleep 1; done" & vbLf)
+        File.WriteAllText(Path.Combine(sDir, "xdg-open"), "#!/bin/sh" & vbLf & sBody & vbLf)
         Process.Start("chmod", "+x " & sDir & "/xdg-open").WaitForExit()
         Environment.SetEnvironmentVariable("PATH", sDir & ":" & Environment.GetEnvironmentVariable("PATH"))
-    End Sub
+        Return sDir
+    End Function
 
     ''' <summary>A copy of the blank template database, the way Dialog1 makes a new one.</summary>
     Friend Function NewDatabase() As String
