@@ -115,7 +115,7 @@ namespace SYSALINControls.Example
                 panel.Controls.Add(items);
                 bar.AddPanel(panel);
             }
-            ExSplitter splitter = new ExSplitter { Dock = DockStyle.Left };
+            ExSplitter splitter = new ExSplitter { Dock = DockStyle.Left, ExpandingControl = bar };
             TabPage page = new TabPage("Navigation bar");
             page.Controls.Add(new Label { Text = "Content", Dock = DockStyle.Fill });
             page.Controls.Add(splitter);

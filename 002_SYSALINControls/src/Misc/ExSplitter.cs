@@ -280,6 +280,9 @@ namespace SYSALIN.Controls.Misc
 					StoreOrigValues();
 
 				DoToggleState ();
+				// Mono's Splitter ends a move on every captured release, also after a press that
+				// began none; with the press's capture let go, the release moves nothing.
+				Capture = false;
 			}
 			else
 				base.OnMouseDown (e);
