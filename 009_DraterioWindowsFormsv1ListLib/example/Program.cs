@@ -50,6 +50,7 @@ namespace ListLibExample
             people.Rows.Add("Ann", "Oslo");
             people.Rows.Add("Bob", "Lyon");
             people.DisplayColumn = people.Columns[0];
+            people.ValueColumn = people.Columns[0];
             people.SelectedIndexChanged += (s, e) => status.Text = "Person: " + people.SelectedValue;
             combos.Controls.Add(colours);
             combos.Controls.Add(people);

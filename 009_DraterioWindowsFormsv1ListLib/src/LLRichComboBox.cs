@@ -1351,9 +1351,9 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 {
                     int dropDownHeight = this.MyRichDropDown.DataGridView.RowTemplate.Height;
                     // For example, 8 of 20 rows at a template height of 22, with a visible
-                    // 20-pixel header and no footer, gives 8*22+2+20 = 198. The 2 pixels allow for
-                    // the border.
-                    this.MyRichDropDown.Height = MaxDropDownItemsCount * dropDownHeight + 2 + (this.MyRichDropDown.HeaderStyle.Visible ? this.MyRichDropDown.HeaderStyle.Height : 0) + (this.MyRichDropDown.FooterStyle.Visible ? this.MyRichDropDown.FooterStyle.Height : 0);
+                    // 20-pixel header, no footer and the grid's 23-pixel column headers, gives
+                    // 8*22+2+20+23 = 221. The 2 pixels allow for the border.
+                    this.MyRichDropDown.Height = MaxDropDownItemsCount * dropDownHeight + 2 + (this.MyRichDropDown.DataGridView.ColumnHeadersVisible ? this.MyRichDropDown.DataGridView.ColumnHeadersHeight : 0) + (this.MyRichDropDown.HeaderStyle.Visible ? this.MyRichDropDown.HeaderStyle.Height : 0) + (this.MyRichDropDown.FooterStyle.Visible ? this.MyRichDropDown.FooterStyle.Height : 0);
                 }
                 else
                 {
