@@ -76,7 +76,10 @@ namespace Draterio.Windows.Forms.v1.ListLib
 
 		public override void InitializeEditingControl(int rowIndex, object initialFormattedValue, DataGridViewCellStyle dataGridViewCellStyle)
 		{
-			base.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle);
+			// Mono's DataGridViewTextBoxCell puts a TextBox of its own on the grid in place of this
+			// cell's editor (its DataGridViewCell part only checks that an editor is there).
+			if (Type.GetType("Mono.Runtime") == null)
+				base.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle);
 			RichDataGridViewProgressColumn localOwningProgressColumn = (RichDataGridViewProgressColumn)this.OwningColumn;
 			
 			RichDataGridViewProgressEditingControl localProgressEditingControl = 

@@ -207,6 +207,25 @@ namespace ListLib.Tests
             }
         }
 
+        [Fact]
+        public void ProgressCellIsEditedOnTheGridAndKeepsTheNewValue()
+        {
+            using (Form form = new Form())
+            {
+                LLRichDataGridView grid = new LLRichDataGridView();
+                grid.Columns.Add(new RichDataGridViewProgressColumn());
+                grid.Rows.Add(30m);
+                form.Controls.Add(grid);
+                form.Show();
+                grid.CurrentCell = grid.Rows[0].Cells[0];
+
+                Assert.True(grid.BeginEdit(true));
+                ((NumericUpDown)grid.EditingControl).Value = 55;
+                Assert.True(grid.EndEdit());
+                Assert.Equal(55m, grid.Rows[0].Cells[0].Value);
+            }
+        }
+
         /// <summary>Runs the document's print job onto a bitmap (Mono prints nothing without a printer).</summary>
         class BitmapPrintDocument : LLGridPrintDocument
         {
