@@ -427,13 +427,19 @@ namespace Draterio.Windows.Forms.v1.ListLib
             Invalidate();
         }
 
+        protected override void OnSizeChanged(EventArgs e)
+        {
+            base.OnSizeChanged(e);
+            UpdateScrollInfo();
+        }
+
         protected override void OnHandleCreated(EventArgs e)
         {
             base.OnHandleCreated(e);
             UpdateScrollInfo();
         }
 
-        /// <summary>Works out the scroll sizes from the measured items, once the list has a handle.</summary>
+        /// <summary>Works out the scroll sizes from the measured items, once the list has a handle, and again on each resize.</summary>
         private void UpdateScrollInfo()
         {
             if (!IsHandleCreated)

@@ -1454,6 +1454,9 @@ namespace Draterio.Windows.Forms.v1.ListLib {
             // and every row is assumed to share it. Example: 5 rows of 18 plus 2 for the border
             // plus a 20-high header gives 112.
             if (MyListBox.DrawMode == DrawMode.Normal && MyListBox.Items.Count > 0) {
+              // Mono measures the items of the owner-drawn list only once it has a handle (.NET's
+              // GetItemRectangle makes one), so the first drop-down makes the list's handles here.
+              IntPtr listHandle = MyListBox.Handle, innerHandle = MyListBox.MyInnerListBox.Handle;
               tmpItemHeight = MyListBox.Items[0].Bounds().Height;
             }
             MyListBox.Height = MyRowCount * tmpItemHeight + 2 + (MyListBox.HeaderStyle.Visible ? MyListBox.HeaderStyle.Height : 0) + (MyListBox.FooterStyle.Visible ? MyListBox.FooterStyle.Height : 0);
