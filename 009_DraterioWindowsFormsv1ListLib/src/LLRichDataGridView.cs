@@ -4,6 +4,7 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.IO;
+using System.Reflection;
 using System.Windows.Forms;
 using System.Xml;
 using Draterio.Windows.Forms.v1.Common;
@@ -425,8 +426,21 @@ namespace Draterio.Windows.Forms.v1.ListLib
             PBackgroundImageStyle.Paint(graphics, gridBounds, RightToLeft, clipBounds);
         }
 
+        /// <summary>Mono's index of the first column shown, which it keeps when the columns go.</summary>
+        private static readonly FieldInfo MonoFirstColumn = typeof(DataGridView).GetField("first_col_index", BindingFlags.NonPublic | BindingFlags.Instance);
+
         protected override void OnPaint(PaintEventArgs e)
         {
+            // Scrolled sideways, then given fewer columns (a new data source), Mono's OnPaint would
+            // index past the last column; the grid and its scroll bar then start again at the left.
+            if (MonoFirstColumn != null && (int)MonoFirstColumn.GetValue(this) >= Math.Max(ColumnCount, 1))
+            {
+                MonoFirstColumn.SetValue(this, 0);
+                HorizontalScrollingOffset = 0;
+                foreach (Control bar in Controls)
+                    if (bar is HScrollBar)
+                        ((HScrollBar)bar).Value = 0;
+            }
             base.OnPaint(e);
             if (PVisualStyle != DataGridViewVisualStyles.Standard && BorderStyle == System.Windows.Forms.BorderStyle.FixedSingle)
                 using (Pen p = new Pen(BorderColor(ControlStates.Normal)))

@@ -226,6 +226,31 @@ namespace ListLib.Tests
             }
         }
 
+        [Fact]
+        public void GridScrolledSidewaysStillPaintsWhenItsColumnsGoAndComeBack()
+        {
+            DataTable table = new DataTable();
+            for (int i = 0; i < 12; i++)
+                table.Columns.Add("Column" + i);
+            table.Rows.Add(new object[12]);
+            using (Form form = new Form())
+            using (Bitmap bitmap = new Bitmap(300, 200))
+            {
+                LLRichDataGridView grid = new LLRichDataGridView();
+                grid.Size = bitmap.Size;
+                form.Controls.Add(grid);
+                form.Show();
+                grid.DataSource = table;
+                grid.CurrentCell = grid.Rows[0].Cells[11];
+
+                grid.DataSource = null;
+                grid.DrawToBitmap(bitmap, new Rectangle(Point.Empty, bitmap.Size));
+                grid.DataSource = table;
+                grid.DrawToBitmap(bitmap, new Rectangle(Point.Empty, bitmap.Size));
+                Assert.Equal(0, grid.HorizontalScrollingOffset);
+            }
+        }
+
         /// <summary>Runs the document's print job onto a bitmap (Mono prints nothing without a printer).</summary>
         class BitmapPrintDocument : LLGridPrintDocument
         {
