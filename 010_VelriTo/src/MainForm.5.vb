@@ -131,6 +131,8 @@ Partial Public Class MainForm
             ElModalBox1.Close()
             fLicenseKeyForm.Hide()
             fLicenseKeyForm.Close()
+            ' Its Closing refuses the empty key of Continue Trial; left open, it would refuse Mono's Application.Exit.
+            fLicenseKeyForm.Dispose()
             fLicenseKeyForm = Nothing
         End If
     End Sub
