@@ -300,7 +300,8 @@ Public Class DatabaseNotFound
 
     ''' <summary>
     ''' Acts on whichever radio button is checked. Close exits the whole application, New leaves
-    ''' creation to the owner, and the other two set the connection state and raise DatabaseChanged.
+    ''' creation to the owner, and the other two set the connection state and raise their mode's
+    ''' menu options and DatabaseChanged.
     ''' </summary>
     Private Sub OpenSelectedDB()
         If rbClose.Checked = True Then
@@ -378,6 +379,7 @@ Public Class DatabaseNotFound
                             _bUseSQLServer = False
                             _gCN = My.Settings.ConnectionString
                             _SQLEdition = SQLDatabaseType.VistaDB
+                            RaiseEvent SetVistaDBModeMenuOptions()
                             RaiseEvent DatabaseChanged()
                         End If
 
@@ -504,6 +506,7 @@ Public Class DatabaseNotFound
             End If
 
             _SQLEdition = SQLDatabaseType.VistaDB
+            RaiseEvent SetVistaDBModeMenuOptions()
             RaiseEvent DatabaseChanged()
 
         ElseIf rbOpenSQL.Checked = True Then
@@ -535,6 +538,7 @@ Public Class DatabaseNotFound
 
             _SQLEdition = SQLDatabaseType.SQLExpress
             _bUseSQLServer = True
+            RaiseEvent SetSQLServerMenuOptions()
             RaiseEvent DatabaseChanged()
 
         End If
