@@ -314,8 +314,9 @@ Partial Public Class MainForm
         If _traceIt Then Tracer(Nothing)
 
         Try
-            ' Under Mono a click on a row (the drag that MouseDown starts ends at once) enters with no data: nothing to drop.
-            If e.Data Is Nothing Then Exit Sub
+            ' Under Mono a click on a row (the drag that MouseDown starts ends at once) enters with no data, or with the
+            ' data of the last outside drop: nothing to drop while the grid's own row is dragged.
+            If e.Data Is Nothing Or _DropType = DropDataTypes.GridRow Then Exit Sub
 
             ' File lists are tested first, so a drag carrying several formats is handled as files.
             ' Plain text is also marked as Files.

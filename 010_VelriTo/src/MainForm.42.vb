@@ -241,11 +241,13 @@ Partial Public Class MainForm
                 Me.GridFiles.ContextMenuStrip = Me.GridContextMenuStrip
             Else
                 ' Any other button pressed on a data row starts a copy drag that carries the row's
-                ' DataRowView.
+                ' DataRowView. While it runs the grid takes no drop (GridFiles_DragEnter): under Mono
+                ' a press ends the drag on the grid itself with the files of the last outside drop.
                 If ht.RowIndex >= 0 Then
                     Dim row As DataRowView = CType(Me.GridFiles.Rows(ht.RowIndex).DataBoundItem, DataRowView)
                     Try
                         If Not row Is Nothing Then
+                            _DropType = DropDataTypes.GridRow
                             Me.GridFiles.DoDragDrop(row, DragDropEffects.Copy)
                         End If
                     Catch ex As Exception
@@ -256,7 +258,7 @@ Partial Public Class MainForm
             HandledExceptionManager.EmailError = False
             HandledExceptionManager.ShowDialog("GridFiles_MouseDown()", "txtHowUserAffected.Text", "txtWhatUserCanDo.Text", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, HandledExceptionManager.UserErrorDefaultButton.Default)
         Finally
-
+            _DropType = DropDataTypes.None
         End Try
     End Sub
 
