@@ -16,7 +16,9 @@
   - Every other procedure the program calls on a VistaDB database is here as it serves 2.20; where the SQL Server
     schema of 003 (modSQLDDL.CreateDefaultSchema) holds the same procedure, its text is taken over.
   Column order matters where the code reads by position: BinaryFileInfo through sp_s_GetBinaryFileInfo
-  (modBinaryFileRoutines.eBinaryFileInfoField: URL, added by step 1.9, lands at 14).
+  (modBinaryFileRoutines.eBinaryFileInfoField: URL, added by step 1.9, lands at 14). So the BinaryFileInfo columns that
+  the Enterprise version's look-ups in clsProcessWaitForExit.ProcessExited read on a local database (added_by,
+  isCheckedOut, CheckedOutByID) are added by step 2.1; their table BinaryFileInfo_Access is here.
 */
 
 CREATE TABLE [DatabaseInfo] (
@@ -140,6 +142,15 @@ CREATE TABLE [ColumnDisplay] (
 [HeaderText] VARCHAR (50) NULL,
 [ColumnWidth] INT NULL,
 CONSTRAINT [PK_ColumnDisplay] PRIMARY KEY ([id])
+);
+GO
+CREATE TABLE [BinaryFileInfo_Access] (
+[id] INT IDENTITY (1, 1) NOT NULL,
+[UserID] INT NULL,
+[binaryfileinfo_id] INT NULL,
+[canDelete] BIT NULL,
+[canCheckInOut] BIT NULL,
+CONSTRAINT [PK_BinaryFileInfo_Access] PRIMARY KEY ([id])
 );
 GO
 /* Written by sp_RecordUserLogOff (DatabaseNotFound.DBConnectionChanged). */

@@ -1126,6 +1126,10 @@ Module modVistaDBRoutines
                 sScript = "ALTER TABLE [BinaryFileInfo] ADD OriginalFileLocation Varchar(250) NULL;"
                 vdbSQL.ExecuteNonQuery(sScript)
 
+                ' Read by the Enterprise version's look-ups in clsProcessWaitForExit.ProcessExited.
+                sScript = "ALTER TABLE [BinaryFileInfo] ADD added_by int NULL, isCheckedOut bit NULL, CheckedOutByID int NULL;"
+                vdbSQL.ExecuteNonQuery(sScript)
+
                 sScript = "ALTER TABLE [BinaryFilesArchive] ADD WhatsChanged Text NULL;"
                 vdbSQL.ExecuteNonQuery(sScript)
 
