@@ -35,8 +35,10 @@ Public Class clsProcessWaitForExit
             p.StartInfo = ShellStartInfo(_FileName)
             p.StartInfo.WindowStyle = ProcessWindowStyle.Normal
             ' The handler is attached and EnableRaisingEvents set before Start. Without
-            ' EnableRaisingEvents the Exited event is never raised.
+            ' EnableRaisingEvents the Exited event is never raised. It is raised on the main
+            ' window's thread, where its handlers reload the grids and ask the user.
             AddHandler p.Exited, AddressOf ProcessExited
+            p.SynchronizingObject = My.Forms.MainForm
             p.EnableRaisingEvents = True
             p.Start()
         Catch ex As Exception
