@@ -21,8 +21,8 @@ Partial Public Class MainForm
     Private Sub HideFormProgress()
         If _traceIt = True Then Tracer(Nothing)
         ' Tab page 7 is hidden and the progress texts are cleared whenever the progress box
-        ' closes.
-        If Me.ElModalBox1.IsShowing = True Then
+        ' closes. A note shown in the box (fMessages) stays there until its OK button.
+        If Me.ElModalBox1.IsShowing = True And (fMessages Is Nothing OrElse fMessages.Parent Is Nothing) Then
             ElTab1.TabPages.Item(7).Visible = False
             Me.fProgressStatus.HeaderText = ""
             Me.fProgressStatus.CurrentActionText = ""
