@@ -30,9 +30,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 				int height = 0;
 
 				// Make sure the string is not broken up
-				StringFormat sf = StringFormat.GenericTypographic;
-				// GenericTypographic returns a new copy on each call, so changing these flags
-				// affects only this one use.
+				StringFormat sf = new StringFormat(StringFormat.GenericTypographic);
+				// A copy, so changing these flags affects only this one use (under Mono
+				// GenericTypographic is one shared object, which its text boxes draw with too).
 				sf.Trimming = sf.Trimming;
 				sf.FormatFlags |= StringFormatFlags.NoWrap;
 				sf.FormatFlags |= StringFormatFlags.MeasureTrailingSpaces;
@@ -54,7 +54,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 
 		protected override void OnInternalPaint(Graphics g)
 		{
-			StringFormat sf = StringFormat.GenericTypographic;
+			StringFormat sf = new StringFormat(StringFormat.GenericTypographic);
 			sf.Trimming = sf.Trimming;
 			sf.FormatFlags |= StringFormatFlags.NoWrap;
 			sf.FormatFlags |= StringFormatFlags.MeasureTrailingSpaces;
