@@ -43,6 +43,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		/// a change.
 		/// </summary>
 		private int MyLastSelectedIndex = -1;
+		private ELListBoxItem MyLastSelectedItem;
 
 		public ELListBox()
 		{
@@ -374,16 +375,18 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		private void MyInnerListBox_SelectedIndexChanged(object sender, EventArgs e)
 		{
-			// In single selection, repeats of the same index are filtered out so handlers run once
-			// per real change. In other selection modes every notification is passed on, because
-			// the selected set can change while SelectedIndex stays the same.
-			if(MyLastSelectedIndex != MyInnerListBox.SelectedIndex || MyInnerListBox.SelectionMode != SelectionMode.One)
+			// In single selection, repeats of the same index and item are filtered out so handlers
+			// run once per real change; a bound list rebuilt anew has a new item at the same index.
+			// In other selection modes every notification is passed on, because the selected set
+			// can change while SelectedIndex stays the same.
+			if(MyLastSelectedIndex != MyInnerListBox.SelectedIndex || MyLastSelectedItem != MyInnerListBox.SelectedItem || MyInnerListBox.SelectionMode != SelectionMode.One)
 			{
 				if(this.SelectedIndexChanged != null)
 					this.SelectedIndexChanged(this, e);
 				// Stored after the handlers run, so a handler that reads SelectedIndex sees the
-				// new value while this field still holds the old one.
+				// new value while these fields still hold the old one.
 				MyLastSelectedIndex = MyInnerListBox.SelectedIndex;
+				MyLastSelectedItem = MyInnerListBox.SelectedItem;
 			}
 		}
 

@@ -167,6 +167,24 @@ Public Class JobTests
         End Using
     End Sub
 
+    ' Saved again after a new user, the first user of the list stays as it was: the list bound anew loads the user it
+    ' shows.
+    <Fact>
+    Public Sub SavingAgainAfterANewUserLeavesTheFirstUser()
+        Using u As User = sql.LogIn()
+            Dim first As String = "Select * From Users Where (deleted = 0 or deleted is null) ORDER by last_name, first_name"
+            sql.Rows("MDDConnections", "Insert Into Users (windows_login, first_name, last_name) Values (@p0, @p0, @p0)", "first")
+            u.Form.btnGetUsers.PerformClick()
+            Dim before As Object() = sql.Rows("MDDConnections", first).Rows(0).ItemArray
+            u.Form.btnAddUser.PerformClick()
+            u.Form.txtWindowsLogin.Text = "zzz"
+            u.Form.txtLastName.Text = "zzz"
+            u.Form.btnSaveUserInfo.PerformClick()
+            u.Form.btnSaveUserInfo.PerformClick()
+            Assert.Equal(before, sql.Rows("MDDConnections", first).Rows(0).ItemArray)
+        End Using
+    End Sub
+
     ' A deleted user is marked deleted, and its documents, folders and e-mails pass to the user chosen, in a document
     ' database as VelriTo leaves it (it adds Added_By to those tables when it opens the database).
     <Fact>
