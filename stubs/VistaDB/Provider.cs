@@ -8,6 +8,9 @@ using System.Data;
 using System.Data.Common;
 using System.Globalization;
 using System.IO;
+using System.Reflection;
+using System.Runtime.InteropServices;
+using System.Text;
 using Mono.Data.Sqlite;
 using VistaDB.Diagnostic;
 
@@ -189,13 +192,33 @@ namespace VistaDB.Provider
 
         public override object GetValue(int ordinal)
         {
-            try { return r.GetValue(ordinal); }
+            try { return Whole(r.GetValue(ordinal), ordinal); }
             catch (Exception) when (r is SqliteDataReader)
             {
                 try { return DateTime.TryParse(r.GetString(ordinal), CultureInfo.CurrentCulture, DateTimeStyles.None, out var d) ? d : (object)DBNull.Value; }
                 catch (Exception) { return DBNull.Value; }
             }
         }
+
+        /// <summary>Mono.Data.Sqlite reads text as a C string, up to its first NUL: a text that holds one is read again
+        /// here by its length in bytes.</summary>
+        object Whole(object value, int ordinal)
+        {
+            if (!(value is string s) || !(r is SqliteDataReader) || ordinal >= r.VisibleFieldCount) return value; // not a hidden key column
+            var statement = ActiveStatement.GetValue(r);
+            IntPtr handle = (IntPtr)StatementHandle.GetValue(SqliteHandle.GetValue(statement));
+            int n = sqlite3_column_bytes(handle, ordinal);
+            if (n == Encoding.UTF8.GetByteCount(s)) return s;
+            var b = new byte[n];
+            Marshal.Copy(sqlite3_column_text(handle, ordinal), b, 0, n);
+            return Encoding.UTF8.GetString(b);
+        }
+
+        static readonly FieldInfo ActiveStatement = typeof(SqliteDataReader).GetField("_activeStatement", BindingFlags.NonPublic | BindingFlags.Instance);
+        static readonly FieldInfo SqliteHandle = ActiveStatement.FieldType.GetField("_sqlite_stmt", BindingFlags.NonPublic | BindingFlags.Instance);
+        static readonly FieldInfo StatementHandle = typeof(CriticalHandle).GetField("handle", BindingFlags.NonPublic | BindingFlags.Instance);
+        [DllImport("sqlite3")] static extern IntPtr sqlite3_column_text(IntPtr statement, int column);
+        [DllImport("sqlite3")] static extern int sqlite3_column_bytes(IntPtr statement, int column);
 
         public override int GetValues(object[] values)
         {
@@ -229,7 +252,7 @@ namespace VistaDB.Provider
         public override long GetInt64(int ordinal) => r.GetInt64(ordinal);
         public override string GetName(int ordinal) => r.GetName(ordinal);
         public override int GetOrdinal(string name) => r.GetOrdinal(name);
-        public override string GetString(int ordinal) => r.GetString(ordinal);
+        public override string GetString(int ordinal) => (string)Whole(r.GetString(ordinal), ordinal);
         public override bool IsDBNull(int ordinal) => r.IsDBNull(ordinal);
         public override bool NextResult() => r.NextResult();
         public override bool Read() => r.Read();
