@@ -451,6 +451,9 @@ Partial Public Class MainForm
             Dim GoodKey As Boolean = True
 
             Try
+                ' Files dropped on a folder select it first, so the tree, the grids and the import
+                ' below all follow the drop folder.
+                If e.Node IsNot Nothing AndAlso e.Data.GetDataPresent(DataFormats.FileDrop) Then NlTreeView1.SelectedNode = e.Node
                 _SelectedNodePKID = CInt(e.Node.Key)
 
                 If _blnDraggingNode Then
