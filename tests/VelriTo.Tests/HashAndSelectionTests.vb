@@ -1,0 +1,46 @@
+Imports VelriTo
+Imports Xunit
+
+''' <summary>Version control of a file whose hash holds a NUL, and the folder a drop selects, each run from AppMgr.Main.</summary>
+Public Class HashAndSelectionTests
+
+    ' With version control on, a file dropped again unchanged is not stored again, also when its
+    ' hash (the raw MD5 as ASCII text) holds a NUL: that of "text 1" is 3F 00 68 ..., on a local
+    ' database and on SQL Server.
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub AnUnchangedFileWhoseHashHoldsANulIsNotStoredAgain(ByVal onSqlServer As Boolean)
+        Dim sDir As String = NewFolder("Docs", "a.txt", "text 1")
+        Dim server As SqlServerStandIn = If(onSqlServer, New SqlServerStandIn, Nothing)
+        Dim db As String = If(onSqlServer, server.NewDocumentDatabase(), Nothing)
+        Dim job As Action(Of MainForm) = Sub(f)
+                                             If Not onSqlServer Then f.UseVersionControlToolStripMenuItem.PerformClick()
+                                             DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                                             DropOnNode(f, Node(f, "Docs"), FileDrop(Path.Combine(sDir, "a.txt")))
+                                             Dim sql As String = "SELECT version, (SELECT count(*) FROM BinaryFilesArchive) FROM BinaryFileInfo"
+                                             Assert.Equal("1|0", If(onSqlServer, server.Rows(db, sql), Rows(sql)))
+                                         End Sub
+        If Not onSqlServer Then
+            RunProgram(job)
+            Return
+        End If
+        Using server
+            server.RunProgram(db, job)
+        End Using
+    End Sub
+
+    ' Files dropped on a folder other than the selected one select it: the tree and the file grid
+    ' show the drop folder with the file.
+    <Fact>
+    Public Sub AFileDroppedOnAnotherFolderSelectsIt()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha")
+        Dim n As String = Path.Combine(NewFolder("New", "n.txt", "new"), "n.txt")
+        RunProgram(Sub(f)
+                       DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                       Assert.Equal("Docs", Tree(f).SelectedNode.Text)
+                       DropOnNode(f, Node(f, "~ Unfiled Documents"), FileDrop(n))
+                       Assert.Equal("~ Unfiled Documents", Tree(f).SelectedNode.Text)
+                       Assert.Equal("n", String.Join(",", From r In f.GridFiles.Rows.Cast(Of DataGridViewRow)() Select CStr(r.Cells(3).Value)))
+                   End Sub)
+    End Sub
+
+End Class
