@@ -147,6 +147,9 @@ Partial Public Class MainForm
         ' is raised before fCopyOrMove is released, so handlers can still read it.
         If fCopyOrMove.f = "Copy" Or fCopyOrMove.f = "Move" Then
             RaiseEvent GridDropOnTreeViewStarted()
+        Else
+            ' Closed without either: the drop folder is dropped again, and files go to the folder shown.
+            _SelectedNodePKID = NlTreeView1.SelectedNode.Key
         End If
 
         HideFormProgress()

@@ -29,7 +29,7 @@ Public Class HashAndSelectionTests
     End Sub
 
     ' Files dropped on a folder other than the selected one select it: the tree and the file grid
-    ' show the drop folder with the file.
+    ' show the drop folder with the file, and the files dropped on the grid go there.
     <Fact>
     Public Sub AFileDroppedOnAnotherFolderSelectsIt()
         Dim sDir As String = NewFolder("Docs", "a.txt", "alpha")
@@ -40,6 +40,11 @@ Public Class HashAndSelectionTests
                        DropOnNode(f, Node(f, "~ Unfiled Documents"), FileDrop(n))
                        Assert.Equal("~ Unfiled Documents", Tree(f).SelectedNode.Text)
                        Assert.Equal("n", String.Join(",", From r In f.GridFiles.Rows.Cast(Of DataGridViewRow)() Select CStr(r.Cells(3).Value)))
+                       ' Its row dropped on Docs and the choice closed unmade: a file dropped on the grid goes to the folder shown.
+                       DropOnNode(f, Node(f, "Docs"), f.GridFiles.Rows(0).DataBoundItem)
+                       CType(Member(Member(f, "fCopyOrMove"), "btnCancel"), Draterio.Windows.Forms.v1.EntryLib.ELButton).PerformClick()
+                       DropOn(f.GridFiles, FileDrop(Path.Combine(sDir, "a.txt")), New Point(50, 50))
+                       Assert.Equal("a|~ Unfiled Documents;n|~ Unfiled Documents", Rows("SELECT f.file_name, c.node_text FROM BinaryFileInfo f JOIN BinaryFilesToCategories b ON b.binary_file_id = f.id JOIN Categories c ON c.id = b.CategoryID WHERE c.node_text <> 'Docs' ORDER BY 1"))
                    End Sub)
     End Sub
 
