@@ -18,12 +18,6 @@ Partial Public Class MainForm
             Tracer(Nothing)
         End If
 
-        ElTab1.SuspendLayout()
-        ' Captions are reset before loading. If counting fails further down, the tabs show 0
-        ' instead of the previous folder's counts.
-        ElTab1.TabPages(0).Text = "Files (0)"
-        ElTab1.TabPages(1).Text = "Email (0)"
-
         ' Permissions are checked only for nodes with a non-zero key. For key 0 the menus keep
         ' whatever state the previous selection left.
         If e.Node.Key <> 0 Then
@@ -153,6 +147,11 @@ Partial Public Class MainForm
             Me.SetSignImageOnSelected()
         Catch ex As Exception
         End Try
+        ElTab1.SuspendLayout()
+        ' Captions are reset before loading. If counting fails further down, the tabs show 0
+        ' instead of the previous folder's counts.
+        ElTab1.TabPages(0).Text = "Files (0)"
+        ElTab1.TabPages(1).Text = "Email (0)"
         ' The grids load even if the block above threw, because its errors are swallowed.
         LoadAllGrids()
         Try

@@ -29,14 +29,18 @@ Public Class HashAndSelectionTests
     End Sub
 
     ' Files dropped on a folder other than the selected one select it: the tree and the file grid
-    ' show the drop folder with the file, and the files dropped on the grid go there.
+    ' show the drop folder with the file, and the files dropped on the grid go there. The tab strip
+    ' is repainted with the folder's file count.
     <Fact>
     Public Sub AFileDroppedOnAnotherFolderSelectsIt()
         Dim sDir As String = NewFolder("Docs", "a.txt", "alpha")
         Dim n As String = Path.Combine(NewFolder("New", "n.txt", "new"), "n.txt")
         RunProgram(Sub(f)
+                       Dim shown As String = Nothing
+                       AddHandler f.ElTab1.Invalidated, Sub() shown = f.ElTab1.TabPages(0).Text
                        DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
                        Assert.Equal("Docs", Tree(f).SelectedNode.Text)
+                       Assert.Equal("Files (1)", shown)
                        DropOnNode(f, Node(f, "~ Unfiled Documents"), FileDrop(n))
                        Assert.Equal("~ Unfiled Documents", Tree(f).SelectedNode.Text)
                        Assert.Equal("n", String.Join(",", From r In f.GridFiles.Rows.Cast(Of DataGridViewRow)() Select CStr(r.Cells(3).Value)))
