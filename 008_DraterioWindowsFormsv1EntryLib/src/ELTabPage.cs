@@ -314,6 +314,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             set
             {
                 PCaptionTextStyle.Text = value;
+                // The caption stands in the tab control's header, which is measured and drawn again.
+                ResetSizeCache();
             }
         }
 

@@ -215,10 +215,8 @@ Partial Public Class MainForm
         Catch ex As Exception
         Finally
             ' Placed in Finally so the caption reflects the grid even after an early exit or a
-            ' failure, for example "Files (12)". The tab strip is refreshed itself, as under Mono the
-            ' form's Refresh does not repaint it.
+            ' failure, for example "Files (12)".
             Me.ElTab1.TabPages.Item(0).Text = "Files (" & GridFiles.RowCount.ToString & ")"
-            Me.ElTab1.Refresh()
             Me.Refresh()
         End Try
 
