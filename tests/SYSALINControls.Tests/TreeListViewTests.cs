@@ -149,6 +149,23 @@ namespace SYSALINControls.Tests
         }
 
         [Fact]
+        public void NumberEditedInTheCellEditorSortsByValueAmongTheColumnsNumbers()
+        {
+            using (Form form = new Form())
+            {
+                ClickableTreeListView grid = BoundGrid(form);
+                grid.SelectionType = SelectionType.Cell;
+                grid.ActiveElement = grid.Rows[0].Cells[1];
+                grid.BeginEdit(false);
+                ((TextBox)grid.Controls.OfType<EditorHost>().Single().Controls[0]).Text = "5";
+                grid.ApplyEdit();
+                grid.GetRenderContext();
+                grid.Click(Middle(grid.Columns[1].Bounds));
+                Assert.Equal(new[] { "carol", "bob", "alice" }, Shown(grid));
+            }
+        }
+
+        [Fact]
         public void ClickOnExpansionIndicatorExpandsAndCollapsesATreeRow()
         {
             using (Form form = new Form())

@@ -329,10 +329,13 @@ namespace SYSALIN.Controls.Grid.Data
             else if (cell2NullValue) iVal = 1;
             else
             {
-                // Non-null values must be IComparable with each other, e.g. comparing a boxed int
-                // with a string makes CompareTo throw ArgumentException.
+                // Values of one type compare by value. Values of different types (text an edit could
+                // not store as the column's type) sort apart, by the name of their type.
                 IComparable comparable1 = cell1.Value as IComparable;
-                iVal = comparable1.CompareTo(cell2.Value);
+                if (cell1.Value.GetType() == cell2.Value.GetType())
+                    iVal = comparable1.CompareTo(cell2.Value);
+                else
+                    iVal = string.CompareOrdinal(cell1.Value.GetType().FullName, cell2.Value.GetType().FullName);
             }
 
             //switch the comparer between ascending/descending

@@ -80,9 +80,12 @@ namespace SYSALIN.Controls.Grid.Editor
         /// </summary>
         public void ApplyEdit()
         {
-            // The cell always receives the edited text as a string, whatever type its value had
-            // before.
-            controller.Cell.Value = this.Data;
+            // The text is stored in the type of the cell's value where it converts (42 in a column
+            // of numbers stays a number); other text is stored as it is.
+            object value = this.Data;
+            try { value = System.Convert.ChangeType(value, controller.Cell.Value.GetType()); }
+            catch (System.SystemException) { }
+            controller.Cell.Value = value;
             controller.TreeListView.Refresh();
         }
 
