@@ -502,6 +502,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             get { return PSelectedIndex; }
             set
             {
+                int OldIndex = PSelectedIndex;
                 // In range, both PValueColumn and PDisplayColumn must be set. Otherwise indexing
                 // their cells throws a NullReferenceException.
                 if (value > -1 && value < MyRichDropDown.DataGridView.Rows.Count)
@@ -526,6 +527,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
                     IgnoreTextChange = false;
                 }
                 OnUpdateSelectedItem();
+                if (PSelectedIndex != OldIndex)
+                    OnSelectedIndexChanged(new EventArgs());
             }
         }
         [Category("Data"), Browsable(false), DefaultValue(null), Bindable(true), Description("Indicates the Selected item value.")]
@@ -534,6 +537,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             get { return PSelectedValue; }
             set
             {
+                int OldIndex = PSelectedIndex;
                 PSelectedValue = value;
                 // The index is looked up from the value. When the value is not found, the index is
                 // -1 and the text is cleared, but PSelectedValue keeps the value that was
@@ -551,6 +555,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 }
                 IgnoreTextChange = false;
                 OnUpdateSelectedItem();
+                if (PSelectedIndex != OldIndex)
+                    OnSelectedIndexChanged(new EventArgs());
             }
         }
         [Category("DropDown Appearance"), Description("Indicates the type of shadow effect for DropDown window."), DefaultValue(DropDownShadowTypes.None)]

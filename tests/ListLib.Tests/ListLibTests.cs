@@ -158,6 +158,36 @@ namespace ListLib.Tests
             }
         }
 
+        [Fact]
+        public void RichComboRaisesSelectedIndexChangedWhenARowIsPickedInItsDropDown()
+        {
+            using (Form form = new Form())
+            {
+                LLRichComboBox combo = new LLRichComboBox();
+                combo.Columns.Add("Name", "Name");
+                combo.Rows.Add("Ann");
+                combo.Rows.Add("Bob");
+                combo.DisplayColumn = combo.ValueColumn = combo.Columns[0];
+                form.Controls.Add(combo);
+                form.Show();
+                int changes = 0;
+                object value = null;
+                combo.SelectedIndexChanged += (s, e) => { changes++; value = combo.SelectedValue; };
+
+                combo.ShowDropDown();
+                combo.DataGridView.CurrentCell = combo.Rows[1].Cells[0];
+                typeof(DataGridView).GetMethod("OnCellMouseClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(combo.DataGridView,
+                    new object[] { new DataGridViewCellMouseEventArgs(0, 1, 5, 5, new MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)) });
+                Assert.Equal(1, changes);
+                Assert.Equal("Bob", value);
+                Assert.Equal("Bob", combo.Text);
+
+                // The same row again is no change.
+                combo.SelectedValue = "Bob";
+                Assert.Equal(1, changes);
+            }
+        }
+
         class PressableCombo : LLComboBox
         {
             public void Press(Point p) { OnMouseDown(new MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0)); }
