@@ -35,8 +35,8 @@ Partial Public Class MainForm
             Me.GridFiles.BeginInit()
 
             ' Zero means no category is chosen. Leaving here still runs the Finally block, so the
-            ' Files tab caption is rewritten from the current row count, but the steps after the
-            ' Try are not reached.
+            ' grid's BeginInit and SuspendLayout are paired and the Files tab caption is rewritten
+            ' from the current row count, but the steps after the Try are not reached.
             If _SelectedNodePKID = 0 Then Exit Sub
             If _bLoadingCategoryExplorer = True Then Exit Sub
 
@@ -214,17 +214,15 @@ Partial Public Class MainForm
 
         Catch ex As Exception
         Finally
-            ' Placed in Finally so the caption reflects the grid even after an early exit or a
-            ' failure, for example "Files (12)".
+            ' Placed in Finally so the grid ends its BeginInit and SuspendLayout, and the caption
+            ' reflects the grid, even after an early exit or a failure, for example "Files (12)".
+            Me.GridFiles.EndInit()
+            Me.GridFiles.ResumeLayout()
             Me.ElTab1.TabPages.Item(0).Text = "Files (" & GridFiles.RowCount.ToString & ")"
             Me.Refresh()
         End Try
 
         Me.GridFiles.DoRefresh()
-
-        ' Pairs with the BeginInit and SuspendLayout calls at the top of the method.
-        Me.GridFiles.EndInit()
-        Me.GridFiles.ResumeLayout()
 
         UpdateFormProgressMessage("Retrieving Data", "Files Grid Ready For Use...", "", "Please wait...", My.Resources.ParsingCompleted)
         System.Windows.Forms.Application.DoEvents()

@@ -97,6 +97,21 @@ Public Class FolderJobsTests
                    End Sub)
     End Sub
 
+    ' After a folder's files load, the file grid's horizontal scroll bar lies along its bottom edge,
+    ' inside its border (each load of the grid since the start ends its BeginInit and SuspendLayout).
+    <Fact>
+    Public Sub TheFileGridsScrollBarLiesAlongItsBottomEdge()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha")
+        RunProgram(Sub(f)
+                       DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                       Assert.Equal(1, f.GridFiles.Rows.Count)
+                       Dim bar As HScrollBar = f.GridFiles.Controls.OfType(Of HScrollBar)().Single()
+                       Assert.True(bar.Visible)
+                       Dim inside As Rectangle = Rectangle.Inflate(New Rectangle(Point.Empty, f.GridFiles.ClientSize), -1, -1)
+                       Assert.Equal(New Rectangle(inside.Left, inside.Bottom - bar.Height, inside.Width, bar.Height), bar.Bounds)
+                   End Sub)
+    End Sub
+
     ' The checks of an import: files on the top-level drop box and a drop outside any folder are
     ' refused with a message; a file over the maximum size is skipped, or imported when the user
     ' agrees to the warning; a file dropped again on its folder is not added twice.
