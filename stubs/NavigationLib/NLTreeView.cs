@@ -319,11 +319,13 @@ namespace Draterio.Windows.Forms.v1.NavigationLib
         #region Mouse, rename, drag and drop
 
         /// <summary>
-        /// A press on a node selects it first (so NodeSelectionChanged comes before NodeClick) and toggles its check.
+        /// A press focuses the tree (Mono moves the focus on a press only within a window that holds it), and on a node
+        /// selects it first (so NodeSelectionChanged comes before NodeClick) and toggles its check.
         /// The tree's own label editing stays off, as WinForms under Mono would begin the edit at the press.
         /// </summary>
         void TreeMouseDown(object sender, MouseEventArgs e)
         {
+            _tree.Focus();
             TreeViewHitTestInfo hit = _tree.HitTest(e.Location);
             NLTreeNode node = hit.Node as NLTreeNode;
             _pressed = null;
