@@ -68,6 +68,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             PFrozenBackgroundStyle.PaintType = PaintTypes.Transparent;
             GridColor = Color.LightGray;
             DefaultCellStyle.SelectionForeColor = SystemColors.ControlText;
+            HorizontalScrollBar.Scroll += HorizontalScrollBarScroll;
         }
 
         #region IRefreshable, ISupportInitialize
@@ -428,6 +429,34 @@ namespace Draterio.Windows.Forms.v1.ListLib
 
         /// <summary>Mono's index of the first column shown, which it keeps when the columns go.</summary>
         private static readonly FieldInfo MonoFirstColumn = typeof(DataGridView).GetField("first_col_index", BindingFlags.NonPublic | BindingFlags.Instance);
+
+        /// <summary>
+        /// Mono scrolls by whole columns and picks the first column shown from the widths of all the columns in the
+        /// order of their index, hidden ones too, so a grid whose scroll range is narrower than its first columns
+        /// never moves sideways. It is picked again here from the shown columns, in the order that Mono paints
+        /// them, as the one whose left edge lies nearest the scrolled offset.
+        /// </summary>
+        private void HorizontalScrollBarScroll(object sender, ScrollEventArgs e)
+        {
+            if (MonoFirstColumn == null)
+                return;
+            List<DataGridViewColumn> columns = new List<DataGridViewColumn>();
+            foreach (DataGridViewColumn column in Columns)
+                columns.Add(column);
+            columns.Sort((a, b) => a.DisplayIndex.CompareTo(b.DisplayIndex));
+            int first = 0, left = 0;
+            for (int i = 0; i < columns.Count; i++)
+            {
+                if (!columns[i].Visible)
+                    continue;
+                first = i;
+                if (e.NewValue < left + columns[i].Width / 2)
+                    break;
+                left += columns[i].Width;
+            }
+            MonoFirstColumn.SetValue(this, first);
+            Invalidate();
+        }
 
         protected override void OnPaint(PaintEventArgs e)
         {

@@ -156,7 +156,7 @@ namespace Draterio.Windows.Forms.v1.NavigationLib
         /// <summary>
         /// A DataTable or DataView: setting it rebuilds the tree from its rows, each row under the row whose key
         /// is its parent key. A node's subtree is built before the node is added, so NodeAdding sees it whole.
-        /// Members naming no column are left out.
+        /// Members naming no column are left out. A rename left open is cancelled, as its node goes.
         /// </summary>
         public object DataSource
         {
@@ -164,6 +164,7 @@ namespace Draterio.Windows.Forms.v1.NavigationLib
             set
             {
                 _dataSource = value;
+                EndEdit(true);
                 _tree.Nodes.Clear();
                 DataView view = value as DataView ?? (value as DataTable)?.DefaultView;
                 if (view == null)

@@ -281,6 +281,29 @@ namespace ListLib.Tests
             }
         }
 
+        [Fact]
+        public void GridWithAWideHiddenColumnMovesSidewaysWhenItsScrollBarIsScrolledToTheEnd()
+        {
+            using (Form form = new Form())
+            {
+                LLRichDataGridView grid = new LLRichDataGridView { Size = new Size(400, 200), AllowUserToAddRows = false };
+                foreach (string name in new[] { "Id", "Title", "A", "B", "C" })
+                    grid.Columns.Add(name, name);
+                grid.Columns["Id"].Visible = false;
+                grid.Columns["Id"].Width = grid.Columns["Title"].Width = 200;
+                grid.Rows.Add();
+                form.Controls.Add(grid);
+                form.Show();
+                using (Bitmap bitmap = new Bitmap(grid.Width, grid.Height))
+                    grid.DrawToBitmap(bitmap, grid.ClientRectangle);
+                HScrollBar bar = grid.Controls.OfType<HScrollBar>().Single();
+                Assert.True(bar.Visible);
+                typeof(ScrollBar).GetMethod("OnScroll", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(bar,
+                    new object[] { new ScrollEventArgs(ScrollEventType.LargeIncrement, bar.Maximum - bar.LargeChange + 1) });
+                Assert.Equal("A", grid.Columns[grid.HitTest(grid.RowHeadersWidth + 5, 5).ColumnIndex].Name);
+            }
+        }
+
         /// <summary>Runs the document's print job onto a bitmap (Mono prints nothing without a printer).</summary>
         class BitmapPrintDocument : LLGridPrintDocument
         {
