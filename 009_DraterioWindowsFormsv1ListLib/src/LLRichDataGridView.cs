@@ -466,9 +466,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             {
                 MonoFirstColumn.SetValue(this, 0);
                 HorizontalScrollingOffset = 0;
-                foreach (Control bar in Controls)
-                    if (bar is HScrollBar)
-                        ((HScrollBar)bar).Value = 0;
+                HorizontalScrollBar.Value = 0;
             }
             base.OnPaint(e);
             if (PVisualStyle != DataGridViewVisualStyles.Standard && BorderStyle == System.Windows.Forms.BorderStyle.FixedSingle)
