@@ -40,16 +40,15 @@ internal partial class ContentReader
 	{
 		this.setEncoding(encoding);
 		this.setMimeType(ReadSource.MHTML);
-		// The BinaryReader takes the argument itself and not the fallback, so a null encoding is
-		// passed straight to BinaryReader.
-		this.brContents = new BinaryReader(stream, encoding);
+		// The BinaryReader takes the stored encoding, so a null encoding uses the fallback.
+		this.brContents = new BinaryReader(stream, this.encContents);
 	}
 	public ContentReader(byte[] data, Encoding encoding)
 	{
 		this.setEncoding(encoding);
 		this.setMimeType(ReadSource.MHTML);
 		MemoryStream input = new MemoryStream(data);
-		this.brContents = new BinaryReader(input, encoding);
+		this.brContents = new BinaryReader(input, this.encContents);
 	}
 	public ContentReader(string contents, Encoding encoding)
 	{
