@@ -254,7 +254,7 @@ internal class MimeDecoder
                 
                 // Content starts after the marker plus one CRLF (13, 10), if one follows it.
                 pos += eLen;
-                if (b[pos] == 13 && b[pos + 1] == 10) pos += 2;
+                if (pos + 1 < b.Length && b[pos] == 13 && b[pos + 1] == 10) pos += 2;
                 // Parts with no bytes between this marker and the next are left out, so later
                 // indexes in the list do not line up with marker positions.
                 if (end > pos)
