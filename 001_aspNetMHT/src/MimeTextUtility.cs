@@ -103,13 +103,13 @@ internal class MimeTextUtility
 
 			if ( strLength > outLength )
 			{
-				if ( outLength > 2 )
+				if ( outLength > 3 )
 				{
-					// An odd limit is lowered by one, so a limit of 57 becomes 56. The even width
-					// is kept only when the limit is above 2.
-					if ( outLength % 2 != 0 )
+					// The limit is lowered to a multiple of 4, so a limit of 57 becomes 56. This
+					// is done only when the limit is above 3.
+					if ( outLength % 4 != 0 )
 					{
-						outLength--;
+						outLength -= outLength % 4;
 					}
 				}
 				// This is the number of breaks to insert. For example, 130 encoded characters with
@@ -603,12 +603,16 @@ internal class MimeTextUtility
 			return arr;
 		}
 		// A file URL prefix is stripped, leading separators are added until the path starts with a
-		// doubled marker, and then slashes are converted. This turns a file URL into a local or
-		// UNC path. Percent escapes are not decoded here.
+		// doubled marker unless it starts with a drive letter, and then slashes are converted. This
+		// turns a file URL into a local or UNC path. Percent escapes are not decoded here.
 		if (str.ToLower().StartsWith(StringDecoder.Decode("ᓏᓒᓕᓎᒣᒘᒘ")) && str.Length>7)
 		{
 			str = str.Substring(7);
-			while ( ! str.StartsWith(StringDecoder.Decode("ᓅᓅ")) )
+			if ( str.Length > 2 && str[0] == '/' && str[2] == ':' )
+			{
+				str = str.Substring(1);
+			}
+			while ( str.IndexOf(':') != 1 && ! str.StartsWith(StringDecoder.Decode("ᓅᓅ")) )
 			{
 				str = StringDecoder.Decode("ᓅ") + str;
 			}
