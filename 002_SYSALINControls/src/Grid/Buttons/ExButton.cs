@@ -830,7 +830,7 @@ namespace SYSALIN.Controls.Grid.Buttons
         /// </summary>
         public void PerformClick()
         {
-            OnClick(new EventArgs());
+            OnClick(EventArgs.Empty);
         }
 
         #endregion
