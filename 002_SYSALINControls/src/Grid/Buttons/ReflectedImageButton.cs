@@ -188,7 +188,7 @@ namespace SYSALIN.Controls.Grid.Buttons
                     imageBuilder.Create(this.Image, out this.sizedBitmap, out this.reflectedBitmap);
                 }
 
-                Rectangle srcRect = new Rectangle(offsetPx, offsetPx, this.sizedBitmap.Width, this.sizedBitmap.Height);
+                Rectangle srcRect = new Rectangle(0, 0, this.sizedBitmap.Width, this.sizedBitmap.Height);
                 // The destination grows by offSetHover on each side beyond the source area, so at
                 // the full offset of 5 a 128 pixel image is drawn about 10 pixels wider and
                 // taller, which gives the zoom.
@@ -301,11 +301,10 @@ namespace SYSALIN.Controls.Grid.Buttons
             {
                 return;
             }
-            // Only mouse clicks pass this check; PerformClick sends a plain EventArgs, so it
-            // neither raises Click nor sets a dialog result.
+            // Mouse clicks and PerformClick, which sends EventArgs.Empty, pass this check.
             MouseEventArgs me = e as MouseEventArgs;
 
-            if (me != null)
+            if (me != null || (object)e == (object)System.EventArgs.Empty)
             {
                 // The zoom is reset at once so the image is shown at normal size after a click.
                 offSetHover = 0;
@@ -406,7 +405,7 @@ namespace SYSALIN.Controls.Grid.Buttons
 
         public void PerformClick()
         {
-            this.OnClick(new EventArgs());
+            this.OnClick(System.EventArgs.Empty);
         }
         #endregion
 
