@@ -82,7 +82,7 @@ namespace SYSALIN.Controls.Grid.Buttons
             int newAngle = 0;
             if (State == SwitchState.State1)
             {
-                newAngle = this.StartAngle + Angle + 10;
+                newAngle = Angle + 10;
                 if (newAngle >= this.StartAngle + this.AngleRange)
                 {
                     newAngle = this.StartAngle + this.AngleRange;
@@ -96,7 +96,7 @@ namespace SYSALIN.Controls.Grid.Buttons
             }
             else
             {
-                newAngle = this.StartAngle + Angle - 10;
+                newAngle = Angle - 10;
                 if (newAngle <= this.StartAngle)
                 {
                     newAngle = this.StartAngle;
@@ -263,6 +263,7 @@ namespace SYSALIN.Controls.Grid.Buttons
                 if (this.image != value)
                 {
                     this.image = value;
+                    this.rotatedImage = null;
                     this.Invalidate();
                 }
             }
@@ -320,9 +321,15 @@ namespace SYSALIN.Controls.Grid.Buttons
         protected override void OnPaint(PaintEventArgs e)
         {
             Graphics g = e.Graphics;
-            Image rotated = GraphicUtil.RotateImage(RotatedImage, Angle);
-            g.DrawImage(FixedImage, 0 , 0, FixedImage.Width, FixedImage.Height);
-            g.DrawImage(rotated, 0, 0, RotatedImage.Width, RotatedImage.Height);
+            if (FixedImage != null)
+            {
+                g.DrawImage(FixedImage, 0 , 0, FixedImage.Width, FixedImage.Height);
+            }
+            if (RotatedImage != null)
+            {
+                Image rotated = GraphicUtil.RotateImage(RotatedImage, Angle);
+                g.DrawImage(rotated, 0, 0, RotatedImage.Width, RotatedImage.Height);
+            }
         }
         #endregion
 
