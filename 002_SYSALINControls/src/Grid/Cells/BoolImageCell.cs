@@ -38,7 +38,7 @@ namespace SYSALIN.Controls.Grid.Cells
 		/// <summary>
 		/// Constructor with a boolean value and two images.
 		/// </summary>
-		public BoolImageCell(bool value, Image trueImage, Image falseImage) : this(value) 
+		public BoolImageCell(bool value, Image trueImage, Image falseImage) : this(value, false) 
 		{
 			this.trueImage = trueImage;
 			this.falseImage = falseImage;
