@@ -51,7 +51,8 @@ namespace SYSALIN.Controls.Grid.Cells
 				if (value is byte[])
 				{
 					byte[] bytes = (byte[])value;
-					using (MemoryStream ms = new MemoryStream(bytes))
+					// The stream stays open for as long as the image is in use.
+					MemoryStream ms = new MemoryStream(bytes);
 					{
 						Image image = Image.FromStream(ms);
 						if (image != null)
