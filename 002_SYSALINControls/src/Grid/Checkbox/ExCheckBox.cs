@@ -326,7 +326,7 @@ namespace SYSALIN.Controls.Grid.Checkbox
 		/// </summary>
 		[EditorBrowsable(EditorBrowsableState.Always)]
 		[DefaultValue(true)]
-		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
+		[DesignerSerializationVisibility(DesignerSerializationVisibility.Visible)]
 		[Browsable(true)]
 		public override bool AutoSize
 		{
@@ -455,8 +455,11 @@ namespace SYSALIN.Controls.Grid.Checkbox
 		/// </summary>
 		private void CalculateBounds()
 		{
-			this.boxBounds.Width = this.uncheckedImage.Width;
-			this.boxBounds.Height = this.uncheckedImage.Height;
+			if (this.uncheckedImage != null)
+			{
+				this.boxBounds.Width = this.uncheckedImage.Width;
+				this.boxBounds.Height = this.uncheckedImage.Height;
+			}
 
 			this.textSize = TextRenderer.MeasureText(this.Text, this.Font);
 
@@ -587,7 +590,8 @@ namespace SYSALIN.Controls.Grid.Checkbox
 
 		protected virtual void DrawImage(Graphics g, Image img)
 		{
-			g.DrawImage(img, this.boxBounds);
+			if (img != null)
+				g.DrawImage(img, this.boxBounds);
 		}
 
 		protected virtual void DrawText(Graphics g)
