@@ -117,7 +117,7 @@ namespace SYSALIN.Controls.Grid.Container
                     //DrawString - in this overload x,y coordinats are the top left corner.
                     e.Graphics.DrawString(part.Title, part.FontTitle, titleBrush, part.MarginTitleLeftBottom.X, yTitle);
 
-                    textHeight -= titleSize.Height - 2 * part.MarginTitleLeftBottom.Y;
+                    textHeight -= titleSize.Height + 2 * part.MarginTitleLeftBottom.Y;
                 }
             }
 
