@@ -131,6 +131,8 @@ namespace SYSALIN.Controls.Grid.Container
         /// </summary>
         void timer_Tick(object sender, EventArgs e)
         {
+            if (currentPart >= Parts.Count)
+                currentPart = -1;
             if (Parts.Count > 0)
             {
                 // The offset is reset before the scroll starts, so the new scroll begins with the
@@ -154,6 +156,16 @@ namespace SYSALIN.Controls.Grid.Container
             // Button rectangles depend on Width, so they are computed once the control has a size.
             // They are not recomputed on resize, only when OffSet changes.
             CalculateButtonBounds();
+        }
+
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing)
+            {
+                timer.Dispose();
+                timerScroll.Dispose();
+            }
+            base.Dispose(disposing);
         }
 
         internal TilePart MainPart
@@ -706,6 +718,8 @@ namespace SYSALIN.Controls.Grid.Container
         /// </summary>
         protected TilePart GetFirstPart()
         {
+            if (currentPart >= Parts.Count)
+                currentPart = -1;
             return currentPart == -1 ? MainPart : Parts[currentPart];
         }
 
