@@ -386,13 +386,14 @@ namespace SYSALIN.Controls.Grid.Container
         }
 
         /// <summary>
-        /// Sums Location offsets up to, but not including, the topmost parent. The result is
-        /// compared against the dragged tile's Bounds in TryFindTileFlowlayout.
+        /// Sums Location offsets up to, but not including, the host, or the topmost parent when
+        /// the host is not an ancestor. The result is compared against the dragged tile's Bounds
+        /// in TryFindTileFlowlayout.
         /// </summary>
         private Point LocationOnClient(Control c)
         {
             Point p = new Point(0, 0);
-            while (c.Parent != null)
+            while (c != host && c.Parent != null)
             {
                 p.Offset(c.Location);
                 c = c.Parent;
