@@ -39,9 +39,9 @@ namespace SYSALIN.Controls.Grid.Container {
 				// Example: a 9 pt font gives "font-size: 9px;".
 				String styleFont = String.Format(NumberFormatInfo.InvariantInfo, "font-size: {0}px; font-family: {1};",
 					FontText.SizeInPoints, FontText.FontFamily.Name);
-				String html = "<div style=\"color: white; " + styleFont + "\"/>";
+				String html = "<div style=\"color: white; " + styleFont + "\">";
 				// Description is inserted as raw markup.
-				html += Description;
+				html += Description + "</div>";
 				htmlContainer = new InitialContainer( html );
 
 			}
