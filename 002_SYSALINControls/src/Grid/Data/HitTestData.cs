@@ -45,8 +45,8 @@ namespace SYSALIN.Controls.Grid.Data
             string res = "";
             string nl = Environment.NewLine;
             string strTemplate = "ElementType: {0}" + nl + "Element: {1}" + nl + "RowIndex: {2}" + nl + "ColIndex: {3}";
-            // Element must be set before this is called, because its ToString is called directly.
-            res = string.Format(strTemplate, ElementType.ToString(), this.Element.ToString(), RowIndex, ColIndex);
+            // Element may be unset; string.Format writes a null element as an empty string.
+            res = string.Format(strTemplate, ElementType.ToString(), this.Element, RowIndex, ColIndex);
             return res;
         }
 
