@@ -31,6 +31,11 @@ namespace SYSALIN.Controls.Grid.Data
         /// </summary>
         private int xPosText;
 
+        /// <summary>
+        /// Font used by the last Paint, read by GetFullWidth when no cell font is set.
+        /// </summary>
+        private Font paintFont;
+
 		private int imageOffSetVertical = 3;
 		private int textOffSetVertical = 3;
         private int textOffSetHorizontal = 6;
@@ -371,8 +376,7 @@ namespace SYSALIN.Controls.Grid.Data
 				format.FormatFlags = StringFormatFlags.DirectionRightToLeft;
 
             // if no special font defined used the one from control
-            if (cellFont == null)
-                cellFont = font;
+            paintFont = cellFont ?? font;
 
 			if(!rightToLeft)
 			{
@@ -400,14 +404,14 @@ namespace SYSALIN.Controls.Grid.Data
                             TextTraceSettings display = filter.TraceSettings;
 
                             // print out each line of heighlighted text
-                            display.Render(g, this.Text, cellFont, format, drawRect, strVal);
+                            display.Render(g, this.Text, paintFont, format, drawRect, strVal);
                         }
                     }
                 }
 
                 // Nothing is drawn when the column leaves 1 px or less.
                 if (drawRect.Width > 1)
-				    g.DrawString(this.Text, this.cellFont, textBrush, drawRect, format);
+				    g.DrawString(this.Text, this.paintFont, textBrush, drawRect, format);
 			}
 			else
 			{
@@ -506,7 +510,7 @@ namespace SYSALIN.Controls.Grid.Data
 			// Measured from the column's left edge to the end of the text, using xPosText from the
 			// last paint.
 			int width = this.xPosText - this.ParentColumn.Bounds.Left;
-			Size txtSize = TextRenderer.MeasureText(this.Text, this.CellFont);
+			Size txtSize = TextRenderer.MeasureText(this.Text, this.CellFont ?? this.paintFont);
 			width += txtSize.Width;
 
 			return width;
