@@ -185,7 +185,7 @@ namespace SYSALIN.Controls.Grid.Data
 				}
 			}
 		}
-		StringAlignment alignHeaderVertical;
+		StringAlignment alignHeaderVertical = StringAlignment.Center;
 		/// <summary>
 		/// Gets or sets the value indicating how to align the header text vertically
 		/// </summary>
@@ -634,7 +634,6 @@ namespace SYSALIN.Controls.Grid.Data
 			fmt.Trimming = StringTrimming.Character;
 			fmt.Alignment = AlignHeaderHorizontal;
 			fmt.LineAlignment = AlignHeaderVertical;
-			fmt.LineAlignment = StringAlignment.Center;
 			return fmt;
 		}
 		/// <summary>
