@@ -37,11 +37,11 @@ namespace SYSALIN.Controls.Grid.Data {
 		}
 
 		/// <summary>
-		/// An added item is assumed to be the last one in the list and is appended without
-		/// re-sorting. Any other change rebuilds all rows and reapplies the sort.
+		/// An item added at the end of the list is appended without re-sorting. Any other
+		/// change rebuilds all rows and reapplies the sort.
 		/// </summary>
 		private void currencyManager_ListChanged(object sender, ListChangedEventArgs e) {
-			if (e.ListChangedType == ListChangedType.ItemAdded) {
+			if (e.ListChangedType == ListChangedType.ItemAdded && e.NewIndex == this.Count - 1) {
 				this.AddDataBoundRow();
 				return;
 			}
@@ -126,6 +126,9 @@ namespace SYSALIN.Controls.Grid.Data {
 					// Columns must exist before rows, because GetRowAtIndex creates one cell per
 					// existing column.
 					treeList.CreateDataBoundColumns();
+					this.CreateDataBoundRows();
+				} else {
+					properties = null;
 					this.CreateDataBoundRows();
 				}
 			}
