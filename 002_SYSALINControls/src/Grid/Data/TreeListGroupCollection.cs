@@ -81,6 +81,23 @@ namespace SYSALIN.Controls.Grid.Data
             List.Insert(index, group);
         }
 
+        protected override void OnClearComplete()
+        {
+            base.OnClearComplete();
+            groupKeys.Clear();
+        }
+
+        protected override void OnRemoveComplete(int index, object value)
+        {
+            base.OnRemoveComplete(index, value);
+            TreeListGroup removed = value as TreeListGroup;
+            TreeListGroup stored;
+            if (removed != null && removed.Value != null && groupKeys.TryGetValue(removed.Value, out stored) && stored == removed)
+            {
+                groupKeys.Remove(removed.Value);
+            }
+        }
+
 
 
         /// <summary>
@@ -140,7 +157,7 @@ namespace SYSALIN.Controls.Grid.Data
             IComparable compareable = groupA.Value as IComparable;
             
 
-            int result = compareable.CompareTo(groupB.Value);
+            int result = compareable != null ? compareable.CompareTo(groupB.Value) : 0;
 
             if (sortColumn.SortDirection == System.Windows.Forms.SortOrder.Ascending)
             {
