@@ -287,7 +287,7 @@ namespace SYSALIN.Controls.Grid.Data
             {
                 row.Children.Clear();
             }
-            if (row.Visible)
+            if (row.Visible && (this.parentRow == null || (this.parentRow.IsExpanded && this.parentRow.Visible)))
             {
                 treeListView.rowsHeight -= row.Height;
             }
