@@ -89,6 +89,13 @@ namespace SYSALIN.Controls.Grid.DropDown {
         public void SetDropDownControl(IDropDownList control) {
             this.dropDownList = control;
             this.dropDownList.SetHost(this);
+            if (ddForm != null) {
+                Control ctrl = this.dropDownList as Control;
+                ctrl.Dock = DockStyle.Fill;
+                ddForm.Controls.Clear();
+                ddForm.Controls.Add(ctrl);
+                ApplyDropDownRenderer();
+            }
         }
         public IDropDownList GetDropDownList() {
             return this.dropDownList;
@@ -158,10 +165,19 @@ namespace SYSALIN.Controls.Grid.DropDown {
         }
         private void DestroyDropDown() {
             if (ddForm != null) {
+                if (this.dropDownList != null) {
+                    ddForm.Controls.Remove(this.dropDownList as Control);
+                }
                 ddForm.Close();
                 // Nulling the field makes IsDropDownOpened and HideDropDown treat the form as
                 // gone.
                 ddForm = null;
+            }
+            if (parent != null) {
+                parent.WindowMove -= new EventHandler(parent_ParentWndMove);
+                parent.WindowMinimize -= new EventHandler(parent_ParentWndMinimizing);
+                parent.ReleaseHandle();
+                parent = null;
             }
         }
 
