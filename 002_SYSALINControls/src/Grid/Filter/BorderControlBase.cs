@@ -84,7 +84,7 @@ namespace SYSALIN.Controls.Grid.Filter
     protected override void OnPaint(PaintEventArgs pe)
     {
       // The border is drawn before base.OnPaint, so Paint handlers draw on top of it.
-      ControlPaint.DrawBorder(pe.Graphics, pe.ClipRectangle,
+      ControlPaint.DrawBorder(pe.Graphics, ClientRectangle,
                               borderColorLeft, 1, ButtonBorderStyle.Solid,          // left
                               borderColorTop, 1, ButtonBorderStyle.Solid,           // top
                               borderColorRight, 1, ButtonBorderStyle.Solid,         // right
