@@ -112,6 +112,7 @@ namespace SYSALIN.Controls.Grid.Forms
             bufferedGC = BufferedGraphicsManager.Current;
             bufferedGraphics = null;
             currentSize = Size.Empty;
+            RenderType = EnRenderType.Office2007;
         }
 
         protected override void OnLoad(EventArgs e)
