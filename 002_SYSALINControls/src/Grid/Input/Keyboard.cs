@@ -393,6 +393,7 @@ namespace SYSALIN.Controls.Grid.Input
                     return;
                 }
                 currentKeySet = value;
+                Invalidate();
             }
         }
 
