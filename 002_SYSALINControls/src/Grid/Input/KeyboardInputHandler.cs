@@ -506,10 +506,11 @@ namespace SYSALIN.Controls.Grid.Input
 			TreeListColumn nextColumn = activeCell.ParentColumn.GetNextVisibleColumn();
 			TreeListCell cell2Go = activeCell.ParentRow.GetCell(nextColumn.Index);
 
-			// A next column with empty bounds resets the view to the far left.
+			// A next column with empty bounds is off-screen, so the view moves forward by its full width.
 			if (nextColumn.Bounds.IsEmpty)
 			{
-				this.treeListView.HorizontalScrollBar.Value = 0;
+				this.treeListView.HorizontalScrollBar.Value = Math.Min(this.treeListView.HorizontalScrollBar.Value + nextColumn.Width,
+					this.treeListView.HorizontalScrollBar.Maximum);
 			}
 			else
 			{
