@@ -49,9 +49,10 @@ namespace SYSALIN.Controls.Grid.Input
 							break;
 						}
 
-						// Rows passed over add their own heights, so variable row heights are
-						// honoured.
-						y += r.Height;
+						// Rows passed over in an expanded group add their own heights, so variable
+						// row heights are honoured.
+						if (grp.IsExpanded == true)
+							y += r.Height;
 					}
 				}
 			}
