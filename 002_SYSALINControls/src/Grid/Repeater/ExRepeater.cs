@@ -269,6 +269,8 @@ namespace SYSALIN.Controls.Grid.Repeater
             else
             {
                 showScrollBar = false;
+                this.horizontalOffset = 0;
+                this.horizScrollBar.Value = 0;
             }
             this.AdjustScrollBars(showScrollBar);
         }
