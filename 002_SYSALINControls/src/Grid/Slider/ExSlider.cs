@@ -296,9 +296,10 @@ namespace SYSALIN.Controls.Grid.Slider
 
                 minimum = value;
 
-                // The field is clamped directly, so the later check never calls Value, and
-                // ValueChanged is not raised for this clamp.
-                if (this.value < value) this.value = value;
+                // The field is clamped directly, and the flag lets the later check raise
+                // ValueChanged for this clamp.
+                bool clamped = this.value < value;
+                if (clamped) this.value = value;
 
                 // LargeChange is kept within the narrowed range.
                 if (largeChange > (maximum - minimum))
@@ -306,13 +307,11 @@ namespace SYSALIN.Controls.Grid.Slider
 
                 CalculateBounds();
 
-                if (this.value < value)
-                    Value = value;
-                else
-                {
-                    MoveThumb(GetPosByValue());
-                    Refresh();
-                }
+                MoveThumb(GetPosByValue());
+                Refresh();
+
+                if (clamped)
+                    FireValueChanged();
             }
         }
 
