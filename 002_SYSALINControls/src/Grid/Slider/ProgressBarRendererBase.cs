@@ -119,10 +119,10 @@ namespace SYSALIN.Controls.Grid.Slider
             Rectangle r = new Rectangle(barLeft, barTop, barWidth, barHeight);
             // The pointer is 4 by 8 pixels centred on halfbounds; the vertical layout swaps it to
             // 8 by 4.
-            Rectangle pointer = new Rectangle(barLeft + barWidth, halfbounds - 4, 4, 8);
+            Rectangle pointer = new Rectangle(barLeft + barWidth, bounds.Top + halfbounds - 4, 4, 8);
             if (orientation == Orientation.Vertical)
             {
-                pointer.X = halfbounds - 4;
+                pointer.X = bounds.Left + halfbounds - 4;
                 pointer.Y = barTop;
                 pointer.Width = 8;
                 pointer.Height = 4;
@@ -194,9 +194,12 @@ namespace SYSALIN.Controls.Grid.Slider
 
             g.DrawRectangle(barBorder, barRect);
 
-            using (System.Drawing.Drawing2D.LinearGradientBrush back = new System.Drawing.Drawing2D.LinearGradientBrush(barRect2, pVal, pVal2, grdMode))
+            if (barRect2.Width > 0 && barRect2.Height > 0)
             {
-                g.FillRectangle(back, barRect2);
+                using (System.Drawing.Drawing2D.LinearGradientBrush back = new System.Drawing.Drawing2D.LinearGradientBrush(barRect2, pVal, pVal2, grdMode))
+                {
+                    g.FillRectangle(back, barRect2);
+                }
             }
 
 
@@ -205,11 +208,11 @@ namespace SYSALIN.Controls.Grid.Slider
                 // over half the bar's thickness.
                 int maxalpha = 10;
                 int minalpha = 255;
-                Rectangle shine = new Rectangle(barLeft + 2, 2, barWidth - 3, halfbounds);
+                Rectangle shine = new Rectangle(barLeft + 2, bounds.Top + 2, barWidth - 3, halfbounds);
                 if (orientation == Orientation.Vertical)
                 {
                     shine.X = barLeft + 1;
-                    shine.Y = sofset + 2;
+                    shine.Y = bounds.Top + sofset + 2;
                     shine.Width = halfbounds;
                     shine.Height = barHeight - 4;
                 }
