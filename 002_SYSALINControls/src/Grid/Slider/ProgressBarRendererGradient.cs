@@ -58,10 +58,9 @@ namespace SYSALIN.Controls.Grid.Slider
                 // Clipping to the rounded path keeps the square fill rectangles inside the rounded
                 // corners.
                 g.SetClip(shape);
-                // The fraction divides value by (max - min) without subtracting min. For example,
-                // min 0, max 200 and value 50 give 0.25. An equal max and min would divide by
-                // zero.
-                double pos = (double) value/(max - min);
+                // The fraction divides (value - min) by (max - min). For example,
+                // min 0, max 200 and value 50 give 0.25. An equal max and min gives no fill.
+                double pos = max == min ? 0 : (double) (value - min)/(max - min);
                 int fill;
 
                 if (orientation == Orientation.Horizontal)
@@ -69,9 +68,9 @@ namespace SYSALIN.Controls.Grid.Slider
                     // The scaled span comes from the raw bounds width less paddingBar, not from
                     // newBounds. For example, width 100 and pos 0.25 give (100-9)*0.25 = 22.
                     fill = (int) ((width - paddingBar.Left - paddingBar.Right)*pos);
-                    // The horizontal solid rectangle is the inner width minus fill, starting at
+                    // The horizontal solid rectangle is fill pixels wide, starting at
                     // the left edge.
-                    var barBounds = new Rectangle(newBounds.Left, newBounds.Top, newBounds.Width - fill, newBounds.Height);
+                    var barBounds = new Rectangle(newBounds.Left, newBounds.Top, fill, newBounds.Height);
                     using (var barBrush = new SolidBrush(ColorBar))
                     {
                         g.FillRectangle(barBrush, barBounds);
@@ -84,7 +83,7 @@ namespace SYSALIN.Controls.Grid.Slider
                         ColorBarMiddle.B);
 
                     // The highlight covers only the lower half of the bar's height.
-                    var barMiddle = new Rectangle(newBounds.Left, newBounds.Top + newBounds.Height/2, newBounds.Width - fill, newBounds.Height/2);
+                    var barMiddle = new Rectangle(newBounds.Left, newBounds.Top + newBounds.Height/2, fill, newBounds.Height/2);
                     // The gradient brush spans all of newBounds while the rectangle covers only
                     // part of it, so the fade is measured against the whole bar.
                     using (var barMiddleBrush = new LinearGradientBrush(newBounds, ColorBarMiddle, transeraparentMiddleColor, LinearGradientMode.Vertical))
