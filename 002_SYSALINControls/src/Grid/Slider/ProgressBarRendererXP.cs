@@ -77,16 +77,18 @@ namespace SYSALIN.Controls.Grid.Slider
             g.DrawPath(penGray, path);
                                     
             int length = 0;
-            // A value of zero or less draws only the empty frame.
-            if (value > 0)
+            // A value at or below min draws only the empty frame.
+            if (value > min)
             {
                 double maxInRange = max - min;
 
                 double percentComplete = 0;
-                // An empty or reversed range leaves percentComplete at 0. The value is not shifted
-                // by min, so with min 10, max 20 and value 15 the fill covers 150 %.
+                // An empty or reversed range leaves percentComplete at 0. The value is shifted
+                // by min and the fill is capped at 100 %.
                 if (maxInRange > 0)
-                    percentComplete = ((double)value) / maxInRange;
+                    percentComplete = ((double)(value - min)) / maxInRange;
+                if (percentComplete > 1)
+                    percentComplete = 1;
 
                 length = 0;
 
