@@ -12,12 +12,13 @@ namespace SYSALIN.Controls.Grid.Slider
     public class SliderRendererGradient : SliderRendererBase
     {
         /// <summary>
-        /// The colours and thumb images are assigned only by the ColorType setter or their own
-        /// properties. This initial value does not run that setter.
+        /// The line and tick colours and thumb images are assigned only by the ColorType setter or
+        /// their own properties; the gradient ends start at the Blue values. This initial value
+        /// does not run that setter.
         /// </summary>
         SliderColorType colorType = SliderColorType.Blue;
-        Color colorSliderFrom;
-        Color colorSliderTo;
+        Color colorSliderFrom = Color.FromArgb(255, 255, 255);
+        Color colorSliderTo = Color.FromArgb(144, 188, 255);
 
         /// <summary>
         /// Initializes a new instance of the <see cref="SliderRendererGradient"/> class.
