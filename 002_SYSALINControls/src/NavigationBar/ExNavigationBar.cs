@@ -318,7 +318,10 @@ namespace SYSALIN.Controls.NavigationBar
         {
             if(formCollapsedArea.Visible)
             {
-                SelectedPanel.Controls.Add(formCollapsedArea.Controls[0]);
+                if (formCollapsedArea.Controls.Count > 0)
+                {
+                    SelectedPanel.Controls.Add(formCollapsedArea.Controls[0]);
+                }
                 formCollapsedArea.Visible = false;
             }
         }
