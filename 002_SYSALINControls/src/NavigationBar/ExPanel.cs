@@ -140,10 +140,10 @@ namespace SYSALIN.Controls.NavigationBar
             // This is decremented on every removal, mirroring the increment in Add.
             _navigationBar.PanelsVisible--;
             // When the selected panel is removed, selection moves to the last remaining control.
-            // If no controls remain, SelectedPanel is left unchanged.
-            if(_navigationBar.SelectedPanel==value && _navigationBar.Controls.Count>0)
+            // If no controls remain, SelectedPanel is set to null.
+            if(_navigationBar.SelectedPanel==value)
             {
-                ExNavigationPanel panel=_navigationBar.Controls[_navigationBar.Controls.Count-1] as ExNavigationPanel;
+                ExNavigationPanel panel=_navigationBar.Controls.Count>0 ? _navigationBar.Controls[_navigationBar.Controls.Count-1] as ExNavigationPanel : null;
                 _navigationBar.SelectedPanel=panel;
             }
             _navigationBar.ResumeLayout();
