@@ -69,6 +69,8 @@ namespace Draterio.Windows.Forms.v1.Common
             MyResult.ImageAlign = this.PImageAlign;
             MyResult.ImageIndent = this.PImageIndent;
             MyResult.ImageList = this.PImageList;
+            MyResult.ImageIndex = this.PImageIndex;
+            MyResult.ImageKey = this.PImageKey;
             MyResult.ImageSize = this.PImageSize;
             MyResult.SizeMode = this.PSizeMode;
             MyResult.TransparentColor = this.PTransparentColor;
@@ -108,7 +110,7 @@ namespace Draterio.Windows.Forms.v1.Common
         {
             get
             {
-                return !(this.PImage != null) && this.PAlpha == 76 && this.PImageAlign == ContentAlignment.BottomRight && this.PSizeMode == SizeMode.Normal && this.PImageSize == Size.Empty && this.PTransparentColor == Color.Empty && this.PFilterColor == Color.Empty && !(this.PImageList != null) && this.PImageIndex == -1 && this.PImageKey == string.Empty && this.PImageIndent == Point.Empty && this.PImageEffect == ImageEffect.None && this.PMirrorSize == 50 && this.PFadeStart == 50;
+                return !(this.PImage != null) && this.PAlpha == 24 && this.PImageAlign == ContentAlignment.BottomRight && this.PSizeMode == SizeMode.Normal && this.PImageSize == Size.Empty && this.PTransparentColor == Color.Empty && this.PFilterColor == Color.Empty && !(this.PImageList != null) && this.PImageIndex == -1 && this.PImageKey == string.Empty && this.PImageIndent == Point.Empty && this.PImageEffect == ImageEffect.None && this.PMirrorSize == 50 && this.PFadeStart == 50;
             }
         }
         internal Guid ChangeId
@@ -813,10 +815,10 @@ namespace Draterio.Windows.Forms.v1.Common
                         // The fade begins FadeStart percent down the height and runs to the
                         // bottom. For example, with height 80 and FadeStart 50, rows 40..79 fade
                         // from 1 by 1/40 = 0.025 per row.
-                        int FadeHeight = Convert.ToInt32(Convert.ToDouble(PaintSize.Height) / (100d / this.PFadeStart));
+                        int FadeHeight = Convert.ToInt32(Convert.ToDouble(DummyBitmap.Height) / (100d / this.PFadeStart));
                         float FadeAlpha = 1;
-                        float FadeAlphaFinal = FadeAlpha / Convert.ToSingle(PaintSize.Height - FadeHeight);
-                        for (int Y = FadeHeight; Y <= PaintSize.Height - 1; Y++)
+                        float FadeAlphaFinal = FadeAlpha / Convert.ToSingle(DummyBitmap.Height - FadeHeight);
+                        for (int Y = FadeHeight; Y <= DummyBitmap.Height - 1; Y++)
                         {
                             for (int X = 0; X <= DummyBitmap.Width - 1; X++)
                             {
