@@ -57,7 +57,7 @@ namespace Draterio.Windows.Forms.v1.Common
                 // next row is found from this start, not from where the pixel pointer stopped.
                 byte* pBytes = (byte*) dataScan0;
 
-                for (int col = 0; col < width; col++)
+                for (int col = 0; col < width;)
                 {
                     // The XOR picks which pixels count as inside: key pixels when makeRegion is
                     // true, non-key pixels when it is false.
