@@ -83,7 +83,8 @@ namespace Draterio.Windows.Forms.v1.Common
 			get
 			{
 				return ( PBackgroundStyle.IsDefault && PBorderStyle.IsDefault && PBackgroundImageStyle.IsDefault
-					&& POffice2003Scheme == Office2003Schemes.ButtonBar && PVisualStyle == ControlVisualStyles.Office2003 && PCursor == Cursors.Default );
+					&& POffice2003Scheme == Office2003Schemes.ButtonBar && POffice2007Scheme == Office2007Schemes.ModernBlue
+					&& PVisualStyle == ControlVisualStyles.Office2007 && PCursor == Cursors.Default );
 			}
 		}
 		#endregion
