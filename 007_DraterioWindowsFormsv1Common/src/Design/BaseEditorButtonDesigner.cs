@@ -30,7 +30,8 @@ namespace Draterio.Windows.Forms.v1.Common.Design
 		{
 			get
 			{
-				DesignerVerbCollection myVerbs = base.Verbs;
+				DesignerVerbCollection myVerbs = new DesignerVerbCollection();
+				myVerbs.AddRange(base.Verbs);
 
                 myVerbs.Add(new DesignerVerb("Predefined Styles", new EventHandler(this.PredefinedControlStyle)));
                 myVerbs.Add(new DesignerVerb("Edit Style", new EventHandler(this.EditControlStyle)));
@@ -150,6 +151,8 @@ namespace Draterio.Windows.Forms.v1.Common.Design
 			{
                 IDesignerHost myIDesignerHost = (IDesignerHost)this.GetService(typeof(IDesignerHost));
                 DesignerTransaction myDesignerTransaction = myIDesignerHost.CreateTransaction("Apply Style");
+				try
+				{
 
 				// The changing notification is raised before the file is read, so the undo engine
 				// records the state from before the load.
@@ -177,6 +180,12 @@ namespace Draterio.Windows.Forms.v1.Common.Design
 				this.RaiseComponentChanged(myMemberDescriptor, null, null);
 
 				myDesignerTransaction.Commit();
+				}
+				catch
+				{
+					myDesignerTransaction.Cancel();
+					throw;
+				}
 
 			
 			}
