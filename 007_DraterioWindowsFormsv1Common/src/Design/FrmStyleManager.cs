@@ -62,9 +62,18 @@ namespace Draterio.Windows.Forms.v1.Common.Design
             dld.Title = "Open Draterio! Windows Forms StyleManager File...";
             if (dld.ShowDialog() == DialogResult.OK)
             {
-                MyStyleXmlDocument.XmlResolver = null;
-                MyStyleXmlDocument.Load(dld.FileName);
-                DeSerializeStyle();
+                try
+                {
+                    XmlDocument MyLoadedDOM = new XmlDocument();
+                    MyLoadedDOM.XmlResolver = null;
+                    MyLoadedDOM.Load(dld.FileName);
+                    MyStyleXmlDocument = MyLoadedDOM;
+                    DeSerializeStyle();
+                }
+                catch (Exception ex)
+                {
+                    MessageBox.Show(this, ex.Message, "Open Style!", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                }
             }
             PGrid.Refresh();
             dld.Dispose();
