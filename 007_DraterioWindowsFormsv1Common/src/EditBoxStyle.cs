@@ -402,6 +402,10 @@ namespace Draterio.Windows.Forms.v1.Common
             {
                 this.RefTextBox.Cursor = this.PCursor;
             }
+            if (this.PFont != this.RefTextBox.Font)
+            {
+                this.RefTextBox.Font = this.PFont;
+            }
             this.DoRefresh();
         }
     }
