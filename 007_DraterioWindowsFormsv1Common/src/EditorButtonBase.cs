@@ -150,8 +150,8 @@ namespace Draterio.Windows.Forms.v1.Common
         #region [Properties]
 
         /// <summary>
-        /// This reports default only when VisualStyle is Office2003, although the field starts as
-        /// Office2007 and its DefaultValue says Office2007.
+        /// This reports default only when VisualStyle is Office2007, matching the field's initial
+        /// value and its DefaultValue.
         /// </summary>
         [Browsable(false)]
         public virtual bool IsDefault
@@ -162,7 +162,7 @@ namespace Draterio.Windows.Forms.v1.Common
                         PForegroundImageStyle.IsDefault &&
                         PTextStyle.IsDefault &&
                         PStateStyles.IsDefault &&
-                        PVisualStyle == EditorButtonVisualStyles.Office2003 &&
+                        PVisualStyle == EditorButtonVisualStyles.Office2007 &&
                         PEnableThemes == true &&
                         PBorderType == BorderTypes.Solid &&
                         PBorderColor == SystemColors.ActiveCaption &&
