@@ -94,8 +94,8 @@ namespace Draterio.Windows.Forms.v1.Common
       #region ICloneable Members
       /// <summary>
       /// Properties are copied while SuspendProperties is set, so each setter skips the rebuild and
-      /// repaint. The cached bitmap is then cloned directly instead of rebuilt. Parent and ImageKey
-      /// are not copied.
+      /// repaint. The cached bitmap is then cloned directly instead of rebuilt. Parent is not
+      /// copied.
       /// </summary>
       public object Clone()
       {
@@ -105,6 +105,7 @@ namespace Draterio.Windows.Forms.v1.Common
          b.ImageAlign = this.ImageAlign;
          b.ImageIndent = this.ImageIndent;
          b.ImageIndex = this.ImageIndex;
+         b.ImageKey = this.ImageKey;
          b.ImageList = this.ImageList;
          b.ImageSize = this.ImageSize;
          b.TransparentColor = this.TransparentColor;
@@ -715,16 +716,16 @@ namespace Draterio.Windows.Forms.v1.Common
             case ImageEffect.Fade:
                // First row to fade: height divided by (100 / FadeStart). Example: height 80 and
                // FadeStart 25 give 80 / 4 = 20, so rows 20 to 79 fade.
-               int FadeStartInPixels = Convert.ToInt32(Convert.ToDouble(MyDrawSize.Height) / (100D / (double)((int)PFadeStart)));
+               int FadeStartInPixels = Convert.ToInt32(Convert.ToDouble(MyOriginalImage.Height) / (100D / (double)((int)PFadeStart)));
                float FadePower = 1;
                // Alpha falls from full to zero over the rows below the fade start. If FadeStart
                // makes the start equal the height, this divides by zero and the float result is
                // infinite, but the loop then runs no rows.
-               float FadeFactor = FadePower / Convert.ToSingle(MyDrawSize.Height - FadeStartInPixels);
-               // The fade works on MyOriginalImage at its own pixel size while the row range comes
-               // from the draw size. This is why the Fade path skipped the earlier draw and draws
+               float FadeFactor = FadePower / Convert.ToSingle(MyOriginalImage.Height - FadeStartInPixels);
+               // The fade works on MyOriginalImage at its own pixel size, and the row range comes
+               // from that size too. This is why the Fade path skipped the earlier draw and draws
                // the faded source here instead.
-               for (int y = FadeStartInPixels; y < MyDrawSize.Height; y++)
+               for (int y = FadeStartInPixels; y < MyOriginalImage.Height; y++)
                {
                   for (int x = 0; x < MyOriginalImage.Width; x++)
                   {
