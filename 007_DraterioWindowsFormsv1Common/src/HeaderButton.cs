@@ -414,6 +414,7 @@ namespace Draterio.Windows.Forms.v1.Common
                 }
 
                 ButtonRenderer.DrawButton(MyGraphics, MyButtonRectangle, MyPushButtonState);
+                DrawDownArrow(MyGraphics, MyButtonRectangle);
             }
             else
             {
@@ -436,7 +437,7 @@ namespace Draterio.Windows.Forms.v1.Common
                 }
 
                 // DrawComboButton paints its own arrow, so DrawDownArrow is not called in the
-                // system style.
+                // classic system style.
                 ControlPaint.DrawComboButton(MyGraphics, MyButtonRectangle, MyButtonState);
             }
         }
