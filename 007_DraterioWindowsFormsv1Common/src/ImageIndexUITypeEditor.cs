@@ -323,7 +323,11 @@ namespace Draterio.Windows.Forms.v1.Common
 
 				// Blocks until the drop-down closes, which the selection handler triggers.
 				MyEditorService.DropDownControl(LstImageList);
-				// With no row selected SelectedIndex is -1, so this returns -2.
+				// With no row selected SelectedIndex is -1, so the original value is kept.
+				if(LstImageList.SelectedIndex < 0)
+				{
+					return base.EditValue(context, provider, value);
+				}
 				return base.EditValue(context, provider, LstImageList.SelectedIndex-1);
 			}
 			return base.EditValue(context, provider, value);
