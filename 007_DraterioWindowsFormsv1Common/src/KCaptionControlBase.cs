@@ -159,6 +159,7 @@ namespace Draterio.Windows.Forms.v1.Common
             // The hover timer gives a 25 ms grace period after the mouse leaves for the text box.
             // If the mouse comes back in that time, the hover look is kept.
             this.MyHoverTimer.Interval = 25;
+            this.MyHoverTimer.SynchronizingObject = this;
             this.MyHoverTimer.Elapsed += new ElapsedEventHandler(MyHoverTimer_Elapsed);
         }
 
@@ -626,7 +627,7 @@ namespace Draterio.Windows.Forms.v1.Common
 
         #region Hover Timer
         /// <summary>
-        /// This runs on a thread-pool thread, because System.Timers.Timer raises Elapsed there.
+        /// This runs on the UI thread, because the timer's SynchronizingObject is this control.
         /// </summary>
         void MyHoverTimer_Elapsed(object sender, ElapsedEventArgs e)
         {
