@@ -272,8 +272,14 @@ namespace Draterio.Windows.Forms.v1.Common
                 // Only the first matching Class element is applied, and inside an init batch so
                 // the control repaints once.
                 BeginInit();
-                XmlSerializer.DeSerializeObjectFromXML(this, (XmlElement)MyXmlNodeList[0]);
-                EndInit();
+                try
+                {
+                    XmlSerializer.DeSerializeObjectFromXML(this, (XmlElement)MyXmlNodeList[0]);
+                }
+                finally
+                {
+                    EndInit();
+                }
             }
         }
 
