@@ -110,10 +110,10 @@ namespace Draterio.Windows.Forms.v1.Common
    if (form != null && !form.AutoScaleDimensions.IsEmpty && Type.GetType("Mono.Runtime") != null)
     ScaleTableLayouts(form, new SizeF(form.CurrentAutoScaleDimensions.Width / form.AutoScaleDimensions.Width,
      form.CurrentAutoScaleDimensions.Height / form.AutoScaleDimensions.Height));
-   // The window setup runs while Initializing is still true, so property setters and DoRefresh
-   // stay silent until the final refresh at the end of OnFinishingInitialization.
-   this.OnFinishingInitialization();
+   // Initializing is cleared before the window setup, so the final refresh at the end of
+   // OnFinishingInitialization is not skipped.
    this.Initializing = false;
+   this.OnFinishingInitialization();
   }
 
   static void ScaleTableLayouts(Control control, SizeF factor)
@@ -309,8 +309,14 @@ namespace Draterio.Windows.Forms.v1.Common
    if (MyNodeList.Count > 0)
    {
     this.BeginInit();
-    XmlSerializer.DeSerializeObjectFromXML(this,(System.Xml.XmlElement)MyNodeList[0]);
-    this.EndInit();
+    try
+    {
+     XmlSerializer.DeSerializeObjectFromXML(this,(System.Xml.XmlElement)MyNodeList[0]);
+    }
+    finally
+    {
+     this.EndInit();
+    }
    }
   }
   #endregion
