@@ -1018,9 +1018,9 @@ namespace Draterio.Windows.Forms.v1.Common
         case WM_NCLBUTTONUP:
         case WM_NCLBUTTONDOWN:
 
-          // On a sited form outside design mode, clicks go to the default procedure and the custom
+          // On a sited form in design mode, clicks go to the default procedure and the custom
           // button handling below is bypassed. Forms without a Site fall through to it.
-          if (this.MyParentForm.Site != null && !this.MyParentForm.Site.DesignMode)
+          if (this.MyParentForm.Site != null && this.MyParentForm.Site.DesignMode)
           {
             base.WndProc(ref m);
 
@@ -1137,13 +1137,13 @@ namespace Draterio.Windows.Forms.v1.Common
     /// <returns></returns>
     private Point GetLocationLParam(IntPtr lParam)
     {
-      // The low and high words of lParam hold the screen X and Y. For example, lParam 0x00C80064
-      // gives x = 100 and y = 13107300 / 65535 = 200.
-      Int32 x = (Int32)lParam % 0x10000;
+      // The low and high words of lParam hold the screen X and Y as signed values. For example,
+      // lParam 0x00C80064 gives x = 100 and y = 200.
+      Int32 x = unchecked((Int16)(lParam.ToInt64() & 0xFFFF));
 
-      // The divisor is 0xffff, not 0x10000, so y is the high word only while the quotient keeps
-      // its integer part. For example, 200 * 65536 + 100 divided by 65535 is still 200.
-      Int32 y = ((Int32)lParam / 0xffff);
+      // Each word is read as a signed 16-bit value, so points on monitors left of or above the
+      // primary one come out negative.
+      Int32 y = unchecked((Int16)((lParam.ToInt64() >> 16) & 0xFFFF));
 
       // Button rectangles are stored in window coordinates with the origin at the top-left of the
       // frame, so the screen point is shifted by the form location.
