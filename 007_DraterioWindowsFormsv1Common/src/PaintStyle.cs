@@ -488,6 +488,7 @@ namespace Draterio.Windows.Forms.v1.Common
                         MyPen.Dispose();
                     }
                     MyPath.Dispose();
+                    MyPathBrsuh.Dispose();
                     MyBottomBrush.Dispose();
                     MyTopBrush.Dispose();
                     goto NoExit;
