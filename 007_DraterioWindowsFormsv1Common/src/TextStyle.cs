@@ -85,6 +85,10 @@ namespace Draterio.Windows.Forms.v1.Common
             MyTextStyle.TextIndent.Right = PTextIndent.Right;
             MyTextStyle.TextIndent.Top = PTextIndent.Top;
             MyTextStyle.TextType = this.PTextType;
+            MyTextStyle.UseCompatibleTextRendering = this.PUseCompatibleTextRendering;
+            MyTextStyle.ShowHotkeyPrefix = this.PShowHotkeyPrefix;
+            MyTextStyle.GlowOffset = this.PGlowOffset;
+            MyTextStyle.GlowColorAlpha = this.PGlowColorAlpha;
             MyTextStyle.TextWrap = this.PTextWrap;
             MyTextStyle.TextImageRelation = PTextImageRelation;
             return MyTextStyle;
