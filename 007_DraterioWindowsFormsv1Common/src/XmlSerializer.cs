@@ -148,7 +148,10 @@ namespace Draterio.Windows.Forms.v1.Common
             }
             else if (MyPropertyDescriptor.PropertyType.GetProperties().Length > 0 && MyPropertyDescriptor.PropertyType != typeof(Image)) //Eğer Property'nin tipi class ise
             {
-                MyXmlElement.AppendChild(SerializeClassToXml(MyPropertyDescriptor.GetValue(MyObject), MyXmlDocument, FilterProperties, MyCultureInfo));
+                if (MyPropertyDescriptor.GetValue(MyObject) != null)
+                {
+                    MyXmlElement.AppendChild(SerializeClassToXml(MyPropertyDescriptor.GetValue(MyObject), MyXmlDocument, FilterProperties, MyCultureInfo));
+                }
             }
             else //Diğer herşey
             {
@@ -222,7 +225,10 @@ namespace Draterio.Windows.Forms.v1.Common
                     // Each Property element is looked up by name on the target. The name must
                     // still exist on the type being loaded into.
                     FindPropertyDescriptor = TypeDescriptor.GetProperties(MyClass)[MyXmlElementChild.Attributes["Name"].Value];
-                    DeSerializePropertyFromXml(MyClass, MyCultureInfo, FindPropertyDescriptor, MyXmlElementChild);
+                    if (FindPropertyDescriptor != null)
+                    {
+                        DeSerializePropertyFromXml(MyClass, MyCultureInfo, FindPropertyDescriptor, MyXmlElementChild);
+                    }
                     // A non-element sibling, such as a comment, would fail this cast.
                     MyXmlElementChild = (System.Xml.XmlElement)MyXmlElementChild.NextSibling;
                 } while (MyXmlElementChild != null);
@@ -278,7 +284,10 @@ namespace Draterio.Windows.Forms.v1.Common
             {
                 // The nested object is filled in place. The property must already hold an
                 // instance, because none is created here.
-                DeSerializeClassFromXml(MyPropertyDescriptor.GetValue(MyObject), (System.Xml.XmlElement)MyXmlElement.FirstChild);
+                if (MyXmlElement.FirstChild != null)
+                {
+                    DeSerializeClassFromXml(MyPropertyDescriptor.GetValue(MyObject), (System.Xml.XmlElement)MyXmlElement.FirstChild);
+                }
             }
             else //Diğer herşey
             {
