@@ -67,9 +67,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				throw new ArgumentException("Not a lineal array", "array");
 			}
 			// Validates arguments only; derived classes do the copying. With Count 3 and index 2
-			// the array needs Length 6 or more, because Length equal to index plus Count is
-			// rejected.
-			if (array.Length <= (index + this.Count))
+			// the array needs Length 5 or more, because Length equal to index plus Count is
+			// accepted.
+			if (array.Length < (index + this.Count))
 			{
 				throw new ArgumentOutOfRangeException("index");
 			}
