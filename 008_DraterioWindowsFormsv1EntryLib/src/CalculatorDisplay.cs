@@ -125,7 +125,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             // 
             // vScrollBar
             // 
-            this.vScrollBar.Dock = System.Windows.Forms.DockStyle.Left;
+            this.vScrollBar.Dock = System.Windows.Forms.DockStyle.Right;
             this.vScrollBar.Location = new System.Drawing.Point(1, 1);
             this.vScrollBar.Name = "vScrollBar";
             this.vScrollBar.Size = new System.Drawing.Size(17, 148);
@@ -240,6 +240,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             if (CalculatorListControl1.ItemCount <= CalculatorListControl1.CantItems)
             {
                 vScrollBar.Visible = false;
+                if (CalculatorListControl1.TopIndex != 0)
+                    CalculatorListControl1.TopIndex = 0;
                 return;
             }
             vScrollBar.Visible = true;
