@@ -970,13 +970,15 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 			if (j == 7) // Default
 				j = (int)Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek;
+			else
+				j = (j + 1) % 7;
 
-			// Example: with j = 1, Sunday (0) gives 6 - (1 - 0) = 5, the same column Saturday (6)
-			// gets from 6 - 1; only i >= j maps one to one.
+			// Example: with j = 1, Sunday (0) gives 7 - (1 - 0) = 6, the column after Saturday (6)
+			// which gets 6 - 1 = 5.
 			if (i >= j) 
 				return i - j;
 			else 
-				return 6 - (j - i);
+				return 7 - (j - i);
 		}
 
 		/// <summary>
