@@ -227,8 +227,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             if (POwner.Value is DateTime) { dt = (DateTime)POwner.Value; }
             // PText holds only digits here, but it must not be empty.
             int tmp = int.Parse(PText);
-            // Hour 0 is typed as 1. Example: typing "0" gives hour 1.
-            if (tmp < 1)
+            // Hour 0 is kept as typed. Example: typing "0" gives hour 0.
+            if (tmp < 0)
             {
                 tmp = 1;
                 PText = "1";
