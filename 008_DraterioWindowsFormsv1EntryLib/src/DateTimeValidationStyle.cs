@@ -78,7 +78,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		#region Default
 		/// <summary>
-		/// Compares the limits with DateTime.Now, which changes on every read.
+		/// Compares the limits with the fixed defaults set in the constructor.
 		/// </summary>
 		[System.ComponentModel.Browsable(false)]
 		public bool IsDefault
@@ -87,8 +87,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			{
 				return PDateSeparator == "" &&
 					   PTimeSeparator == "" &&
-					   PMaximum == DateTime.Now &&
-					   PMinimum == DateTime.Now &&
+					   PMaximum == DateTime.MaxValue.Date.AddYears(-1) &&
+					   PMinimum == DateTime.MinValue.Date.AddYears(1752) &&
 					   PFormatType == DateTimeFormatTypes.ShortDate &&
 					   PSecondIncrement == 5 &&
 					   PMinuteIncrement == 5 &&
@@ -476,12 +476,15 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		bool IValidator.CheckKey(string text, ref char keyChar, ref int caretPos)
 		{
 			bool result = false;
-			// Short formats accept only digits and the effective separators; the other formats
+			// Short formats accept only digits, the effective separators, spaces and the letters
+			// of the AM/PM designators; the other formats
 			// accept any letter, digit, punctuation, separator or symbol. The text and caret
 			// position are not used.
 			if (FormatType == DateTimeFormatTypes.ShortDate || FormatType == DateTimeFormatTypes.ShortTime || FormatType == DateTimeFormatTypes.ShortDateTime)
 			{
-				result = Char.IsDigit(keyChar) || dateSeparator.IndexOf(keyChar) >= 0 || timeSeparator.IndexOf(keyChar) >= 0;
+				result = Char.IsDigit(keyChar) || dateSeparator.IndexOf(keyChar) >= 0 || timeSeparator.IndexOf(keyChar) >= 0 ||
+					Char.IsSeparator(keyChar) ||
+					(MyDateTimeFormat.AMDesignator + MyDateTimeFormat.PMDesignator).ToUpper().IndexOf(Char.ToUpper(keyChar)) >= 0;
 			}
 			else
 			{
