@@ -97,14 +97,15 @@ namespace Draterio.Windows.Forms.v1.EntryLib
         {
             get
             {
-                // True only when every child style is default, text is hidden and AnimationSize is
-                // 20. PercentageAlignment is not part of this check.
+                // True only when every child style is default, text is hidden, AnimationSize is
+                // 20 and PercentageAlignment is Left.
                 return  this.PBackgroundStyle.IsDefault && 
                         this.PTextStyle.IsDefault && 
                         this.PBorderStyle.IsDefault &&
                         this.PForegroundStyle.IsDefault &&
                         !this.PTextVisible && 
-                        this.PAnimationSize == 20;
+                        this.PAnimationSize == 20 &&
+                        this.PPercentageAlignment == LeftRightAlignment.Left;
             }
         }
         #endregion
