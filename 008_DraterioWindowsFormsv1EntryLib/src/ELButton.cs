@@ -667,10 +667,13 @@ namespace Draterio.Windows.Forms.v1.EntryLib
         //MouseUp
         protected override void OnMouseUp(MouseEventArgs e)
         {
-            // OnClick runs on every mouse-up, whatever the button. It does its own filtering by
+            // OnClick runs on every left-button mouse-up. It does its own filtering by
             // the last stored cursor position, so a release outside the painted shape raises no
             // Click and closes no dialog.
-            OnClick(EventArgs.Empty);
+            if (e.Button == MouseButtons.Left)
+            {
+                OnClick(EventArgs.Empty);
+            }
 
             //Reset button
             if (e.Button == MouseButtons.Left)
