@@ -1306,9 +1306,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             RelationItemsRectangles MyRelationItemsRectangles;
             MyRelationItemsRectangles = MyTextStyle.CalculateTextImageItemRectangle(MyGraphics, MyTextStyle.Text, MyForegroundImageStyle.RealImageSize, MyTextRectangle, RightToLeft, MyForegroundImageStyle.ImageAlign);
 
-            PForegroundImageStyle.Paint(MyGraphics, MyRelationItemsRectangles.ImageRectangle, RightToLeft);
+            MyForegroundImageStyle.Paint(MyGraphics, MyRelationItemsRectangles.ImageRectangle, RightToLeft);
 
-            PTextStyle.Paint(MyGraphics, MyRelationItemsRectangles.TextRectangle, RightToLeft);
+            MyTextStyle.Paint(MyGraphics, MyRelationItemsRectangles.TextRectangle, RightToLeft);
 
             if (PDrawFocusRectangle && MySelected)
             {
