@@ -2208,13 +2208,13 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				switch(this.PEditBoxStyle.TextAlign)
 				{
 					case HorizontalAlignment.Center:
-						MyStringFormat.LineAlignment = StringAlignment.Center;
+						MyStringFormat.Alignment = StringAlignment.Center;
 						break;
 					case HorizontalAlignment.Left:
-						MyStringFormat.LineAlignment = StringAlignment.Near;
+						MyStringFormat.Alignment = StringAlignment.Near;
 						break;
 					case HorizontalAlignment.Right:
-						MyStringFormat.LineAlignment = StringAlignment.Far;
+						MyStringFormat.Alignment = StringAlignment.Far;
 						break;
 				}
 				MyStringFormat.LineAlignment = StringAlignment.Center;
