@@ -573,10 +573,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 							break;
 					}
 
-					// Themed drop-down drawing uses MyButtonRectangle2, while the classic path
-					// below uses MyButtonRectangle; both rectangles must be kept current for the
-					// two paths to draw in the same place.
-					MyVisualStyleRenderer.DrawBackground(MyGraphics, MyButtonRectangle2);
+					// Themed drop-down drawing uses MyButtonRectangle, as does the classic path
+					// below, so the two paths draw in the same place.
+					MyVisualStyleRenderer.DrawBackground(MyGraphics, MyButtonRectangle);
 					// Returning here skips the classic drawing below, so only one look is ever
 					// drawn per call.
 					return;
@@ -724,9 +723,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				{
 					VisualStyles.VisualStyleRenderer MyVisualStyleRenderer = null;
 
-					// Themed down-half drawing uses MyControlState, the up half's state, while the
-					// classic path and the standard drawing use MyControlState2.
-					switch(MyControlState)
+					// Themed down-half drawing uses MyControlState2, the down half's own state, as
+					// do the classic path and the standard drawing.
+					switch(MyControlState2)
 					{
 						case Common.ControlStates.Normal:
 							MyVisualStyleRenderer = new VisualStyles.VisualStyleRenderer(VisualStyles.VisualStyleElement.Spin.Down.Normal);
