@@ -533,15 +533,13 @@ namespace Draterio.Windows.Forms.v1.EntryLib
         protected override void OnMouseMove(MouseEventArgs e)
         {
             base.OnMouseMove(e);
-            int captionheight = GetCaptionHeight();
-
             // The caption is tested first, so it wins where it overlaps the body. Outside both
             // paths the cursor the parent had on entry is put back.
             if (MyCaptionGraphicsPath.IsVisible(e.X - PCaptionStyle.PositionIndent.X, e.Y - PCaptionStyle.PositionIndent.Y) && PCaptionStyle.Visible)
             {
                 base.Cursor = PCaptionStyle.Cursor;
             }
-            else if (MyGraphicsPath.IsVisible(e.X, e.Y - captionheight))
+            else if (MyGraphicsPath.IsVisible(e.X, e.Y))
             {
                 base.Cursor = PCursor;
             }
@@ -553,8 +551,6 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
         protected override void OnClick(EventArgs e)
         {
-            int captionheight = GetCaptionHeight();
-
             // This uses the pointer position at the time the event is handled. A click outside
             // both paths raises neither Click nor CaptionClick.
             Point mousepos = PointToClient(Cursor.Position);
@@ -564,7 +560,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             }
             else
             {
-                if (MyGraphicsPath.IsVisible(mousepos.X, mousepos.Y - captionheight))
+                if (MyGraphicsPath.IsVisible(mousepos.X, mousepos.Y))
                 {
                     base.OnClick(e);
                 }
