@@ -306,7 +306,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		internal bool Owned() 
 		{
-			return POwner == null;
+			return POwner != null;
 		}
 
 		internal Rectangle Bounds() 
