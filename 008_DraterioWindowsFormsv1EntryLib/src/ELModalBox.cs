@@ -91,6 +91,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
         private Control MyOldContentParent = null;
         private bool MyOldContentVisibleState = true;
         private Rectangle MyOldContentBounds = Rectangle.Empty;
+        private DockStyle MyOldContentDock = DockStyle.None;
         private ELModalBoxInternalControl MyModalBox = null;
 
         [Category("Appearance")]
@@ -214,8 +215,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             g.Dispose();
             //Relocate Content
             MyOldContentParent = content.Parent;
-            // Docking is turned off so the alignment below can set Top and Left; the old bounds
-            // are saved for restoring.
+            MyOldContentDock = content.Dock;
+            // Docking is turned off so the alignment below can set Top and Left; the old dock
+            // style and bounds are saved for restoring.
             content.Dock = DockStyle.None;
             MyOldContentVisibleState = content.Visible;
             MyOldContentBounds = content.Bounds;
@@ -314,6 +316,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
                 {
                     MyModalBox.Controls[0].Bounds = MyOldContentBounds;
                     MyModalBox.Controls[0].Visible = MyOldContentVisibleState;
+                    MyModalBox.Controls[0].Dock = MyOldContentDock;
                     MyModalBox.Controls[0].Parent = MyOldContentParent;
                 }
                 // Disposing runs only after the content has moved out, because disposing a control
