@@ -273,8 +273,14 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				// Wrapping the load in BeginInit and EndInit stops every property setter from
 				// repainting. EndInit then repaints once.
 				BeginInit();
-				XmlSerializer.DeSerializeObjectFromXML(this,(System.Xml.XmlElement)MyXmlNodeList[0]);
-				EndInit();
+				try
+				{
+					XmlSerializer.DeSerializeObjectFromXML(this,(System.Xml.XmlElement)MyXmlNodeList[0]);
+				}
+				finally
+				{
+					EndInit();
+				}
 			}
 		}
 
