@@ -2084,7 +2084,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             int MyIndex = PSelectedTabPageIndex;
 
             Rectangle MyRect = DisplayRectangle;
-            if (MyIndex != -1)
+            if (MyIndex != -1 && MyIndex < this.PTabPages.Count)
             {
                 ELTabPage page = this.PTabPages[MyIndex];
                 page.Bounds = MyRect;
