@@ -464,7 +464,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
                     else
                     {
                         // A page that becomes the only visible one is selected.
-                        if (this.TabControl.GetVisibleTabPagesCount() == 1)
+                        if (this.TabControl != null && this.TabControl.GetVisibleTabPagesCount() == 1)
                         {
                             if (value == true)
                             {
