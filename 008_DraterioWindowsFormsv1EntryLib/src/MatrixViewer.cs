@@ -403,8 +403,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
                 case Keys.Right:
                 case (Keys.Shift | Keys.Right):
                     // Right and Left wrap to the next or previous row. Moving Left from the
-                    // top-left cell makes i negative; that cell then fails ValidCoords in
-                    // OnMouseDown and nothing happens.
+                    // top-left cell returns at once, so nothing happens.
                     if (j + 1 == cellMat.GetLength(1))
                     {
                         i++;
@@ -418,6 +417,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
                 case (Keys.Shift | Keys.Left):
                     if (j == 0)
                     {
+                        if (i == 0)
+                            return;
                         i--;
                         j = cellMat.GetLength(1) - 1;
                     }
