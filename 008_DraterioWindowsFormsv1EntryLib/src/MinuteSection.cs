@@ -174,8 +174,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             // PText holds only digits here, because InsertChar accepts nothing else.
             int _typedValue = int.Parse(PText);
 
-            // Zero is raised to 1, so "0" or "00" becomes minute 1.
-            if (_typedValue < 1)
+            // Values below zero are raised to 1; "0" or "00" stays minute 0.
+            if (_typedValue < 0)
             {
                 _typedValue = 1;
                 PText = "1";
