@@ -189,8 +189,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				date = (DateTime)POwner.Value;
 			}
 
-			// Out-of-range input is clamped to 1..12, e.g. "00" gives 1 and "15" gives 12. Unlike
-			// the letter path, time of day is dropped.
+			// Out-of-range input is clamped to 1..12, e.g. "00" gives 1 and "15" gives 12. As in
+			// the letter path, time of day is kept.
 			int m = int.Parse(PText);
 			if (m > 12)
 			{
@@ -202,7 +202,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			}
 
 			int day = Math.Min(date.Day, DateTime.DaysInMonth(date.Year, m));
-			POwner.Value = new DateTime(date.Year, m, day);
+			POwner.Value = new DateTime(date.Year, m, day, date.Hour, date.Minute, date.Second);
 		}
 
 		#endregion
