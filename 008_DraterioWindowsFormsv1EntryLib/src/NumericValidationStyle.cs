@@ -466,12 +466,13 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
       if ((((this.AllowParenthesess))))
       {
-        // When both parentheses are present they are stripped here. Since this happens before
-        // parsing, a value written as "(5)" reaches Parse as "5".
+        // When both parentheses are present they are replaced here by a leading minus sign, so a
+        // value written as "(5)" reaches Parse as "-5".
         if ((data.IndexOf(")") > -1 && data.IndexOf("(") > -1))
         {
           data = RemoveFirst(data, "(");
           data = RemoveLast(data, ")");
+          if ((data.Trim() != "")) data = "-" + data;
         }
         // A lone opening or closing parenthesis is also removed. This lets a keystroke that starts
         // a negative value, such as "(12", pass CheckKey before the closing one is typed.
@@ -534,6 +535,12 @@ namespace Draterio.Windows.Forms.v1.EntryLib
           break;
         case NumericTypes.UInt16:
           returnValue = UInt16.Parse(data, MyNumberStyle, MyNumberFormat);
+          break;
+        case NumericTypes.UInt32:
+          returnValue = UInt32.Parse(data, MyNumberStyle, MyNumberFormat);
+          break;
+        case NumericTypes.UInt64:
+          returnValue = UInt64.Parse(data, MyNumberStyle, MyNumberFormat);
           break;
         default:
           returnValue = null;
@@ -834,6 +841,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib
           return (Single.MaxValue);
         case NumericTypes.UInt16:
           return (UInt16.MaxValue);
+        case NumericTypes.UInt32:
+          return (UInt32.MaxValue);
+        case NumericTypes.UInt64:
+          return (UInt64.MaxValue);
         default:
           return (0);
       }
