@@ -581,9 +581,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel {
 							if (!baseLineAdjust) {
 								VAlign = element.VAlign;
 							} 
-							else {
-								// the base line settings will override any individual settings
-								switch (VAlign) {
+							// the base line settings will override any individual settings
+							switch (VAlign) {
 									case ElementAlignment.Near:
 										// With a line height of 20 and an element height of 12,
 										// Center gives Y = 4 and Far gives Y = 8.
@@ -595,7 +594,6 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel {
 									case ElementAlignment.Far:
 										pt.Y = eLine.LineHeight - element.Bounds.Height;
 										break;
-								}
 							}
 							// adjust HAlign
 							switch (element.HAlign) {
