@@ -33,8 +33,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 		public int Add(ELRichLabelElementStyle style)
 		{
 			// Each added style is hooked so that its changes relayout the owner; Insert and the
-			// indexer setters add styles without this hook, so changes to those styles do not
-			// trigger a relayout.
+			// indexer setters hook the styles they add in the same way.
 			style.StyleChanged += new System.EventHandler(style_StyleChanged);
 			return List.Add(style);
 		}
@@ -66,6 +65,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 		public void Insert(int index, ELRichLabelElementStyle style)
 		{
 		   List.Insert(index, style);
+		   style.StyleChanged += new System.EventHandler(style_StyleChanged);
 		}
 
 		/// <summary>
@@ -126,7 +126,12 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 			}
 			set
 			{
+				ELRichLabelElementStyle old = (ELRichLabelElementStyle)List[index];
+				if (old != null)
+					old.StyleChanged -= new System.EventHandler(style_StyleChanged);
 				List[index] = value;
+				if (value != null)
+					value.StyleChanged += new System.EventHandler(style_StyleChanged);
 			}
 		}
 
@@ -166,7 +171,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 				{
 					if (element.Name.ToLower().Equals(name))
 					{
-						List[List.IndexOf(element)] = value;
+						this[List.IndexOf(element)] = value;
 						break;
 					}
 				}
