@@ -16,12 +16,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
         {
             base.Initialize(node);
 
-            // Starts from the inherited font's name and size. The style starts as Regular, so
-            // bold, italic or underline set on the parent are not carried over unless they are set
-            // here.
+            // Starts from the inherited font's name, size and style, so bold, italic or underline
+            // set on the parent are carried over unless they are changed here.
             Font BaseFont = Font;
 
-            FontStyle newFontStyle = FontStyle.Regular;
+            FontStyle newFontStyle = BaseFont.Style;
             string newFontName = BaseFont.Name;
             float newFontSize = BaseFont.Size;
 
