@@ -166,9 +166,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 			}
 			set 
 			{
-				// A null value throws a NullReferenceException here. Parse errors are swallowed so
+				// A null value is treated as an empty string. Parse errors are swallowed so
 				// an invalid markup string can still be stored as Text without the setter
 				// throwing.
+				if (value == null)
+					value = "";
 				if (!value.Equals(base.Text))
 				{
 					base.Text = value;
