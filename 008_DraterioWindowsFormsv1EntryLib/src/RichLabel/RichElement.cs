@@ -310,7 +310,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 					// empty value.
 					if (PBuffer.Length > 0 || hasAttributeValue == true)
 					{
-						element.PAttributes.Add(attributeName, PBuffer.ToString());
+						element.PAttributes[attributeName] = PBuffer.ToString();
 						PBuffer.Length = 0;
 						// Steps past the closing quote (or the '>' that stopped the value).
 						PPos++;
@@ -340,8 +340,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 		{
 			bool hasAttributeValue = false;
 			SkipWhiteSpace();
-			// Reads PPos without a bounds check, so markup that ends right after an attribute name
-			// throws here.
+			// Markup that ends right after an attribute name has no value to read.
+			if (PPos >= PMaxLength)
+			{
+				return false;
+			}
 			PChar = PXmlText[PPos];
 
 			if (PChar == '<')
