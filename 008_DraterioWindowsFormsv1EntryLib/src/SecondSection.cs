@@ -157,15 +157,15 @@ namespace Draterio.Windows.Forms.v1.EntryLib
                 MyDateTime = (DateTime)POwner.Value;
             }
 
-            // PText holds only digits typed here. Zero becomes 1, and a value above 59 keeps only
+            // PText holds only digits typed here. Zero is kept, and a value above 59 keeps only
             // its second digit, so "75" gives 5.
             int seconds = int.Parse(PText);
 
             //range check the input
-            if (seconds < 1)
+            if (seconds < 0)
             {
-                seconds = 1;
-                PText = "1";
+                seconds = 0;
+                PText = "0";
             }
             else if (seconds > 59)
             {
