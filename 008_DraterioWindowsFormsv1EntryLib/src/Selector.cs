@@ -150,9 +150,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
                 if (!lTimer.Enabled)
                 {
                     if (e.Y < 0)
-                    { lTimer.Interval = WAIT / ((-MyMousePositionY / (Font.Height / 2)) + 1); }
+                    { lTimer.Interval = Math.Max(1, WAIT / ((-MyMousePositionY / (Font.Height / 2)) + 1)); }
                     else
-                    { lTimer.Interval = WAIT / (((MyMousePositionY - Height) / (Font.Height / 2)) + 1); }
+                    { lTimer.Interval = Math.Max(1, WAIT / (((MyMousePositionY - Height) / (Font.Height / 2)) + 1)); }
                     // The first step is taken at once; each tick then stops and restarts the timer
                     // with an interval computed from the latest pointer position.
                     lTimer_Tick(this, new EventArgs());
@@ -235,6 +235,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             {
                 SelectedIndex(lIndex);
             }
+            lTimer.Stop();
             Hide();
         }
 
@@ -246,7 +247,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             if (lIndex == 0)
             {
                 OnUpEvent();
-                lTimer.Interval = WAIT / ((-MyMousePositionY / (Font.Height / 2)) + 1);
+                lTimer.Interval = Math.Max(1, WAIT / ((-MyMousePositionY / (Font.Height / 2)) + 1));
                 lTimer.Start();
             }
             else
@@ -254,7 +255,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
                 if (lIndex == lValues.Length - 1)
                 {
                     OnDownEvent();
-                    lTimer.Interval = WAIT / (((MyMousePositionY - Height) / (Font.Height / 2)) + 1);
+                    lTimer.Interval = Math.Max(1, WAIT / (((MyMousePositionY - Height) / (Font.Height / 2)) + 1));
                     lTimer.Start();
                 }
             }
