@@ -86,7 +86,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				if(PInvalidCharacters != value)
 				{
 					PInvalidCharacters = value;
-					OnCharacterCasingChanged(EventArgs.Empty);
+					OnInvalidCharactersChanged(EventArgs.Empty);
 				}
 			}
 		}
@@ -179,7 +179,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		/// <summary>
 		/// Each period-separated segment keeps its leading spaces, gets its first letter uppercased
-		/// and the rest lowercased, and is followed by '.' when not blank. For example, "hello
+		/// and the rest lowercased, and is followed by '.'. For example, "hello
 		/// WORLD. foo" becomes "Hello world. Foo".
 		/// </summary>
 		private string ToProper(string value)
@@ -199,14 +199,13 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						sb.Append(word.Substring(i + 1, word.Length - i -1).ToLower(CultureInfo.CurrentCulture));
 				}
 
-				if ((word == null?"":word.Trim()) != "")
-					sb.Append('.');
+				sb.Append('.');
 			}
 
 			string result = sb.ToString();
 
-			// The final period added by the loop is dropped when the input did not end with one.
-			if (!value.EndsWith(".") && value.Trim() != "")
+			// The loop adds one period more than the input holds, so the final one is dropped.
+			if (result.Length > 0)
 				return (result.Substring(0, result.Length-1));
 
 			return result;
