@@ -141,6 +141,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					PNumericValidationStyle.ThousandSeparatorChanged-=MyPropertyChangedHandler;
 				}
 				PNumericValidationStyle=value;
+				if(PValidationType==ValidationTypes.Numeric)
+					MyCurrentValidator=PNumericValidationStyle;
 				PNumericValidationStyle.AllowParenthesessChanged+=MyPropertyChangedHandler;
 				PNumericValidationStyle.CurrencySymbolChanged+=MyPropertyChangedHandler;
 				PNumericValidationStyle.DecimalDigitsChanged+=MyPropertyChangedHandler;
@@ -460,6 +462,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				PMaskValidationStyle.KeyPress(sender, e);
 				return;
 			}
+			if(PValidationType==ValidationTypes.None)
+				return;
 			KInnerTextBox MyTextBox=sender as KInnerTextBox;
 			string NewValue=MyTextBox.Text;
 			// NewValue is the text as it would read after this key lands. The selection is
@@ -496,6 +500,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		}
 		internal virtual void TextBox_Enter(object sender, EventArgs e)
 		{
+			if(PValidationType==ValidationTypes.None)
+				return;
 			if(PValidationType==ValidationTypes.Mask)
 			{
 				PMaskValidationStyle.Enter(sender, EventArgs.Empty);
@@ -549,6 +555,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		}
 		internal protected virtual void TextBox_Leave(object sender, EventArgs e)
 		{
+			if(PValidationType==ValidationTypes.None)
+				return;
 			if(PValidationType==ValidationTypes.Mask)
 			{
 				PMaskValidationStyle.Leave(sender, EventArgs.Empty);
