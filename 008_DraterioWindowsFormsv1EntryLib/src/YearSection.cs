@@ -47,9 +47,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					if(!POwner.Focused || POwner.CurrentSection != this)
 					{
 
-						// Throws if the text is shorter than four characters, for example a partly
-						// typed year.
-						text = text.Substring(2, 2);
+						// Text shorter than four characters, for example a partly typed year, is
+						// padded with leading zeros first.
+						text = text.PadLeft(4, '0').Substring(2, 2);
 					}
 				}
 	
