@@ -24,7 +24,8 @@ namespace Draterio.Windows.Forms.v1.ListLib.Design
       {
         // Base verbs are kept and the four style verbs are appended after them, so the smart tag
         // shows them in this order.
-        DesignerVerbCollection DVerbColl = base.Verbs;
+        DesignerVerbCollection DVerbColl = new DesignerVerbCollection();
+        DVerbColl.AddRange(base.Verbs);
         DVerbColl.Add( new DesignerVerb("Predefined Styles", new EventHandler(PredefinedControlStyle)));
         DVerbColl.Add( new DesignerVerb("Edit Style", new EventHandler(EditControlStyle)));
         DVerbColl.Add( new DesignerVerb("Load Style", new EventHandler(LoadControlStyle)));
