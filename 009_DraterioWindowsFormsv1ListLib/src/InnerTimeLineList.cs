@@ -1300,9 +1300,9 @@ namespace Draterio.Windows.Forms.v1.ListLib
             {
                 if ( this.MyMouseDownItem != null )
                 {
-                    // Rows are reordered only while the cursor is SizeAll and exactly one item is
-                    // selected. The time drag below still runs on the same move.
-                    if ( ( this.Cursor == Cursors.SizeAll ) && ( this.PSelectedItems.Count == 1 ) )
+                    // Rows are reordered only when reordering is allowed, the cursor is SizeAll and
+                    // exactly one item is selected. The time drag below still runs on the same move.
+                    if ( this.PAllowReOrder && ( this.Cursor == Cursors.SizeAll ) && ( this.PSelectedItems.Count == 1 ) )
                     {
                         // calculate the Height difference
                         Rectangle r = this.GetItemRectangle( this.MyMouseDownItem , this.MyHeaderRectangle , this.MyCaptionRectangle );
