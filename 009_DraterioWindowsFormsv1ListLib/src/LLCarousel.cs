@@ -710,7 +710,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				// single step. For example, moving 4 items with AnimationStep 3 gives 12 points
 				// per tick. If PSelectedItem is null, IndexOf returns -1, so the distance is
 				// counted from -1.
-				MyCurrentStepCount = Math.Abs(PItems.IndexOf(value) - PItems.IndexOf(PSelectedItem)) * PAnimationStep;
+				MyCurrentStepCount = Math.Max(1, Math.Abs(PItems.IndexOf(value) - PItems.IndexOf(PSelectedItem))) * PAnimationStep;
 				bool RaiseEvent = !(PSelectedItem == value);
 				PSelectedItem = value;
 
