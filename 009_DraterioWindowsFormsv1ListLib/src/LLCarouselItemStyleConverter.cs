@@ -92,7 +92,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                         // An empty argument array matches the parameterless constructor; the
                         // descriptor is left incomplete so the designer also emits the property
                         // values.
-                        return new InstanceDescriptor(member, new object[0]);
+                        return new InstanceDescriptor(member, new object[0], false);
                     }
                 }
             }
