@@ -6,7 +6,7 @@ using Draterio.Windows.Forms.v1.Common;
 namespace Draterio.Windows.Forms.v1.ListLib
 {
     [Serializable()]
-    [TypeConverter(typeof(LLTimeLineListCaptionStyleConverter))]
+    [TypeConverter(typeof(LLCarouselPathStyleConverter))]
     public class LLCarouselPathStyle : IRefreshable, IDefault
     {
         /// <summary>
