@@ -279,8 +279,9 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 }
 
                 // If the next rows height does not fit into the
-                // page, then this page is finished...
-                if (MyHeight + PDataGridView.Rows[MyCurrentRowNo].Height > e.MarginBounds.Bottom)
+                // page, then this page is finished, unless it is the first row of the page...
+                if (MyHeight + PDataGridView.Rows[MyCurrentRowNo].Height > e.MarginBounds.Bottom &&
+                    MyCurrentRowNo != MyPageStartRowNo)
                 {
                     break;
                 }
@@ -818,7 +819,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
         public void Add(LLCarouselItem item)
         {
             // ParentCarousel is only set in OnInsertComplete and OnSetComplete, and only cleared
-            // on removal or replacement, so it shows whether the item is owned by a carousel right
+            // on removal, replacement or clearing, so it shows whether the item is owned by a carousel right
             // now.
             if (item.ParentCarousel != null)
             {
@@ -935,6 +936,18 @@ namespace Draterio.Windows.Forms.v1.ListLib
             MyNewItem.Parent = this;
 
             DoRefresh();
+        }
+
+        /// <summary>
+        /// Fires before clearing the collection.
+        /// </summary>
+        protected override void OnClear()
+        {
+            foreach (LLCarouselItem MyTempItem in List)
+            {
+                MyTempItem.ParentCarousel = null;
+                MyTempItem.Parent = null;
+            }
         }
 
         /// <summary>
