@@ -190,7 +190,10 @@ namespace Draterio.Windows.Forms.v1.ListLib
         {
             if (MyColumn is DataGridViewImageColumn)
             {
-                return ((DataGridViewImageColumn)MyColumn).Image.Size;
+                if (((DataGridViewImageColumn)MyColumn).Image != null)
+                {
+                    return ((DataGridViewImageColumn)MyColumn).Image.Size;
+                }
             }
             else if (MyColumn is RichDataGridViewComboColumn)
             {
