@@ -1164,15 +1164,19 @@ namespace Draterio.Windows.Forms.v1.ListLib
             // meaningful for the copied pair.
             CloneColumn.ComboBoxType = this.ComboBoxType;
             CloneColumn.CheckOnClick = this.CheckOnClick;
-            // Moves every item rather than copying it: each pass takes the source's first item and
-            // adds it to the clone. The loop ends only if that Add takes the item out of this
-            // column's Items, so the source ends up empty and the clone holds all items in their
-            // old order. If Add ever left the item in place, Count would never drop and the loop
-            // would never end.
-            while (this.Items.Count > 0)
+            // Adds a copy of every item of this column to the clone, so the clone holds all items
+            // in their old order. An item belongs to one list only, so adding the item itself
+            // would take it out of this column. A clone made by copying fields (as under Mono)
+            // shares this column's list box and so already holds the items.
+            if (CloneColumn.MyListBox != this.MyListBox)
             {
-                LLListBoxItem NewItem = this.Items[0];
-                CloneColumn.Items.Add(NewItem);
+                foreach (LLListBoxItem MyItem in this.Items)
+                {
+                    LLListBoxItem NewItem = new LLListBoxItem(MyItem.Value, MyItem.Key, MyItem.Description, MyItem.CheckState, MyItem.ImageIndex, MyItem.SignImageIndex);
+                    NewItem.Tag = MyItem.Tag;
+                    NewItem.Style = MyItem.Style;
+                    CloneColumn.Items.Add(NewItem);
+                }
             }
             return CloneColumn;
         }
