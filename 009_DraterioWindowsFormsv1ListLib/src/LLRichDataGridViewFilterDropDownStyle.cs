@@ -105,9 +105,10 @@ namespace Draterio.Windows.Forms.v1.ListLib
         {
             get
             {
-                // Drives whether the designer writes this object; EmptyText and Office2007Scheme
-                // are not part of this check.
+                // Drives whether the designer writes this object.
                 return (PBackgroundStyle.IsDefault &&
+                        PEmptyText == "(Empty)" &&
+                        POffice2007Scheme == Office2007Schemes.Black &&
                         PBorderStyle.IsDefault &&
                         PDropDownAlignment == LeftRightAlignment.Left &&
                         PDropDownShadowType == DropDownShadowTypes.None &&
