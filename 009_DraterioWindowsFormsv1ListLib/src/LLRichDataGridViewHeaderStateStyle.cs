@@ -308,9 +308,15 @@ namespace Draterio.Windows.Forms.v1.ListLib
         {
             LLRichDataGridViewHeaderStateStyle NewDataGridViewHeaderStateStyle = new LLRichDataGridViewHeaderStateStyle();
             NewDataGridViewHeaderStateStyle.BackgroundGradientAngle = this.PBackgroundGradientAngle;
-            // The blend collection is assigned by reference, so the copy and this style share one
-            // collection and changing entries in one changes both.
-            NewDataGridViewHeaderStateStyle.BackgroundGradientBlend = this.PBackgroundGradientBlend;
+            // The blend entries are copied, so the copy and this style each hold their own
+            // collection.
+            foreach (GradientBlend NewGradientBlend in this.PBackgroundGradientBlend)
+            {
+                GradientBlend MyGradientBlend = new GradientBlend();
+                MyGradientBlend.Factor = NewGradientBlend.Factor;
+                MyGradientBlend.Position = NewGradientBlend.Position;
+                NewDataGridViewHeaderStateStyle.BackgroundGradientBlend.Add(MyGradientBlend);
+            }
             NewDataGridViewHeaderStateStyle.BackgroundGradientEndColor = this.PBackgroundGradientEndColor;
             NewDataGridViewHeaderStateStyle.BackgroundGradientStartColor = this.PBackgroundGradientStartColor;
             NewDataGridViewHeaderStateStyle.BackgroundPaintType = this.PBackgroundPaintType;
