@@ -166,9 +166,13 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			}
 			set
 			{
-				// Unlike BackgroundStyle, the new collection is not re-parented and no refresh is
-				// done, so its later changes do not reach this header.
+				// Like BackgroundStyle, the new collection is re-parented to this header and a
+				// refresh is done, so its later changes reach this header.
 				PStateStyles = value;
+				if (PStateStyles != null) {
+					PStateStyles.Parent = this;
+				}
+				DoRefresh();
 			}
 		}
 
