@@ -146,9 +146,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
             // or serialization and the reported default state disagree.
             get
             {
-                // PVisible and PTickHeight are not compared, so changing only those still reports
-                // the style as default.
+                // PVisible and PTickHeight are compared as well, so changing only those reports
+                // the style as not default.
                 return (PBackgroundStyle.IsDefault &&
+                    PVisible == true &&
+                    PTickHeight == 5 &&
                     PTextStyle.IsDefault &&
                     POffice2007Scheme == Office2007Schemes.ModernBlue &&
                     POffice2003Scheme == Office2003Schemes.Blue &&
