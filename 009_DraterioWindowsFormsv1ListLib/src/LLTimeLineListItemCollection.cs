@@ -132,11 +132,24 @@ namespace Draterio.Windows.Forms.v1.ListLib {
 
         }
 
+        protected override void OnClear() {
+            if (!object.ReferenceEquals(this, this.MyOwner.SelectedItems)) {
+                foreach (LLTimeLineListItem item in this.InnerList) {
+                    // Selected is read while the owner link is set, so it comes from SelectedItems.
+                    if (item.Selected) {
+                        this.MyOwner.SelectedItems.RemoveWihoutOwner(item);
+                    }
+                    item.ParentTimeLineList = null;
+                }
+            }
+        }
+
         /// <summary>
-        /// No redraw here; only the change notification is raised.
+        /// Redraws and raises the change notification.
         /// </summary>
         protected override void OnClearComplete() {
             base.OnClearComplete();
+            this.DoRefresh();
             if (this.CollectionChanged != null) {
                 this.CollectionChanged(this, EventArgs.Empty);
             }
