@@ -101,7 +101,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			{
 				// Every default in this check must match its field initialiser and its
 				// DefaultValue attribute, or the designer will save or skip values wrongly.
-				return PBackgroundStyle.IsDefault && PBorderStyle.IsDefault && PImageStyle.IsDefault && PTextStyle.IsDefault && POffice2007Scheme == Office2007Schemes.Blue && POffice2003Scheme == Office2003Schemes.Blue && PVisualStyle == ControlVisualStyles.Office2003 && PTextVisible == true && PImageVisible == true && PStateStyles.IsDefault;
+				return PBackgroundStyle.IsDefault && PBorderStyle.IsDefault && PImageStyle.IsDefault && PTextStyle.IsDefault && POffice2007Scheme == Office2007Schemes.Blue && POffice2003Scheme == Office2003Schemes.Blue && PVisualStyle == ControlVisualStyles.Office2003 && PTextVisible == true && PImageVisible == true && PStateStyles.IsDefault && PCursor.Equals(Cursors.SizeAll);
 			}
 		}
 		/// <summary>
