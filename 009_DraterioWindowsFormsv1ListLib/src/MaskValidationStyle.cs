@@ -60,7 +60,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
     {
       get { return PMask; }
       set
-      { PMask = value;
+      { PMask = (value == null) ? "" : value;
         // A null or empty mask turns masking off.
         PIsMasked = ((PMask != null) && ((PMask.Length > 0)));
         BuildCharPosition();
@@ -317,7 +317,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
           // Any visible character
           case '&':
           case 'C':
-            int MyIndex = System.Text.Encoding.ASCII.GetBytes(MyMask.ToString())[0];
+            int MyIndex = System.Text.Encoding.ASCII.GetBytes(key.ToString())[0];
             if ((MyIndex>=32 && MyIndex<=126) || (MyIndex>=128 && MyIndex<=255))
               CanInsert = true;
             break;
@@ -354,7 +354,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
         // then insert PromptChar
         for (int i = 0; i < PMask.Length; i++)
         {
-          WilExist = (i < PLiteralString.Length);
+          int MyPos = ResultBuilder.Length;
+          WilExist = (MyPos < PLiteralString.Length);
           MyMaskChar = PMask[i];
 
           // A backslash at the very end of the mask appends nothing.
@@ -371,8 +372,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 case '0':
                     if (WilExist)
                     {
-                        if (Char.IsDigit(PLiteralString[i]))
-                            ResultBuilder.Append(PLiteralString[i]);
+                        if (Char.IsDigit(PLiteralString[MyPos]))
+                            ResultBuilder.Append(PLiteralString[MyPos]);
                         else
                             ResultBuilder.Append(INTERNAL_PROMPT_CHAR);
                     }
@@ -384,8 +385,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 case '#':
                     if (WilExist)
                     {
-                        if ((Char.IsDigit(PLiteralString[i]) || PLiteralString[i] == ' '))
-                            ResultBuilder.Append(PLiteralString[i]);
+                        if ((Char.IsDigit(PLiteralString[MyPos]) || PLiteralString[MyPos] == ' '))
+                            ResultBuilder.Append(PLiteralString[MyPos]);
                         else
                             ResultBuilder.Append(INTERNAL_PROMPT_CHAR);
                     }
@@ -397,8 +398,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 case 'a':
                     if (WilExist)
                     {
-                        if (Char.IsLetterOrDigit(PLiteralString[i]))
-                            ResultBuilder.Append(PLiteralString[i]);
+                        if (Char.IsLetterOrDigit(PLiteralString[MyPos]))
+                            ResultBuilder.Append(PLiteralString[MyPos]);
                         else
                             ResultBuilder.Append(INTERNAL_PROMPT_CHAR);
                     }
@@ -410,8 +411,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 case '?':
                     if (WilExist)
                     {
-                        if (Char.IsLetter(PLiteralString[i]))
-                            ResultBuilder.Append(PLiteralString[i]);
+                        if (Char.IsLetter(PLiteralString[MyPos]))
+                            ResultBuilder.Append(PLiteralString[MyPos]);
                         else
                             ResultBuilder.Append(INTERNAL_PROMPT_CHAR);
                     }
@@ -423,9 +424,9 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 case 'C':
                     if (WilExist)
                     {
-                        byte MyIndex = System.Text.Encoding.ASCII.GetBytes(PLiteralString)[i];
+                        byte MyIndex = System.Text.Encoding.ASCII.GetBytes(PLiteralString)[MyPos];
                         if ((MyIndex >= 32 && MyIndex <= 126) || (MyIndex >= 128 && MyIndex <= 255))
-                            ResultBuilder.Append(PLiteralString[i]);
+                            ResultBuilder.Append(PLiteralString[MyPos]);
                         else
                             ResultBuilder.Append(INTERNAL_PROMPT_CHAR);
                     }
@@ -586,8 +587,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
             break;
           case '&':
           case 'C':
-            byte MyIndex = System.Text.Encoding.ASCII.GetBytes(MyMaskChar.ToString())[0];
-            if ((MyIndex >= 32 && MyIndex <= 126) || (MyIndex >= 128 && MyIndex <= 255))
+            byte MyIndex = System.Text.Encoding.ASCII.GetBytes(MyChar.ToString())[0];
+            if ((MyChar != INTERNAL_PROMPT_CHAR) && ((MyIndex >= 32 && MyIndex <= 126) || (MyIndex >= 128 && MyIndex <= 255)))
               MyValid = true;
             if ((MyMaskChar == 'C') && (MyChar == INTERNAL_PROMPT_CHAR))
               MyValid = true;
