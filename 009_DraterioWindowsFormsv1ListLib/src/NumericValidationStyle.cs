@@ -478,6 +478,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 {
                     Number = RemoveFirst(Number, "(");
                     Number = RemoveLast(Number, ")");
+                    if (Number.Trim() != "") Number = "-" + Number;
                 } if (Number.IndexOf(")") == -1)
                 {
                     Number = RemoveFirst(Number, "(");
