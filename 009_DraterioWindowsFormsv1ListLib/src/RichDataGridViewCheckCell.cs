@@ -185,8 +185,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 // Checked wins if CheckedValue and UncheckedValue happen to be equal.
                 if (val != null && val.Equals(column.CheckedValue))
                     return CheckState.Checked;
-                else if (val != null &&
-                    (val.Equals(column.UncheckedValue) || !column.CheckThreeState))
+                else if ((val != null && val.Equals(column.UncheckedValue)) ||
+                    !column.CheckThreeState)
                     return CheckState.Unchecked;
                 else
                     return CheckState.Indeterminate;
