@@ -1139,9 +1139,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
             
             switch(e.KeyCode)
             {
-                // Return closes the pop-up. In Combo mode this calls SetListBoxValue, which loads
-                // the cell's value into the list rather than writing the list's selection to the
-                // cell.
+                // Return closes the pop-up. In Combo mode a changed list selection is written to
+                // the cell.
                 case Keys.Return:                    
                     if (MyListBox.Visible)
                     {
@@ -1149,7 +1148,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                         
                         if (MyListBox.SelectedIndex != MyLastSelectedIndex && MyListBox.ListBoxType == ListBoxTypes.Combo)
                         {                            
-                            SetListBoxValue();
+                            this.Value = GetListBoxValue();
                         }
 
                         DataGridView.InvalidateCell(this);
