@@ -118,6 +118,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             // The text is set from code here, so the flag stops OnTextChanged from marking the
             // cell dirty when editing starts.
             SuspendTextChange = true;
+            MyCurrentItemPosition = -1;
             // The cell shows the display Value of the list item that matches its stored value, or
             // empty when there is no match.
             this.Text = GetListBoxString();
@@ -197,6 +198,15 @@ namespace Draterio.Windows.Forms.v1.ListLib
         }
 
         private int MyCurrentItemPosition = -1;
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            if (e.KeyCode == Keys.Delete)
+            {
+                MyCurrentItemPosition = -1;
+            }
+            base.OnKeyDown(e);
+        }
+
         protected override void OnKeyPress(KeyPressEventArgs e)
         {
             // Backspace (character 8) is left to the text box and never starts a list search, so
@@ -204,6 +214,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             if (e.KeyChar == 8)
             {
                 //BackSpace
+                MyCurrentItemPosition = -1;
                 return;
             }
 
