@@ -141,8 +141,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			
 			if(owningEntryCell.ValidationStyle.ValidationType == ValidationTypes.Mask)
 			{
-				// This reads the cell's Value property, not the value parameter passed in.
-				return(Value.ToString());
+				// This reads the value parameter passed in, not the cell's Value property.
+				return(value.ToString());
 			}
 			
 			#endregion
@@ -399,12 +399,16 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			string key = ImageKey;
 			
 			// When the index is missing or out of range, the ImageKey is tried instead. A key not
-			// in the list leaves the index as it was.
+			// in the list, or no list, means no image.
 			if((owningEntryCell.ImageList == null) || (index <= -1) || (index >= owningEntryCell.ImageList.Images.Count))
 			{
-				if((key != string.Empty) && owningEntryCell.ImageList.Images.ContainsKey(key))
+				if((owningEntryCell.ImageList != null) && (key != string.Empty) && owningEntryCell.ImageList.Images.ContainsKey(key))
 				{
 					index = owningEntryCell.ImageList.Images.IndexOfKey(key);
+				}
+				else
+				{
+					index = -1;
 				}
 			}
 			
@@ -765,13 +769,20 @@ namespace Draterio.Windows.Forms.v1.ListLib
 							V = (Convert.ToDouble((V == null) || (V == DBNull.Value) ? 0 : V) + (ButtonClickArgs.ButtonPart == LLRichDataGridViewCellButtonParts.Top ? owningEntryCell.ValidationStyle.NumericValidationStyle.Increment : -owningEntryCell.ValidationStyle.NumericValidationStyle.Increment));
 							
 							// With a Maximum set, the stepped value is kept only if the numeric
-							// validator accepts it, so steps past the range are dropped. That path
-							// always writes through the ValidationStyle, even outside edit mode.
+							// validator accepts it, so steps past the range are dropped. Outside
+							// edit mode that path writes the cell value.
 							if(owningEntryCell.ValidationStyle.NumericValidationStyle.Maximum.Trim() != string.Empty)
 							{
 								if(owningEntryCell.ValidationStyle.NumericValidationStyle.Validate(V))
 								{
-									owningEntryCell.ValidationStyle.Value = V;
+									if(IsInEditMode)
+									{
+										owningEntryCell.ValidationStyle.Value = V;
+									}
+									else
+									{
+										Value = V;
+									}
 								}
 							}
 							else
@@ -1287,12 +1298,13 @@ namespace Draterio.Windows.Forms.v1.ListLib
 
 		/// <summary>
 		/// Resets the drop-down button look and tracking when its context menu closes, and returns
-		/// focus to the editing control. The MyDropDownButton in the event args is read after the
+		/// focus to the editing control. The event args carry the button that was open before the
 		/// field is cleared.
 		/// </summary>
 		void MyDropDownContextMenuStrip_Closed(object sender,ToolStripDropDownClosedEventArgs e)
 		{
 			//MyDropDownContextMenuStrip_Closed() This is the handler for the ContextMenuStrip's Closed Event
+			((ToolStripDropDown)sender).Closed -= new ToolStripDropDownClosedEventHandler(MyDropDownContextMenuStrip_Closed);
 			if(MyDropDownButton != null)
 			{
 				LLRichDataGridViewCellButtonState ButtonState = GetButtonState(MyDropDownButton);
@@ -1311,6 +1323,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				}
 			}
 
+			LLRichDataGridViewCellButton closedButton = MyDropDownButton;
 			MyDropDownButton = null;
 			MyDropDownActive = false;
 			
@@ -1319,7 +1332,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				DataGridView.EditingControl.Focus();
 			}
 
-			((LLRichDataGridView)DataGridView).RaiseOnDropDownClosed(new LLRichDataGridViewCellButtonDropDownEventArgs(this,MyDropDownButton));
+			((LLRichDataGridView)DataGridView).RaiseOnDropDownClosed(new LLRichDataGridViewCellButtonDropDownEventArgs(this,closedButton));
 		}
 
 		/// <summary>
@@ -1392,6 +1405,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				}
 			}
 
+			LLRichDataGridViewCellButton closedButton = MyDropDownButton;
 			MyDropDownButton = null;
 			MyDropDownActive = false;
 			
@@ -1399,7 +1413,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			MyDropDownContainer.Dispose();
 			MyDropDownContainer = null;
 			
-			((LLRichDataGridView)DataGridView).RaiseOnDropDownClosed(new LLRichDataGridViewCellButtonDropDownEventArgs(this,MyDropDownButton));
+			((LLRichDataGridView)DataGridView).RaiseOnDropDownClosed(new LLRichDataGridViewCellButtonDropDownEventArgs(this,closedButton));
 		}
 		
 		/// <summary>
