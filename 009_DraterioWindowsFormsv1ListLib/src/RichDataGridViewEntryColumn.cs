@@ -209,6 +209,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 
       Result.CellButtonStyle         = (LLRichDataGridViewCellButtonStyle)this.CellButtonStyle.Clone();
       Result.ImageAlignment          = PImageAlignment;
+      Result.TextImageRelation       = PTextImageRelation;
       Result.ImageIndexMember        = PImageIndexMember;
       Result.ImageKeyMember          = PImageKeyMember;
       // The ImageList is shared by reference, not copied.
