@@ -68,9 +68,9 @@ namespace Draterio.Windows.Forms.v1.ListLib
 
         protected override object GetFormattedValue(object value, int rowIndex, ref DataGridViewCellStyle cellStyle, System.ComponentModel.TypeConverter valueTypeConverter, System.ComponentModel.TypeConverter formattedValueTypeConverter, DataGridViewDataErrorContexts context)
         {
-            // The displayed text comes from the cached selection row, not from the value argument.
+            // The displayed text comes from the list row whose key matches the value argument.
             // A key with no matching list row formats as an empty string.
-            return this.GetRichDropDownString(MySelectionRow);
+            return this.GetRichDropDownString(this.GetRowFromValue(value));
         }
         protected override bool SetValue(int rowIndex, object value)
         {
