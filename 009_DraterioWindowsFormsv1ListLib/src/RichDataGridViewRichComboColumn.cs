@@ -849,9 +849,9 @@ namespace Draterio.Windows.Forms.v1.ListLib
 
             col.DataMember = this.DataMember;
             col.DataSource = this.DataSource;
-            // The clone's dropdown has no columns yet at this point. So if the clone is not
-            // initializing and the column is non-null, the Contains check throws.
-            col.DisplayColumn = this.PDisplayColumn;
+            // The clone's dropdown has no columns yet at this point, so the field is set directly
+            // and the Contains check is not run.
+            col.PDisplayColumn = this.PDisplayColumn;
             col.DropDownAllowUserToOrderColumns = this.DropDownAllowUserToOrderColumns;
             col.DropDownAllowUserToResizeColumns = this.DropDownAllowUserToResizeColumns;
             col.DropDownAlternatingRowsDefaultCellStyle = this.DropDownAlternatingRowsDefaultCellStyle.Clone();
@@ -887,9 +887,9 @@ namespace Draterio.Windows.Forms.v1.ListLib
             col.DropDownStyle = this.DropDownStyle;
             col.DropDownVisualStyle = this.DropDownVisualStyle;
 
-            // Runs before the columns are copied below, so the same Contains check applies as for
+            // Runs before the columns are copied below, so the field is set directly as for
             // DisplayColumn.
-            col.ValueColumn = this.ValueColumn;
+            col.PValueColumn = this.PValueColumn;
 
             // Columns are cloned one by one so the copy owns its own instances. DisplayColumn and
             // ValueColumn still point at this column's originals.
