@@ -110,6 +110,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
         {
 
             // Set the text according to the selected rich dropdown item
+            MyCurrentItemPosition = -1;
             SuspendTextChange = true;
             this.Text = GetRichDropDownString();
             SuspendTextChange = false;
