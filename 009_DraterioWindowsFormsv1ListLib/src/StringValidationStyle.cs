@@ -217,18 +217,15 @@ namespace Draterio.Windows.Forms.v1.ListLib
             sb.Append( sentence.Substring( i + 1, sentence.Length - i - 1 ).ToLower() );
         }
 
-        // A full stop is appended after every non-blank sentence, so a final one is added even
+        // A full stop is appended after every sentence, so a final one is added even
         // when the input had none.
-        if( ( sentence ?? "" ).Trim() != "" )
-        {
-          sb.Append( '.' );
-        }
+        sb.Append( '.' );
       }
 
       string result = sb.ToString();
-      // Drops the trailing full stop added above when the input did not end with one; for example
+      // Drops the extra full stop added above after the last sentence; for example
       // "hello. world" gives "Hello. World".
-      if( !value.EndsWith( "." ) && value.Trim() != "" )
+      if( result.Length > 0 )
       {
         return result.Substring( 0, result.Length - 1 );
       }
