@@ -1100,7 +1100,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 		///  KeyPress information</param>
 		internal virtual void TextBox_KeyPress(object sender, System.Windows.Forms.KeyPressEventArgs e)
 		{
-			if (PReadOnly)
+			if (PReadOnly || PValidationType == ValidationTypes.None)
 			{
 				return;
 			}
@@ -1161,14 +1161,15 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				}
 
 				// Removed the selected text.
+				string	MyText	= MyTextBox.Text;
 				if (MyTextBox.SelectionLength > 0)
 				{
 					// Mirrors what the text box would have done for the swallowed key: the
 					// selection is replaced by the char.
-					MyTextBox.Text	= MyTextBox.Text.Remove(MyTextBox.SelectionStart, MyTextBox.SelectionLength);
+					MyText	= MyText.Remove(MyTextBox.SelectionStart, MyTextBox.SelectionLength);
 				}
 
-				MyTextBox.Text		= MyTextBox.Text.Insert(MyTextBox.SelectionStart, MyNewChar.ToString());
+				MyTextBox.Text		= MyText.Insert(MyTextBox.SelectionStart, MyNewChar.ToString());
 				// Example: caret at 3 and unchanged gives 4, just after the inserted char.
 				MyTextBox.SelectionStart
 									= MySelectionStart + 1;
@@ -1188,6 +1189,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			{
 				// The mask style manages its own text on focus.
 				PMaskValidationStyle.Enter(sender, EventArgs.Empty);
+				return;
+			}
+
+			if (PValidationType == ValidationTypes.None)
+			{
 				return;
 			}
 
@@ -1441,6 +1447,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			if (PTextBox != null)
 			{
 				// Key events are hooked here each time the validation type is set.
+				UnhookKeyEvents(PTextBox);
 				HookKeyEvents(PTextBox);
 
 				// Need the use Value property to correctly format the Mask
