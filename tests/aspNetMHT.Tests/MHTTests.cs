@@ -1,4 +1,5 @@
 using System;
+using System.Collections;
 using System.ComponentModel;
 using System.Globalization;
 using System.IO;
@@ -126,5 +127,20 @@ public class MHTTests : IDisposable
 	{
 		Assert.Equal(new byte[] { 0x47, 0x49, 0x46, 0x38, 0x39, 0x61 }, MimeDecoder.DecodeBase64Bytes("R0lG\r\nODlh"));
 		Assert.Equal("caf\u00e9 menu", MHTHeader.DecodeHeaderValue("=?utf-8?B?Y2Fmw6k=?= =?utf-8?B?IG1lbnU=?="));
+	}
+
+	[Fact]
+	public void BytesWithoutAnEncodingAreReadAsUtf8()
+	{
+		byte[] data = Encoding.UTF8.GetBytes("Content-Type: text/html\r\n\r\n<p>caf\u00e9</p>");
+		Assert.Equal("<p>caf\u00e9</p>", MimePart.ParseBytes(data, null, false).RawText);
+	}
+
+	[Fact]
+	public void SplitKeepsThePartsWhenTheDataEndsInAMarker()
+	{
+		ArrayList parts = MimeDecoder.SplitBinaryParts(Encoding.ASCII.GetBytes("head\r\n--b\r\n<p>Hi</p>\r\n--b"), Encoding.ASCII.GetBytes("--b"));
+		Assert.Equal(2, parts.Count);
+		Assert.Equal("<p>Hi</p>", Encoding.ASCII.GetString((byte[])parts[1]));
 	}
 }
