@@ -169,7 +169,8 @@ namespace SYSALIN.Controls.Grid.Data
             {
                 if (row.Visible)
                 {
-                    treeListView.rowsHeight -= row.Height;
+                    if (this.parentRow == null || (this.parentRow.IsExpanded && this.parentRow.Visible))
+                        treeListView.rowsHeight -= row.Height;
                     row.IsSelected = false;
                 }
             }
