@@ -66,10 +66,10 @@ namespace SYSALIN.Controls.Grid.Slider
                 // プロパティを更新しない 
 				if (this.minimum != value && value >= 0 && value < this.maximum)
 				{
-					// Raising the minimum pulls Value up directly, without raising ValueChanged.
+					// Raising the minimum pulls Value up through the Value setter, so ValueChanged fires.
 					this.minimum = value;
 					if(this.value < value) 
-						this.value = value;
+						Value = value;
 					Invalidate();
 				}
             }
