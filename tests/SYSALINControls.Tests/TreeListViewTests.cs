@@ -188,5 +188,49 @@ namespace SYSALINControls.Tests
                 Assert.Equal(new[] { "parent" }, Shown(grid));
             }
         }
+
+        [Fact]
+        public void ItemInsertedIntoTheBoundListShowsAtItsPlace()
+        {
+            using (Form form = new Form())
+            {
+                ClickableTreeListView grid = BoundGrid(form);
+                DataTable table = (DataTable)grid.DataSource;
+                DataRow dave = table.NewRow();
+                dave["Name"] = "dave";
+                dave["Age"] = 52;
+                table.Rows.InsertAt(dave, 0);
+                Assert.Equal(new[] { "dave", "carol", "alice", "bob" }, Shown(grid));
+            }
+        }
+
+        [Fact]
+        public void DataSourceSetToNullTakesAwayTheBoundRows()
+        {
+            using (Form form = new Form())
+            {
+                ClickableTreeListView grid = BoundGrid(form);
+                grid.DataSource = null;
+                Assert.Empty(Shown(grid));
+            }
+        }
+    
+
+        [Fact]
+        public void RowHeaderStaysSelectedWhileOneOfItsCellsIs()
+        {
+            using (Form form = new Form())
+            {
+                ClickableTreeListView grid = BoundGrid(form);
+                grid.SelectionType = SelectionType.Cell;
+                grid.MultiSelect = true;
+                grid.SelectAll();
+                TreeListRow row = grid.Rows[0];
+                row.Cells[0].IsSelected = false;
+                Assert.True(row.IsHeaderSelected);
+                row.Cells[1].IsSelected = false;
+                Assert.False(row.IsHeaderSelected);
+            }
+        }
     }
 }
