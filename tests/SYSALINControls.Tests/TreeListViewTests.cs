@@ -232,5 +232,18 @@ namespace SYSALINControls.Tests
                 Assert.False(row.IsHeaderSelected);
             }
         }
+    
+
+        [Fact]
+        public void PaintedCellLeavesCellFontUnsetSoItFollowsTheGridFont()
+        {
+            using (Form form = new Form())
+            {
+                ClickableTreeListView grid = BoundGrid(form);
+                using (Bitmap bmp = new Bitmap(grid.Width, grid.Height))
+                    grid.DrawToBitmap(bmp, grid.ClientRectangle);
+                Assert.Null(grid.Rows[0].Cells[0].CellFont);
+            }
+        }
     }
 }
