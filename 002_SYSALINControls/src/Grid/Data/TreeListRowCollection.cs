@@ -334,7 +334,7 @@ namespace SYSALIN.Controls.Grid.Data
                 // not store as the column's type) sort apart, by the name of their type.
                 IComparable comparable1 = cell1.Value as IComparable;
                 if (cell1.Value.GetType() == cell2.Value.GetType())
-                    iVal = comparable1.CompareTo(cell2.Value);
+                    iVal = comparable1 != null ? comparable1.CompareTo(cell2.Value) : 0;
                 else
                     iVal = string.CompareOrdinal(cell1.Value.GetType().FullName, cell2.Value.GetType().FullName);
             }
