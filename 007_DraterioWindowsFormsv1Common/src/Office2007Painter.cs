@@ -2299,7 +2299,7 @@ namespace Draterio.Windows.Forms.v1.Common
 					sf.LineAlignment = StringAlignment.Far;
 					RectangleF cpt = new RectangleF(rect.X, rect.Y, rect.Width, rect.Height);
 					FontConverter converter = new FontConverter();
-					Font FontComment = (Font)converter.ConvertFrom("Tahoma; 8,25pt");
+					Font FontComment = new Font("Tahoma", 8.25f, GraphicsUnit.Point);
 					g.DrawString(text, FontComment, brush, cpt, sf);
 				}
 
