@@ -107,7 +107,7 @@ namespace Draterio.Windows.Forms.v1.Common
             {
                 // The whole style is default only when every listed field matches the constants
                 // compared here.
-                if ((PFont.Equals(new Font("Microsoft Sans Serif", 8.25F))) && (PForeColor == SystemColors.ControlText) && (PBackColor == SystemColors.Window) && (PText == "") && (PTextType == TextTypes.Default) && (PShadowOffset.X == 1) && (PShadowOffset.Y == 0) && (PTextAlign == ContentAlignment.TopLeft) && (PTextIndent.IsDefault) && (PTextWrap == true) && (PShowHotkeyPrefix == true) && (PGlowOffset == 4) && (PGlowColorAlpha == 6) && (PUseCompatibleTextRendering == true))
+                if ((PFont.Equals(new Font("Microsoft Sans Serif", 8.25F))) && (PForeColor == SystemColors.ControlText) && (PBackColor == SystemColors.Window) && (PText == "") && (PTextType == TextTypes.Default) && (PShadowOffset.X == 0) && (PShadowOffset.Y == 1) && (PTextAlign == ContentAlignment.MiddleLeft) && (PTextIndent.IsDefault) && (PTextWrap == true) && (PShowHotkeyPrefix == true) && (PGlowOffset == 4) && (PGlowColorAlpha == 6) && (PUseCompatibleTextRendering == true))
                 {
                     return true;
                 }
