@@ -100,6 +100,103 @@ namespace Common.Tests
             }
         }
 
+        [Fact]
+        public void BitmapRegionHoldsEveryPixelOutsideTheTransparencyKey()
+        {
+            using (Bitmap bitmap = new Bitmap(8, 2))
+            {
+                using (Graphics g = Graphics.FromImage(bitmap)) g.Clear(Color.White);
+                bitmap.SetPixel(0, 0, Color.Magenta);
+                bitmap.SetPixel(5, 1, Color.Magenta);
+
+                Region region = BitmapRegion.ConvertBitmapToRegion(bitmap, Color.Magenta, TransparencyMode.ColorKeyTransparent);
+
+                Assert.False(region.IsVisible(0, 0));
+                Assert.True(region.IsVisible(1, 0));
+                Assert.True(region.IsVisible(7, 0));
+                Assert.False(region.IsVisible(5, 1));
+                Assert.True(region.IsVisible(6, 1));
+            }
+        }
+
+        static Bitmap RedSquare(int size)
+        {
+            Bitmap bitmap = new Bitmap(size, size);
+            using (Graphics g = Graphics.FromImage(bitmap)) g.Clear(Color.Red);
+            return bitmap;
+        }
+
+        [Fact]
+        public void ForegroundImageFadesWhenDrawnLargerThanItsSource()
+        {
+            ForegroundImageStyle style = new ForegroundImageStyle();
+            style.Image = RedSquare(10);
+            style.ImageSize = new Size(20, 20);
+            style.ImageEffect = ImageEffect.Fade;
+
+            Assert.Equal(new Size(20, 20), style.RealImageSize);
+        }
+
+        [Fact]
+        public void BackgroundImageFadesWhenDrawnLargerThanItsSource()
+        {
+            BackgroundImageStyle style = new BackgroundImageStyle();
+            style.Image = RedSquare(10);
+            style.ImageSize = new Size(20, 20);
+            style.ImageEffect = ImageEffect.Fade;
+
+            Assert.Equal(new Size(20, 20), style.RealImageSize);
+        }
+
+        [Fact]
+        public void StyleWithoutImageListSavesAndLoadsBack()
+        {
+            ForegroundImageStyle style = new ForegroundImageStyle();
+            style.ImageAlign = ContentAlignment.TopRight;
+            XmlDocument doc = new XmlDocument();
+            Draterio.Windows.Forms.v1.Common.XmlSerializer.SerializeObjectToXml(style, doc, false);
+
+            ForegroundImageStyle loaded = new ForegroundImageStyle();
+            Draterio.Windows.Forms.v1.Common.XmlSerializer.DeSerializeObjectFromXML(loaded, doc);
+
+            Assert.Equal(ContentAlignment.TopRight, loaded.ImageAlign);
+            Assert.Null(loaded.ImageList);
+        }
+
+        [Fact]
+        public void TextStyleCloneKeepsRenderingAndGlowSettings()
+        {
+            TextStyle style = new TextStyle();
+            style.UseCompatibleTextRendering = false;
+            style.ShowHotkeyPrefix = false;
+            style.GlowOffset = 8;
+            style.GlowColorAlpha = 40;
+
+            TextStyle copy = (TextStyle)style.Clone();
+
+            Assert.False(copy.UseCompatibleTextRendering);
+            Assert.False(copy.ShowHotkeyPrefix);
+            Assert.Equal(8, copy.GlowOffset);
+            Assert.Equal(40, copy.GlowColorAlpha);
+        }
+
+        class ProbeFormManager : KFormManager
+        {
+            public bool IsInitializing { get { return Initializing; } }
+        }
+
+        [Fact]
+        public void FormManagerEndsInitializationWhenAStyleFailsToLoad()
+        {
+            ProbeFormManager formManager = new ProbeFormManager();
+            string style = "<KWFControlStyle><Class Type='" + typeof(ProbeFormManager).FullName + "'>" +
+                "<Property Name='VisualStyle' Value='NoSuchStyle'/></Class></KWFControlStyle>";
+
+            formManager.LoadStyle(new StringReader(style));
+
+            Assert.False(formManager.IsInitializing);
+        }
+
         // The evaluation's first day, as the licence provider's RegistryEvaluationMonitor keeps it
         // (a key is opened per access: under Mono, closing one handle of a key closes them all).
         static object FirstUse(object value)
