@@ -117,7 +117,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib {
 				}
 				intValue=int.Parse(PText);
 			}
-			POwner.Value=new DateTime(dt.Year, dt.Month, intValue);
+			POwner.Value=new DateTime(dt.Year, dt.Month, intValue, dt.Hour, dt.Minute, dt.Second);
 		}
 	}
 }
