@@ -105,11 +105,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib {
 				dt=(DateTime)POwner.Value;
 			}
 			int intValue=int.Parse(PText);
-			// Zero is raised to day 1. A value past the month's length keeps only its second
-			// digit, and a second digit of zero is raised to 1. Example: "35" in a 31-day month becomes day 5.
+			// Zero is raised to day 1, while the typed 0 stays for the next digit. A value past the
+			// month's length keeps only its second digit, and a second digit of zero is raised to 1.
+			// Example: "35" in a 31-day month becomes day 5.
 			if (intValue<1) {
 				intValue=1;
-				PText="1";
 			} else if (intValue>DateTime.DaysInMonth(dt.Year, dt.Month)) {
 				PText=PText.Substring(1, 1);
 				if (PText=="0") {
