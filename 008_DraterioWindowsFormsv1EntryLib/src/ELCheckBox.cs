@@ -654,7 +654,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib
         {
             // Click is raised before the state cycles. A Click handler reading CheckState sees the
             // old value. PerformClick does the opposite.
-            OnClick(EventArgs.Empty);
+            if (e.Button == MouseButtons.Left)
+            {
+                OnClick(EventArgs.Empty);
+            }
 
             if (e.Button == MouseButtons.Left && !CheckPointInPath(MyCursorPosition.X, MyCursorPosition.Y) && MyControlState != ControlStates.Disabled)
             {
