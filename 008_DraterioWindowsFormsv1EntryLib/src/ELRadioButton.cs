@@ -633,7 +633,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		{
 			// Click is raised before the state update. OnClick itself drops it when the stored
 			// position is outside the hit area.
-			this.OnClick(EventArgs.Empty);
+			if (e.Button == MouseButtons.Left)
+			{
+				this.OnClick(EventArgs.Empty);
+			}
 
 			if (e.Button == MouseButtons.Left &&
 				!CheckPointInPath(MyCursorPosition.X, MyCursorPosition.Y) &&
