@@ -219,8 +219,14 @@ namespace Draterio.Windows.Forms.v1.EntryLib
                 // BeginInit and EndInit bracket deserialization so that the grid receives the
                 // property changes as one batch.
                 ((ISupportInitialize)this).BeginInit();
-                Common.XmlSerializer.DeSerializeObjectFromXML(this, (XmlElement)NodeSet[0]);
-                ((ISupportInitialize)this).EndInit();
+                try
+                {
+                    Common.XmlSerializer.DeSerializeObjectFromXML(this, (XmlElement)NodeSet[0]);
+                }
+                finally
+                {
+                    ((ISupportInitialize)this).EndInit();
+                }
             }
         }
         #endregion
