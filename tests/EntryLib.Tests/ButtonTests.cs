@@ -1,4 +1,5 @@
 using System.Drawing;
+using System.Reflection;
 using System.Windows.Forms;
 using Draterio.Windows.Forms.v1.Common;
 using Draterio.Windows.Forms.v1.EntryLib;
@@ -35,6 +36,29 @@ namespace EntryLib.Tests
                 }
                 Assert.Equal(2, clicks);
                 Assert.True(radio.Checked);
+            }
+        }
+
+        [Fact]
+        public void RightButtonReleaseOnAButtonRaisesNoClickAndKeepsTheDialogOpen()
+        {
+            using (Form form = new Form())
+            {
+                ELButton button = new ELButton();
+                button.Size = new Size(100, 30);
+                button.DialogResult = DialogResult.OK;
+                int clicks = 0;
+                button.Click += delegate { clicks++; };
+                form.Controls.Add(button);
+                form.Show();
+                form.Refresh();
+
+                Point inside = new Point(button.Width / 2, button.Height / 2);
+                Input.Move(button, inside);
+                typeof(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic | BindingFlags.Instance)
+                    .Invoke(button, new object[] { new MouseEventArgs(MouseButtons.Right, 1, inside.X, inside.Y, 0) });
+                Assert.Equal(0, clicks);
+                Assert.Equal(DialogResult.None, form.DialogResult);
             }
         }
     }

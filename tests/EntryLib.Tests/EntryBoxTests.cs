@@ -1,6 +1,7 @@
 using System;
 using System.Globalization;
 using System.Linq;
+using System.Threading;
 using System.Windows.Forms;
 using Draterio.Windows.Forms.v1.EntryLib;
 using Xunit;
@@ -77,6 +78,49 @@ namespace EntryLib.Tests
             TypeInto("ab#c");
             Assert.Equal("ABC", box.Text);
             Assert.Equal("ABC", entry.Value);
+        }
+
+        void Press(params Keys[] keys)
+        {
+            foreach (Keys key in keys)
+            {
+                Message msg = Message.Create(entry.Handle, 0x0100, (IntPtr)key, IntPtr.Zero);
+                entry.PreProcessMessage(ref msg);
+            }
+        }
+
+        DateTime TypeIntoMaskedEntry(DateTimeFormatTypes format, params Keys[] keys)
+        {
+            CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture;
+            try
+            {
+                entry.ValidationStyle.ValidationType = ValidationTypes.DateTime;
+                entry.ValidationStyle.DateTimeValidationStyle.EntryType = DateTimeEntryTypes.Masked;
+                entry.ValidationStyle.DateTimeValidationStyle.FormatType = format;
+                entry.Value = new DateTime(2021, 3, 4, 13, 30, 0);
+                entry.Focus();
+                Press(keys);
+                return (DateTime)entry.Value;
+            }
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = culture;
+            }
+        }
+
+        [Fact]
+        public void MaskedTimeEntryTakesHourAndMinuteWithALeadingZero()
+        {
+            DateTime value = TypeIntoMaskedEntry(DateTimeFormatTypes.ShortTime, Keys.D0, Keys.D5, Keys.D0, Keys.D7);
+            Assert.Equal(new TimeSpan(5, 7, 0), value.TimeOfDay);
+        }
+
+        [Fact]
+        public void MaskedDateEntryTakesMonthAndDayAndKeepsTheTimeOfDay()
+        {
+            DateTime value = TypeIntoMaskedEntry(DateTimeFormatTypes.ShortDateTime, Keys.D0, Keys.D5, Keys.D0, Keys.D7);
+            Assert.Equal(new DateTime(2021, 5, 7, 13, 30, 0), value);
         }
     }
 }

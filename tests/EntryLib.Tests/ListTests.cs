@@ -108,5 +108,16 @@ namespace EntryLib.Tests
             Assert.Equal("red", combo.Text);
             Assert.Equal(3, events);
         }
+
+        [Fact]
+        public void ItemsCopyIntoAnArrayOfExactlyTheirCount()
+        {
+            ELListBox list = Show(new ELListBox());
+            list.Items.Add("red");
+            list.Items.Add("green");
+            object[] items = new object[3];
+            list.Items.CopyTo(items, 1);
+            Assert.Equal(new[] { "red", "green" }, items.Skip(1).Cast<ELListBoxItem>().Select(i => i.Value));
+        }
     }
 }

@@ -84,5 +84,14 @@ namespace EntryLib.Tests
             keys.Controls.OfType<ELButton>().First().PerformClick();
             Assert.Equal(0.5, okValue);
         }
+
+        [Fact]
+        public void TabPageOutsideATabCanBeHiddenAndShownAgain()
+        {
+            ELTabPage page = new ELTabPage();
+            page.Visible = false;
+            page.Visible = true;
+            Assert.True(page.Visible);
+        }
     }
 }
