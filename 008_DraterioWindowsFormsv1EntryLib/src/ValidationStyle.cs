@@ -78,6 +78,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					PDateTimeValidationStyle.EntryTypeChanged -= MyPropertyChangedHandler;
 				}
 				PDateTimeValidationStyle=value;
+				if(PValidationType==ValidationTypes.DateTime)
+					MyCurrentValidator=PDateTimeValidationStyle;
 				PDateTimeValidationStyle.DateSeparatorChanged += MyPropertyChangedHandler;
 				PDateTimeValidationStyle.FormatTypeChanged += MyPropertyChangedHandler;
 				PDateTimeValidationStyle.MaximumChanged += MyPropertyChangedHandler;
@@ -107,6 +109,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					PStringValidationStyle.InvalidCharactersChanged-=MyPropertyChangedHandler;
 				}
 				PStringValidationStyle=value;
+				if(PValidationType==ValidationTypes.String)
+					MyCurrentValidator=PStringValidationStyle;
 				PStringValidationStyle.CharacterCasingChanged+=MyPropertyChangedHandler;
 				PStringValidationStyle.InvalidCharactersChanged+=MyPropertyChangedHandler;
 			}
@@ -178,6 +182,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					PMaskValidationStyle.PromptCharChanged-=MyPropertyChangedHandler;
 				}
 				PMaskValidationStyle=value;
+				if(PValidationType==ValidationTypes.Mask)
+					MyCurrentValidator=PMaskValidationStyle;
 				PMaskValidationStyle.AllowPromptChanged+=MyPropertyChangedHandler;
 				PMaskValidationStyle.MaskChanged+=MyPropertyChangedHandler;
 				PMaskValidationStyle.PromptCharChanged+=MyPropertyChangedHandler;
