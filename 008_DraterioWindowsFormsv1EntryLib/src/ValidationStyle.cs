@@ -583,7 +583,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		internal EventHandler ValidationPropertyChanged;
 		void PropertyChanged(object sender, EventArgs e)
 		{
-			if(TextBox!=null)
+			if(TextBox!=null && PValidationType!=ValidationTypes.None)
 			{
 				// This re-parses the current text under the changed settings, then rewrites the
 				// text in the new format. Without it the shown text would keep the old format.
@@ -621,6 +621,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				ValidationResult.ValidationResult=false;
 				return;
 			}
+			if(PValidationType==ValidationTypes.None)
+				return;
 			try
 			{
 				MyCurrentValidator.Parse(ValidationResult.String);
