@@ -671,6 +671,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             return (float)cero;
           case NumericTypes.UInt16:
             return (ushort)cero;
+          case NumericTypes.UInt32:
+            return (uint)cero;
+          case NumericTypes.UInt64:
+            return (ulong)cero;
           default:
             return cero;
         }
