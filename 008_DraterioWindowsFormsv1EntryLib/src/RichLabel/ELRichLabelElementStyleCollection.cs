@@ -85,6 +85,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 				}
 
 				List.Remove(style);
+				style.StyleChanged -= new System.EventHandler(style_StyleChanged);
 			}
 		}
 
