@@ -122,5 +122,90 @@ namespace EntryLib.Tests
             DateTime value = TypeIntoMaskedEntry(DateTimeFormatTypes.ShortDateTime, Keys.D0, Keys.D5, Keys.D0, Keys.D7);
             Assert.Equal(new DateTime(2021, 5, 7, 13, 30, 0), value);
         }
+    
+
+        [Fact]
+        public void NumericEntryReadsParenthesesAsANegativeNumber()
+        {
+            entry.ValidationStyle.ValidationType = ValidationTypes.Numeric;
+            entry.ValidationStyle.NumericValidationStyle.AllowParenthesess = true;
+            entry.Text = "(5)";
+            Assert.Equal(-5, Convert.ToInt32(entry.Value));
+        }
+
+        [Fact]
+        public void NumericEntryOfTypeUInt32TakesTypedDigits()
+        {
+            entry.ValidationStyle.ValidationType = ValidationTypes.Numeric;
+            entry.ValidationStyle.NumericValidationStyle.NumericType = NumericTypes.UInt32;
+            TypeInto("42");
+            Assert.Equal(42u, entry.Value);
+        }
+
+        [Fact]
+        public void EntryWithoutValidationTakesStyleChanges()
+        {
+            entry.ValidationStyle.ValidationType = ValidationTypes.None;
+            entry.ValidationStyle.NumericValidationStyle.DecimalDigits = 2;
+            Assert.Equal(2, entry.ValidationStyle.NumericValidationStyle.DecimalDigits);
+        }
+
+        [Fact]
+        public void ProperCasingKeepsEveryPeriodAndSpace()
+        {
+            entry.ValidationStyle.StringValidationStyle.CharacterCasing = Draterio.Windows.Forms.v1.EntryLib.CharacterCasing.Proper;
+            entry.Text = "one..two. ";
+            Assert.Equal("One..Two. ", entry.Value);
+        }
+
+        [Fact]
+        public void MaskedTimeEntryTakesZeroSeconds()
+        {
+            CultureInfo culture = CultureInfo.CurrentCulture;
+            System.Threading.Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture;
+            try
+            {
+                entry.ValidationStyle.ValidationType = ValidationTypes.DateTime;
+                entry.ValidationStyle.DateTimeValidationStyle.FormatType = DateTimeFormatTypes.LongTime;
+                entry.ValidationStyle.DateTimeValidationStyle.EntryType = DateTimeEntryTypes.Masked;
+                entry.Value = DateTime.Today.AddHours(10).AddMinutes(20).AddSeconds(30);
+                entry.Focus();
+                Press(Keys.Left, Keys.D0, Keys.D5, Keys.Left);
+                Assert.Equal(new TimeSpan(10, 20, 5), ((DateTime)entry.Value).TimeOfDay);
+            }
+            finally
+            {
+                System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+            }
+        }
+
+        [Fact]
+        public void MaskedDateEntryShowsAThreeDigitYearInTwoDigitFormat()
+        {
+            CultureInfo culture = CultureInfo.CurrentCulture;
+            CultureInfo shortYear = (CultureInfo)CultureInfo.InvariantCulture.Clone();
+            shortYear.DateTimeFormat.ShortDatePattern = "MM/dd/yy";
+            System.Threading.Thread.CurrentThread.CurrentCulture = shortYear;
+            Exception thrown = null;
+            System.Threading.ThreadExceptionEventHandler paintFailed = (s, e) => thrown = e.Exception;
+            Application.ThreadException += paintFailed;
+            try
+            {
+                entry.ValidationStyle.ValidationType = ValidationTypes.DateTime;
+                entry.ValidationStyle.DateTimeValidationStyle.EntryType = DateTimeEntryTypes.Masked;
+                entry.ValidationStyle.DateTimeValidationStyle.Minimum = DateTime.MinValue;
+                entry.Value = new DateTime(2021, 3, 4);
+                entry.Focus();
+                Press(Keys.Left, Keys.D1, Keys.D2, Keys.D3, Keys.Left);
+                entry.Refresh();
+                Assert.Null(thrown);
+                Assert.Equal(new DateTime(123, 3, 4), entry.Value);
+            }
+            finally
+            {
+                Application.ThreadException -= paintFailed;
+                System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+            }
+        }
     }
 }

@@ -38,5 +38,29 @@ namespace EntryLib.Tests
                 Assert.Equal("page1", clicked);
             }
         }
+
+        [Fact]
+        public void LinkWithARepeatedAttributeStillShows()
+        {
+            using (Form form = new Form())
+            {
+                ELRichLabel label = new ELRichLabel();
+                label.Size = new Size(200, 60);
+                label.Text = "<body>Open <a href='page1' href='page1'>the page</a></body>";
+                form.Controls.Add(label);
+                form.Show();
+                label.Refresh();
+                InnerRichLabel inner = label.Controls.OfType<InnerRichLabel>().Single();
+
+                bool hand = false;
+                for (int x = 0; x < inner.Width && !hand; x += 2)
+                    for (int y = 0; y < inner.Height && !hand; y += 2)
+                    {
+                        Input.Move(inner, new Point(x, y));
+                        hand = inner.Cursor == Cursors.Hand;
+                    }
+                Assert.True(hand);
+            }
+        }
     }
 }
