@@ -26,7 +26,8 @@ namespace Draterio.Windows.Forms.v1.ListLib.Design
         {
             get
             {
-                DesignerVerbCollection verbs = base.Verbs;
+                DesignerVerbCollection verbs = new DesignerVerbCollection();
+                verbs.AddRange(base.Verbs);
                 verbs.Add(new DesignerVerb("Predefined Styles", new EventHandler(PredefinedControlStyle)));
                 verbs.Add(new DesignerVerb("Edit Style", new EventHandler(EditControlStyle)));
                 verbs.Add(new DesignerVerb("Load Style", new EventHandler(LoadControlStyle)));
