@@ -18,9 +18,8 @@ namespace Draterio.Windows.Forms.v1.ListLib.Design
         {
             get
             {
-                // Verbs are appended to the base collection on every get, so each read adds the
-                // four verbs again.
-                DesignerVerbCollection col = base.Verbs; 
+                DesignerVerbCollection col = new DesignerVerbCollection();
+                col.AddRange(base.Verbs);
                 col.Add(new DesignerVerb("Predefined Styles",new EventHandler (PredefinedControlStyle)));
                 col.Add(new DesignerVerb("Edit Style", new EventHandler(EditControlStyle)));
                 col.Add(new DesignerVerb("Load Style",new EventHandler (LoadControlStyle)));
