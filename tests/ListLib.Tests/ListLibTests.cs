@@ -352,5 +352,25 @@ namespace ListLib.Tests
                 Assert.Equal((60 + rowsPerPage - 1) / rowsPerPage, document.PrintPages(margins));
             }
         }
+
+        [Fact]
+        public void PrintDocumentPrintsARowTallerThanThePageOnAPageOfItsOwn()
+        {
+            using (Form form = new Form())
+            {
+                DataGridView grid = new DataGridView();
+                grid.AllowUserToAddRows = false;
+                grid.Columns.Add("Name", "Name");
+                for (int i = 0; i < 3; i++)
+                    grid.Rows.Add("row " + i);
+                grid.Rows[1].Height = 1000;
+                form.Controls.Add(grid);
+                form.Show();
+                BitmapPrintDocument document = new BitmapPrintDocument();
+                document.DataGridView = grid;
+
+                Assert.Equal(3, document.PrintPages(new Rectangle(50, 50, 600, 800)));
+            }
+        }
     }
 }
