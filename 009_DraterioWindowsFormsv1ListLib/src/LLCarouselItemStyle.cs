@@ -80,8 +80,6 @@ namespace Draterio.Windows.Forms.v1.ListLib
         {
             get
             {
-                // Cursor is not part of this check, so a style that differs only in its cursor
-                // still counts as default.
                 return
                     PBackgroundStyle.IsDefault &&
                     PBorderStyle.IsDefault &&
@@ -90,7 +88,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
                     POffice2007Scheme == Office2007Schemes.ModernBlue &&
                     POffice2003Scheme == Office2003Schemes.Blue &&
                     PVisualStyle == ControlVisualStyles.Office2007 &&
-                    PSize.Width == 96 && PSize.Height == 64;
+                    PSize.Width == 96 && PSize.Height == 64 &&
+                    PCursor.Equals(System.Windows.Forms.Cursors.Hand);
             }
         }
 
