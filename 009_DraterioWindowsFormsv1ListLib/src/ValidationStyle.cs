@@ -1272,6 +1272,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				return;
 			}
 
+			if (PValidationType == ValidationTypes.None)
+			{
+				return;
+			}
+
 			// On leaving, null, DBNull and (with NoNulls) the default value all show as empty
 			// text. Every other value shows in display form.
 			if (PValue == null || PValue == System.DBNull.Value || (PNullType == NullTypes.NoNulls && PValue == MyCurrentValidator.Default))
@@ -1292,7 +1297,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 		private void PropertyChanged(object sender, EventArgs e)
 		{
 			// Validate everything
-			if (TextBox != null)
+			if (TextBox != null && PValidationType != ValidationTypes.None)
 			{
 				// The current text is re-parsed under the changed settings first. Only then is it
 				// reformatted from PValue.
