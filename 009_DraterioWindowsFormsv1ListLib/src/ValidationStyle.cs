@@ -345,6 +345,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				// Add handlers
 				PStringValidationStyle.CharacterCasingChanged		+= MyPropertyChangedHandler;
 				PStringValidationStyle.InvalidCharactersChanged		+= MyPropertyChangedHandler;
+
+				if (PValidationType == ValidationTypes.String)
+				{
+					MyCurrentValidator = PStringValidationStyle;
+				}
 			}
 		}
 
@@ -403,6 +408,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				PDateTimeValidationStyle.MaximumChanged				+= MyPropertyChangedHandler;
 				PDateTimeValidationStyle.MinimumChanged				+= MyPropertyChangedHandler;
 				PDateTimeValidationStyle.TimeSeparatorChanged		+= MyPropertyChangedHandler;
+
+				if (PValidationType == ValidationTypes.DateTime)
+				{
+					MyCurrentValidator = PDateTimeValidationStyle;
+				}
 			}
 		}
 
@@ -473,6 +483,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				PNumericValidationStyle.NumericTypeChanged			+= MyPropertyChangedHandler;
 				PNumericValidationStyle.SymbolAlignmentChanged		+= MyPropertyChangedHandler;
 				PNumericValidationStyle.ThousandSeparatorChanged	+= MyPropertyChangedHandler;
+
+				if (PValidationType == ValidationTypes.Numeric)
+				{
+					MyCurrentValidator = PNumericValidationStyle;
+				}
 			}
 		}
 
@@ -527,6 +542,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				PMaskValidationStyle.AllowPromptChanged			+= MyPropertyChangedHandler;
 				PMaskValidationStyle.MaskChanged				+= MyPropertyChangedHandler;
 				PMaskValidationStyle.PromptCharChanged			+= MyPropertyChangedHandler;
+
+				if (PValidationType == ValidationTypes.Mask)
+				{
+					MyCurrentValidator = PMaskValidationStyle;
+				}
 
 				if (TextBox != null)
 				{
