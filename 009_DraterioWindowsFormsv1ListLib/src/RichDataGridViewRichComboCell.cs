@@ -142,6 +142,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 
             // Text goes in the entry rectangle only when buttons are drawn. Otherwise it uses the
             // full cell, because EntryRectangle may be stale.
+            this.MySelectionRow = this.GetRowFromValue(value);
             this.DrawCellForeground(graphics, this.ShouldDrawButtons() ? EntryRectangle : cellBounds, false);
 
         }
