@@ -86,9 +86,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
             if (MyListBox.ListBoxType == ListBoxTypes.Combo)
             {
                 
-                // This passes the Value property rather than the value parameter, so the lookup
-                // uses the cell's stored value and ignores the value being formatted.
-                MyListBoxItem = GetListBoxItem(Value);
+                // The lookup uses the value being formatted, not the cell's Value property.
+                MyListBoxItem = GetListBoxItem(value);
 
                 if (MyListBoxItem != null)
                 {
@@ -102,10 +101,10 @@ namespace Draterio.Windows.Forms.v1.ListLib
             // Each element is resolved by the same rules as GetListBoxItem. An element that
             // matches nothing contributes no text but still gets a separator. For example, {0, 9,
             // 2} with separator ", ", where index 9 is out of range, gives "A, , C".
-            if (Value is object[])
+            if (value is object[])
             {                    
                 int MyLoopIndex = 0;
-                foreach (object MyObject in (object[]) Value)
+                foreach (object MyObject in (object[]) value)
                 {
                     MyListBoxItem = null;
                     switch (MyOwner.ComboValueType)
@@ -130,7 +129,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                     
                     // The separator is written after every element except the last, so a
                     // one-element array never shows it.
-                    if (((object[]) Value).Length > MyLoopIndex + 1)
+                    if (((object[]) value).Length > MyLoopIndex + 1)
                     {
                         MyValue += MyOwner.CheckedDisplaySeparator;
                     }
