@@ -167,6 +167,15 @@ namespace Draterio.Windows.Forms.v1.ListLib
         }
 
 
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            if (e.KeyCode == Keys.Delete)
+            {
+                MyCurrentItemPosition = -1;
+            }
+            base.OnKeyDown(e);
+        }
+
         protected override void OnKeyPress(KeyPressEventArgs e)
         {
             RichDataGridViewRichComboCell mycell = (RichDataGridViewRichComboCell)EditingControlDataGridView.CurrentCell;
