@@ -1378,7 +1378,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				// always reported false, so the text box does not apply the action a second time.
 				ValidationResult.ValidationResult	= false;
 			}
-			else
+			else if (PValidationType != ValidationTypes.None)
 			{
 				try
 				{
