@@ -43,6 +43,40 @@ namespace ListLib.Tests
         }
 
         [Fact]
+        public void UpperCasingReplacesTheSelectionWithTheTypedCharacter()
+        {
+            using (Form form = new Form())
+            {
+                KInnerTextBox box = new KInnerTextBox();
+                form.Controls.Add(box);
+                ValidationStyle style = new ValidationStyle();
+                style.StringValidationStyle.CharacterCasing = Draterio.Windows.Forms.v1.ListLib.CharacterCasing.Upper;
+                style.TextBox = box;
+                box.Text = "ABCD";
+                box.Select(1, 2);
+                style.TextBox_KeyPress(box, new KeyPressEventArgs('x'));
+                Assert.Equal("AXD", box.Text);
+                Assert.Equal(2, box.SelectionStart);
+            }
+        }
+
+        [Fact]
+        public void StyleWithoutValidationLetsKeysThrough()
+        {
+            using (Form form = new Form())
+            {
+                KInnerTextBox box = new KInnerTextBox();
+                form.Controls.Add(box);
+                ValidationStyle style = new ValidationStyle();
+                style.ValidationType = ValidationTypes.None;
+                style.TextBox = box;
+                KeyPressEventArgs key = new KeyPressEventArgs('a');
+                style.TextBox_KeyPress(box, key);
+                Assert.False(key.Handled);
+            }
+        }
+
+        [Fact]
         public void ClonedStyleFormatsWithItsOwnCasing()
         {
             ValidationStyle style = new ValidationStyle();
