@@ -515,8 +515,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 case NumericTypes.SByte: result = SByte.Parse(Number, MyNumberStyle, MyNumberFormat); break;
                 case NumericTypes.Single: result = Single.Parse(Number, MyNumberStyle, MyNumberFormat); break;
                 case NumericTypes.UInt16: result = UInt16.Parse(Number, MyNumberStyle, MyNumberFormat); break;
-                // UInt32 and UInt64 are not parsed here, so they yield null, which is then checked
-                // like any other result.
+                case NumericTypes.UInt32: result = UInt32.Parse(Number, MyNumberStyle, MyNumberFormat); break;
+                case NumericTypes.UInt64: result = UInt64.Parse(Number, MyNumberStyle, MyNumberFormat); break;
                 default: result = null; break;
             }
             // During keyboard entry the range check is skipped. The value is checked later, when
@@ -757,8 +757,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 case NumericTypes.SByte: return (double)SByte.MaxValue;
                 case NumericTypes.Single: return (double)Single.MaxValue;
                 case NumericTypes.UInt16: return (double)UInt16.MaxValue;
-                // Types not listed, such as UInt32 and UInt64, get 0 as their limit. Without
-                // explicit limits, only 0 passes Validate for those types.
+                case NumericTypes.UInt32: return (double)UInt32.MaxValue;
+                case NumericTypes.UInt64: return (double)UInt64.MaxValue;
                 default: return (double)0;
             }
         }
