@@ -85,9 +85,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
         if( PInvalidCharacters != value )
         {
           PInvalidCharacters = value;
-          // This raises CharacterCasingChanged, so listeners of InvalidCharactersChanged are not
-          // notified by this setter.
-          OnCharacterCasingChanged( EventArgs.Empty );
+          OnInvalidCharactersChanged( EventArgs.Empty );
         }
       }
     }
