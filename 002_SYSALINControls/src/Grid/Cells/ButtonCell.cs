@@ -119,11 +119,7 @@ namespace SYSALIN.Controls.Grid.Cells
                     renderer.DrawImage(g, CellImage, CellImage.Size, rect.Width, rect.Height, imageAlign, drawPt, 0);
                 }
 
-                if (CellFont == null)
-                    CellFont = font;
-
-
-                renderer.DrawText(g, Text, CellFont, ForeColor, textAlign, rectText, 0, true, state);
+                renderer.DrawText(g, Text, CellFont ?? font, ForeColor, textAlign, rectText, 0, true, state);
             }
         }
         public ButtonCell() { }
