@@ -60,7 +60,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib {
 				// Order matters here. The editable positions must be rebuilt before the literal
 				// string, and PLiteralString is cleared so every place starts empty under the new
 				// mask.
-				PMask = value;
+				PMask = (value == null) ? "" : value;
 				PIsMasked = (PMask != null && PMask.Length > 0);
 				BuildCharPosition();
 				PLiteralString = "";
@@ -277,7 +277,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib {
 						break;
 					case '&':
 					case 'C':
-						byte asciibyte = Encoding.ASCII.GetBytes(mChar.ToString())[0];
+						byte asciibyte = Encoding.ASCII.GetBytes(key.ToString())[0];
 						if ((asciibyte >= 32 && asciibyte <= 126) || (asciibyte >= 128 && asciibyte <= 255)) {
 							result = true;
 						}
@@ -304,8 +304,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib {
 			StringBuilder sb = new StringBuilder();
 			if (PIsMasked) {
 				for (int i = 0; i < PMask.Length; i++) {
-					// Tells whether an earlier character exists at this index to keep.
-					bool isLiteral = (i < PLiteralString.Length)?true:false;
+					// Tells whether an earlier character exists at this display position to keep.
+					int pos = sb.Length;
+					bool isLiteral = (pos < PLiteralString.Length)?true:false;
 					char mChar = PMask[i];
 					if (mChar == '\\') {
 						i++;
@@ -316,10 +317,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib {
 						switch (mChar) {
 							case '0':
 								if (isLiteral) {
-									if (!Char.IsDigit(PLiteralString[i])) {
+									if (!Char.IsDigit(PLiteralString[pos])) {
 										sb.Append(INTERNAL_PROMPT_CHAR);
 									} else {
-										sb.Append(PLiteralString[i]);
+										sb.Append(PLiteralString[pos]);
 									}
 								} else {
 									sb.Append(INTERNAL_PROMPT_CHAR);
@@ -328,10 +329,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib {
 							case '9':
 							case '#':
 								if (isLiteral) {
-									if ((!Char.IsDigit(PLiteralString[i])) && PLiteralString[i] != ' ') {
+									if ((!Char.IsDigit(PLiteralString[pos])) && PLiteralString[pos] != ' ') {
 										sb.Append(INTERNAL_PROMPT_CHAR);
 									} else {
-										sb.Append(PLiteralString[i]);
+										sb.Append(PLiteralString[pos]);
 									}
 								} else {
 									sb.Append(INTERNAL_PROMPT_CHAR);
@@ -340,10 +341,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib {
 							case 'a':
 							case 'A':
 								if (isLiteral) {
-									if (!Char.IsLetterOrDigit(PLiteralString[i])) {
+									if (!Char.IsLetterOrDigit(PLiteralString[pos])) {
 										sb.Append(INTERNAL_PROMPT_CHAR);
 									} else {
-										sb.Append(PLiteralString[i]);
+										sb.Append(PLiteralString[pos]);
 									}
 								} else {
 									sb.Append(INTERNAL_PROMPT_CHAR);
@@ -352,10 +353,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib {
 							case 'L':
 							case '?':
 								if (isLiteral) {
-									if (!Char.IsLetter(PLiteralString[i])) {
+									if (!Char.IsLetter(PLiteralString[pos])) {
 										sb.Append(INTERNAL_PROMPT_CHAR);
 									} else {
-										sb.Append(PLiteralString[i]);
+										sb.Append(PLiteralString[pos]);
 									}
 								} else {
 									sb.Append(INTERNAL_PROMPT_CHAR);
@@ -364,11 +365,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib {
 							case '&':
 							case 'C':
 								if (isLiteral) {
-									byte asciibyte = Encoding.ASCII.GetBytes(PLiteralString)[i];
+									byte asciibyte = Encoding.ASCII.GetBytes(PLiteralString)[pos];
 									if ((!(asciibyte >= 32 && asciibyte <= 126)) && (!(asciibyte >= 128 && asciibyte <= 255))) {
 										sb.Append(INTERNAL_PROMPT_CHAR);
 									} else {
-										sb.Append(PLiteralString[i]);
+										sb.Append(PLiteralString[pos]);
 									}
 								} else {
 									sb.Append(INTERNAL_PROMPT_CHAR);
@@ -508,9 +509,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib {
 						break;
 					case '&':
 					case 'C':
-						byte asciibyte = Encoding.ASCII.GetBytes(mChar.ToString())[0];
-						if ((asciibyte >= 32 && asciibyte <= 126) ||
-							(asciibyte >= 128 && asciibyte <= 255)) {
+						byte asciibyte = Encoding.ASCII.GetBytes(lChar.ToString())[0];
+						if (lChar != INTERNAL_PROMPT_CHAR && ((asciibyte >= 32 && asciibyte <= 126) ||
+							(asciibyte >= 128 && asciibyte <= 255))) {
 							valid = true;
 						}
 						if (mChar == 'C' && lChar == INTERNAL_PROMPT_CHAR) {
