@@ -164,9 +164,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				}
 
 				// Clamps the day for the new year, e.g. Feb 29 in 2024 set to 2023 becomes Feb 28.
-				// Time of day is dropped.
+				// Time of day is kept.
 				int day = Math.Min(date.Day, DateTime.DaysInMonth(y, date.Month));
-				POwner.Value = new DateTime(y, date.Month, day);
+				POwner.Value = new DateTime(y, date.Month, day, date.Hour, date.Minute, date.Second);
 
 				PText = string.Empty;
 				PCharPos = 0;
