@@ -297,9 +297,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 
         internal bool Owned()
         {
-            // This returns true when there is no owner, which is the reverse of what the name
-            // suggests.
-            return (POwner == null);
+            return (POwner != null);
         }
         internal Rectangle Bounds()
         {
