@@ -88,6 +88,8 @@ Friend Module JobRunner
 
     ''' <summary>A left click in the middle of a control, as the mouse gives it.</summary>
     Friend Sub ClickControl(ByVal c As Control)
+        ' A user clicks what is drawn: shaped controls hit-test against the path their paint builds.
+        c.Refresh()
         For Each m As String In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
             Call1(c, m, New MouseEventArgs(If(m = "OnMouseMove", MouseButtons.None, MouseButtons.Left), 1, c.Width \ 2, c.Height \ 2, 0))
         Next
