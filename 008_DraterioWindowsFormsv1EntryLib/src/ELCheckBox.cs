@@ -654,7 +654,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib
         {
             // Click is raised before the state cycles. A Click handler reading CheckState sees the
             // old value. PerformClick does the opposite.
-            OnClick(EventArgs.Empty);
+            if (e.Button == MouseButtons.Left)
+            {
+                OnClick(EventArgs.Empty);
+            }
 
             if (e.Button == MouseButtons.Left && !CheckPointInPath(MyCursorPosition.X, MyCursorPosition.Y) && MyControlState != ControlStates.Disabled)
             {
@@ -1306,9 +1309,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             RelationItemsRectangles MyRelationItemsRectangles;
             MyRelationItemsRectangles = MyTextStyle.CalculateTextImageItemRectangle(MyGraphics, MyTextStyle.Text, MyForegroundImageStyle.RealImageSize, MyTextRectangle, RightToLeft, MyForegroundImageStyle.ImageAlign);
 
-            PForegroundImageStyle.Paint(MyGraphics, MyRelationItemsRectangles.ImageRectangle, RightToLeft);
+            MyForegroundImageStyle.Paint(MyGraphics, MyRelationItemsRectangles.ImageRectangle, RightToLeft);
 
-            PTextStyle.Paint(MyGraphics, MyRelationItemsRectangles.TextRectangle, RightToLeft);
+            MyTextStyle.Paint(MyGraphics, MyRelationItemsRectangles.TextRectangle, RightToLeft);
 
             if (PDrawFocusRectangle && MySelected)
             {

@@ -78,6 +78,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					PDateTimeValidationStyle.EntryTypeChanged -= MyPropertyChangedHandler;
 				}
 				PDateTimeValidationStyle=value;
+				if(PValidationType==ValidationTypes.DateTime)
+					MyCurrentValidator=PDateTimeValidationStyle;
 				PDateTimeValidationStyle.DateSeparatorChanged += MyPropertyChangedHandler;
 				PDateTimeValidationStyle.FormatTypeChanged += MyPropertyChangedHandler;
 				PDateTimeValidationStyle.MaximumChanged += MyPropertyChangedHandler;
@@ -107,6 +109,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					PStringValidationStyle.InvalidCharactersChanged-=MyPropertyChangedHandler;
 				}
 				PStringValidationStyle=value;
+				if(PValidationType==ValidationTypes.String)
+					MyCurrentValidator=PStringValidationStyle;
 				PStringValidationStyle.CharacterCasingChanged+=MyPropertyChangedHandler;
 				PStringValidationStyle.InvalidCharactersChanged+=MyPropertyChangedHandler;
 			}
@@ -141,6 +145,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					PNumericValidationStyle.ThousandSeparatorChanged-=MyPropertyChangedHandler;
 				}
 				PNumericValidationStyle=value;
+				if(PValidationType==ValidationTypes.Numeric)
+					MyCurrentValidator=PNumericValidationStyle;
 				PNumericValidationStyle.AllowParenthesessChanged+=MyPropertyChangedHandler;
 				PNumericValidationStyle.CurrencySymbolChanged+=MyPropertyChangedHandler;
 				PNumericValidationStyle.DecimalDigitsChanged+=MyPropertyChangedHandler;
@@ -176,6 +182,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					PMaskValidationStyle.PromptCharChanged-=MyPropertyChangedHandler;
 				}
 				PMaskValidationStyle=value;
+				if(PValidationType==ValidationTypes.Mask)
+					MyCurrentValidator=PMaskValidationStyle;
 				PMaskValidationStyle.AllowPromptChanged+=MyPropertyChangedHandler;
 				PMaskValidationStyle.MaskChanged+=MyPropertyChangedHandler;
 				PMaskValidationStyle.PromptCharChanged+=MyPropertyChangedHandler;
@@ -460,6 +468,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				PMaskValidationStyle.KeyPress(sender, e);
 				return;
 			}
+			if(PValidationType==ValidationTypes.None)
+				return;
 			KInnerTextBox MyTextBox=sender as KInnerTextBox;
 			string NewValue=MyTextBox.Text;
 			// NewValue is the text as it would read after this key lands. The selection is
@@ -496,6 +506,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		}
 		internal virtual void TextBox_Enter(object sender, EventArgs e)
 		{
+			if(PValidationType==ValidationTypes.None)
+				return;
 			if(PValidationType==ValidationTypes.Mask)
 			{
 				PMaskValidationStyle.Enter(sender, EventArgs.Empty);
@@ -549,6 +561,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		}
 		internal protected virtual void TextBox_Leave(object sender, EventArgs e)
 		{
+			if(PValidationType==ValidationTypes.None)
+				return;
 			if(PValidationType==ValidationTypes.Mask)
 			{
 				PMaskValidationStyle.Leave(sender, EventArgs.Empty);
@@ -569,7 +583,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		internal EventHandler ValidationPropertyChanged;
 		void PropertyChanged(object sender, EventArgs e)
 		{
-			if(TextBox!=null)
+			if(TextBox!=null && PValidationType!=ValidationTypes.None)
 			{
 				// This re-parses the current text under the changed settings, then rewrites the
 				// text in the new format. Without it the shown text would keep the old format.
@@ -607,6 +621,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				ValidationResult.ValidationResult=false;
 				return;
 			}
+			if(PValidationType==ValidationTypes.None)
+				return;
 			try
 			{
 				MyCurrentValidator.Parse(ValidationResult.String);

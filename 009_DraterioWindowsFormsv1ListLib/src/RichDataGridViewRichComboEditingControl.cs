@@ -110,6 +110,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
         {
 
             // Set the text according to the selected rich dropdown item
+            MyCurrentItemPosition = -1;
             SuspendTextChange = true;
             this.Text = GetRichDropDownString();
             SuspendTextChange = false;
@@ -165,6 +166,15 @@ namespace Draterio.Windows.Forms.v1.ListLib
             base.OnTextChanged(eventargs);
         }
 
+
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            if (e.KeyCode == Keys.Delete)
+            {
+                MyCurrentItemPosition = -1;
+            }
+            base.OnKeyDown(e);
+        }
 
         protected override void OnKeyPress(KeyPressEventArgs e)
         {

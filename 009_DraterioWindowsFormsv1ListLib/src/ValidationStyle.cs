@@ -345,6 +345,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				// Add handlers
 				PStringValidationStyle.CharacterCasingChanged		+= MyPropertyChangedHandler;
 				PStringValidationStyle.InvalidCharactersChanged		+= MyPropertyChangedHandler;
+
+				if (PValidationType == ValidationTypes.String)
+				{
+					MyCurrentValidator = PStringValidationStyle;
+				}
 			}
 		}
 
@@ -403,6 +408,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				PDateTimeValidationStyle.MaximumChanged				+= MyPropertyChangedHandler;
 				PDateTimeValidationStyle.MinimumChanged				+= MyPropertyChangedHandler;
 				PDateTimeValidationStyle.TimeSeparatorChanged		+= MyPropertyChangedHandler;
+
+				if (PValidationType == ValidationTypes.DateTime)
+				{
+					MyCurrentValidator = PDateTimeValidationStyle;
+				}
 			}
 		}
 
@@ -473,6 +483,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				PNumericValidationStyle.NumericTypeChanged			+= MyPropertyChangedHandler;
 				PNumericValidationStyle.SymbolAlignmentChanged		+= MyPropertyChangedHandler;
 				PNumericValidationStyle.ThousandSeparatorChanged	+= MyPropertyChangedHandler;
+
+				if (PValidationType == ValidationTypes.Numeric)
+				{
+					MyCurrentValidator = PNumericValidationStyle;
+				}
 			}
 		}
 
@@ -527,6 +542,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				PMaskValidationStyle.AllowPromptChanged			+= MyPropertyChangedHandler;
 				PMaskValidationStyle.MaskChanged				+= MyPropertyChangedHandler;
 				PMaskValidationStyle.PromptCharChanged			+= MyPropertyChangedHandler;
+
+				if (PValidationType == ValidationTypes.Mask)
+				{
+					MyCurrentValidator = PMaskValidationStyle;
+				}
 
 				if (TextBox != null)
 				{
@@ -1100,7 +1120,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 		///  KeyPress information</param>
 		internal virtual void TextBox_KeyPress(object sender, System.Windows.Forms.KeyPressEventArgs e)
 		{
-			if (PReadOnly)
+			if (PReadOnly || PValidationType == ValidationTypes.None)
 			{
 				return;
 			}
@@ -1161,14 +1181,15 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				}
 
 				// Removed the selected text.
+				string	MyText	= MyTextBox.Text;
 				if (MyTextBox.SelectionLength > 0)
 				{
 					// Mirrors what the text box would have done for the swallowed key: the
 					// selection is replaced by the char.
-					MyTextBox.Text	= MyTextBox.Text.Remove(MyTextBox.SelectionStart, MyTextBox.SelectionLength);
+					MyText	= MyText.Remove(MyTextBox.SelectionStart, MyTextBox.SelectionLength);
 				}
 
-				MyTextBox.Text		= MyTextBox.Text.Insert(MyTextBox.SelectionStart, MyNewChar.ToString());
+				MyTextBox.Text		= MyText.Insert(MyTextBox.SelectionStart, MyNewChar.ToString());
 				// Example: caret at 3 and unchanged gives 4, just after the inserted char.
 				MyTextBox.SelectionStart
 									= MySelectionStart + 1;
@@ -1188,6 +1209,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			{
 				// The mask style manages its own text on focus.
 				PMaskValidationStyle.Enter(sender, EventArgs.Empty);
+				return;
+			}
+
+			if (PValidationType == ValidationTypes.None)
+			{
 				return;
 			}
 
@@ -1266,6 +1292,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				return;
 			}
 
+			if (PValidationType == ValidationTypes.None)
+			{
+				return;
+			}
+
 			// On leaving, null, DBNull and (with NoNulls) the default value all show as empty
 			// text. Every other value shows in display form.
 			if (PValue == null || PValue == System.DBNull.Value || (PNullType == NullTypes.NoNulls && PValue == MyCurrentValidator.Default))
@@ -1286,7 +1317,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 		private void PropertyChanged(object sender, EventArgs e)
 		{
 			// Validate everything
-			if (TextBox != null)
+			if (TextBox != null && PValidationType != ValidationTypes.None)
 			{
 				// The current text is re-parsed under the changed settings first. Only then is it
 				// reformatted from PValue.
@@ -1347,7 +1378,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				// always reported false, so the text box does not apply the action a second time.
 				ValidationResult.ValidationResult	= false;
 			}
-			else
+			else if (PValidationType != ValidationTypes.None)
 			{
 				try
 				{
@@ -1441,6 +1472,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			if (PTextBox != null)
 			{
 				// Key events are hooked here each time the validation type is set.
+				UnhookKeyEvents(PTextBox);
 				HookKeyEvents(PTextBox);
 
 				// Need the use Value property to correctly format the Mask

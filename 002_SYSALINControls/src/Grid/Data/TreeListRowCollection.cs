@@ -169,7 +169,8 @@ namespace SYSALIN.Controls.Grid.Data
             {
                 if (row.Visible)
                 {
-                    treeListView.rowsHeight -= row.Height;
+                    if (this.parentRow == null || (this.parentRow.IsExpanded && this.parentRow.Visible))
+                        treeListView.rowsHeight -= row.Height;
                     row.IsSelected = false;
                 }
             }
@@ -287,7 +288,7 @@ namespace SYSALIN.Controls.Grid.Data
             {
                 row.Children.Clear();
             }
-            if (row.Visible)
+            if (row.Visible && (this.parentRow == null || (this.parentRow.IsExpanded && this.parentRow.Visible)))
             {
                 treeListView.rowsHeight -= row.Height;
             }
@@ -333,7 +334,7 @@ namespace SYSALIN.Controls.Grid.Data
                 // not store as the column's type) sort apart, by the name of their type.
                 IComparable comparable1 = cell1.Value as IComparable;
                 if (cell1.Value.GetType() == cell2.Value.GetType())
-                    iVal = comparable1.CompareTo(cell2.Value);
+                    iVal = comparable1 != null ? comparable1.CompareTo(cell2.Value) : 0;
                 else
                     iVal = string.CompareOrdinal(cell1.Value.GetType().FullName, cell2.Value.GetType().FullName);
             }
