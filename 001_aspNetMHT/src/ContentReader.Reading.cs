@@ -3,14 +3,14 @@
 /// </summary>
 internal partial class ContentReader
 {
-	private ReadSource mtVar;
+	private ReadSource source;
 
 	/// <summary>
 	/// The next line without its line break, or null at the end of input.
 	/// </summary>
 	internal string ReadLine()
 	{
-		if (this.mtVar == ReadSource.HTML)
+		if (this.source == ReadSource.HTML)
 		{
 			return this.srContents == null ? null : this.srContents.ReadLine();
 		}
@@ -23,7 +23,7 @@ internal partial class ContentReader
 	/// </summary>
 	internal byte[] ReadToEnd()
 	{
-		if (this.mtVar == ReadSource.HTML)
+		if (this.source == ReadSource.HTML)
 		{
 			return this.readContents();
 		}

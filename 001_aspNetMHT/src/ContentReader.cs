@@ -6,11 +6,11 @@ internal partial class ContentReader
 	private BinaryReader brContents;
 	private StringReader srContents;
 	private Encoding encContents;
-	public ReadSource mtType
+	public ReadSource Source
 	{
 		get
 		{
-			return this.mtVar;
+			return this.source;
 		}
 	}
 	public Encoding Encoding
@@ -28,32 +28,31 @@ internal partial class ContentReader
 	{
 		this.brContents = br;
 		this.setEncoding(encoding);
-		this.setMimeType(ReadSource.MHTML);
+		this.setSource(ReadSource.MHTML);
 	}
 	public ContentReader(StringReader sr, Encoding encoding)
 	{
 		this.srContents = sr;
 		this.setEncoding(encoding);
-		this.setMimeType(ReadSource.HTML);
+		this.setSource(ReadSource.HTML);
 	}
 	public ContentReader(Stream stream, Encoding encoding)
 	{
 		this.setEncoding(encoding);
-		this.setMimeType(ReadSource.MHTML);
+		this.setSource(ReadSource.MHTML);
 		// The BinaryReader takes the stored encoding, so a null encoding uses the fallback.
 		this.brContents = new BinaryReader(stream, this.encContents);
 	}
 	public ContentReader(byte[] data, Encoding encoding)
 	{
 		this.setEncoding(encoding);
-		this.setMimeType(ReadSource.MHTML);
-		MemoryStream input = new MemoryStream(data);
-		this.brContents = new BinaryReader(input, this.encContents);
+		this.setSource(ReadSource.MHTML);
+		this.brContents = new BinaryReader(new MemoryStream(data), this.encContents);
 	}
 	public ContentReader(string contents, Encoding encoding)
 	{
 		this.setEncoding(encoding);
-		this.setMimeType(ReadSource.HTML);
+		this.setSource(ReadSource.HTML);
 		this.srContents = new StringReader(contents);
 	}
 	/// <summary>
@@ -63,12 +62,12 @@ internal partial class ContentReader
 	private byte[] readByteContents()
 	{
 		MemoryStream memoryStream = new MemoryStream();
-		byte[] array = new byte[1024];
-		int num = this.brContents.Read(array, 0, array.Length);
-		while (num > 0)
+		byte[] buffer = new byte[1024];
+		int count = this.brContents.Read(buffer, 0, buffer.Length);
+		while (count > 0)
 		{
-			memoryStream.Write(array, 0, num);
-			num = this.brContents.Read(array, 0, array.Length);
+			memoryStream.Write(buffer, 0, count);
+			count = this.brContents.Read(buffer, 0, buffer.Length);
 		}
 		this.brContents.Close();
 		this.brContents = null;
@@ -147,8 +146,8 @@ internal partial class ContentReader
 		}
 		this.encContents = enc;
 	}
-	private void setMimeType(ReadSource type)
+	private void setSource(ReadSource type)
 	{
-		this.mtVar = type;
+		this.source = type;
 	}
 }

@@ -134,8 +134,7 @@ internal partial class MimePart
 	internal MimePart(byte[] data, Encoding encoding, ArrayList mimeParts, MimePart parent)
 	{
 		this.partParent = parent;
-		ContentReader readMHT = new ContentReader(data, encoding);
-		this.parseHeaders(readMHT, mimeParts);
+		this.parseHeaders(new ContentReader(data, encoding), mimeParts);
 	}
 	internal MimePart(ContentReader reader, ArrayList mimeParts, MimePart parent)
 	{
@@ -327,13 +326,13 @@ internal partial class MimePart
 		}
 		return result;
 	}
-	internal bool ContentTypeIs(string curUrl)
+	internal bool ContentTypeIs(string type)
 	{
 		if (this.ContentType == null)
 		{
 			return false;
 		}
-		if (curUrl == null)
+		if (type == null)
 		{
 			return false;
 		}
@@ -343,8 +342,8 @@ internal partial class MimePart
 			return false;
 		}
 		text = text.ToLower().Trim();
-		curUrl = curUrl.Trim().ToLower();
-		return string.Equals(text, curUrl);
+		type = type.Trim().ToLower();
+		return string.Equals(text, type);
 	}
 	/// <summary>
 	/// Walks the parent chain until a non-empty charset turns up. If none is found, a fixed default
@@ -373,9 +372,9 @@ internal partial class MimePart
 	{
 		MHTPart result = new MHTPart();
 		result.Headers.Clear();
-		foreach (MHTHeader mHTHeader in this.arrHeaders)
+		foreach (MHTHeader header in this.arrHeaders)
 		{
-			result.Headers.Add(mHTHeader);
+			result.Headers.Add(header);
 		}
 		// Only base64 parts are kept as bytes; every other encoding is stored as decoded text.
 		if (this.ContentTransferEncoding != null && this.ContentTransferEncoding.ToLower() == StringDecoder.Decode("ᓋᓊᓜᓎᒟᒝ"))
@@ -448,14 +447,14 @@ internal partial class MimePart
 	{
 		if (this.Charset != null && this.Charset.ToLower(CultureInfo.CurrentCulture) == StringDecoder.Decode("ᓞᓝᓏᒖᒠ"))
 		{
-			this.extractQP();
+			this.readHeadersAsUtf7();
 		}
 	}
 	/// <summary>
 	/// Every header is rebuilt as ASCII bytes read back as UTF-7, re-parsed, and fed through
 	/// setParam again, so the fields match the decoded values.
 	/// </summary>
-	private void extractQP()
+	private void readHeadersAsUtf7()
 	{
 		if (this.arrHeaders == null)
 		{
@@ -463,12 +462,12 @@ internal partial class MimePart
 		}
 		for (int i = 0; i < this.arrHeaders.Count; i++)
 		{
-			MHTHeader mHTHeader = (MHTHeader)this.arrHeaders[i];
-			string text = mHTHeader.ToString();
+			MHTHeader header = (MHTHeader)this.arrHeaders[i];
+			string text = header.ToString();
 			byte[] bytes = Encoding.ASCII.GetBytes(text);
 			text = Encoding.UTF7.GetString(bytes);
-			mHTHeader.Parse(text);
-			this.setParam(mHTHeader);
+			header.Parse(text);
+			this.setParam(header);
 		}
 	}
 	/// <summary>
@@ -477,51 +476,51 @@ internal partial class MimePart
 	/// </summary>
 	internal string ContentDecoder()
 	{
-		string text = null;
+		string decoder = null;
 		if (this.contentTransferEncoding.Length > 0)
 		{
-			string text2 = this.contentTransferEncoding.Trim().ToLower(CultureInfo.CurrentCulture);
-			if (text2.StartsWith(StringDecoder.Decode("ᓚᓞᓘᓝᓎᓍ")))
+			string encodingName = this.contentTransferEncoding.Trim().ToLower(CultureInfo.CurrentCulture);
+			if (encodingName.StartsWith(StringDecoder.Decode("ᓚᓞᓘᓝᓎᓍ")))
 			{
-				text = StringDecoder.Decode("ᓚᓙ");
+				decoder = StringDecoder.Decode("ᓚᓙ");
 			}
 			else
 			{
-				if (text2.StartsWith(StringDecoder.Decode("ᓋᓊᓜᓎ")))
+				if (encodingName.StartsWith(StringDecoder.Decode("ᓋᓊᓜᓎ")))
 				{
-					text = StringDecoder.Decode("ᓋᓊᓜᓎᒟᒝ");
+					decoder = StringDecoder.Decode("ᓋᓊᓜᓎᒟᒝ");
 				}
 				else
 				{
-					if (text2.StartsWith(StringDecoder.Decode("ᒠᓋᓒᓝ")))
+					if (encodingName.StartsWith(StringDecoder.Decode("ᒠᓋᓒᓝ")))
 					{
-						text = StringDecoder.Decode("ᒠᓋᓒᓝ");
+						decoder = StringDecoder.Decode("ᒠᓋᓒᓝ");
 					}
 				}
 			}
 		}
-		return text;
+		return decoder;
 	}
 	internal MHTEncoding GetEncodingType()
 	{
-		string text = this.ContentDecoder();
-		MHTEncoding wsEncoding = MHTEncoding.NullEncoding;
-		if (text != null)
+		string decoder = this.ContentDecoder();
+		MHTEncoding encodingType = MHTEncoding.NullEncoding;
+		if (decoder != null)
 		{
-			if (text == StringDecoder.Decode("ᓚᓙ"))
+			if (decoder == StringDecoder.Decode("ᓚᓙ"))
 			{
-				wsEncoding = MHTEncoding.QuotedPrintable;
+				encodingType = MHTEncoding.QuotedPrintable;
 			}
-			else if (text == StringDecoder.Decode("ᓋᓊᓜᓎᒟᒝ"))
+			else if (decoder == StringDecoder.Decode("ᓋᓊᓜᓎᒟᒝ"))
 			{
-				wsEncoding = MHTEncoding.Base64;
+				encodingType = MHTEncoding.Base64;
 			}
-			else if (text == StringDecoder.Decode("ᒠᓋᓒᓝ"))
+			else if (decoder == StringDecoder.Decode("ᒠᓋᓒᓝ"))
 			{
-				wsEncoding = MHTEncoding.Bit7;
+				encodingType = MHTEncoding.Bit7;
 			}
 		}
-		return wsEncoding;
+		return encodingType;
 	}
 	/// <summary>
 	/// Soft line breaks made of '=' plus CRLF are dropped. A bad hex pair is skipped. An '=' with
@@ -539,15 +538,15 @@ internal partial class MimePart
 				{
 					break;
 				}
-				char c2 = text[++i];
-				char c3 = text[++i];
-				if (c2 != '\r' || c3 != '\n')
+				char high = text[++i];
+				char low = text[++i];
+				if (high != '\r' || low != '\n')
 				{
-					string value = Convert.ToString(c2) + Convert.ToString(c3);
+					string hex = Convert.ToString(high) + Convert.ToString(low);
 					try
 					{
-						byte value2 = Convert.ToByte(value, 16);
-						memoryStream.WriteByte(value2);
+						byte decoded = Convert.ToByte(hex, 16);
+						memoryStream.WriteByte(decoded);
 					}
 					catch
 					{
@@ -579,21 +578,15 @@ internal partial class MimePart
 	}
 	internal static MHT ParseStream(Stream stream, Encoding defaultEncoding, bool throwOnMissingHeaders)
 	{
-		ContentReader readMHT = new ContentReader(stream, defaultEncoding);
-		MHT result = parseMHTReader(readMHT, throwOnMissingHeaders);
-		return result;
+		return parseMHTReader(new ContentReader(stream, defaultEncoding), throwOnMissingHeaders);
 	}
 	internal static MHT ParseText(string data, Encoding defaultEncoding, bool throwOnMissingHeaders)
 	{
-		ContentReader readMHT = new ContentReader(data, defaultEncoding);
-		MHT result = parseMHTReader(readMHT, throwOnMissingHeaders);
-		return result;
+		return parseMHTReader(new ContentReader(data, defaultEncoding), throwOnMissingHeaders);
 	}
 	internal static MHT ParseBytes(byte[] data, Encoding defaultEncoding, bool throwOnMissingHeaders)
 	{
-		ContentReader readMHT = new ContentReader(data, defaultEncoding);
-		MHT result = parseMHTReader(readMHT, throwOnMissingHeaders);
-		return result;
+		return parseMHTReader(new ContentReader(data, defaultEncoding), throwOnMissingHeaders);
 	}
 	/// <summary>
 	/// Top-level headers other than the content type are copied to the result. A multipart root
@@ -602,40 +595,40 @@ internal partial class MimePart
 	/// </summary>
 	private static MHT parseMHTReader(ContentReader reader, bool throwOnMissingHeaders)
 	{
-		bool flag = false;
-		ArrayList arrayList = new ArrayList();
-		MimePart mimePart = new MimePart(reader, arrayList, null);
-		MHT mHT = new MHT();
-		string format = StringDecoder.Decode("ᒽᓑᓎᒉᓏᓘᓕᓕᓘᓠᓒᓗᓐᒉᓎᓡᓌᓎᓙᓝᓒᓘᓗᒉᓠᓊᓜᒉᓝᓑᓛᓘᓠᓗᒕᒉᓠᓑᓒᓕᓎᒉᓊᓝᓝᓎᓖᓙᓝᓒᓗᓐᒉᓝᓘᒉᓙᓊᓛᓜᓎᒉᓝᓑᓎᒉᒐᓤᒙᓦᒐᒉᓙᓊᓛᓝᒉᓘᓏᒉᓝᓑᓎᒉᒶᒱᒽᒉᓍᓘᓌᓞᓖᓎᓗᓝᒗᒉᒬᓑᓎᓌᓔᒉᓝᓑᓎᒉᓒᓗᓗᓎᓛᒉᓎᓡᓌᓎᓙᓝᓒᓘᓗᓜᒉᓏᓘᓛᒉᓖᓘᓛᓎᒉᓒᓗᓏᓘᓛᓖᓊᓝᓒᓘᓗᒗᒉᓤᒚᓦ");
-		ArrayList arrHeaders = mimePart.arrHeaders;
+		bool isMultipart = false;
+		ArrayList parts = new ArrayList();
+		MimePart root = new MimePart(reader, parts, null);
+		MHT result = new MHT();
+		string messageFormat = StringDecoder.Decode("ᒽᓑᓎᒉᓏᓘᓕᓕᓘᓠᓒᓗᓐᒉᓎᓡᓌᓎᓙᓝᓒᓘᓗᒉᓠᓊᓜᒉᓝᓑᓛᓘᓠᓗᒕᒉᓠᓑᓒᓕᓎᒉᓊᓝᓝᓎᓖᓙᓝᓒᓗᓐᒉᓝᓘᒉᓙᓊᓛᓜᓎᒉᓝᓑᓎᒉᒐᓤᒙᓦᒐᒉᓙᓊᓛᓝᒉᓘᓏᒉᓝᓑᓎᒉᒶᒱᒽᒉᓍᓘᓌᓞᓖᓎᓗᓝᒗᒉᒬᓑᓎᓌᓔᒉᓝᓑᓎᒉᓒᓗᓗᓎᓛᒉᓎᓡᓌᓎᓙᓝᓒᓘᓗᓜᒉᓏᓘᓛᒉᓖᓘᓛᓎᒉᓒᓗᓏᓘᓛᓖᓊᓝᓒᓘᓗᒗᒉᓤᒚᓦ");
+		ArrayList arrHeaders = root.arrHeaders;
 		if (arrHeaders != null)
 		{
 			for (int i = 0; i < arrHeaders.Count; i++)
 			{
-				MHTHeader mHTHeader = arrHeaders[i] as MHTHeader;
-				if (mHTHeader != null && mHTHeader.Name != null)
+				MHTHeader header = arrHeaders[i] as MHTHeader;
+				if (header != null && header.Name != null)
 				{
-					string text = mHTHeader.Name.Trim().ToLower();
-					if (!(text == StringDecoder.Decode("ᓌᓘᓗᓝᓎᓗᓝᒖᓝᓢᓙᓎ")))
+					string name = header.Name.Trim().ToLower();
+					if (!(name == StringDecoder.Decode("ᓌᓘᓗᓝᓎᓗᓝᒖᓝᓢᓙᓎ")))
 					{
-						mHT.Headers.Add(mHTHeader);
+						result.Headers.Add(header);
 					}
 				}
 			}
 		}
-		string text2 = null;
+		string type = null;
 		try
 		{
-			text2 = mimePart.ContentType.ToLower(CultureInfo.CurrentCulture);
-			if (text2.Length > 0)
+			type = root.ContentType.ToLower(CultureInfo.CurrentCulture);
+			if (type.Length > 0)
 			{
-				if (text2.StartsWith(StringDecoder.Decode("ᓖᓞᓕᓝᓒᓙᓊᓛᓝ")))
+				if (type.StartsWith(StringDecoder.Decode("ᓖᓞᓕᓝᓒᓙᓊᓛᓝ")))
 				{
-					flag = true;
+					isMultipart = true;
 				}
 				else
 				{
-					mHT.ContentType = new MHTHeader(Texts.Text07, text2);
+					result.ContentType = new MHTHeader(Texts.Text07, type);
 				}
 			}
 		}
@@ -645,56 +638,56 @@ internal partial class MimePart
 			// keeps its default.
 			if (throwOnMissingHeaders)
 			{
-				throw new MHTParseException(string.Format(format, StringDecoder.Decode("ᒬᓘᓗᓝᓎᓗᓝᒖᒽᓢᓙᓎᒉᒱᓎᓊᓍᓎᓛ"), ex.ToString()), ex);
+				throw new MHTParseException(string.Format(messageFormat, StringDecoder.Decode("ᒬᓘᓗᓝᓎᓗᓝᒖᒽᓢᓙᓎᒉᒱᓎᓊᓍᓎᓛ"), ex.ToString()), ex);
 			}
 		}
 		try
 		{
-			if (mimePart.Charset.Length > 0)
+			if (root.Charset.Length > 0)
 			{
-				mHT.CharSet = mimePart.Charset;
+				result.CharSet = root.Charset;
 			}
 		}
 		catch (Exception ex2)
 		{
 			if (throwOnMissingHeaders)
 			{
-				throw new MHTParseException(string.Format(format, StringDecoder.Decode("ᒬᓑᓊᓛᓊᓌᓝᓎᓛᓜᓎᓝᒉᓑᓎᓊᓍᓎᓛ"), ex2.ToString()), ex2);
+				throw new MHTParseException(string.Format(messageFormat, StringDecoder.Decode("ᒬᓑᓊᓛᓊᓌᓝᓎᓛᓜᓎᓝᒉᓑᓎᓊᓍᓎᓛ"), ex2.ToString()), ex2);
 			}
 		}
 		try
 		{
-			MHTEncoding mHTEncoding = mimePart.GetEncodingType();
-			if (mHTEncoding != MHTEncoding.NullEncoding)
+			MHTEncoding encodingType = root.GetEncodingType();
+			if (encodingType != MHTEncoding.NullEncoding)
 			{
-				mHT.ContentTransferEncoding = mHTEncoding;
+				result.ContentTransferEncoding = encodingType;
 			}
 		}
 		catch (Exception ex3)
 		{
 			if (throwOnMissingHeaders)
 			{
-				throw new MHTParseException(string.Format(format, StringDecoder.Decode("ᒬᓘᓗᓝᓎᓗᓝᒖᒽᓛᓊᓗᓜᓏᓎᓛᒖᒮᓗᓌᓘᓍᓒᓗᓐ"), ex3.ToString()), ex3);
+				throw new MHTParseException(string.Format(messageFormat, StringDecoder.Decode("ᒬᓘᓗᓝᓎᓗᓝᒖᒽᓛᓊᓗᓜᓏᓎᓛᒖᒮᓗᓌᓘᓍᓒᓗᓐ"), ex3.ToString()), ex3);
 			}
 		}
-		if (!flag)
+		if (!isMultipart)
 		{
-			mHT.RawText = mimePart.Body;
+			result.RawText = root.Body;
 		}
 		else
 		{
-			if (arrayList.Count > 0)
+			if (parts.Count > 0)
 			{
-				for (int j = 0; j < arrayList.Count; j++)
+				for (int j = 0; j < parts.Count; j++)
 				{
-					MimePart part = arrayList[j] as MimePart;
+					MimePart part = parts[j] as MimePart;
 					if (part != null && !part.IsNestedSection())
 					{
-						mHT.MHTParts.Add(part.ToMhtPart());
+						result.MHTParts.Add(part.ToMhtPart());
 					}
 				}
 			}
 		}
-		return mHT;
+		return result;
 	}
 }
