@@ -19,25 +19,25 @@ internal class MimeDecoder
     /// </summary>
     internal static int FindBytes(byte[] b, byte[] e, int start)
 	{
-        int rc = start;
-        int bc = 0;
+        int bIndex = start;
+        int eIndex = 0;
         int bLen = b.Length;
         int eLen = e.Length;
 
         int returnValue = -1;
         int LastIndex = bLen - eLen;
-        while (rc <= LastIndex && returnValue == -1)
+        while (bIndex <= LastIndex && returnValue == -1)
         {
-            returnValue = rc;
-            // rc and bc both advance while bytes agree. After a mismatch, rc restarts one past the
-            // last candidate and bc resets, so overlapping candidates are still tried.
-            while (bc < eLen && b[rc++] == e[bc++])
+            returnValue = bIndex;
+            // bIndex and eIndex both advance while bytes agree. After a mismatch, bIndex restarts one
+            // past the last candidate and eIndex resets, so overlapping candidates are still tried.
+            while (eIndex < eLen && b[bIndex++] == e[eIndex++])
             {
             }
-            if (bc != eLen)
+            if (eIndex != eLen)
             {
-                bc = 0;
-                rc = returnValue + 1;
+                eIndex = 0;
+                bIndex = returnValue + 1;
                 returnValue = -1;
             }
         }
@@ -101,9 +101,7 @@ internal class MimeDecoder
             }
         }
 
-        byte[] textArray1 = stream.ToArray();
-        string returnValue = currentEncoding.GetString(textArray1);
-        return returnValue;
+        return currentEncoding.GetString(stream.ToArray());
     }
 
     internal static string DecodeQuotedPrintableUtf8(string Text)
@@ -188,8 +186,7 @@ internal class MimeDecoder
     internal static string DecodeBase64Text(string Text, Encoding currentEncoding)
     {
         if (Text == null) return null;
-        byte[] textArray1 = DecodeBase64Bytes(Text);
-        return currentEncoding.GetString(textArray1);
+        return currentEncoding.GetString(DecodeBase64Bytes(Text));
     }
 
     /// <summary>
@@ -238,9 +235,9 @@ internal class MimeDecoder
             }
             else
             {
-                byte[] sBuffer2 = new byte[pos];
-                Array.Copy(b, 0, sBuffer2, 0, pos);
-                returnValue.Add(sBuffer2);
+                byte[] preamble = new byte[pos];
+                Array.Copy(b, 0, preamble, 0, pos);
+                returnValue.Add(preamble);
             }
 
             for (int i = 0; i < IndexArray.Length; i++)
@@ -299,7 +296,7 @@ internal class MimeDecoder
 
         String param = String.Empty;
 
-        bool bInQuotas = false;
+        bool inQuotes = false;
         char c;
         System.CharEnumerator ch = Input.GetEnumerator();
         while (ch.MoveNext())
@@ -309,9 +306,9 @@ internal class MimeDecoder
             {
                 // Quote characters are kept in the entry; they only toggle whether separators
                 // count.
-                bInQuotas = !bInQuotas;
+                inQuotes = !inQuotes;
             }
-            if (!bInQuotas && (c == ',' || c == ';'))
+            if (!inQuotes && (c == ',' || c == ';'))
             {
                 param = param.Trim();
                 if (param.Length > 0)
@@ -449,10 +446,10 @@ internal class MimeDecoder
         {
             if (Difference.Length == 5)
             {
-                int vz = -1;
-                if (Difference[0] == '-') vz = 1;
-                int Stunden = int.Parse(Difference.Substring(1, 2)) * vz;
-                int Minuten = int.Parse(Difference.Substring(3, 2)) * vz;
+                int sign = -1;
+                if (Difference[0] == '-') sign = 1;
+                int Stunden = int.Parse(Difference.Substring(1, 2)) * sign;
+                int Minuten = int.Parse(Difference.Substring(3, 2)) * sign;
                 dDate = dDate.AddMinutes(Minuten);
                 dDate = dDate.AddHours(Stunden);
             }
@@ -498,8 +495,8 @@ internal class MimeDecoder
     internal static DateTime ParseDate(string Date)
     {
         string[] DateParts = Regex.Split(Date, Constants.container.name_8144);
-        string ParseDate = String.Empty;
         string ParseMonth = String.Empty;
+        string Month = String.Empty;
         string ParseYear = String.Empty;
         string ParseTime = String.Empty;
         string ParseDay = String.Empty;
@@ -516,12 +513,12 @@ internal class MimeDecoder
             }
             // The month test lower-cases the token and stores the mapped value, not the token
             // itself.
-            if (ParseDate == String.Empty && IsDate(currentPart.ToLower(CultureInfo.CurrentCulture), out ParseMonth))
+            if (ParseMonth == String.Empty && IsMonth(currentPart.ToLower(CultureInfo.CurrentCulture), out Month))
             {
-                ParseDate = ParseMonth;
+                ParseMonth = Month;
                 continue;
             }
-            if (ParseDay == String.Empty && IsDate(currentPart))
+            if (ParseDay == String.Empty && IsDay(currentPart))
             {
                 ParseDay = currentPart;
                 continue;
@@ -536,11 +533,10 @@ internal class MimeDecoder
 
         try
         {
-            string X = Constants.container.name_8224;
             string DateString = String.Format(
-                                             X,
+                                             Constants.container.name_8224,
                                              ParseDay,
-                                             ParseDate,
+                                             ParseMonth,
                                              ParseYear,
                                              ParseTime);
 
@@ -560,7 +556,7 @@ internal class MimeDecoder
     /// <summary>
     /// A day is one or two characters that pass IsNumber.
     /// </summary>
-    private static bool IsDate(string sText)
+    private static bool IsDay(string sText)
     {
         bool returnValue = false;
         if (sText.Length == 1 || sText.Length == 2) returnValue = IsNumber(sText);
@@ -587,7 +583,7 @@ internal class MimeDecoder
         return true;
     }
 
-    private static bool IsDate(string Text, out string result)
+    private static bool IsMonth(string Text, out string result)
     {
         bool returnValue = false;
         result = String.Empty;
