@@ -95,11 +95,11 @@ internal class MimeTextUtility
 			string enStr = Convert.ToBase64String(enc.GetBytes(str));
 			int strLength = enStr.Length;
 			
-			int l2 = startStr.Length;
-			int l3 = endStr.Length;
+			int prefixLength = startStr.Length;
+			int suffixLength = endStr.Length;
 			// Допустимая длина закодированной части строки.
 
-			int outLength = maxHeaderLength-l2-l3;
+			int outLength = maxHeaderLength-prefixLength-suffixLength;
 
 			if ( strLength > outLength )
 			{
@@ -165,25 +165,25 @@ internal class MimeTextUtility
 				curChar = ' ';
 				break;
 		}
-		string charset = StringDecoder.Decode("ᒦᒨ")+encoding+StringDecoder.Decode("ᒨᒺᒨ");
+		string startStr = StringDecoder.Decode("ᒦᒨ")+encoding+StringDecoder.Decode("ᒨᒺᒨ");
 		string endStr = StringDecoder.Decode("ᒨᒦ");
-		string returnStr = charset+endStr;
-		System.Text.Encoding winEnc = MHTUtility.GetEncoding(encoding);
+		string returnStr = startStr+endStr;
+		System.Text.Encoding enc = MHTUtility.GetEncoding(encoding);
 		if ( str != null )
 		{
 			// The text is first encoded as a whole body, and only then adapted to header form.
-			str = QuotedPrintableEncodeText(str,winEnc);
+			str = QuotedPrintableEncodeText(str,enc);
 			// Затем заменяем спец символы и убираем мягкие переносы строк
 			str = str.Replace(StringDecoder.Decode("ᒉ"),StringDecoder.Decode("ᓈ"));
 			str = str.Replace(StringDecoder.Decode("ᒨ"),StringDecoder.Decode("ᒦᒜᒯ"));
 			str = str.Replace(StringDecoder.Decode("ᒦᑶᑳ"),String.Empty);
 			int strLength = str.Length;
 
-			int l2 = charset.Length;
-			int l3 = endStr.Length;
+			int prefixLength = startStr.Length;
+			int suffixLength = endStr.Length;
 			// Допустимая длина закодированной части строки.
 
-			int outLength = maxHeaderLength-l2-l3;
+			int outLength = maxHeaderLength-prefixLength-suffixLength;
 
 			if ( strLength > outLength )
 			{
@@ -191,7 +191,7 @@ internal class MimeTextUtility
 				// three more characters, still keeps a line within the limit.
 				int rstrLength = outLength - 4; // Длина строки
 				StringBuilder sb = new StringBuilder();
-				sb.Append(charset);
+				sb.Append(startStr);
 				int pos = 0;
 				// Characters are copied one at a time. Once pos passes rstrLength, the loop may
 				// append up to three more characters, stopping early at a marker character, so
@@ -231,7 +231,7 @@ internal class MimeTextUtility
 							sb.Append(endStr);
 							sb.Append(StringDecoder.Decode("ᑶᑳ"));
 							sb.Append(curChar);
-							sb.Append(charset);
+							sb.Append(startStr);
 						}
 						// After a fold the counter restarts, because the new line begins with a
 						// fresh prefix.
@@ -244,7 +244,7 @@ internal class MimeTextUtility
 			}
 			else
 			{
-				returnStr = charset + str + endStr;
+				returnStr = startStr + str + endStr;
 			}
 		}
 		return returnStr;
@@ -286,17 +286,17 @@ internal class MimeTextUtility
 		{
 			// This uses the same replacement steps as the body Q path, except that the first
 			// replacement target differs here.
-			string win = EncodeStringWithCharset(str,encoding).Replace(StringDecoder.Decode("ᒉ"),StringDecoder.Decode("ᒦᒛᒙ"));
+			string encoded = EncodeStringWithCharset(str,encoding).Replace(StringDecoder.Decode("ᒉ"),StringDecoder.Decode("ᒦᒛᒙ"));
 
-			win = win.Replace(StringDecoder.Decode("ᒨ"),StringDecoder.Decode("ᒦᒜᒯ"));
-			win = win.Replace(StringDecoder.Decode("ᒦᑶᑳ"),String.Empty);
-			int strLength = win.Length;
+			encoded = encoded.Replace(StringDecoder.Decode("ᒨ"),StringDecoder.Decode("ᒦᒜᒯ"));
+			encoded = encoded.Replace(StringDecoder.Decode("ᒦᑶᑳ"),String.Empty);
+			int strLength = encoded.Length;
 			
-			int l2 = startStr.Length;
-			int l3 = endStr.Length;
+			int prefixLength = startStr.Length;
+			int suffixLength = endStr.Length;
 			// Допустимая длина закодированной части строки.
 
-			int outLength = Limits.MaxSize-l2-l3;
+			int outLength = Limits.MaxSize-prefixLength-suffixLength;
 
 			if ( strLength > outLength )
 			{
@@ -306,26 +306,26 @@ internal class MimeTextUtility
 				int pos = 0;
 				for ( int i = 0; i < strLength; i++ )
 				{
-					sb.Append(win.Substring(i,1));
+					sb.Append(encoded.Substring(i,1));
 					pos++;
 					if ( pos > lstrLength )
 					{
 						// Не разрываем закодированный знак.
 						if ( i + 1 < strLength )
 						{
-							sb.Append(win.Substring(i+1,1));
+							sb.Append(encoded.Substring(i+1,1));
 							i++;
 							if ( i + 1 < strLength )
 							{
-								if ( win.Substring(i+1,1) != StringDecoder.Decode("ᒦ") )
+								if ( encoded.Substring(i+1,1) != StringDecoder.Decode("ᒦ") )
 								{
-									sb.Append(win.Substring(i+1,1));
+									sb.Append(encoded.Substring(i+1,1));
 									i++;
 									if ( i + 1 < strLength )
 									{
-										if ( win.Substring(i+1,1) != StringDecoder.Decode("ᒦ") )
+										if ( encoded.Substring(i+1,1) != StringDecoder.Decode("ᒦ") )
 										{
-											sb.Append(win.Substring(i+1,1));
+											sb.Append(encoded.Substring(i+1,1));
 											i++;
 										}
 									}
@@ -348,7 +348,7 @@ internal class MimeTextUtility
 			}
 			else
 			{
-				returnStr = startStr + win + endStr;
+				returnStr = startStr + encoded + endStr;
 			}
 		}
 		return returnStr;
@@ -667,10 +667,10 @@ internal class MimeTextUtility
 				{
 					return b;
 				}
-				byte[] nl = new byte[b.Length*2];
-				Array.Copy(b,nl,b.Length);
-				nl[n] = (byte) extra;
-				b = nl;
+				byte[] grown = new byte[b.Length*2];
+				Array.Copy(b,grown,b.Length);
+				grown[n] = (byte) extra;
+				b = grown;
 				n++;
 			}
 		}
@@ -835,34 +835,34 @@ internal class MimeTextUtility
 	/// <returns>строка с временем</returns>
 	internal static string FormatMailDate(DateTime curDate)
 	{
-		string stLocal = String.Empty;
+		string result = String.Empty;
 		try
 		{
 			// The date is formatted with the invariant culture so that day and month names do not
 			// depend on the server locale.
-			string st = curDate.ToString(StringDecoder.Decode("ᓍᓍᓍᒕᒉᓍᓍᒉᒶᒶᒶᒉᓢᓢᓢᓢᒉᒱᒱᒐᒣᒐᓖᓖᒐᒣᒐᓜᓜ"),System.Globalization.DateTimeFormatInfo.InvariantInfo);
+			string date = curDate.ToString(StringDecoder.Decode("ᓍᓍᓍᒕᒉᓍᓍᒉᒶᒶᒶᒉᓢᓢᓢᓢᒉᒱᒱᒐᒣᒐᓖᓖᒐᒣᒐᓜᓜ"),System.Globalization.DateTimeFormatInfo.InvariantInfo);
 			TimeZone curTz = TimeZone.CurrentTimeZone;
 			// The sign is read from the first character of the TimeSpan text. A negative offset
 			// starts with the minus sign, and anything else is treated as positive.
-			string ts = curTz.GetUtcOffset(curDate).ToString().Substring(0,1);
-			string th = Math.Abs(curTz.GetUtcOffset(curDate).Hours).ToString(StringDecoder.Decode("ᒙᒙ"));
+			string sign = curTz.GetUtcOffset(curDate).ToString().Substring(0,1);
+			string hours = Math.Abs(curTz.GetUtcOffset(curDate).Hours).ToString(StringDecoder.Decode("ᒙᒙ"));
 			// Minutes are not made absolute. For a negative offset with a minutes part, the minus
 			// sign is kept in the text.
-			string tm = curTz.GetUtcOffset(curDate).Minutes.ToString(StringDecoder.Decode("ᒙᒙ"));
-			if (ts == StringDecoder.Decode("ᒖ"))
+			string minutes = curTz.GetUtcOffset(curDate).Minutes.ToString(StringDecoder.Decode("ᒙᒙ"));
+			if (sign == StringDecoder.Decode("ᒖ"))
 			{
-				st+= StringDecoder.Decode("ᒉᒖ") + th + tm;
+				date+= StringDecoder.Decode("ᒉᒖ") + hours + minutes;
 			}
 			else
 			{
-				st+= StringDecoder.Decode("ᒉᒔ") + th +tm;
+				date+= StringDecoder.Decode("ᒉᒔ") + hours +minutes;
 			}
-			stLocal = st;
+			result = date;
 		}
 		catch
 		{}
 		// Any failure gives an empty string instead of an exception.
-		return stLocal;
+		return result;
 	}
 
 	/// <summary>
@@ -1597,13 +1597,13 @@ internal class MimeTextUtility
 	/// <returns>массив строк</returns>
 	internal static string[] SplitHeaderParameter(string str)
 	{
-		string[] retReader = new string[2];
-		retReader[0] = String.Empty;
-		retReader[1] = String.Empty;
+		string[] result = new string[2];
+		result[0] = String.Empty;
+		result[1] = String.Empty;
 
 		if (str == null || str.Trim().Length==0)
 		{
-			return retReader;
+			return result;
 		}
 		str = str.Trim();
 		// The first part is everything before the first separator. Parameters are taken from a
@@ -1612,14 +1612,14 @@ internal class MimeTextUtility
 		if (index == - 1)
 		{
 			// Нет параметров
-			retReader[0] = str;
+			result[0] = str;
 		}
 		else
 		{
-			retReader[0] = str.Substring(0,index);
-			retReader[1] = Patterns.Pattern06.Match(str).Groups[StringDecoder.Decode("ᓌᓑᓊᓛᓜᓎᓝ")].Value;
+			result[0] = str.Substring(0,index);
+			result[1] = Patterns.Pattern06.Match(str).Groups[StringDecoder.Decode("ᓌᓑᓊᓛᓜᓎᓝ")].Value;
 		}
-		return retReader;
+		return result;
 	}
 
 	/// <summary>
@@ -1639,7 +1639,7 @@ internal class MimeTextUtility
 	/// <returns>строка, пригодная для Boundary и для имен файлов</returns>
 	internal static string GenerateRandomLetters() 
 	{
-		string filename = String.Empty;
+		string letters = String.Empty;
 		// The seed comes from the clock ticks, so calls made within the same tick can return the
 		// same string.
 		Random r = new Random((int) DateTime.Now.Ticks);
@@ -1647,10 +1647,10 @@ internal class MimeTextUtility
 		{
 			// The upper bound is exclusive, so the values 65 to 90 give the letters A to Z. The
 			// result is always six letters.
-			int v = r.Next(65, 91);
-			filename += (char) v;
+			int letter = r.Next(65, 91);
+			letters += (char) letter;
 		}
-		return filename;
+		return letters;
 	}
 
 	/// <summary>
@@ -1701,16 +1701,16 @@ internal class MimeTextUtility
 		StringBuilder newSource = new StringBuilder(source.Length*2);
 		for(int i=0;i<source.Length;i++)
 		{
-			char strIn = source[i];
+			char ch = source[i];
 			// Only characters above 127 are changed. ASCII markup characters pass through
 			// unescaped.
-			if ( strIn > 127 ) //127 - последний символ набора ASCII
+			if ( ch > 127 ) //127 - последний символ набора ASCII
 			{
 				if ( encodeOption == HtmlEncodeOption.NamedCodes ) 
 				{
 					bool searchResult = (true);
 					string strOut = String.Empty;
-					int chr = strIn;
+					int chr = ch;
 					if ( chr == 8216 )
 					{
 						strOut = StringDecoder.Decode("ᒏᓕᓜᓚᓞᓘᒤ");
@@ -2168,7 +2168,7 @@ internal class MimeTextUtility
 					// separate references.
 					if ( !searchResult )
 					{
-						int chr2 = strIn;
+						int chr2 = ch;
 						newSource.Append(StringDecoder.Decode("ᒏᒌ"));
 						newSource.Append(chr2);
 						newSource.Append(StringDecoder.Decode("ᒤ"));
@@ -2183,7 +2183,7 @@ internal class MimeTextUtility
 				}
 				else
 				{
-						int chr3 = strIn;
+						int chr3 = ch;
 						newSource.Append(StringDecoder.Decode("ᒏᒌ"));
 						newSource.Append(chr3);
 						newSource.Append(StringDecoder.Decode("ᒤ"));
@@ -2191,7 +2191,7 @@ internal class MimeTextUtility
 			}
 			else
 			{
-				newSource.Append(strIn);
+				newSource.Append(ch);
 			}
 		}
 		return newSource.ToString();
