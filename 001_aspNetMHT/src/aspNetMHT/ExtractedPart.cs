@@ -146,27 +146,27 @@ namespace aspNetMHT
 			sw.Close();
 		}
 
-		private Category CtoF_CheckFileSaveContext()
+		private Category GetContentCategory()
 		{
 			Category ctx = Category.Undefined;
 			if (ContentType != null)
 			{
-				string content_type = ContentType.ToLower().Trim();
+				string contentType = ContentType.ToLower().Trim();
 				// The checks run in order and the first substring hit wins. A content type
 				// containing more than one token is classified by the earliest branch.
-				if (content_type.IndexOf(StringDecoder.Decode("ᓒᓖᓊᓐᓎᒘ")) > -1)
+				if (contentType.IndexOf(StringDecoder.Decode("ᓒᓖᓊᓐᓎᒘ")) > -1)
 				{
 					ctx = Category.IMG;
 				}
-				else if (content_type.IndexOf(StringDecoder.Decode("ᓜᓌᓛᓒᓙᓝ")) > -1)
+				else if (contentType.IndexOf(StringDecoder.Decode("ᓜᓌᓛᓒᓙᓝ")) > -1)
 				{
 					ctx = Category.Script;
 				}
-				else if (content_type.IndexOf(StringDecoder.Decode("ᓑᓝᓖᓕ")) > -1)
+				else if (contentType.IndexOf(StringDecoder.Decode("ᓑᓝᓖᓕ")) > -1)
 				{
 					ctx = Category.Html;
 				}
-				else if (content_type.IndexOf(StringDecoder.Decode("ᓌᓜᓜ")) > -1)
+				else if (contentType.IndexOf(StringDecoder.Decode("ᓌᓜᓜ")) > -1)
 				{
 					ctx = Category.Css;
 				}
@@ -239,7 +239,7 @@ namespace aspNetMHT
 		/// Determines whether the saved file is a Gif image file or not.
 		/// </summary>
 		/// <returns>Returns true if its a Gif image file, false if not</returns>
-		private bool IsSavedFileActuallyGifButSlapped_N_Dashed()
+		private bool IsGifData()
 		{
 			// This looks only at the first four bytes for the "GIF8" signature, whatever the
 			// declared content type says.
@@ -284,7 +284,7 @@ namespace aspNetMHT
 		/// Gets a file name from the content location of the part.
 		/// </summary>
 		/// <returns>File name, or null if no content location is set.</returns>
-		private string QB_GetSaveFileName()
+		private string GetSaveFileName()
 		{
 			string sTempfileName = null;
 			// If a contentLocation was specified proceed as usual.
@@ -349,7 +349,7 @@ namespace aspNetMHT
 		/// <returns>The file name to save the part under</returns>
 		internal string BuildFileName()
 		{
-			string fName = QB_GetSaveFileName();
+			string fName = GetSaveFileName();
 			// ContentId is used only when there is no ContentLocation. It is sanitized and
 			// lowercased.
 			if (fName == null && ContentId != null)
@@ -378,7 +378,7 @@ namespace aspNetMHT
 				{
 					// For this extension the name changes only when the bytes carry the GIF
 					// signature. Otherwise the name is left as it is and no extension is added.
-					if (IsSavedFileActuallyGifButSlapped_N_Dashed())
+					if (IsGifData())
 					{
 						ext = System.IO.Path.GetExtension(fName);
 						if (ext != null && ext.Length > 0)
