@@ -304,13 +304,13 @@ namespace SYSALIN.Controls.Grid.Buttons
             // Mouse clicks and PerformClick, which sends EventArgs.Empty, pass this check.
             MouseEventArgs me = e as MouseEventArgs;
 
-            if (me != null || (object)e == (object)System.EventArgs.Empty)
+            if (me != null || e == System.EventArgs.Empty)
             {
                 // The zoom is reset at once so the image is shown at normal size after a click.
                 offSetHover = 0;
                 if (this.DialogResult != DialogResult.None)
                 {
-                    if ((object)e == (object)System.EventArgs.Empty || me != null && me.Button == MouseButtons.Left)
+                    if (e == System.EventArgs.Empty || me != null && me.Button == MouseButtons.Left)
                     {
                         Form form = this.FindForm();
                         if (form != null)

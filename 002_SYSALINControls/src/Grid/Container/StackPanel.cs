@@ -204,7 +204,7 @@ namespace SYSALIN.Controls.Grid.Container {
       }
       set {
         // Compares references, so assigning the same instance does not reapply it.
-        if( (object)sbRenderer != (object)value ) {
+        if( sbRenderer != value ) {
           sbRenderer = value;
           this.ApplyRenderer();
         }
