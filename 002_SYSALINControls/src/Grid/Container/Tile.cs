@@ -599,27 +599,26 @@ namespace SYSALIN.Controls.Grid.Container
         {
             base.OnMouseMove(e);
 
-            // This local shadows the field of the same name and only holds the previous hover
-            // state.
-            bool hoverred = closeBtnHoverred;
+            // Holds the previous hover state of each button in turn.
+            bool wasHovered = closeBtnHoverred;
             closeBtnHoverred = closeBtnBounds.Contains(e.Location);
-            if (hoverred != closeBtnHoverred)
+            if (wasHovered != closeBtnHoverred)
             {
                 this.Refresh();
                 return;
             }
 
-            hoverred = helpBtnHoverred;
+            wasHovered = helpBtnHoverred;
             helpBtnHoverred = helpBtnBounds.Contains(e.Location);
-            if (hoverred != helpBtnHoverred)
+            if (wasHovered != helpBtnHoverred)
             {
                 this.Refresh();
                 return;
             }
 
-            hoverred = settingsBtnHoverred;
+            wasHovered = settingsBtnHoverred;
             settingsBtnHoverred = settingsBtnBounds.Contains(e.Location);
-            if (hoverred != settingsBtnHoverred)
+            if (wasHovered != settingsBtnHoverred)
             {
                 this.Refresh();
                 return;
