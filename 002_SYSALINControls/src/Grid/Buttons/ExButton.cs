@@ -75,7 +75,7 @@ namespace SYSALIN.Controls.Grid.Buttons
             renderer.Initialize(this, RenderType);
             LicenseCheck.Check();
 
-            tmEnter.Tick += new EventHandler(MousEnter_Tick);
+            tmEnter.Tick += new EventHandler(MouseEnter_Tick);
             tmEnter.Interval = 15;
             tmLeave.Tick += new EventHandler(MouseLeave_Tick);
             tmLeave.Interval = 15;
@@ -775,7 +775,7 @@ namespace SYSALIN.Controls.Grid.Buttons
 
         #endregion
 
-        private void MousEnter_Tick(object sender, EventArgs e)
+        private void MouseEnter_Tick(object sender, EventArgs e)
         {
             if (alphaHover + offsetAlpha >= 1)
             {

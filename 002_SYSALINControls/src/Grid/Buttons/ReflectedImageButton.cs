@@ -33,7 +33,7 @@ namespace SYSALIN.Controls.Grid.Buttons
 
             this.BackColor = Color.Transparent;
 
-            tmEnter.Tick += MousEnter_Tick;
+            tmEnter.Tick += MouseEnter_Tick;
             // Each tick moves the zoom by incHover, so with offsetPx 5 and a step of 0.5 a full
             // zoom takes 10 ticks, about 150 ms.
             tmEnter.Interval = 15;
@@ -351,7 +351,7 @@ namespace SYSALIN.Controls.Grid.Buttons
             this.LeaveButton();
         }
 
-        private void MousEnter_Tick(object sender, EventArgs e)
+        private void MouseEnter_Tick(object sender, EventArgs e)
         {
             // The offset is clamped to exactly offsetPx so repeated steps never overshoot the
             // margin.

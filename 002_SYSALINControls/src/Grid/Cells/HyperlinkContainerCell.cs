@@ -213,7 +213,7 @@ namespace SYSALIN.Controls.Grid.Cells
         {            
             bool hasImage = (CellImage != null);
             // Running vertical position; each link is stacked below the previous one.
-            int yOfsetText = bounds.Top + padding.Top;
+            int yOffsetText = bounds.Top + padding.Top;
             int xPosBaseline = 0;
             
             if (hasImage)
@@ -236,11 +236,11 @@ namespace SYSALIN.Controls.Grid.Cells
                 Size textSize = TextRenderer.MeasureText(link.Text, link.LinkFont);
                 // textOffSet.Y is added before each link, so it adds to the spacing between links
                 // as well as the top gap.
-                yOfsetText += textOffSet.Y;
+                yOffsetText += textOffSet.Y;
 
                 if (link.Image != null)
                 {                                      
-                    int yImage = yOfsetText + link.ImageOffset.Y;
+                    int yImage = yOffsetText + link.ImageOffset.Y;
                     xPosText += link.ImageOffset.X;
                     // BoundsImage is set only when the link has an image; HyperLinkPainter draws
                     // the image whenever BoundsImage is non-empty.
@@ -253,11 +253,11 @@ namespace SYSALIN.Controls.Grid.Cells
                 // width can make Bounds very narrow or empty.
                 int right = textSize.Width + xPosText - padding.Right;
                 
-                Rectangle bounds2 = Rectangle.FromLTRB(xPosText, yOfsetText, right, yOfsetText + textSize.Height);
+                Rectangle bounds2 = Rectangle.FromLTRB(xPosText, yOffsetText, right, yOffsetText + textSize.Height);
                 link.Bounds = bounds2;
                 // Next link starts below this text plus its bottom padding, e.g. 15 px text with 2
                 // px padding moves down 17 px.
-                yOfsetText += textSize.Height + link.PaddingText.Bottom;
+                yOffsetText += textSize.Height + link.PaddingText.Bottom;
                 
                 HyperLinkPainter.Paint(
                     g,                    

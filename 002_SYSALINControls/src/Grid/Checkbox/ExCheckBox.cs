@@ -68,7 +68,7 @@ namespace SYSALIN.Controls.Grid.Checkbox
 		/// </summary>
 		private int offSetBox = 3;
 		private Size textSize = Size.Empty;
-		private Point textPositon = Point.Empty;
+		private Point textPosition = Point.Empty;
 
 		private CheckBoxPosition checkBoxPosition;
 
@@ -490,8 +490,8 @@ namespace SYSALIN.Controls.Grid.Checkbox
 				this.boxBounds.X = this.offSetBox + this.Padding.Left;
 				this.boxBounds.Y = (this.Bounds.Height / 2) - (this.boxBounds.Height / 2);
 
-				this.textPositon.X = this.boxBounds.Right + this.offSetBox;
-				this.textPositon.Y = this.Bounds.Height / 2 - this.textSize.Height / 2;
+				this.textPosition.X = this.boxBounds.Right + this.offSetBox;
+				this.textPosition.Y = this.Bounds.Height / 2 - this.textSize.Height / 2;
 			}
 			else if (this.CheckBoxPosition == CheckBoxPosition.Right)
 			{
@@ -500,8 +500,8 @@ namespace SYSALIN.Controls.Grid.Checkbox
 				this.boxBounds.X = this.Bounds.Width - this.boxBounds.Width - this.offSetBox - this.Padding.Right;
 				this.boxBounds.Y = (this.Bounds.Height / 2) - (this.boxBounds.Height / 2);
 
-				this.textPositon.X = this.boxBounds.Left - this.offSetBox - this.textSize.Width;
-				this.textPositon.Y = this.Bounds.Height / 2 - this.textSize.Height / 2;
+				this.textPosition.X = this.boxBounds.Left - this.offSetBox - this.textSize.Width;
+				this.textPosition.Y = this.Bounds.Height / 2 - this.textSize.Height / 2;
 			}
 			else if (this.CheckBoxPosition == CheckBoxPosition.Top)
 			{
@@ -510,18 +510,18 @@ namespace SYSALIN.Controls.Grid.Checkbox
 				this.boxBounds.X = this.Bounds.Width / 2 - this.boxBounds.Width / 2;
 				this.boxBounds.Y = this.offSetBox;
 
-				this.textPositon.X = this.Bounds.Width / 2 - this.textSize.Width / 2;
-				this.textPositon.Y = this.boxBounds.Bottom + this.offSetBox;
+				this.textPosition.X = this.Bounds.Width / 2 - this.textSize.Width / 2;
+				this.textPosition.Y = this.boxBounds.Bottom + this.offSetBox;
 			}
 			else if (this.CheckBoxPosition == CheckBoxPosition.Bottom)
 			{
-				this.textPositon.X = this.Bounds.Width / 2 - this.textSize.Width / 2;
-				this.textPositon.Y = this.offSetBox;
+				this.textPosition.X = this.Bounds.Width / 2 - this.textSize.Width / 2;
+				this.textPosition.Y = this.offSetBox;
 
 				this.boxBounds.X = this.Bounds.Width / 2 - this.boxBounds.Width / 2;
 				// With Bottom, the box sits below the text. Example: 15px text gives a box Y of 3
 				// + 3 + 15 = 21.
-				this.boxBounds.Y = this.offSetBox + this.textPositon.Y + this.textSize.Height;
+				this.boxBounds.Y = this.offSetBox + this.textPosition.Y + this.textSize.Height;
 			}
 		}
 
@@ -600,7 +600,7 @@ namespace SYSALIN.Controls.Grid.Checkbox
 			Color clr = this.Enabled ? this.ForeColor : SystemColors.GrayText;
 			using (SolidBrush b = new SolidBrush(clr))
 			{
-				g.DrawString(this.Text, this.Font, b, this.textPositon.X, this.textPositon.Y);
+				g.DrawString(this.Text, this.Font, b, this.textPosition.X, this.textPosition.Y);
 			}
 		}
 

@@ -283,7 +283,7 @@ namespace SYSALIN.Controls.Grid.Container
                         List<Tile> tilesInParent = GetTilesInParent(tileFlowLayoutPanel);
                         int insertIndex = 0;
                         int shortestDist = int.MaxValue;
-                        bool isBeweenTiles = false;
+                        bool isBetweenTiles = false;
                         // Picks the sibling whose top-left corner is nearest by |dx|+|dy|. For a
                         // drop at (120,40), a tile at (100,30) scores 30 and one at (200,40)
                         // scores 80, so the first tile's index is taken.
@@ -300,12 +300,12 @@ namespace SYSALIN.Controls.Grid.Container
                             }
                             if (r.IntersectsWith(tl.Bounds))
                             {
-                                isBeweenTiles = true;
+                                isBetweenTiles = true;
                             }
                         }
                         // If the dropped rectangle overlaps no sibling, the tile goes to the end
                         // instead of to the nearest sibling's index.
-                        if (!isBeweenTiles)
+                        if (!isBetweenTiles)
                         {
                             insertIndex = tilesInParent.Count;
                         }
@@ -608,7 +608,7 @@ namespace SYSALIN.Controls.Grid.Container
                     Point p = GetArrangePosition(tile);
                     if (!p.IsEmpty)
                     {
-                        if (!IntersetcsOtherTile(p))
+                        if (!IntersectsOtherTile(p))
                         {
                             ApplyTileLocation(p);
                         }
@@ -620,7 +620,7 @@ namespace SYSALIN.Controls.Grid.Container
         /// <summary>
         /// Hidden tiles in the same parent also block a snap position.
         /// </summary>
-        private bool IntersetcsOtherTile(Point p)
+        private bool IntersectsOtherTile(Point p)
         {
             Rectangle r = new Rectangle(p.X, p.Y, currentDragTile.Width, currentDragTile.Height);
             foreach (Tile tl in moveableTiles)
