@@ -262,14 +262,14 @@ namespace SYSALIN.Controls.Grid.Input
                 // Each colour left as Color.Empty on the key defers to the value the caller
                 // passes, so one keyboard palette covers all keys and a key overrides only what it
                 // sets.
-                Color color = this.BackColor.IsEmpty ? backColor : this.BackColor;
-                Color color2 = this.BackColorPressed.IsEmpty ? backColorPressed : this.BackColorPressed;
-                Color color3 = this.ForeColor.IsEmpty ? foreColor : this.ForeColor;
-                Color color4 = this.ForeColorPressed.IsEmpty ? foreColorPressed : this.ForeColorPressed;
+                Color back = this.BackColor.IsEmpty ? backColor : this.BackColor;
+                Color backPressed = this.BackColorPressed.IsEmpty ? backColorPressed : this.BackColorPressed;
+                Color fore = this.ForeColor.IsEmpty ? foreColor : this.ForeColor;
+                Color forePressed = this.ForeColorPressed.IsEmpty ? foreColorPressed : this.ForeColorPressed;
                 // Background goes first so the text is drawn over it; swapping these calls would
                 // hide the label.
-                this.DrawBackground(g, this.Pressed, color2, color, uppered);
-                this.DrawText(g, this.Pressed, color4, color3, uppered, font);
+                this.DrawBackground(g, this.Pressed, backPressed, back, uppered);
+                this.DrawText(g, this.Pressed, forePressed, fore, uppered, font);
             }
         }
 
@@ -282,8 +282,8 @@ namespace SYSALIN.Controls.Grid.Input
                 format.LineAlignment = StringAlignment.Center;
                 // Both the one-shot and the permanent upper state show the upper text; every other
                 // state shows the plain text.
-                bool flag = (uppered == UpperState.Upper) || (uppered == UpperState.UpperPermanent);
-                string s = flag ? this.UpperText : this.Text;
+                bool upper = (uppered == UpperState.Upper) || (uppered == UpperState.UpperPermanent);
+                string s = upper ? this.UpperText : this.Text;
                 g.DrawString(s, font, brush, this.bounds, format);
             }
         }
