@@ -460,10 +460,9 @@ namespace SYSALIN.Controls.Grid.Slider
 
                     if (sliderBounds.Contains(e.Location))
                     {
-                        Point p2 = e.Location;
                         // Clicking the track centres the thumb on the cursor and jumps there,
                         // rather than paging by LargeChange.
-                        px = p2.X - (thumbBounds.Width / 2);
+                        px = e.Location.X - (thumbBounds.Width / 2);
 
                         if (px < 1)
                             px = 1;
