@@ -144,10 +144,10 @@ namespace SYSALIN.Controls.Grid.Input
         /// </summary>
         internal static void SelectElement(TreeListElement element, bool select, bool activate) 
         {
-            TreeListElementCancelEventArgs e1 = new TreeListElementCancelEventArgs(element.TreeListView);
-            element.TreeListView.OnBeforeSelectionChange(e1);
+            TreeListElementCancelEventArgs beforeArgs = new TreeListElementCancelEventArgs(element.TreeListView);
+            element.TreeListView.OnBeforeSelectionChange(beforeArgs);
 
-            if (e1.Cancel)
+            if (beforeArgs.Cancel)
             {
                 return;
             }
@@ -159,8 +159,8 @@ namespace SYSALIN.Controls.Grid.Input
                 element.TreeListView.ActiveElement = element;
             }
 
-            TreeListElementEventArgs e2 = new TreeListElementEventArgs(element.TreeListView);
-            element.TreeListView.OnAfterSelectionChanged(e2);
+            TreeListElementEventArgs afterArgs = new TreeListElementEventArgs(element.TreeListView);
+            element.TreeListView.OnAfterSelectionChanged(afterArgs);
         }
     }
 }
