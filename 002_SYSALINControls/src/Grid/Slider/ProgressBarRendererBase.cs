@@ -86,14 +86,14 @@ namespace SYSALIN.Controls.Grid.Slider
             int barTop = bounds.Top + 1;
             // Five pixels are kept free at the far end for the pointer nub: at the right for
             // horizontal bars, at the top for vertical ones.
-            int sofset = 5; //width of pointer on right
+            int pointerWidth = 5; //width of pointer on right
 
-            int barWidth = bounds.Width - sofset;
+            int barWidth = bounds.Width - pointerWidth;
             int barHeight = bounds.Height - 2;
             if (orientation == Orientation.Vertical)
             {
                 barWidth = bounds.Width - 2;
-                barHeight = bounds.Height - sofset;
+                barHeight = bounds.Height - pointerWidth;
 
                 halfbounds = bounds.Width / 2;
             }
@@ -127,7 +127,7 @@ namespace SYSALIN.Controls.Grid.Slider
                 pointer.Width = 8;
                 pointer.Height = 4;
 
-                r.Y += sofset - 1;
+                r.Y += pointerWidth - 1;
                 r.Height = barHeight - 1;
             }
 
@@ -140,12 +140,12 @@ namespace SYSALIN.Controls.Grid.Slider
             Color pVal2 = Color.FromArgb(160, 255, 160);
             Color barBorderColor = Color.FromArgb(10, 99, 10);
 
-            // The colour uses a fraction of barWidth minus sofset, not of barWidth: with barWidth
+            // The colour uses a fraction of barWidth minus pointerWidth, not of barWidth: with barWidth
             // 95 and pointerPos 38 that is 38 / 90 ≈ 0.42, yellow for the default offsets.
-            double valuepercent = pointerPos / (double)(barWidth - sofset);
+            double valuepercent = pointerPos / (double)(barWidth - pointerWidth);
             if (orientation == Orientation.Vertical)
             {
-                valuepercent = pointerPos / (double)(barHeight - sofset);
+                valuepercent = pointerPos / (double)(barHeight - pointerWidth);
             }
 
             // The first matching threshold wins; at or above yellowOffset the green defaults above
@@ -206,20 +206,20 @@ namespace SYSALIN.Controls.Grid.Slider
             {
                 // The shine fades from alpha 255 at its start edge to alpha 10 at the far edge,
                 // over half the bar's thickness.
-                int maxalpha = 10;
-                int minalpha = 255;
+                int endAlpha = 10;
+                int startAlpha = 255;
                 Rectangle shine = new Rectangle(barLeft + 2, bounds.Top + 2, barWidth - 3, halfbounds);
                 if (orientation == Orientation.Vertical)
                 {
                     shine.X = barLeft + 1;
-                    shine.Y = bounds.Top + sofset + 2;
+                    shine.Y = bounds.Top + pointerWidth + 2;
                     shine.Width = halfbounds;
                     shine.Height = barHeight - 4;
                 }
 
-                Color sh = Color.FromArgb(minalpha, 222, 222, 222);
-                Color sh2 = Color.FromArgb(maxalpha, 222, 222, 222);
-                using (System.Drawing.Drawing2D.LinearGradientBrush back = new System.Drawing.Drawing2D.LinearGradientBrush(shine, sh, sh2, grdMode))
+                Color shineStart = Color.FromArgb(startAlpha, 222, 222, 222);
+                Color shineEnd = Color.FromArgb(endAlpha, 222, 222, 222);
+                using (System.Drawing.Drawing2D.LinearGradientBrush back = new System.Drawing.Drawing2D.LinearGradientBrush(shine, shineStart, shineEnd, grdMode))
                 {
                     g.FillRectangle(back, shine);
                 }
