@@ -24,9 +24,9 @@ namespace SYSALIN.Controls.Grid.DropDown {
             InitializeComponent();
             // AddButton is virtual, so this call runs the override below and wires the drop-down
             // click.
-            TextButtonDescriptor tbd = new TextButtonDescriptor("__PF_ComboBox___");
-            tbd.CornerRadius = 0;
-            AddButton(tbd);
+            TextButtonDescriptor descriptor = new TextButtonDescriptor("__PF_ComboBox___");
+            descriptor.CornerRadius = 0;
+            AddButton(descriptor);
         }
 
         public EnMouseSelectionType MouseSelectionType {
@@ -126,9 +126,9 @@ namespace SYSALIN.Controls.Grid.DropDown {
             // Only a DropDownList receives the combo's render settings; other IDropDownList types
             // keep their own.
             if (ctrl is DropDownList) {
-                DropDownList mx = (ctrl as DropDownList);
-                TreeListView grid = mx.GetTreeListView();
-                mx.MouseSelectionType = this.MouseSelectionType;
+                DropDownList list = (ctrl as DropDownList);
+                TreeListView grid = list.GetTreeListView();
+                list.MouseSelectionType = this.MouseSelectionType;
                 grid.RenderType = RenderType;
                 grid.MetroColorScheme = MetroColorScheme;
             }
@@ -207,15 +207,15 @@ namespace SYSALIN.Controls.Grid.DropDown {
         /// DropDownParent is made on every call.
         /// </summary>
         private DropDownParent FindParent(IntPtr handle) {
-            DropDownParent pdd = null;
+            DropDownParent dropDownParent = null;
             IntPtr hWnd = IntPtr.Zero, ph = handle;
             while (ph != IntPtr.Zero) {
                 hWnd = ph;
                 ph = WinAPI.GetParent(ph);
             }
-            pdd = new DropDownParent();
-            pdd.AssignHandle(hWnd);
-            return pdd;
+            dropDownParent = new DropDownParent();
+            dropDownParent.AssignHandle(hWnd);
+            return dropDownParent;
         }
         protected override void OnHandleCreated(EventArgs e) {
             base.OnHandleCreated(e);
