@@ -567,8 +567,8 @@ namespace SYSALIN.Controls.Grid.Forms
                     {
                         WINDOWPOS wp = (WINDOWPOS)m.GetLParam(typeof(WINDOWPOS));
 
-                        // When flag bit 0x0001 is set, the current region is kept as it is.
-                        if ((wp.flags & 0x0001) != 0)
+                        // When SWP_NOSIZE is set, the current region is kept as it is.
+                        if ((wp.flags & (int)SWPFlags.SWP_NOSIZE) != 0)
                             break;
                         SetRegion(new Size(wp.cx, wp.cy));
                         break;
