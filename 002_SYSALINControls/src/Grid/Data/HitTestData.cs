@@ -42,12 +42,10 @@ namespace SYSALIN.Controls.Grid.Data
 
         public override string ToString()
         {
-            string res = "";
             string nl = Environment.NewLine;
             string strTemplate = "ElementType: {0}" + nl + "Element: {1}" + nl + "RowIndex: {2}" + nl + "ColIndex: {3}";
             // Element may be unset; string.Format writes a null element as an empty string.
-            res = string.Format(strTemplate, ElementType.ToString(), this.Element, RowIndex, ColIndex);
-            return res;
+            return string.Format(strTemplate, ElementType.ToString(), this.Element, RowIndex, ColIndex);
         }
 
     }
