@@ -74,7 +74,7 @@ namespace SYSALIN.Controls.Grid.Data {
 
 		private void AddDataBoundRow() {
 			// Example: with 5 items, the new row is built from index 4.
-			Int32 index = (Int32)this.Count - 1;
+			Int32 index = this.Count - 1;
 			TreeListRow r = this.GetRowAtIndex(index);
 			treeList.Rows.InsertInternal(treeList.Rows.Count, r);
 			if (treeList.IsGrouped) {
@@ -188,8 +188,7 @@ namespace SYSALIN.Controls.Grid.Data {
 					PropertyDescriptor propertyDescriptor = properties.Find(c.DataPropertyName, false);
 
 					if (propertyDescriptor != null) {
-						object val = propertyDescriptor.GetValue(dataSourceRow);
-						cell.Value = val;
+						cell.Value = propertyDescriptor.GetValue(dataSourceRow);
 					}
 				}
 
