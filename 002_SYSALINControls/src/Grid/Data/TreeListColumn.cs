@@ -506,15 +506,15 @@ namespace SYSALIN.Controls.Grid.Data
 		{
 			get{return resizeBounds;}
 		}
-		Rectangle resizeBounds2;
+		Rectangle leftResizeBounds;
 		/// <summary>
 		/// Gets the column resizebounds on the left side of the header
 		/// </summary>
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)] 
 		[Browsable(false)]
-		public Rectangle ResizeBounds2
+		public Rectangle LeftResizeBounds
 		{
-			get{return resizeBounds2;}
+			get{return leftResizeBounds;}
 		}
 		Rectangle filterBounds;
 		[Browsable(false)]
@@ -542,7 +542,7 @@ namespace SYSALIN.Controls.Grid.Data
 				var left = rightToLeft ? bounds.Right : bounds.Left;
 
 				resizeBounds=Rectangle.FromLTRB(right-6,bounds.Top,right+6,bounds.Bottom);
-				resizeBounds2=Rectangle.FromLTRB(left-6,bounds.Top,left+6,bounds.Bottom);
+				leftResizeBounds=Rectangle.FromLTRB(left-6,bounds.Top,left+6,bounds.Bottom);
 			}
 		}
 		public TreeListColumn GetPrevVisibleColumn()
