@@ -11,6 +11,6 @@ namespace SYSALIN.Controls.Grid.Util
 		public RECT rect0;
 		public RECT rect1;
 		public RECT rect2;
-		public System.IntPtr IntPtr;
+		public System.IntPtr lppos;
 	}
 }
