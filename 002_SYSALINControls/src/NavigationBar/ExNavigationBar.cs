@@ -268,12 +268,12 @@ namespace SYSALIN.Controls.NavigationBar
                     return;
                 }
 
-                ExNavigationPanel selectedPanel = GetPanelFromPoint(e.Location);
-                if (selectedPanel != null)
+                ExNavigationPanel panelUnderMouse = GetPanelFromPoint(e.Location);
+                if (panelUnderMouse != null)
                 {
-                    if (_hoveredPanel != selectedPanel)
+                    if (_hoveredPanel != panelUnderMouse)
                     {
-                        _hoveredPanel = selectedPanel;
+                        _hoveredPanel = panelUnderMouse;
                         // Refresh repaints at once so the hover highlight follows the mouse
                         // without lag.
                         Refresh();
