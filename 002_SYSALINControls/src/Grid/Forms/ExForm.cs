@@ -25,7 +25,7 @@ namespace SYSALIN.Controls.Grid.Forms
         /// <summary>
         /// The corner radius is 2 for the Office themes and 0 for Metro.
         /// </summary>
-        int CORNERRADIUS = 2;
+        int cornerRadius = 2;
 
         protected WindowButton closeButton = new WindowButton();
         protected WindowButton minButton = new WindowButton();
@@ -34,8 +34,8 @@ namespace SYSALIN.Controls.Grid.Forms
         /// <summary>
         /// These are only starting values; CalculateButtonsBounds replaces them on every layout.
         /// </summary>
-        int BUTTON_WIDTH = 35;
-        int BUTTON_HEIGHT = 21;
+        int buttonWidth = 35;
+        int buttonHeight = 21;
         int buttonsTop = 4;
 
         WindowButton pressedButton = null;
@@ -258,7 +258,7 @@ namespace SYSALIN.Controls.Grid.Forms
                 renderType = value;
                 // The radius is reset to 2 for the Office themes; ApplyMetroScheme sets it back to
                 // 0.
-                CORNERRADIUS = 2;
+                cornerRadius = 2;
                 if (value == EnRenderType.Office2007)
                 {
                     BackColor = Color.FromArgb(195, 215, 245);
@@ -350,7 +350,7 @@ namespace SYSALIN.Controls.Grid.Forms
         /// </summary>
         private void ApplyMetroScheme()
         {
-            CORNERRADIUS = 0;
+            cornerRadius = 0;
             switch (metroColor)
             {
                 case MetroScheme.Orange:
@@ -843,41 +843,41 @@ namespace SYSALIN.Controls.Grid.Forms
                     FormBorderStyle == FormBorderStyle.FixedToolWindow ||
                     FormBorderStyle == FormBorderStyle.FixedDialog)
                 {
-                    BUTTON_WIDTH = 30;
-                    BUTTON_HEIGHT = 17;
+                    buttonWidth = 30;
+                    buttonHeight = 17;
                     buttonsTop = 3;
                 }
                 else
                 {
-                    BUTTON_WIDTH = 35;
-                    BUTTON_HEIGHT = 21;
+                    buttonWidth = 35;
+                    buttonHeight = 21;
                     buttonsTop = 4;
                 }
             }
             else
             {
-                BUTTON_WIDTH = 30;
-                BUTTON_HEIGHT = 21;
+                buttonWidth = 30;
+                buttonHeight = 21;
                 buttonsTop = 1;
             }
             buttonsTop += MaxTopOffSet;
 
             // top_offset serves here as the horizontal gap between buttons.
             int top_offset = 1;
-            int left = this.Bounds.Width - BUTTON_WIDTH - top_offset - 7;
+            int left = this.Bounds.Width - buttonWidth - top_offset - 7;
 
-            closeButton.Bounds = new Rectangle(left, buttonsTop, BUTTON_WIDTH, BUTTON_HEIGHT);
+            closeButton.Bounds = new Rectangle(left, buttonsTop, buttonWidth, buttonHeight);
 
             if (MaximizeBox)
-                maxButton.Bounds = new Rectangle(left - top_offset - BUTTON_WIDTH, buttonsTop, BUTTON_WIDTH, BUTTON_HEIGHT);
+                maxButton.Bounds = new Rectangle(left - top_offset - buttonWidth, buttonsTop, buttonWidth, buttonHeight);
             else
                 maxButton.Bounds = Rectangle.Empty;
 
             // Without a max button, min takes the slot next to close.
             if (MinimizeBox && MaximizeBox)
-                minButton.Bounds = new Rectangle(maxButton.Bounds.Left - top_offset - BUTTON_WIDTH, buttonsTop, BUTTON_WIDTH, BUTTON_HEIGHT);
+                minButton.Bounds = new Rectangle(maxButton.Bounds.Left - top_offset - buttonWidth, buttonsTop, buttonWidth, buttonHeight);
             else if (MinimizeBox && !MaximizeBox)
-                minButton.Bounds = new Rectangle(left - top_offset - BUTTON_WIDTH, buttonsTop, BUTTON_WIDTH, BUTTON_HEIGHT);
+                minButton.Bounds = new Rectangle(left - top_offset - buttonWidth, buttonsTop, buttonWidth, buttonHeight);
             else if (!MinimizeBox)
                 minButton.Bounds = Rectangle.Empty;
         }
@@ -1226,12 +1226,12 @@ namespace SYSALIN.Controls.Grid.Forms
         }
 
         /// <summary>
-        /// The border follows the same rounded path as the window region, with CORNERRADIUS
+        /// The border follows the same rounded path as the window region, with cornerRadius
         /// applied.
         /// </summary>
         protected virtual void DrawBorder(Graphics g, Rectangle bounds)
         {
-            GraphicsPath gp = GraphicUtil.RoundRect(bounds, CORNERRADIUS, CORNERRADIUS, 0, 0);
+            GraphicsPath gp = GraphicUtil.RoundRect(bounds, cornerRadius, cornerRadius, 0, 0);
             using (Pen pen = new Pen(borderColor, 1))
             {
                 g.DrawPath(pen, gp);
@@ -1247,13 +1247,13 @@ namespace SYSALIN.Controls.Grid.Forms
         }
 
         /// <summary>
-        /// Uses the same path and CORNERRADIUS as DrawBorder, so the visible window outline matches
+        /// Uses the same path and cornerRadius as DrawBorder, so the visible window outline matches
         /// the painted border.
         /// </summary>
         private void SetRegion(Size size)
         {
             Rectangle rect = new Rectangle(0, 0, size.Width, size.Height);
-            GraphicsPath pathRgn = GraphicUtil.RoundRect(rect, CORNERRADIUS, CORNERRADIUS, 0, 0);
+            GraphicsPath pathRgn = GraphicUtil.RoundRect(rect, cornerRadius, cornerRadius, 0, 0);
             Region rgn = new Region(pathRgn);
             this.Region = rgn;
         }
