@@ -78,7 +78,7 @@ namespace SYSALIN.Controls.Grid.Slider
 
                     // This is the same colour as ColorBarMiddle with alpha 0, so the band fades
                     // out toward its far edge.
-                    Color transeraparentMiddleColor = Color.FromArgb(0,
+                    Color transparentMiddleColor = Color.FromArgb(0,
                         ColorBarMiddle.R, colorBarMiddle.G,
                         ColorBarMiddle.B);
 
@@ -86,7 +86,7 @@ namespace SYSALIN.Controls.Grid.Slider
                     var barMiddle = new Rectangle(newBounds.Left, newBounds.Top + newBounds.Height/2, fill, newBounds.Height/2);
                     // The gradient brush spans all of newBounds while the rectangle covers only
                     // part of it, so the fade is measured against the whole bar.
-                    using (var barMiddleBrush = new LinearGradientBrush(newBounds, ColorBarMiddle, transeraparentMiddleColor, LinearGradientMode.Vertical))
+                    using (var barMiddleBrush = new LinearGradientBrush(newBounds, ColorBarMiddle, transparentMiddleColor, LinearGradientMode.Vertical))
                     {
                         g.FillRectangle(barMiddleBrush, barMiddle);
                     }
@@ -102,12 +102,12 @@ namespace SYSALIN.Controls.Grid.Slider
                         g.FillRectangle(barBrush, barBounds);
                     }
 
-                    Color transeraparentMiddleColor = Color.FromArgb(0,
+                    Color transparentMiddleColor = Color.FromArgb(0,
                          ColorBarMiddle.R, colorBarMiddle.G,
                          ColorBarMiddle.B);
                     // The highlight covers the right half of the filled strip.
                     var barMiddle = new Rectangle(newBounds.Left + newBounds.Width/2, newBounds.Bottom - fill, newBounds.Width/2, fill);
-                    using (var barMiddleBrush = new LinearGradientBrush(newBounds, ColorBarMiddle, transeraparentMiddleColor, LinearGradientMode.Horizontal))
+                    using (var barMiddleBrush = new LinearGradientBrush(newBounds, ColorBarMiddle, transparentMiddleColor, LinearGradientMode.Horizontal))
                     {
                         g.FillRectangle(barMiddleBrush, barMiddle);
                     }
