@@ -154,10 +154,10 @@ namespace SYSALIN.Controls.Grid.Data
                 return 0;
             }
 
-            IComparable compareable = groupA.Value as IComparable;
+            IComparable comparable = groupA.Value as IComparable;
             
 
-            int result = compareable != null ? compareable.CompareTo(groupB.Value) : 0;
+            int result = comparable != null ? comparable.CompareTo(groupB.Value) : 0;
 
             if (sortColumn.SortDirection == System.Windows.Forms.SortOrder.Ascending)
             {
