@@ -201,12 +201,12 @@ namespace Draterio.Windows.Forms.v1.Common
   {
    try
    {
-    System.Xml.XmlDocument MyDcoument = new System.Xml.XmlDocument();
+    System.Xml.XmlDocument MyDocument = new System.Xml.XmlDocument();
     // Clearing the resolver stops the document from fetching external entities or DTDs while
     // loading.
-    MyDcoument.XmlResolver = null;
-    MyDcoument.Load(fileName);
-    this.DeSerializeClass(MyDcoument);
+    MyDocument.XmlResolver = null;
+    MyDocument.Load(fileName);
+    this.DeSerializeClass(MyDocument);
    }
    catch
    {
@@ -218,9 +218,9 @@ namespace Draterio.Windows.Forms.v1.Common
   {
    try
    {
-    System.Xml.XmlDocument MyDcoument = new System.Xml.XmlDocument();
-    MyDcoument.Load(xmlReader);
-    this.DeSerializeClass(MyDcoument);
+    System.Xml.XmlDocument MyDocument = new System.Xml.XmlDocument();
+    MyDocument.Load(xmlReader);
+    this.DeSerializeClass(MyDocument);
    }
    catch
    {
@@ -232,10 +232,10 @@ namespace Draterio.Windows.Forms.v1.Common
   {
    try
    {
-    System.Xml.XmlDocument MyDcoument = new System.Xml.XmlDocument();
-    MyDcoument.XmlResolver = null;
-    MyDcoument.Load(textReader);
-    this.DeSerializeClass(MyDcoument);
+    System.Xml.XmlDocument MyDocument = new System.Xml.XmlDocument();
+    MyDocument.XmlResolver = null;
+    MyDocument.Load(textReader);
+    this.DeSerializeClass(MyDocument);
    }
    catch
    {
@@ -247,10 +247,10 @@ namespace Draterio.Windows.Forms.v1.Common
   {
    try
    {
-    System.Xml.XmlDocument MyDcoument = new System.Xml.XmlDocument();
-    MyDcoument.XmlResolver = null;
-    MyDcoument.Load(stream);
-    this.DeSerializeClass(MyDcoument);
+    System.Xml.XmlDocument MyDocument = new System.Xml.XmlDocument();
+    MyDocument.XmlResolver = null;
+    MyDocument.Load(stream);
+    this.DeSerializeClass(MyDocument);
    }
    catch
    {

@@ -696,11 +696,11 @@ namespace Draterio.Windows.Forms.v1.Common
 
         BindingFlags bindFlags = BindingFlags.Instance | BindingFlags.NonPublic;
 
-        MethodInfo mI = myControlType.GetMethod("SetStyle", bindFlags);
+        MethodInfo setStyleMethod = myControlType.GetMethod("SetStyle", bindFlags);
 
-        mI.Invoke(MyControl, new object[] { ControlStyles.OptimizedDoubleBuffer, true });
+        setStyleMethod.Invoke(MyControl, new object[] { ControlStyles.OptimizedDoubleBuffer, true });
 
-        mI.Invoke(MyControl, new object[] { ControlStyles.AllPaintingInWmPaint, true });
+        setStyleMethod.Invoke(MyControl, new object[] { ControlStyles.AllPaintingInWmPaint, true });
       }
       catch (SecurityException)
       {

@@ -473,22 +473,22 @@ namespace Draterio.Windows.Forms.v1.Common
                     Rectangle MyEllipseRectangle = new Rectangle( MyRectangle.X - 10 , MyRectangle.Y + MyRectangle.Height / 2 , MyRectangle.Width + 20 , MyRectangle.Height );
 
                     MyPath.AddRectangle( MyEllipseRectangle );
-                    PathGradientBrush MyPathBrsuh = new PathGradientBrush( MyPath );
+                    PathGradientBrush MyPathBrush = new PathGradientBrush( MyPath );
                     // Four surround colours, one for each corner of the rectangle path added
                     // above, in the path's point order.
-                    MyPathBrsuh.SurroundColors = new Color[] { MyBottomColorLeft , MyBottomColorLeft , ControlPaint.Light( MyBottomColorRight ) , ControlPaint.Light( MyBottomColorRight )};
-                    MyPathBrsuh.CenterColor = ControlPaint.Light ( MyBottomColorRight );
+                    MyPathBrush.SurroundColors = new Color[] { MyBottomColorLeft , MyBottomColorLeft , ControlPaint.Light( MyBottomColorRight ) , ControlPaint.Light( MyBottomColorRight )};
+                    MyPathBrush.CenterColor = ControlPaint.Light ( MyBottomColorRight );
                     // This second fill is painted over the first, so the glow must come after the
                     // top gradient.
-                    MyGraphics.FillPath( MyPathBrsuh , MyGraphicsPath );
+                    MyGraphics.FillPath( MyPathBrush , MyGraphicsPath );
                     if ( MyDrawPath )
                     {
-                        Pen MyPen = new Pen ( MyPathBrsuh );
+                        Pen MyPen = new Pen ( MyPathBrush );
                         MyGraphics.DrawPath( MyPen , MyGraphicsPath ); 
                         MyPen.Dispose();
                     }
                     MyPath.Dispose();
-                    MyPathBrsuh.Dispose();
+                    MyPathBrush.Dispose();
                     MyBottomBrush.Dispose();
                     MyTopBrush.Dispose();
                     goto NoExit;
