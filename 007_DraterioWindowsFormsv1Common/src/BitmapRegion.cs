@@ -61,11 +61,11 @@ namespace Draterio.Windows.Forms.v1.Common
                 {
                     // The XOR picks which pixels count as inside: key pixels when makeRegion is
                     // true, non-key pixels when it is false.
-                    if (!(makeRegion ^ (uint) *dataScan0 == key))
+                    if (!(makeRegion ^ *dataScan0 == key))
                     {
                         int start = col;
 
-                        while ((col < width) && !(makeRegion ^ (uint) *dataScan0 == key))
+                        while ((col < width) && !(makeRegion ^ *dataScan0 == key))
                         {
                             col++;
                             dataScan0++;

@@ -671,7 +671,7 @@ namespace Draterio.Windows.Forms.v1.Common
                // Rows reflected below the image: height divided by (100 / MirrorSize). Example:
                // height 40 and MirrorSize 50 give 40 / 2 = 20 rows. A MirrorSize of 0 makes the
                // divisor infinite and the result 0, so the loops below do nothing.
-               int MirrorSizeInPixels = Convert.ToInt32(Convert.ToDouble(MyDrawSize.Height) / (100D / (double)((int)PMirrorSize)));
+               int MirrorSizeInPixels = Convert.ToInt32(Convert.ToDouble(MyDrawSize.Height) / (100D / PMirrorSize));
                Bitmap MyMirror = (Bitmap)MyBitmap.Clone();
                // Rotating 180 degrees and then flipping on X amounts to a vertical flip, so the
                // bottom row of the image becomes row 0 of the reflection.
@@ -716,7 +716,7 @@ namespace Draterio.Windows.Forms.v1.Common
             case ImageEffect.Fade:
                // First row to fade: height divided by (100 / FadeStart). Example: height 80 and
                // FadeStart 25 give 80 / 4 = 20, so rows 20 to 79 fade.
-               int FadeStartInPixels = Convert.ToInt32(Convert.ToDouble(MyOriginalImage.Height) / (100D / (double)((int)PFadeStart)));
+               int FadeStartInPixels = Convert.ToInt32(Convert.ToDouble(MyOriginalImage.Height) / (100D / PFadeStart));
                float FadePower = 1;
                // Alpha falls from full to zero over the rows below the fade start. If FadeStart
                // makes the start equal the height, this divides by zero and the float result is

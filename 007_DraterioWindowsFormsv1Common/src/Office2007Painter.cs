@@ -2275,7 +2275,6 @@ namespace Draterio.Windows.Forms.v1.Common
 					sf.Alignment = StringAlignment.Center;
 					sf.LineAlignment = StringAlignment.Center;
 					RectangleF cpt = new RectangleF(rect.X, rect.Y, rect.Width, rect.Height);
-					FontConverter converter = new FontConverter();
 					Font FontComment = new Font("Tahoma", 8.25f, GraphicsUnit.Point);
 					g.DrawString(text, FontComment, brush, cpt, sf);
 				}
@@ -2298,7 +2297,6 @@ namespace Draterio.Windows.Forms.v1.Common
 					sf.Alignment = StringAlignment.Center;
 					sf.LineAlignment = StringAlignment.Far;
 					RectangleF cpt = new RectangleF(rect.X, rect.Y, rect.Width, rect.Height);
-					FontConverter converter = new FontConverter();
 					Font FontComment = new Font("Tahoma", 8.25f, GraphicsUnit.Point);
 					g.DrawString(text, FontComment, brush, cpt, sf);
 				}
