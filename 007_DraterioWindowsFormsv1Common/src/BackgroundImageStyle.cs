@@ -889,14 +889,14 @@ namespace Draterio.Windows.Forms.v1.Common
                         // Above the threshold, the position is mapped into 0..1 toward white. For
                         // example, gray 200 with threshold 127 gives 73 / 128 ≈ 0.57 white and
                         // 0.43 filter color.
-                        float MyFloat = (float)(MyPixelIntensity - FilterInt32) / (float)(255 - FilterInt32);
+                        float MyFloat = (float)(MyPixelIntensity - FilterInt32) / (255 - FilterInt32);
                         MyPixelResultColor = CalculateFilterColor(MyPixel.A, Color.White, MyFilterColor, MyFloat);
                     }
                     else
                     {
                         // At or below the threshold, the position runs 0..1 from black to the
                         // filter color. For example, intensity 64 gives about 0.5 of each.
-                        float MyFloat = (float)MyPixelIntensity / (float)FilterInt32;
+                        float MyFloat = (float)MyPixelIntensity / FilterInt32;
                         MyPixelResultColor = CalculateFilterColor(MyPixel.A, MyFilterColor, Color.Black, MyFloat);
                     }
                     MyBitmapRef.SetPixel(X, Y, MyPixelResultColor);

@@ -470,7 +470,7 @@ namespace Draterio.Windows.Forms.v1.Common
                      {
                         // Stretched images fill the whole rectangle and ignore alignment and
                         // indent.
-                        MyGraphics.DrawImage(MyBitmap, MyRectangle, 0, 0, (int)MyBitmap.Width, (int)MyBitmap.Height, GraphicsUnit.Pixel);
+                        MyGraphics.DrawImage(MyBitmap, MyRectangle, 0, 0, MyBitmap.Width, MyBitmap.Height, GraphicsUnit.Pixel);
                      }
                      else
                      {

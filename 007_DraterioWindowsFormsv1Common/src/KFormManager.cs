@@ -764,42 +764,42 @@ namespace Draterio.Windows.Forms.v1.Common
      {
       case Office2007Schemes.ClassicBlue:
        MyToolStripOffice2007Renderer = new ToolStripOffice2007Renderer(
-        (ProfessionalColorTable)new Office2007ClassicBlueColorTable());
+        new Office2007ClassicBlueColorTable());
        MyToolStripOffice2007Renderer.CurrentColorTheme = new Office2007BlueColors();
        MyToolStripOffice2007Renderer.RendererStyle = ToolStripRendererStyle.Classic;
        break;
 
       case Office2007Schemes.ModernBlue:
        MyToolStripOffice2007Renderer = new ToolStripOffice2007Renderer(
-        (ProfessionalColorTable)new Office2007ModernBlueColorTable());
+        new Office2007ModernBlueColorTable());
        MyToolStripOffice2007Renderer.CurrentColorTheme = new Office2007BlueColors();
        MyToolStripOffice2007Renderer.RendererStyle = ToolStripRendererStyle.Modern;
        break;
 
       case Office2007Schemes.ClassicBlack:
        MyToolStripOffice2007Renderer = new ToolStripOffice2007Renderer(
-        (ProfessionalColorTable)new Office2007ClassicBlackColorTable());
+        new Office2007ClassicBlackColorTable());
        MyToolStripOffice2007Renderer.CurrentColorTheme = new Office2007BlackColors();
        MyToolStripOffice2007Renderer.RendererStyle = ToolStripRendererStyle.Classic;
        break;
 
       case Office2007Schemes.ModernBlack:
        MyToolStripOffice2007Renderer = new ToolStripOffice2007Renderer(
-        (ProfessionalColorTable)new Office2007ModernBlackColorTable());
+        new Office2007ModernBlackColorTable());
        MyToolStripOffice2007Renderer.CurrentColorTheme = new Office2007BlackColors();
        MyToolStripOffice2007Renderer.RendererStyle = ToolStripRendererStyle.Modern;
        break;
 
       case Office2007Schemes.ClassicSilver:
        MyToolStripOffice2007Renderer = new ToolStripOffice2007Renderer(
-        (ProfessionalColorTable)new Office2007ClassicSilverColorTable());
+        new Office2007ClassicSilverColorTable());
        MyToolStripOffice2007Renderer.CurrentColorTheme = new Office2007SilverColors();
        MyToolStripOffice2007Renderer.RendererStyle = ToolStripRendererStyle.Classic;
        break;
 
       case Office2007Schemes.ModernSilver:
        MyToolStripOffice2007Renderer = new ToolStripOffice2007Renderer(
-        (ProfessionalColorTable)new Office2007ModernSilverColorTable());
+        new Office2007ModernSilverColorTable());
        MyToolStripOffice2007Renderer.CurrentColorTheme = new Office2007SilverColors();
        MyToolStripOffice2007Renderer.RendererStyle = ToolStripRendererStyle.Modern;
        break;
@@ -809,7 +809,7 @@ namespace Draterio.Windows.Forms.v1.Common
     // A single renderer instance is shared by all collected toolstrips.
     foreach (ToolStrip MyToolStrip in this.MyToolStripComponents)
     {
-     MyToolStrip.Renderer = (ToolStripRenderer)MyToolStripOffice2007Renderer;
+     MyToolStrip.Renderer = MyToolStripOffice2007Renderer;
     }
    }
    else

@@ -241,10 +241,10 @@ namespace Draterio.Windows.Forms.v1.Common
 
 			Rectangle rectUp = new Rectangle(rect.X, rect.Y, rect.Width, rect.Height / 2);
 			using (LinearGradientBrush brushup = new LinearGradientBrush(
-				rectUp, colorUpBegin, colorUpEnd, (float)90))
+				rectUp, colorUpBegin, colorUpEnd, 90))
 			{
 				using (LinearGradientBrush brushdown = new LinearGradientBrush(
-					rectUp, colorDownBegin, colorDownEnd, (float)-90))
+					rectUp, colorDownBegin, colorDownEnd, -90))
 				{
 
 					brushdown.WrapMode = WrapMode.TileFlipXY;
@@ -373,10 +373,10 @@ namespace Draterio.Windows.Forms.v1.Common
 			// band.
 			Rectangle rectUp = new Rectangle(rect.X, rect.Y, rect.Width, rect.Height / 2 + 1);
 			using (LinearGradientBrush brushup = new LinearGradientBrush(
-				rectUp, colorUpBegin, colorUpEnd, (float)90))
+				rectUp, colorUpBegin, colorUpEnd, 90))
 			{
 				using (LinearGradientBrush brushdown = new LinearGradientBrush(
-					rectUp, colorDownBegin, colorDownEnd, (float)-90))
+					rectUp, colorDownBegin, colorDownEnd, -90))
 				{
 
 					brushdown.WrapMode = WrapMode.TileFlipXY;
@@ -517,10 +517,10 @@ namespace Draterio.Windows.Forms.v1.Common
 				rect.X + 2, rect.Y + 2, rect.Width - 2, rect.Height / 2);
 
 			using (LinearGradientBrush brushup = new LinearGradientBrush(
-				rectUp, colorUpBegin, colorUpEnd, (float)90))
+				rectUp, colorUpBegin, colorUpEnd, 90))
 			{
 				using (LinearGradientBrush brushdown = new LinearGradientBrush(
-					rectUp, colorDownBegin, colorDownEnd, (float)-90))
+					rectUp, colorDownBegin, colorDownEnd, -90))
 				{
 
 					brushdown.WrapMode = WrapMode.TileFlipXY;
@@ -1266,11 +1266,11 @@ namespace Draterio.Windows.Forms.v1.Common
 			LinearGradientMode gradientMode)
 		{
 			// draw the inner part, "pillow" effect
-			int h = (int)(rect.Width / 2);
+			int h = rect.Width / 2;
 			// h and v split the rectangle into halves along the gradient axis. Example: with width
 			// 15, h is 7. The first band covers columns X + 1 to X + 7 and the second X + 7 to X +
 			// 13; the second is painted later and keeps the shared column.
-			int v = (int)(rect.Height / 2);
+			int v = rect.Height / 2;
 			Rectangle rectLeft = new Rectangle(rect.X + 1, rect.Y, h, rect.Height);
 			Rectangle rectRight = new Rectangle(rect.X + h, rect.Y, h, rect.Height);
 			if (gradientMode == LinearGradientMode.Vertical)
@@ -1443,8 +1443,8 @@ namespace Draterio.Windows.Forms.v1.Common
 			LinearGradientMode gradientMode)
 		{
 			// draw the inner part, "pillow" effect
-			int h = (int)(rect.Width / 2);
-			int v = (int)(rect.Height / 2);
+			int h = rect.Width / 2;
+			int v = rect.Height / 2;
 			Rectangle rectLeft = new Rectangle(rect.X + 1, rect.Y, h, rect.Height);
 			Rectangle rectRight = new Rectangle(rect.X + h, rect.Y, h, rect.Height);
 			if (gradientMode == LinearGradientMode.Vertical)
@@ -1575,7 +1575,7 @@ namespace Draterio.Windows.Forms.v1.Common
 
 			Rectangle rectUpall = new Rectangle(rect.X, rect.Y, rect.Width, rect.Height / 2);
 			using (LinearGradientBrush brushup = new LinearGradientBrush(
-				rectUpall, colorUpBegin, colorUpEnd, (float)90))
+				rectUpall, colorUpBegin, colorUpEnd, 90))
 			{
 				brushup.WrapMode = WrapMode.TileFlipXY;
 				Rectangle rectUp = new Rectangle(rect.X, rect.Y, rect.Width, rect.Height / 2);
@@ -1615,7 +1615,7 @@ namespace Draterio.Windows.Forms.v1.Common
           							colorDownEnd };
 						brushMiddle.CenterColor = colorDownBegin;
 						brushMiddle.CenterPoint =
-							new PointF(rectDown.Width / 2 + (int)rectDown.Left, (int)rectDown.Top);
+							new PointF(rectDown.Width / 2 + rectDown.Left, rectDown.Top);
 						brushMiddle.FocusScales =
 							new PointF((float)0.4, (float)0.4);
 
@@ -1628,7 +1628,7 @@ namespace Draterio.Windows.Forms.v1.Common
 				else
 				{
 					using (LinearGradientBrush brushdown = new LinearGradientBrush(
-						rectDown, colorDownBegin, colorDownEnd, (float)90))
+						rectDown, colorDownBegin, colorDownEnd, 90))
 					{
 						g.FillRectangle(brushdown, rectDown);
 					}
@@ -2189,13 +2189,13 @@ namespace Draterio.Windows.Forms.v1.Common
 						angle = 0;
 						break;
 					case ArrowDirection.Left:
-						angle = (float)180;
+						angle = 180;
 						break;
 					case ArrowDirection.Down:
-						angle = (float)90;
+						angle = 90;
 						break;
 					case ArrowDirection.Up:
-						angle = (float)270;
+						angle = 270;
 						break;
 				}
 
