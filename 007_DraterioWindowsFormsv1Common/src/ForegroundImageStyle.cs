@@ -99,34 +99,34 @@ namespace Draterio.Windows.Forms.v1.Common
       /// </summary>
       public object Clone()
       {
-            ForegroundImageStyle b = new ForegroundImageStyle();
-         b.SuspendProperties = true;
-         b.Image = this.Image;
-         b.ImageAlign = this.ImageAlign;
-         b.ImageIndent = this.ImageIndent;
-         b.ImageIndex = this.ImageIndex;
-         b.ImageKey = this.ImageKey;
-         b.ImageList = this.ImageList;
-         b.ImageSize = this.ImageSize;
-         b.TransparentColor = this.TransparentColor;
-         b.StretchImage = this.StretchImage;
-         b.FadeStart = this.FadeStart;
-         b.ImageEffect = this.ImageEffect;
-         b.MirrorSize = this.MirrorSize;
+            ForegroundImageStyle MyResult = new ForegroundImageStyle();
+         MyResult.SuspendProperties = true;
+         MyResult.Image = this.Image;
+         MyResult.ImageAlign = this.ImageAlign;
+         MyResult.ImageIndent = this.ImageIndent;
+         MyResult.ImageIndex = this.ImageIndex;
+         MyResult.ImageKey = this.ImageKey;
+         MyResult.ImageList = this.ImageList;
+         MyResult.ImageSize = this.ImageSize;
+         MyResult.TransparentColor = this.TransparentColor;
+         MyResult.StretchImage = this.StretchImage;
+         MyResult.FadeStart = this.FadeStart;
+         MyResult.ImageEffect = this.ImageEffect;
+         MyResult.MirrorSize = this.MirrorSize;
          if (MyBitmap != null)
          {
             try
             {
                // If the clone fails, the copy keeps no bitmap. RealImageSize is still copied, so
                // it reads as non-empty.
-               b.MyBitmap = (Bitmap)MyBitmap.Clone();
+               MyResult.MyBitmap = (Bitmap)MyBitmap.Clone();
             }
             catch { }
          }
             // Copying this also gives the clone its own new ChangeId.
-            b.RealImageSize = RealImageSize;
-           b.SuspendProperties = false;
-         return b;
+            MyResult.RealImageSize = RealImageSize;
+           MyResult.SuspendProperties = false;
+         return MyResult;
       }
       #endregion
 

@@ -326,11 +326,11 @@ namespace Draterio.Windows.Forms.v1.Common
       {
         this.applyCustomPaint = false;
 
-        OperatingSystem oSI = Environment.OSVersion;
+        OperatingSystem MyOSVersion = Environment.OSVersion;
 
         // Custom painting is turned on only for OS versions 5.1 and newer. Older versions leave
         // the flag false.
-        if ((oSI.Version.Major == 5 && oSI.Version.Minor >= 1) || oSI.Version.Major >= 6)
+        if ((MyOSVersion.Version.Major == 5 && MyOSVersion.Version.Minor >= 1) || MyOSVersion.Version.Major >= 6)
         {
           try
           {
@@ -1251,11 +1251,11 @@ namespace Draterio.Windows.Forms.v1.Common
         needNewRegion = true;
       }
 
-      Graphics ig = Graphics.FromImage(MyFormBitmap);
+      Graphics MyFormGraphics = Graphics.FromImage(MyFormBitmap);
 
       try
       {
-        this.DrawFrame(ig);
+        this.DrawFrame(MyFormGraphics);
 
         g.DrawImageUnscaled(this.MyFormBitmap, Point.Empty);
 
@@ -1275,9 +1275,9 @@ namespace Draterio.Windows.Forms.v1.Common
       }
       finally
       {
-        if (ig != null)
+        if (MyFormGraphics != null)
         {
-          ig.Dispose();
+          MyFormGraphics.Dispose();
         }
       }
     }

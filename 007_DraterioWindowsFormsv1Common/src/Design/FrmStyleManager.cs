@@ -57,16 +57,16 @@ namespace Draterio.Windows.Forms.v1.Common.Design
         /// </summary>
         private void BtnOpenStyle_Click(object sender, EventArgs e)
         {
-            OpenFileDialog dld = new OpenFileDialog();
-            dld.Filter = "Draterio! Windows Forms StyleManager File(*.kwsm)|*.kwsm";
-            dld.Title = "Open Draterio! Windows Forms StyleManager File...";
-            if (dld.ShowDialog() == DialogResult.OK)
+            OpenFileDialog MyDialog = new OpenFileDialog();
+            MyDialog.Filter = "Draterio! Windows Forms StyleManager File(*.kwsm)|*.kwsm";
+            MyDialog.Title = "Open Draterio! Windows Forms StyleManager File...";
+            if (MyDialog.ShowDialog() == DialogResult.OK)
             {
                 try
                 {
                     XmlDocument MyLoadedDOM = new XmlDocument();
                     MyLoadedDOM.XmlResolver = null;
-                    MyLoadedDOM.Load(dld.FileName);
+                    MyLoadedDOM.Load(MyDialog.FileName);
                     MyStyleXmlDocument = MyLoadedDOM;
                     DeSerializeStyle();
                 }
@@ -76,19 +76,19 @@ namespace Draterio.Windows.Forms.v1.Common.Design
                 }
             }
             PGrid.Refresh();
-            dld.Dispose();
+            MyDialog.Dispose();
         } 
         private void BtnSaveStyle_Click(object sender, EventArgs e)
         {
-            SaveFileDialog dld = new SaveFileDialog();
-            dld.Filter = "Draterio! Windows Forms StyleManager File(*.kwsm)|*.kwsm";
-            dld.Title = "Save Draterio! Windows Forms StyleManager File...";
-            if (dld.ShowDialog() == DialogResult.OK)
+            SaveFileDialog MyDialog = new SaveFileDialog();
+            MyDialog.Filter = "Draterio! Windows Forms StyleManager File(*.kwsm)|*.kwsm";
+            MyDialog.Title = "Save Draterio! Windows Forms StyleManager File...";
+            if (MyDialog.ShowDialog() == DialogResult.OK)
             {
                 SerializeStyle();
-                MyStyleXmlDocument.Save(dld.FileName);
+                MyStyleXmlDocument.Save(MyDialog.FileName);
             } 
-            dld.Dispose();
+            MyDialog.Dispose();
         }
         private void BtnResetStyle_Click(object sender, EventArgs e)
         {

@@ -18,9 +18,9 @@ namespace Draterio.Windows.Forms.v1.Common.Design
             linePen.Dispose();
             // Image must be set before painting; the text starts 8 pixels past the image's width.
             e.Graphics.DrawImageUnscaled(this.Image, 4, 2);
-            SolidBrush txtBrsh = new SolidBrush(System.Drawing.Color.FromArgb(0x15, 0x42, 0x8b));
-            e.Graphics.DrawString(this.Text, this.Font, txtBrsh, this.Image.Width + 8, 1f);
-            txtBrsh.Dispose();
+            SolidBrush txtBrush = new SolidBrush(System.Drawing.Color.FromArgb(0x15, 0x42, 0x8b));
+            e.Graphics.DrawString(this.Text, this.Font, txtBrush, this.Image.Width + 8, 1f);
+            txtBrush.Dispose();
         }
 
         private Office2007BlueColors MyOffice2007Colors = new Office2007BlueColors();
