@@ -75,8 +75,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			{
 				// The old style is unhooked from events and the text box before replacement, so it
 				// no longer drives this control.
-				bool flag = this.PValidationStyle != null;
-				if (flag)
+				if (this.PValidationStyle != null)
 				{
 					this.PValidationStyle.ValidationPropertyChanged -= new EventHandler(this.ValidationStylePropertyChanged);
 					this.PValidationStyle.MyPropertyChangedHandler -= new EventHandler(this.ValidationStylePropertyChanged);
@@ -131,19 +130,16 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			{
 				// During initialization the value is parked so OnFinishingInitialization can apply
 				// it once the validation settings are complete.
-				bool flag = base.Initializing;
-				if (flag)
+				if (base.Initializing)
 				{
 					this.MyTempValue = value;
 					this.ValueSetDuringInitilization = true;
 				}
 				// In the designer and during initialization, Mask validation ignores assigned
 				// values.
-				bool flag2 = base.DesignMode || base.Initializing;
-				if (flag2)
+				if (base.DesignMode || base.Initializing)
 				{
-					bool flag3 = this.PValidationStyle.ValidationType == ValidationTypes.Mask;
-					if (flag3)
+					if (this.PValidationStyle.ValidationType == ValidationTypes.Mask)
 					{
 						return;
 					}
@@ -151,8 +147,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				this.PValidationStyle.Value = value;
 				// A hidden text box (None or masked DateTime modes) does not repaint itself, so
 				// the control redraws the value.
-				bool flag4 = this.MyTextBox.Visible;
-				if (!flag4)
+				if (!this.MyTextBox.Visible)
 				{
 					this.DoRefresh();
 				}
@@ -165,17 +160,16 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		{
 			get
 			{
-				bool flag = this.PValidationStyle.ValidationType == ValidationTypes.Mask;
-				string arg_15_0;
-				if (flag)
+				string text;
+				if (this.PValidationStyle.ValidationType == ValidationTypes.Mask)
 				{
-					arg_15_0 = this.PValidationStyle.MaskValidationStyle.GetUnmaskedText();
+					text = this.PValidationStyle.MaskValidationStyle.GetUnmaskedText();
 				}
 				else
 				{
-					arg_15_0 = this.Text;
+					text = this.Text;
 				}
-				return arg_15_0;
+				return text;
 			}
 		}
 
@@ -184,32 +178,28 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		{
 			get
 			{
-				bool flag = this.PValidationStyle.ValidationType == ValidationTypes.Mask;
-				string arg_15_0;
-				if (flag)
+				string text;
+				if (this.PValidationStyle.ValidationType == ValidationTypes.Mask)
 				{
-					arg_15_0 = this.PValidationStyle.Value.ToString();
+					text = this.PValidationStyle.Value.ToString();
 				}
 				else
 				{
-					arg_15_0 = this.MyTextBox.Text;
+					text = this.MyTextBox.Text;
 				}
-				return arg_15_0;
+				return text;
 			}
 			set
 			{
 				try
 				{
-					bool flag = this.PValidationStyle.MyCurrentValidator != null;
-					if (flag)
+					if (this.PValidationStyle.MyCurrentValidator != null)
 					{
-						bool flag2 = this.PValidationStyle.ValidationType == ValidationTypes.Mask;
-						if (flag2)
+						if (this.PValidationStyle.ValidationType == ValidationTypes.Mask)
 						{
 							// A blank string resets the mask by re-assigning the same Mask, which
 							// empties the entry.
-							bool flag3 = value.Trim() == "";
-							if (flag3)
+							if (value.Trim() == "")
 							{
 								this.PValidationStyle.MaskValidationStyle.Mask = this.PValidationStyle.MaskValidationStyle.Mask;
 							}
@@ -271,8 +261,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		{
 			// In None and masked DateTime modes the text box must stay hidden, so any attempt to
 			// show it is undone at once.
-			bool flag = (this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked) || this.PValidationStyle.ValidationType == ValidationTypes.None;
-			if (flag)
+			if ((this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked) || this.PValidationStyle.ValidationType == ValidationTypes.None)
 			{
 				bool visible = this.MyTextBox.Visible;
 				if (visible)
@@ -285,8 +274,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		protected override void OnGotFocus(EventArgs e)
 		{
-			bool flag = this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked;
-			if (flag)
+			if (this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked)
 			{
 				this.OnMaskedGotFocus(EventArgs.Empty);
 			}
@@ -295,11 +283,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		protected override void OnLostFocus(EventArgs e)
 		{
-			bool flag = this.PValidationStyle.ValidationType == ValidationTypes.None;
-			if (flag)
+			if (this.PValidationStyle.ValidationType == ValidationTypes.None)
 			{
-				bool flag2 = this.MyControlState != Draterio.Windows.Forms.v1.Common.ControlStates.Focus;
-				if (flag2)
+				if (this.MyControlState != Draterio.Windows.Forms.v1.Common.ControlStates.Focus)
 				{
 					this.MyControlState = Draterio.Windows.Forms.v1.Common.ControlStates.None;
 					this.MySelected = false;
@@ -308,8 +294,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			}
 			else
 			{
-				bool flag3 = this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked;
-				if (flag3)
+				if (this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked)
 				{
 					this.OnMaskedLostFocus(EventArgs.Empty);
 				}
@@ -352,8 +337,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				case EntryBoxButtonTypes.Standard:
 				case EntryBoxButtonTypes.DropDown:
 				{
-					bool flag = isButtonStyle ? current.MyButtonRectangle.Contains(point) : current.MyGraphicsPath.IsVisible(point);
-					if (flag)
+					if (isButtonStyle ? current.MyButtonRectangle.Contains(point) : current.MyGraphicsPath.IsVisible(point))
 					{
 						if (current.MyControlState != ControlStates.Focus && e.Button == MouseButtons.None)
 						{
@@ -548,14 +532,12 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					}
 					else
 					{
-						bool flag28 = current.MyControlState != Draterio.Windows.Forms.v1.Common.ControlStates.None;
-						if (flag28)
+						if (current.MyControlState != Draterio.Windows.Forms.v1.Common.ControlStates.None)
 						{
 							current.MyControlState = Draterio.Windows.Forms.v1.Common.ControlStates.None;
 							base.Invalidate(current.MyButtonRectangle, true);
 						}
-						bool flag29 = current.MyControlState2 != Draterio.Windows.Forms.v1.Common.ControlStates.None;
-						if (flag29)
+						if (current.MyControlState2 != Draterio.Windows.Forms.v1.Common.ControlStates.None)
 						{
 							current.MyControlState2 = Draterio.Windows.Forms.v1.Common.ControlStates.None;
 							base.Invalidate(current.MyButtonRectangle2, true);
@@ -573,8 +555,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			foreach (Draterio.Windows.Forms.v1.Common.KRichToolTip current in MyButton.MyRichToolTipExtenders)
 			{
 				Draterio.Windows.Forms.v1.Common.KRichToolTipItem richToolTip = current.GetRichToolTip(MyButton);
-				bool flag = !richToolTip.IsDefault;
-				if (flag)
+				if (!richToolTip.IsDefault)
 				{
 					richToolTip.ShowWithDelay(base.PointToScreen(MyLocation));
 					this.MyLastToolTipButton = MyButton;
@@ -588,8 +569,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			foreach (Draterio.Windows.Forms.v1.Common.KRichToolTip current in MyButton.MyRichToolTipExtenders)
 			{
 				Draterio.Windows.Forms.v1.Common.KRichToolTipItem richToolTip = current.GetRichToolTip(MyButton);
-				bool flag = !richToolTip.IsDefault;
-				if (flag)
+				if (!richToolTip.IsDefault)
 				{
 					richToolTip.Hide();
 					this.MyLastToolTipButton = null;
@@ -608,19 +588,16 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				base.OnMouseLeave(e);
 				foreach (ELEntryBoxButton current in this.PButtonStyle.Buttons)
 				{
-					bool flag = current.MyControlState == Draterio.Windows.Forms.v1.Common.ControlStates.Focus || current.MyControlState == Draterio.Windows.Forms.v1.Common.ControlStates.Hover;
-					if (flag)
+					if (current.MyControlState == Draterio.Windows.Forms.v1.Common.ControlStates.Focus || current.MyControlState == Draterio.Windows.Forms.v1.Common.ControlStates.Hover)
 					{
 						current.MyControlState = Draterio.Windows.Forms.v1.Common.ControlStates.None;
 						base.Invalidate(current.MyButtonRectangle, true);
 					}
 					else
 					{
-						bool flag2 = current.ButtonType == EntryBoxButtonTypes.Spin;
-						if (flag2)
+						if (current.ButtonType == EntryBoxButtonTypes.Spin)
 						{
-							bool flag3 = current.MyControlState2 == Draterio.Windows.Forms.v1.Common.ControlStates.Focus || current.MyControlState2 == Draterio.Windows.Forms.v1.Common.ControlStates.Hover;
-							if (flag3)
+							if (current.MyControlState2 == Draterio.Windows.Forms.v1.Common.ControlStates.Focus || current.MyControlState2 == Draterio.Windows.Forms.v1.Common.ControlStates.Hover)
 							{
 								current.MyControlState2 = Draterio.Windows.Forms.v1.Common.ControlStates.None;
 								base.Invalidate(current.MyButtonRectangle2, true);
@@ -641,11 +618,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		protected override void OnMouseDown(MouseEventArgs e)
 		{
-			bool flag = false;
+			bool buttonClicked = false;
 			base.OnMouseDown(e);
 			Point point = new Point(e.X, e.Y);
-			bool flag2 = e.Button == MouseButtons.Left;
-			if (flag2)
+			if (e.Button == MouseButtons.Left)
 			{
 				foreach (ELEntryBoxButton current in this.PButtonStyle.Buttons)
 				{
@@ -666,20 +642,18 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					case EntryBoxButtonTypes.Standard:
 					case EntryBoxButtonTypes.DropDown:
 					{
-						bool flag4 = isButtonStyle ? current.MyButtonRectangle.Contains(point) : current.MyGraphicsPath.IsVisible(point);
-						if (flag4)
+						if (isButtonStyle ? current.MyButtonRectangle.Contains(point) : current.MyGraphicsPath.IsVisible(point))
 						{
 							bool mySelected = this.MySelected;
 							if (!mySelected)
 							{
 								base.Select();
 							}
-							bool flag5 = current.MyControlState != Draterio.Windows.Forms.v1.Common.ControlStates.Hover;
-							if (flag5)
+							if (current.MyControlState != Draterio.Windows.Forms.v1.Common.ControlStates.Hover)
 							{
 								current.MyControlState = Draterio.Windows.Forms.v1.Common.ControlStates.Hover;
 								base.Invalidate(current.MyButtonRectangle, true);
-								flag = true;
+								buttonClicked = true;
 								this.OnCustomClick(point);
 							}
 						}
@@ -687,11 +661,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					}
 					case EntryBoxButtonTypes.Spin:
 					{
-						bool flag3 = isButtonStyle || current.MyGraphicsPath.IsVisible(point);
-						if (flag3)
+						if (isButtonStyle || current.MyGraphicsPath.IsVisible(point))
 						{
-							bool flag6 = current.MyButtonRectangle.Contains(point) && current.MyControlState != Draterio.Windows.Forms.v1.Common.ControlStates.Hover;
-							if (flag6)
+							if (current.MyButtonRectangle.Contains(point) && current.MyControlState != Draterio.Windows.Forms.v1.Common.ControlStates.Hover)
 							{
 								bool mySelected2 = this.MySelected;
 								if (!mySelected2)
@@ -700,11 +672,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 								}
 								current.MyControlState = Draterio.Windows.Forms.v1.Common.ControlStates.Hover;
 								base.Invalidate(current.MyButtonRectangle, true);
-								flag = true;
+								buttonClicked = true;
 								this.OnCustomClick(point);
 							}
-							bool flag7 = current.MyButtonRectangle2.Contains(point) && current.MyControlState2 != Draterio.Windows.Forms.v1.Common.ControlStates.Hover;
-							if (flag7)
+							if (current.MyButtonRectangle2.Contains(point) && current.MyControlState2 != Draterio.Windows.Forms.v1.Common.ControlStates.Hover)
 							{
 								bool mySelected3 = this.MySelected;
 								if (!mySelected3)
@@ -713,7 +684,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 								}
 								current.MyControlState2 = Draterio.Windows.Forms.v1.Common.ControlStates.Hover;
 								base.Invalidate(current.MyButtonRectangle2, true);
-								flag = true;
+								buttonClicked = true;
 								this.OnCustomClick(point);
 							}
 						}
@@ -722,16 +693,13 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					}
 				}
 			}
-			bool flag8 = this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked;
-			if (flag8)
+			if (this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked)
 			{
-				// flag is true when a button consumed the click, so the edit box is not activated
+				// buttonClicked is true when a button consumed the click, so the edit box is not activated
 				// for a button press.
-				bool flag9 = !flag && this.MyEditBoxRectangle.Contains(new Point(e.X, e.Y));
-				if (flag9)
+				if (!buttonClicked && this.MyEditBoxRectangle.Contains(new Point(e.X, e.Y)))
 				{
-					bool flag10 = !this.MySelected;
-					if (flag10)
+					if (!this.MySelected)
 					{
 						this.MyControlState = Draterio.Windows.Forms.v1.Common.ControlStates.Highlight;
 						this.MySelected = true;
@@ -743,14 +711,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			}
 			else
 			{
-				bool flag11 = this.PValidationStyle.ValidationType == ValidationTypes.None;
-				if (flag11)
+				if (this.PValidationStyle.ValidationType == ValidationTypes.None)
 				{
-					bool flag12 = !flag && this.MyEditBoxRectangle.Contains(new Point(e.X, e.Y));
-					if (flag12)
+					if (!buttonClicked && this.MyEditBoxRectangle.Contains(new Point(e.X, e.Y)))
 					{
-						bool flag13 = !this.MySelected;
-						if (flag13)
+						if (!this.MySelected)
 						{
 							this.MyControlState = Draterio.Windows.Forms.v1.Common.ControlStates.Highlight;
 							this.MySelected = true;
@@ -762,8 +727,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			}
 			// A press that hit no button cancels any drop-down tracking, so the next drop-down
 			// click opens instead of toggling.
-			bool flag14 = !flag;
-			if (flag14)
+			if (!buttonClicked)
 			{
 				this.MyDropDownButton = null;
 				this.MyDropDownActive = false;
@@ -787,23 +751,19 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				case EntryBoxButtonTypes.Standard:
 				case EntryBoxButtonTypes.DropDown:
 				{
-					bool flag2 = isButtonStyle ? current.MyButtonRectangle.Contains(MyCursorPosition) : current.MyGraphicsPath.IsVisible(MyCursorPosition);
-					if (flag2)
+					if (isButtonStyle ? current.MyButtonRectangle.Contains(MyCursorPosition) : current.MyGraphicsPath.IsVisible(MyCursorPosition))
 					{
-						bool flag6 = this.ButtonClick != null;
-						if (flag6)
+						if (this.ButtonClick != null)
 						{
 							this.HideToolTip(current);
 							ELEntryBoxButtonClickEventArgs e = new ELEntryBoxButtonClickEventArgs(current, ELEntryBoxButtonParts.Top);
 							this.ButtonClick(this, e);
 						}
-						bool flag3 = current.ButtonType == EntryBoxButtonTypes.DropDown;
-						if (flag3)
+						if (current.ButtonType == EntryBoxButtonTypes.DropDown)
 						{
 							// Clicking the same drop-down button that is already open toggles it
 							// off instead of reopening it.
-							bool flag4 = this.MyDropDownButton != current;
-							if (flag4)
+							if (this.MyDropDownButton != current)
 							{
 								this.MyDropDownButton = current;
 								this.PrivateShowDropDown();
@@ -816,8 +776,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						}
 						else
 						{
-							bool flag7 = this.MyDropDownButton != null;
-							if (flag7)
+							if (this.MyDropDownButton != null)
 							{
 								this.MyDropDownButton = null;
 								this.MyDropDownActive = false;
@@ -829,48 +788,43 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				}
 				case EntryBoxButtonTypes.Spin:
 				{
-					bool flag8;
-					bool flag16;
+					bool upperHit;
+					bool lowerHit;
 					if (isButtonStyle)
 					{
-						flag8 = current.MyButtonRectangle.Contains(MyCursorPosition);
-						flag16 = current.MyButtonRectangle2.Contains(MyCursorPosition);
+						upperHit = current.MyButtonRectangle.Contains(MyCursorPosition);
+						lowerHit = current.MyButtonRectangle2.Contains(MyCursorPosition);
 					}
 					else
 					{
 						// For path-drawn spin buttons, a hit inside the path but outside the top
 						// rectangle counts as the bottom half.
-						bool flag5 = current.MyGraphicsPath.IsVisible(MyCursorPosition);
-						flag8 = flag5 && current.MyButtonRectangle.Contains(MyCursorPosition);
-						flag16 = flag5 && !current.MyButtonRectangle.Contains(MyCursorPosition);
+						bool insidePath = current.MyGraphicsPath.IsVisible(MyCursorPosition);
+						upperHit = insidePath && current.MyButtonRectangle.Contains(MyCursorPosition);
+						lowerHit = insidePath && !current.MyButtonRectangle.Contains(MyCursorPosition);
 					}
-					if (flag8)
+					if (upperHit)
 					{
-						bool flag9 = this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked && !this.PValidationStyle.ReadOnly;
-						if (flag9)
+						if (this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked && !this.PValidationStyle.ReadOnly)
 						{
 							// Date stepping needs a selected section. With nothing selected, the
 							// spin click only raises ButtonClick.
-							bool flag10 = this._SelectionPosition >= 0 && this.ProcessStep(true);
-							if (flag10)
+							if (this._SelectionPosition >= 0 && this.ProcessStep(true))
 							{
 								this.DoRefresh();
 							}
 						}
 						else
 						{
-							bool flag11 = this.PValidationStyle.ValidationType == ValidationTypes.Numeric && !this.PValidationStyle.ReadOnly && this.PValidationStyle.NumericValidationStyle.Increment != 0f;
-							if (flag11)
+							if (this.PValidationStyle.ValidationType == ValidationTypes.Numeric && !this.PValidationStyle.ReadOnly && this.PValidationStyle.NumericValidationStyle.Increment != 0f)
 							{
 								// Numeric step up. The result is checked against the validator
 								// only when a Maximum is set, and a value that fails validation
 								// leaves Value unchanged.
 								object value = Convert.ToDouble(this.Value) + this.PValidationStyle.NumericValidationStyle.Increment;
-								bool flag12 = this.PValidationStyle.NumericValidationStyle.Maximum.Trim() != string.Empty;
-								if (flag12)
+								if (this.PValidationStyle.NumericValidationStyle.Maximum.Trim() != string.Empty)
 								{
-									bool flag13 = this.PValidationStyle.NumericValidationStyle.Validate(value);
-									if (flag13)
+									if (this.PValidationStyle.NumericValidationStyle.Validate(value))
 									{
 										this.Value = value;
 									}
@@ -881,50 +835,43 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 								}
 							}
 						}
-						bool flag14 = this.ButtonClick != null;
-						if (flag14)
+						if (this.ButtonClick != null)
 						{
 							this.HideToolTip(current);
 							ELEntryBoxButtonClickEventArgs e2 = new ELEntryBoxButtonClickEventArgs(current, ELEntryBoxButtonParts.Top);
 							this.ButtonClick(this, e2);
 						}
-						bool flag15 = this.MyDropDownButton != null;
-						if (flag15)
+						if (this.MyDropDownButton != null)
 						{
 							this.MyDropDownButton = null;
 							this.MyDropDownActive = false;
 						}
 						result = true;
 					}
-					if (flag16)
+					if (lowerHit)
 					{
-						bool flag17 = this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked && !this.PValidationStyle.ReadOnly;
-						if (flag17)
+						if (this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked && !this.PValidationStyle.ReadOnly)
 						{
-							bool flag18 = this._SelectionPosition >= 0 && this.ProcessStep(false);
-							if (flag18)
+							if (this._SelectionPosition >= 0 && this.ProcessStep(false))
 							{
 								this.DoRefresh();
 							}
 						}
 						else
 						{
-							bool flag19 = this.PValidationStyle.ValidationType == ValidationTypes.Numeric && !this.PValidationStyle.ReadOnly && this.PValidationStyle.NumericValidationStyle.Increment != 0f;
-							if (flag19)
+							if (this.PValidationStyle.ValidationType == ValidationTypes.Numeric && !this.PValidationStyle.ReadOnly && this.PValidationStyle.NumericValidationStyle.Increment != 0f)
 							{
 								// Numeric step down applies the increment without any validation.
 								this.Value = Convert.ToDouble(this.Value) - this.PValidationStyle.NumericValidationStyle.Increment;
 							}
 						}
-						bool flag20 = this.ButtonClick != null;
-						if (flag20)
+						if (this.ButtonClick != null)
 						{
 							this.HideToolTip(current);
 							ELEntryBoxButtonClickEventArgs e3 = new ELEntryBoxButtonClickEventArgs(current, ELEntryBoxButtonParts.Bottom);
 							this.ButtonClick(this, e3);
 						}
-						bool flag21 = this.MyDropDownButton != null;
-						if (flag21)
+						if (this.MyDropDownButton != null)
 						{
 							this.MyDropDownButton = null;
 							this.MyDropDownActive = false;
@@ -950,8 +897,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			{
 				// Shortcut keys are compared against the full key data, modifiers included, and
 				// only the first match is handled.
-				bool flag = (int)current.Shortcut == (int)e.KeyData;
-				if (flag)
+				if ((int)current.Shortcut == (int)e.KeyData)
 				{
 					// A keyboard shortcut is turned into a synthetic click at the horizontal
 					// centre and a quarter of the way down the button rectangle, so it lands on
@@ -961,8 +907,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					e.Handled = true;
 					break;
 				}
-				bool flag2 = current.ButtonType == EntryBoxButtonTypes.Spin && (int)current.SecondShortcut == (int)e.KeyData;
-				if (flag2)
+				if (current.ButtonType == EntryBoxButtonTypes.Spin && (int)current.SecondShortcut == (int)e.KeyData)
 				{
 					this.OnCustomClick(new Point(current.MyButtonRectangle2.Left + current.MyButtonRectangle2.Width / 2, current.MyButtonRectangle2.Top + current.MyButtonRectangle2.Height / 4));
 					e.Handled = true;
@@ -981,33 +926,27 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		{
 			// With no ButtonSize set, the height is capped at the 16-pixel default button width.
 			// Otherwise it is capped at the smaller positive side of ButtonSize.
-			bool flag = this.PButtonStyle.ButtonSize == Size.Empty;
-			if (flag)
+			if (this.PButtonStyle.ButtonSize == Size.Empty)
 			{
-				bool flag2 = MyDistanceRectangle.Height > 16;
-				if (flag2)
+				if (MyDistanceRectangle.Height > 16)
 				{
 					MyDistanceRectangle.Height = 16;
 				}
 			}
 			else
 			{
-				bool flag3 = this.PButtonStyle.ButtonSize.Height > this.PButtonStyle.ButtonSize.Width && this.PButtonStyle.ButtonSize.Width > 0;
-				if (flag3)
+				if (this.PButtonStyle.ButtonSize.Height > this.PButtonStyle.ButtonSize.Width && this.PButtonStyle.ButtonSize.Width > 0)
 				{
-					bool flag4 = MyDistanceRectangle.Height > this.PButtonStyle.ButtonSize.Width;
-					if (flag4)
+					if (MyDistanceRectangle.Height > this.PButtonStyle.ButtonSize.Width)
 					{
 						MyDistanceRectangle.Height = this.PButtonStyle.ButtonSize.Width;
 					}
 				}
 				else
 				{
-					bool flag5 = this.PButtonStyle.ButtonSize.Width > this.PButtonStyle.ButtonSize.Height && this.PButtonStyle.ButtonSize.Height > 0;
-					if (flag5)
+					if (this.PButtonStyle.ButtonSize.Width > this.PButtonStyle.ButtonSize.Height && this.PButtonStyle.ButtonSize.Height > 0)
 					{
-						bool flag6 = MyDistanceRectangle.Height > this.PButtonStyle.ButtonSize.Height;
-						if (flag6)
+						if (MyDistanceRectangle.Height > this.PButtonStyle.ButtonSize.Height)
 						{
 							MyDistanceRectangle.Height = this.PButtonStyle.ButtonSize.Height;
 						}
@@ -1022,8 +961,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			Rectangle textBoxRectangle = e.TextBoxRectangle;
 			Rectangle rectangle = new Rectangle(textBoxRectangle.Location, e.TextBoxRectangle.Size);
 			rectangle.Inflate(1, 0);
-			bool flag = this.PEditBoxStyle.BorderStyle.BorderType == Draterio.Windows.Forms.v1.Common.BorderTypes.Style3D;
-			if (flag)
+			if (this.PEditBoxStyle.BorderStyle.BorderType == Draterio.Windows.Forms.v1.Common.BorderTypes.Style3D)
 			{
 				rectangle.Inflate(1, 1);
 			}
@@ -1032,11 +970,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				rectangle.Inflate(0, 0);
 			}
 			Size size = Size.Empty;
-			bool flag2 = this.PButtonStyle.ButtonSize.Height > 0;
-			if (flag2)
+			if (this.PButtonStyle.ButtonSize.Height > 0)
 			{
-				bool flag3 = rectangle.Height > this.PButtonStyle.ButtonSize.Height;
-				if (flag3)
+				if (rectangle.Height > this.PButtonStyle.ButtonSize.Height)
 				{
 					size.Height = this.PButtonStyle.ButtonSize.Height;
 				}
@@ -1049,13 +985,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			{
 				size.Height = rectangle.Height;
 			}
-			bool flag4 = this.PButtonStyle.ButtonSize.Width > 0;
-			if (flag4)
+			if (this.PButtonStyle.ButtonSize.Width > 0)
 			{
 				// When ButtonSize.Width is set, the width is compared with the slot height, so
 				// buttons never grow wider than the row is tall.
-				bool flag5 = rectangle.Height > this.PButtonStyle.ButtonSize.Width;
-				if (flag5)
+				if (rectangle.Height > this.PButtonStyle.ButtonSize.Width)
 				{
 					size.Width = this.PButtonStyle.ButtonSize.Width;
 				}
@@ -1066,8 +1000,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			}
 			else
 			{
-				bool flag6 = rectangle.Height > 16;
-				if (flag6)
+				if (rectangle.Height > 16)
 				{
 					size.Width = 16;
 				}
@@ -1076,29 +1009,25 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					size.Width = rectangle.Height;
 				}
 			}
-			bool flag7 = true;
-			bool flag8 = true;
+			bool firstLeftButton = true;
+			bool firstRightButton = true;
 			foreach (ELEntryBoxButton current in this.PButtonStyle.Buttons)
 			{
 				Size size2 = current.TextStyle.CalculateTextImageContentSize(e.Graphics, current.ForegroundImageStyle.RealImageSize, base.RightToLeft);
-				bool flag9 = current.Text.Trim() != string.Empty;
-				if (flag9)
+				if (current.Text.Trim() != string.Empty)
 				{
 					size2.Width += size.Width - this.PEditBoxStyle.BorderStyle.GetInnerRectangle(new Rectangle(Point.Empty, size), this.MyEditBoxRectangle).Width;
 				}
 				Size size3 = new Size(size.Width, size.Height);
 				// Only Standard buttons widen to fit their text and image. Spin and DropDown
 				// buttons keep the computed square-ish size.
-				bool flag10 = current.ButtonType == EntryBoxButtonTypes.Standard && size3.Width < size2.Width;
-				if (flag10)
+				if (current.ButtonType == EntryBoxButtonTypes.Standard && size3.Width < size2.Width)
 				{
 					size3.Width = size2.Width;
 				}
-				bool flag11 = base.RtlTranslateLeftRight(current.ButtonPosition) == LeftRightAlignment.Left;
-				if (flag11)
+				if (base.RtlTranslateLeftRight(current.ButtonPosition) == LeftRightAlignment.Left)
 				{
-					bool flag12 = current.ButtonType == EntryBoxButtonTypes.Spin;
-					if (flag12)
+					if (current.ButtonType == EntryBoxButtonTypes.Spin)
 					{
 						// A spin button is split vertically. With an odd height the bottom half
 						// takes the extra pixel: for example, height 17 gives a top of 8 and a
@@ -1117,8 +1046,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				}
 				else
 				{
-					bool flag13 = current.ButtonType == EntryBoxButtonTypes.Spin;
-					if (flag13)
+					if (current.ButtonType == EntryBoxButtonTypes.Spin)
 					{
 						current.MyButtonRectangle = new Rectangle(new Point(rectangle.Location.X + rectangle.Size.Width - size3.Width - this.PButtonStyle.ButtonGap, (rectangle.Size.Height - size3.Height) / 2 + rectangle.Location.Y), new Size(size3.Width, size3.Height / 2));
 						current.MyButtonRectangle2 = new Rectangle(new Point(rectangle.Location.X + rectangle.Size.Width - size3.Width - this.PButtonStyle.ButtonGap, (rectangle.Size.Height - size3.Height) / 2 + rectangle.Location.Y + size3.Height / 2), new Size(size3.Width, size3.Height - size3.Height / 2));
@@ -1133,27 +1061,25 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				current.MyInnerRectangle = this.MyDistanceRectangle;
 				// The first button on each side takes the edit box's outer corner shapes. Inner
 				// buttons get square corners so that adjacent buttons join cleanly.
-				bool flag14 = base.RtlTranslateLeftRight(current.ButtonPosition) == LeftRightAlignment.Left && flag7;
-				if (flag14)
+				if (base.RtlTranslateLeftRight(current.ButtonPosition) == LeftRightAlignment.Left && firstLeftButton)
 				{
 					current.MyBorderStyle.BorderShape.BottomRight = Draterio.Windows.Forms.v1.Common.BorderShapes.Square;
 					current.MyBorderStyle.BorderShape.BottomLeft = this.PEditBoxStyle.BorderStyle.BorderShape.BottomLeft;
 					current.MyBorderStyle.BorderShape.TopLeft = this.PEditBoxStyle.BorderStyle.BorderShape.TopLeft;
 					current.MyBorderStyle.BorderShape.TopRight = Draterio.Windows.Forms.v1.Common.BorderShapes.Square;
 					current.MyBorderStyle.EdgeRadius = this.PEditBoxStyle.BorderStyle.EdgeRadius;
-					flag7 = false;
+					firstLeftButton = false;
 				}
 				else
 				{
-					bool flag15 = base.RtlTranslateLeftRight(current.ButtonPosition) == LeftRightAlignment.Right && flag8;
-					if (flag15)
+					if (base.RtlTranslateLeftRight(current.ButtonPosition) == LeftRightAlignment.Right && firstRightButton)
 					{
 						current.MyBorderStyle.BorderShape.BottomRight = this.PEditBoxStyle.BorderStyle.BorderShape.BottomRight;
 						current.MyBorderStyle.BorderShape.BottomLeft = Draterio.Windows.Forms.v1.Common.BorderShapes.Square;
 						current.MyBorderStyle.BorderShape.TopLeft = Draterio.Windows.Forms.v1.Common.BorderShapes.Square;
 						current.MyBorderStyle.BorderShape.TopRight = this.PEditBoxStyle.BorderStyle.BorderShape.TopRight;
 						current.MyBorderStyle.EdgeRadius = this.PEditBoxStyle.BorderStyle.EdgeRadius;
-						flag8 = false;
+						firstRightButton = false;
 					}
 					else
 					{
@@ -1173,14 +1099,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		protected override void OnPaint(PaintEventArgs e)
 		{
 			base.OnPaint(e);
-			bool flag = this.MyTextBox.Width > 0 && this.MyTextBox.Height > 0;
-			if (flag)
+			if (this.MyTextBox.Width > 0 && this.MyTextBox.Height > 0)
 			{
-				bool flag2 = this.PValidationStyle.ValidationType == ValidationTypes.None;
-				if (flag2)
+				if (this.PValidationStyle.ValidationType == ValidationTypes.None)
 				{
-					bool flag3 = this.DrawEditBox != null;
-					if (flag3)
+					if (this.DrawEditBox != null)
 					{
 						Color backColor = this.PEditBoxStyle.BackColor;
 						Color foreColor = this.PEditBoxStyle.ForeColor;
@@ -1188,8 +1111,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						bool myEditBoxFlashState = this.MyEditBoxFlashState;
 						if (myEditBoxFlashState)
 						{
-							bool flag4 = this.PVisualStyle == ControlVisualStyles.Office2K3;
-							if (flag4)
+							if (this.PVisualStyle == ControlVisualStyles.Office2K3)
 							{
 								backColor = Color.FromArgb(253, 240, 191);
 							}
@@ -1210,13 +1132,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 									{
 										if (controlStates == ControlStates.Focus)
 										{
-											bool flag5 = this.PEditBoxStyle.StateStyles.HoverStyle.BackColor != Color.Empty;
-											if (flag5)
+											if (this.PEditBoxStyle.StateStyles.HoverStyle.BackColor != Color.Empty)
 											{
 												backColor = this.PEditBoxStyle.StateStyles.HoverStyle.BackColor;
 											}
-											bool flag6 = this.PEditBoxStyle.StateStyles.HoverStyle.ForeColor != Color.Empty;
-											if (flag6)
+											if (this.PEditBoxStyle.StateStyles.HoverStyle.ForeColor != Color.Empty)
 											{
 												foreColor = this.PEditBoxStyle.StateStyles.HoverStyle.ForeColor;
 											}
@@ -1232,13 +1152,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 								}
 								else
 								{
-									bool flag7 = this.PEditBoxStyle.StateStyles.DisabledStyle.BackColor != Color.Empty;
-									if (flag7)
+									if (this.PEditBoxStyle.StateStyles.DisabledStyle.BackColor != Color.Empty)
 									{
 										backColor = this.PEditBoxStyle.StateStyles.DisabledStyle.BackColor;
 									}
-									bool flag8 = this.PEditBoxStyle.StateStyles.DisabledStyle.ForeColor != Color.Empty;
-									if (flag8)
+									if (this.PEditBoxStyle.StateStyles.DisabledStyle.ForeColor != Color.Empty)
 									{
 										foreColor = this.PEditBoxStyle.StateStyles.DisabledStyle.ForeColor;
 									}
@@ -1254,13 +1172,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				}
 				else
 				{
-					bool flag9 = this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked;
-					if (flag9)
+					if (this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked)
 					{
 						// The off-screen bitmap is recreated only when the text box size changes,
 						// and the old one is disposed first.
-						bool flag10 = this.MyMaskedBitmap.Size.Width != this.MyTextBox.Width || this.MyMaskedBitmap.Size.Height != this.MyTextBox.Height;
-						if (flag10)
+						if (this.MyMaskedBitmap.Size.Width != this.MyTextBox.Width || this.MyMaskedBitmap.Size.Height != this.MyTextBox.Height)
 						{
 							this.MyMaskedBitmap.Dispose();
 							this.MyMaskedBitmap = new Bitmap(this.MyTextBox.Width, this.MyTextBox.Height);
@@ -1270,8 +1186,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						bool myEditBoxFlashState2 = this.MyEditBoxFlashState;
 						if (myEditBoxFlashState2)
 						{
-							bool flag11 = this.PVisualStyle == ControlVisualStyles.Office2K3;
-							if (flag11)
+							if (this.PVisualStyle == ControlVisualStyles.Office2K3)
 							{
 								solidBrush.Color = Color.FromArgb(253, 240, 191);
 							}
@@ -1292,8 +1207,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 									{
 										if (controlStates2 == ControlStates.Focus)
 										{
-											bool flag12 = this.PEditBoxStyle.StateStyles.HoverStyle.BackColor != Color.Empty;
-											if (flag12)
+											if (this.PEditBoxStyle.StateStyles.HoverStyle.BackColor != Color.Empty)
 											{
 												solidBrush.Color = this.PEditBoxStyle.StateStyles.HoverStyle.BackColor;
 											}
@@ -1301,8 +1215,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 									}
 									else
 									{
-										bool flag13 = this.PEditBoxStyle.StateStyles.FocusStyle.BackColor != Color.Empty;
-										if (flag13)
+										if (this.PEditBoxStyle.StateStyles.FocusStyle.BackColor != Color.Empty)
 										{
 											solidBrush.Color = this.PEditBoxStyle.StateStyles.FocusStyle.BackColor;
 										}
@@ -1310,8 +1223,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 								}
 								else
 								{
-									bool flag14 = this.PEditBoxStyle.StateStyles.DisabledStyle.BackColor != Color.Empty;
-									if (flag14)
+									if (this.PEditBoxStyle.StateStyles.DisabledStyle.BackColor != Color.Empty)
 									{
 										solidBrush.Color = this.PEditBoxStyle.StateStyles.DisabledStyle.BackColor;
 									}
@@ -1338,11 +1250,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		protected override void Dispose(bool disposing)
 		{
-			bool flag = disposing;
-			if (flag)
+			if (disposing)
 			{
-				bool flag2 = this.MyMaskedBitmap != null;
-				if (flag2)
+				if (this.MyMaskedBitmap != null)
 				{
 					this.MyMaskedBitmap.Dispose();
 				}
@@ -1359,8 +1269,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		{
 			// The parked value is not applied for Mask validation, matching the Value setter,
 			// which ignores values in that mode.
-			bool flag = this.PValidationStyle.ValidationType != ValidationTypes.Mask;
-			if (flag)
+			if (this.PValidationStyle.ValidationType != ValidationTypes.Mask)
 			{
 				bool valueSetDuringInitilization = this.ValueSetDuringInitilization;
 				if (valueSetDuringInitilization)
@@ -1382,8 +1291,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					EditorButtonVisualStyles visualStyle = current.VisualStyle;
 					if (visualStyle == EditorButtonVisualStyles.Button)
 					{
-						bool flag = current.MyButtonRectangle.Contains(MyPosition);
-						if (flag)
+						if (current.MyButtonRectangle.Contains(MyPosition))
 						{
 							return current.Cursor;
 						}
@@ -1392,8 +1300,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					{
 						if (visualStyle == EditorButtonVisualStyles.Symbol || visualStyle == EditorButtonVisualStyles.Graphics || visualStyle == EditorButtonVisualStyles.Shape)
 						{
-							bool flag2 = current.MyGraphicsPath.IsVisible(MyPosition);
-							if (flag2)
+							if (current.MyGraphicsPath.IsVisible(MyPosition))
 							{
 								return current.Cursor;
 							}
@@ -1410,8 +1317,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			// DroppingDown is raised before the controls are checked, so a handler can assign
 			// DropDownControl or the context menu at that point.
 			this.OnDroppingDown(new ELEntryBoxDropDownEventArgs(this.MyDropDownButton));
-			bool flag = this.MyDropDownButton.DropDownControl != null;
-			if (flag)
+			if (this.MyDropDownButton.DropDownControl != null)
 			{
 				this.Cursor = base.GetCurrentCursor(Point.Empty);
 				Rectangle myEditBoxRectangle = this.MyEditBoxRectangle;
@@ -1419,11 +1325,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				// box, in screen coordinates. It is then shifted left according to alignment and
 				// which side the button is on.
 				Point point = base.PointToScreen(new Point(this.MyDropDownButton.MyButtonRectangle.Right, myEditBoxRectangle.Bottom));
-				bool flag2 = this.MyDropDownButton.DropDownAlignment == LeftRightAlignment.Right;
-				if (flag2)
+				if (this.MyDropDownButton.DropDownAlignment == LeftRightAlignment.Right)
 				{
-					bool flag3 = base.RtlTranslateLeftRight(this.MyDropDownButton.ButtonPosition) == LeftRightAlignment.Right;
-					if (flag3)
+					if (base.RtlTranslateLeftRight(this.MyDropDownButton.ButtonPosition) == LeftRightAlignment.Right)
 					{
 						point = new Point(point.X - this.MyDropDownButton.DropDownControl.Width, point.Y);
 					}
@@ -1434,8 +1338,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				}
 				else
 				{
-					bool flag4 = base.RtlTranslateLeftRight(this.MyDropDownButton.ButtonPosition) == LeftRightAlignment.Right;
-					if (flag4)
+					if (base.RtlTranslateLeftRight(this.MyDropDownButton.ButtonPosition) == LeftRightAlignment.Right)
 					{
 						point = new Point(point.X - (this.MyDropDownButton.MyButtonRectangle.Right - this.MyEditBoxRectangle.Left), point.Y);
 					}
@@ -1444,8 +1347,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						point = new Point(point.X - (this.MyDropDownButton.MyButtonRectangle.Right - this.MyEditBoxRectangle.Right) - this.MyDropDownButton.DropDownControl.Width, point.Y);
 					}
 				}
-				bool flag5 = this.MyDropDownButton.DropDownControl is ELCalendar;
-				if (flag5)
+				if (this.MyDropDownButton.DropDownControl is ELCalendar)
 				{
 					(this.MyDropDownButton.DropDownControl as ELCalendar).MyCalendarControl.MyMainForm = base.FindTopMostControl();
 					(this.MyDropDownButton.DropDownControl as ELCalendar).SelectionChanged += new EventHandler(this.DropDownCalendar_SelectionChanged);
@@ -1460,8 +1362,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				}
 				else
 				{
-					bool flag6 = this.MyDropDownButton.DropDownControl is ELCalculator;
-					if (flag6)
+					if (this.MyDropDownButton.DropDownControl is ELCalculator)
 					{
 						(this.MyDropDownButton.DropDownControl as ELCalculator).OkButtonClick += new EventHandler(this.DropDownCalculator_OkButtonClick);
 						(this.MyDropDownButton.DropDownControl as ELCalculator).CancelButtonClick += new EventHandler(this.DropDownCalculator_CancelButtonClick);
@@ -1490,15 +1391,13 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					break;
 				}
 				// The region path is read only from controls that implement IRegionPath.
-				bool flag7 = this.MyDropDownButton.DropDownControl.GetType().GetInterface("IRegionPath") != null;
-				if (flag7)
+				if (this.MyDropDownButton.DropDownControl.GetType().GetInterface("IRegionPath") != null)
 				{
 					this.MyDropDownContainer.RegionPath = (this.MyDropDownButton.DropDownControl as IRegionPath).RegionPath;
 				}
 				this.MyDropDownContainer.DropDownClosed += new EventHandler(this.MyDropDownContainer_DropDownClosed);
 				this.MyDropDownContainer.ShowDropDown(this.MyDropDownButton.DropDownControl, point, 255);
-				bool flag8 = this.MyDropDownButton.DropDownControl is ELCalendar;
-				if (flag8)
+				if (this.MyDropDownButton.DropDownControl is ELCalendar)
 				{
 					(this.MyDropDownButton.DropDownControl as ELCalendar).MyCalendarControl.MyDropDownParent = this.MyDropDownContainer.RealDropDown;
 				}
@@ -1506,17 +1405,14 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			}
 			else
 			{
-				bool flag9 = this.MyDropDownButton.DropDownContextMenuStrip != null;
-				if (flag9)
+				if (this.MyDropDownButton.DropDownContextMenuStrip != null)
 				{
 					this.Cursor = base.GetCurrentCursor(Point.Empty);
 					Rectangle myEditBoxRectangle = this.MyEditBoxRectangle;
 					Point point2 = base.PointToScreen(new Point(this.MyDropDownButton.MyButtonRectangle.Right, myEditBoxRectangle.Bottom));
-					bool flag10 = this.MyDropDownButton.DropDownAlignment == LeftRightAlignment.Right;
-					if (flag10)
+					if (this.MyDropDownButton.DropDownAlignment == LeftRightAlignment.Right)
 					{
-						bool flag11 = base.RtlTranslateLeftRight(this.MyDropDownButton.ButtonPosition) == LeftRightAlignment.Right;
-						if (flag11)
+						if (base.RtlTranslateLeftRight(this.MyDropDownButton.ButtonPosition) == LeftRightAlignment.Right)
 						{
 							point2 = new Point(point2.X - this.MyDropDownButton.DropDownContextMenuStrip.Width, point2.Y);
 						}
@@ -1527,8 +1423,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					}
 					else
 					{
-						bool flag12 = base.RtlTranslateLeftRight(this.MyDropDownButton.ButtonPosition) == LeftRightAlignment.Right;
-						if (flag12)
+						if (base.RtlTranslateLeftRight(this.MyDropDownButton.ButtonPosition) == LeftRightAlignment.Right)
 						{
 							point2 = new Point(point2.X - this.MyDropDownButton.MyButtonRectangle.Width, point2.Y);
 						}
@@ -1552,8 +1447,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		protected void OnDroppingDown(ELEntryBoxDropDownEventArgs e)
 		{
-			bool flag = this.DroppingDown != null;
-			if (flag)
+			if (this.DroppingDown != null)
 			{
 				this.DroppingDown(this, e);
 			}
@@ -1561,8 +1455,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		protected void OnDropDownClosed(ELEntryBoxDropDownEventArgs e)
 		{
-			bool flag = this.DropDownClosed != null;
-			if (flag)
+			if (this.DropDownClosed != null)
 			{
 				this.DropDownClosed(this, e);
 			}
@@ -1570,12 +1463,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		private void MyDropDownContextMenuStrip_Closed(object sender, ToolStripDropDownClosedEventArgs e)
 		{
-			bool flag = this.MyDropDownButton != null;
-			if (flag)
+			if (this.MyDropDownButton != null)
 			{
 				Point point = base.PointToClient(Control.MousePosition);
-				bool flag2 = this.MyDropDownButton.MyButtonRectangle.Contains(point);
-				if (flag2)
+				if (this.MyDropDownButton.MyButtonRectangle.Contains(point))
 				{
 					this.MyDropDownButton.MyControlState = Draterio.Windows.Forms.v1.Common.ControlStates.Focus;
 				}
@@ -1584,8 +1475,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					this.MyDropDownButton.MyControlState = Draterio.Windows.Forms.v1.Common.ControlStates.None;
 				}
 			}
-			bool flag3 = !this.Focused && !this.MyTextBox.Focused;
-			if (flag3)
+			if (!this.Focused && !this.MyTextBox.Focused)
 			{
 				this.MySelected = false;
 				this.OnMouseLeave(e);
@@ -1599,11 +1489,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		private void MyDropDownContainer_DropDownClosed(object sender, EventArgs e)
 		{
-			bool flag = this.MyDropDownButton != null;
-			if (flag)
+			if (this.MyDropDownButton != null)
 			{
-				bool flag2 = this.MyDropDownButton.DropDownControl is ELCalendar;
-				if (flag2)
+				if (this.MyDropDownButton.DropDownControl is ELCalendar)
 				{
 					(this.MyDropDownButton.DropDownControl as ELCalendar).MyCalendarControl.MyMainForm = null;
 					(this.MyDropDownButton.DropDownControl as ELCalendar).MyCalendarControl.MyDropDownParent = null;
@@ -1611,16 +1499,14 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				}
 				else
 				{
-					bool flag3 = this.MyDropDownButton.DropDownControl is ELCalculator;
-					if (flag3)
+					if (this.MyDropDownButton.DropDownControl is ELCalculator)
 					{
 						(this.MyDropDownButton.DropDownControl as ELCalculator).OkButtonClick -= new EventHandler(this.DropDownCalculator_OkButtonClick);
 						(this.MyDropDownButton.DropDownControl as ELCalculator).CancelButtonClick -= new EventHandler(this.DropDownCalculator_CancelButtonClick);
 					}
 				}
 				Point point = base.PointToClient(Control.MousePosition);
-				bool flag4 = this.MyDropDownButton.MyButtonRectangle.Contains(point);
-				if (flag4)
+				if (this.MyDropDownButton.MyButtonRectangle.Contains(point))
 				{
 					this.MyDropDownButton.MyControlState = Draterio.Windows.Forms.v1.Common.ControlStates.Focus;
 				}
@@ -1631,8 +1517,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			}
 			// This clears the selection when focus lies outside the control itself. That includes
 			// the case where the inner text box holds focus.
-			bool flag5 = !this.Focused || this.MyTextBox.Focused;
-			if (flag5)
+			if (!this.Focused || this.MyTextBox.Focused)
 			{
 				this.MySelected = false;
 				this.OnMouseLeave(e);
@@ -1653,8 +1538,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		{
 			try
 			{
-				bool flag = this.PValidationStyle.ValidationType == ValidationTypes.DateTime || this.PValidationStyle.ValidationType == ValidationTypes.String;
-				if (flag)
+				if (this.PValidationStyle.ValidationType == ValidationTypes.DateTime || this.PValidationStyle.ValidationType == ValidationTypes.String)
 				{
 					// A calendar pick is applied only in DateTime or String mode. Conversion
 					// errors are ignored, and the drop-down closes in either case.
@@ -1664,8 +1548,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			catch
 			{
 			}
-			bool flag2 = this.MyDropDownContainer != null;
-			if (flag2)
+			if (this.MyDropDownContainer != null)
 			{
 				this.MyDropDownContainer.CloseDropDown();
 			}
@@ -1676,8 +1559,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		{
 			try
 			{
-				bool flag = this.PValidationStyle.ValidationType == ValidationTypes.Numeric || this.PValidationStyle.ValidationType == ValidationTypes.String;
-				if (flag)
+				if (this.PValidationStyle.ValidationType == ValidationTypes.Numeric || this.PValidationStyle.ValidationType == ValidationTypes.String)
 				{
 					this.Value = (this.MyDropDownButton.DropDownControl as ELCalculator).Value;
 				}
@@ -1685,8 +1567,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			catch
 			{
 			}
-			bool flag2 = this.MyDropDownContainer != null;
-			if (flag2)
+			if (this.MyDropDownContainer != null)
 			{
 				this.MyDropDownContainer.CloseDropDown();
 			}
@@ -1695,8 +1576,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		private void DropDownCalculator_CancelButtonClick(object sender, EventArgs e)
 		{
-			bool flag = this.MyDropDownContainer != null;
-			if (flag)
+			if (this.MyDropDownContainer != null)
 			{
 				this.MyDropDownContainer.CloseDropDown();
 			}
@@ -1705,14 +1585,12 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		private void OnMaskedLostFocus(EventArgs e)
 		{
-			bool flag = this.MyControlState != Draterio.Windows.Forms.v1.Common.ControlStates.Focus;
-			if (flag)
+			if (this.MyControlState != Draterio.Windows.Forms.v1.Common.ControlStates.Focus)
 			{
 				this.MyControlState = Draterio.Windows.Forms.v1.Common.ControlStates.None;
 				this.MySelected = false;
 			}
-			bool flag2 = this._CurrentSection != null;
-			if (flag2)
+			if (this._CurrentSection != null)
 			{
 				// Leaving the control commits a half-typed section.
 				this._CurrentSection.CommitChanges();
@@ -1722,14 +1600,12 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		private void OnMaskedGotFocus(EventArgs e)
 		{
-			bool flag = this.MyControlState != Draterio.Windows.Forms.v1.Common.ControlStates.Highlight;
-			if (flag)
+			if (this.MyControlState != Draterio.Windows.Forms.v1.Common.ControlStates.Highlight)
 			{
 				this.MyControlState = Draterio.Windows.Forms.v1.Common.ControlStates.Highlight;
 				this.MySelected = true;
 			}
-			bool flag2 = this._SelectionPosition < 0;
-			if (flag2)
+			if (this._SelectionPosition < 0)
 			{
 				// On first focus the selection moves from -1 to 0. The setter then skips forward
 				// past any leading separator.
@@ -1741,22 +1617,20 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		private void OnMaskedPaint(PaintEventArgs e)
 		{
 			Rectangle b = Rectangle.Empty;
-			int num = 0;
-			bool flag = base.RightToLeft == RightToLeft.Yes;
-			if (flag)
+			int x = 0;
+			if (base.RightToLeft == RightToLeft.Yes)
 			{
-				num = e.ClipRectangle.Width;
+				x = e.ClipRectangle.Width;
 			}
 			StringFormat stringFormat = new StringFormat();
-			int num2;
-			for (num2 = 0; num2 < this.PSections.Count; num2++)
+			int sectionIndex;
+			for (sectionIndex = 0; sectionIndex < this.PSections.Count; sectionIndex++)
 			{
-				BaseDateTimeSection baseDateTimeSection = this.PSections[num2];
+				BaseDateTimeSection baseDateTimeSection = this.PSections[sectionIndex];
 				SizeF empty = SizeF.Empty;
 				// A four-digit year is measured with a fixed four-digit width so the layout does
 				// not shift as the year text changes.
-				bool flag2 = baseDateTimeSection is YearSection && baseDateTimeSection.SectionFormat == "yyyy";
-				if (flag2)
+				if (baseDateTimeSection is YearSection && baseDateTimeSection.SectionFormat == "yyyy")
 				{
 					empty = e.Graphics.MeasureString("1234", this.Font);
 				}
@@ -1764,24 +1638,21 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				{
 					empty = e.Graphics.MeasureString(baseDateTimeSection.Text, this.Font);
 				}
-				bool flag3 = base.RightToLeft == RightToLeft.Yes;
-				if (flag3)
+				if (base.RightToLeft == RightToLeft.Yes)
 				{
-					b = Rectangle.FromLTRB(num - (int)Math.Ceiling((double)empty.Width), 0, num, (int)Math.Ceiling((double)empty.Height));
+					b = Rectangle.FromLTRB(x - (int)Math.Ceiling((double)empty.Width), 0, x, (int)Math.Ceiling((double)empty.Height));
 				}
 				else
 				{
-					b = Rectangle.FromLTRB(num, 0, num + (int)Math.Ceiling((double)empty.Width), (int)Math.Ceiling((double)empty.Height));
+					b = Rectangle.FromLTRB(x, 0, x + (int)Math.Ceiling((double)empty.Width), (int)Math.Ceiling((double)empty.Height));
 				}
 				baseDateTimeSection.Bounds = b;
-				bool flag4 = baseDateTimeSection.Selected && this.Focused;
-				if (flag4)
+				if (baseDateTimeSection.Selected && this.Focused)
 				{
 					e.Graphics.FillRectangle(SystemBrushes.Highlight, b);
 					// Field text is drawn only when Value is a DateTime, so a null or non-date
 					// value shows just the separators.
-					bool flag5 = this.Value is DateTime || baseDateTimeSection is Separator;
-					if (flag5)
+					if (this.Value is DateTime || baseDateTimeSection is Separator)
 					{
 						e.Graphics.DrawString(baseDateTimeSection.Text, this.Font, SystemBrushes.HighlightText, b, stringFormat);
 					}
@@ -1801,8 +1672,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 							{
 								if (controlStates == ControlStates.Disabled)
 								{
-									bool flag6 = this.PEditBoxStyle.StateStyles.DisabledStyle.ForeColor != Color.Empty;
-									if (flag6)
+									if (this.PEditBoxStyle.StateStyles.DisabledStyle.ForeColor != Color.Empty)
 									{
 										solidBrush.Color = this.PEditBoxStyle.StateStyles.DisabledStyle.ForeColor;
 									}
@@ -1810,8 +1680,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 							}
 							else
 							{
-								bool flag7 = this.PEditBoxStyle.StateStyles.FocusStyle.ForeColor != Color.Empty;
-								if (flag7)
+								if (this.PEditBoxStyle.StateStyles.FocusStyle.ForeColor != Color.Empty)
 								{
 									solidBrush.Color = this.PEditBoxStyle.StateStyles.FocusStyle.ForeColor;
 								}
@@ -1819,15 +1688,13 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						}
 						else
 						{
-							bool flag8 = this.PEditBoxStyle.StateStyles.HoverStyle.ForeColor != Color.Empty;
-							if (flag8)
+							if (this.PEditBoxStyle.StateStyles.HoverStyle.ForeColor != Color.Empty)
 							{
 								solidBrush.Color = this.PEditBoxStyle.StateStyles.HoverStyle.ForeColor;
 							}
 						}
 					}
-					bool flag9 = this.Value is DateTime || baseDateTimeSection is Separator;
-					if (flag9)
+					if (this.Value is DateTime || baseDateTimeSection is Separator)
 					{
 						e.Graphics.DrawString(baseDateTimeSection.Text, this.Font, solidBrush, b, stringFormat);
 					}
@@ -1835,14 +1702,13 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				}
 				// Sections are laid out one after another, leftwards from the clip width in
 				// right-to-left mode and rightwards from 0 otherwise.
-				bool flag10 = base.RightToLeft == RightToLeft.Yes;
-				if (flag10)
+				if (base.RightToLeft == RightToLeft.Yes)
 				{
-					num -= b.Width;
+					x -= b.Width;
 				}
 				else
 				{
-					num += b.Width;
+					x += b.Width;
 				}
 			}
 			stringFormat.Dispose();
@@ -1857,39 +1723,35 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			catch
 			{
 			}
-			int num = -1;
+			int hitIndex = -1;
 			for (int i = 0; i < this.PSections.Count; i++)
 			{
 				BaseDateTimeSection baseDateTimeSection = this.PSections[i];
-				bool flag = !(baseDateTimeSection is Separator);
-				if (flag)
+				if (!(baseDateTimeSection is Separator))
 				{
 					// Day sections with a format longer than two characters (day names) are never
 					// selectable, so a click on them does not move the selection.
-					bool flag2 = !(baseDateTimeSection is DaySection) || baseDateTimeSection.SectionFormat.Length <= 2;
-					if (flag2)
+					if (!(baseDateTimeSection is DaySection) || baseDateTimeSection.SectionFormat.Length <= 2)
 					{
 						baseDateTimeSection.Selected = baseDateTimeSection.Hittest(e.X, e.Y);
 						bool selected = baseDateTimeSection.Selected;
 						if (selected)
 						{
-							num = i;
+							hitIndex = i;
 						}
 					}
 				}
 			}
 			// The selection is repositioned only when the click hit a different section, which
 			// avoids needless redraws and commits.
-			bool flag3 = num != -1 && num != this._SelectionPosition;
-			if (flag3)
+			if (hitIndex != -1 && hitIndex != this._SelectionPosition)
 			{
-				this.SelectionPosition = num;
+				this.SelectionPosition = hitIndex;
 				base.DoRefresh(this.MyEditBoxRectangle);
 			}
 			// A click that hits no section restores the highlight on the previous selection,
 			// because the loop above cleared every Selected flag.
-			bool flag4 = num == -1 && this._SelectionPosition != -1;
-			if (flag4)
+			if (hitIndex == -1 && this._SelectionPosition != -1)
 			{
 				this.PSections[this._SelectionPosition].Selected = true;
 			}
@@ -1897,18 +1759,16 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		protected override bool ProcessCmdKey(ref Message msg, Keys keyData)
 		{
-			bool flag = this.PValidationStyle.ValidationType != ValidationTypes.DateTime || this.PValidationStyle.DateTimeValidationStyle.EntryType != DateTimeEntryTypes.Masked;
 			// Only masked DateTime entry with a selected section takes keys here; every other mode
 			// passes them to the base class unchanged.
 			bool result;
-			if (flag)
+			if (this.PValidationStyle.ValidationType != ValidationTypes.DateTime || this.PValidationStyle.DateTimeValidationStyle.EntryType != DateTimeEntryTypes.Masked)
 			{
 				result = base.ProcessCmdKey(ref msg, keyData);
 			}
 			else
 			{
-				bool flag2 = this._SelectionPosition < 0;
-				if (flag2)
+				if (this._SelectionPosition < 0)
 				{
 					result = base.ProcessCmdKey(ref msg, keyData);
 				}
@@ -1917,8 +1777,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					switch (keyData)
 					{
 					case Keys.Left:
-						bool flag3 = base.RightToLeft == RightToLeft.Yes;
-						if (flag3)
+						if (base.RightToLeft == RightToLeft.Yes)
 						{
 							this.SelectionPosition++;
 						}
@@ -1929,16 +1788,14 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						result = true;
 						break;
 					case Keys.Up:
-						bool flag4 = this.ProcessStep(true);
-						if (flag4)
+						if (this.ProcessStep(true))
 						{
 							this.DoRefresh();
 						}
 						result = true;
 						break;
 					case Keys.Right:
-						bool flag5 = base.RightToLeft == RightToLeft.Yes;
-						if (flag5)
+						if (base.RightToLeft == RightToLeft.Yes)
 						{
 							this.SelectionPosition--;
 						}
@@ -1949,8 +1806,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						result = true;
 						break;
 					case Keys.Down:
-						bool flag6 = this.ProcessStep(false);
-						if (flag6)
+						if (this.ProcessStep(false))
 						{
 							this.DoRefresh();
 						}
@@ -1962,23 +1818,20 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						result = false;
 						break;
 					default:
-						bool flag7 = !this.PValidationStyle.ReadOnly;
-						if (flag7)
+						if (!this.PValidationStyle.ReadOnly)
 						{
 							// Numeric keypad digits are folded onto the digit characters before
 							// insertion: NumPad5 is 0x65 ('e'), and 0x65 - 48 = 0x35, which is
 							// '5'. The range test admits 0x60 to 0x69, NumPad0 to NumPad9.
 							char c = (char)keyData;
-							bool flag8 = c > '_' && c < 'j';
-							if (flag8)
+							if (c > '_' && c < 'j')
 							{
 								c = Convert.ToChar(c - 48);
 							}
 							// This assumes a current section exists, which holds once
 							// _SelectionPosition is 0 or more because the SelectionPosition setter
 							// assigns _CurrentSection.
-							bool flag9 = this._CurrentSection.InsertChar(c);
-							if (flag9)
+							if (this._CurrentSection.InsertChar(c))
 							{
 								this.DoRefresh();
 								result = true;
@@ -1997,8 +1850,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		private void ValidationStylePropertyChanged(object sender, EventArgs e)
 		{
-			bool flag = this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked;
-			if (flag)
+			if (this.PValidationStyle.ValidationType == ValidationTypes.DateTime && this.PValidationStyle.DateTimeValidationStyle.EntryType == DateTimeEntryTypes.Masked)
 			{
 				bool visible = this.MyTextBox.Visible;
 				if (visible)
@@ -2010,16 +1862,14 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			}
 			else
 			{
-				bool flag2 = this.PValidationStyle.ValidationType == ValidationTypes.None;
-				if (flag2)
+				if (this.PValidationStyle.ValidationType == ValidationTypes.None)
 				{
 					this.MyTextBox.Visible = false;
 					this.ChangeTabStop(true);
 				}
 				else
 				{
-					bool flag3 = !this.MyTextBox.Visible;
-					if (flag3)
+					if (!this.MyTextBox.Visible)
 					{
 						this.MyTextBox.Visible = true;
 						this.ChangeTabStop(false);
@@ -2033,20 +1883,18 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		private int SelectableSectionCount()
 		{
-			int num = 0;
+			int count = 0;
 			foreach (BaseDateTimeSection baseDateTimeSection in this.PSections)
 			{
-				bool flag = !(baseDateTimeSection is Separator);
-				if (flag)
+				if (!(baseDateTimeSection is Separator))
 				{
-					bool flag2 = !(baseDateTimeSection is DaySection) || baseDateTimeSection.SectionFormat.Length <= 2;
-					if (flag2)
+					if (!(baseDateTimeSection is DaySection) || baseDateTimeSection.SectionFormat.Length <= 2)
 					{
-						num++;
+						count++;
 					}
 				}
 			}
-			return num;
+			return count;
 		}
 
 		internal BaseDateTimeSection CurrentSection
@@ -2068,54 +1916,46 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			// the same direction.
 			set
 			{
-				bool flag = this._SelectionPosition != value;
-				if (flag)
+				if (this._SelectionPosition != value)
 				{
 					// A pending edit in the section being left is committed before the index
 					// moves, so typed digits are not lost.
-					bool flag2 = this._CurrentSection != null && this._CurrentSection.InEdit;
-					if (flag2)
+					if (this._CurrentSection != null && this._CurrentSection.InEdit)
 					{
 						this._CurrentSection.CommitChanges();
 						this._CurrentSection.InEdit = false;
 					}
 					// The step (for example +1 or -1) is taken before the index is wrapped, so the
 					// recursive skip keeps going the way the user moved.
-					int num = value - this._SelectionPosition;
+					int step = value - this._SelectionPosition;
 					this._SelectionPosition = value;
-					bool flag3 = this._SelectionPosition >= this.PSections.Count;
-					if (flag3)
+					if (this._SelectionPosition >= this.PSections.Count)
 					{
 						this._SelectionPosition = 0;
 					}
-					bool flag4 = this._SelectionPosition < 0;
-					if (flag4)
+					if (this._SelectionPosition < 0)
 					{
 						this._SelectionPosition = this.PSections.Count - 1;
 					}
 					this._CurrentSection = this.PSections[this._SelectionPosition];
-					bool flag5 = this._CurrentSection is Separator;
-					if (flag5)
+					if (this._CurrentSection is Separator)
 					{
 						// With a single section there is nothing to skip to, so the separator
 						// stays selected and the recursion stops.
-						bool flag6 = this.PSections.Count > 1;
-						if (flag6)
+						if (this.PSections.Count > 1)
 						{
-							this.SelectionPosition += num;
+							this.SelectionPosition += step;
 						}
 					}
 					else
 					{
-						bool flag7 = this._CurrentSection is DaySection && this._CurrentSection.SectionFormat.Length > 2;
-						if (flag7)
+						if (this._CurrentSection is DaySection && this._CurrentSection.SectionFormat.Length > 2)
 						{
 							// This stops the recursion when no section can be selected. If one
 							// can, the repeated steps will reach it.
-							bool flag8 = this.SelectableSectionCount() > 0;
-							if (flag8)
+							if (this.SelectableSectionCount() > 0)
 							{
-								this.SelectionPosition += num;
+								this.SelectionPosition += step;
 							}
 						}
 						else
@@ -2158,8 +1998,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				break;
 			}
 			// If no format type matched, the previous mask and sections are kept.
-			bool flag = this.PDateMask != null && this.PDateMask.Length > 0;
-			if (flag)
+			if (this.PDateMask != null && this.PDateMask.Length > 0)
 			{
 				this.PSections.Clear();
 				ArrayList arrayList = this.SplitMask();
@@ -2167,64 +2006,56 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				{
 					// These prefix checks are case-sensitive: "M" is month and "m" is minute, "H"
 					// and "h" are both hour.
-					bool flag2 = text.StartsWith("M");
-					if (flag2)
+					if (text.StartsWith("M"))
 					{
 						BaseDateTimeSection baseDateTimeSection = this.PSections.Add(typeof(MonthSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
 						baseDateTimeSection.SectionFormat = text;
 					}
 					else
 					{
-						bool flag3 = text.StartsWith("d");
-						if (flag3)
+						if (text.StartsWith("d"))
 						{
 							BaseDateTimeSection baseDateTimeSection2 = this.PSections.Add(typeof(DaySection), new SectionValueChangedHandler(this.section_SectionValueChanged));
 							baseDateTimeSection2.SectionFormat = text;
 						}
 						else
 						{
-							bool flag4 = text.StartsWith("y");
-							if (flag4)
+							if (text.StartsWith("y"))
 							{
 								BaseDateTimeSection baseDateTimeSection3 = this.PSections.Add(typeof(YearSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
 								baseDateTimeSection3.SectionFormat = text;
 							}
 							else
 							{
-								bool flag5 = text.StartsWith("H");
-								if (flag5)
+								if (text.StartsWith("H"))
 								{
 									BaseDateTimeSection baseDateTimeSection4 = this.PSections.Add(typeof(HourSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
 									baseDateTimeSection4.SectionFormat = text;
 								}
 								else
 								{
-									bool flag6 = text.StartsWith("h");
-									if (flag6)
+									if (text.StartsWith("h"))
 									{
 										BaseDateTimeSection baseDateTimeSection5 = this.PSections.Add(typeof(HourSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
 										baseDateTimeSection5.SectionFormat = text;
 									}
 									else
 									{
-										bool flag7 = text.StartsWith("m");
-										if (flag7)
+										if (text.StartsWith("m"))
 										{
 											BaseDateTimeSection baseDateTimeSection6 = this.PSections.Add(typeof(MinuteSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
 											baseDateTimeSection6.SectionFormat = text;
 										}
 										else
 										{
-											bool flag8 = text.StartsWith("s");
-											if (flag8)
+											if (text.StartsWith("s"))
 											{
 												BaseDateTimeSection baseDateTimeSection7 = this.PSections.Add(typeof(SecondSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
 												baseDateTimeSection7.SectionFormat = text;
 											}
 											else
 											{
-												bool flag9 = text.StartsWith("t");
-												if (flag9)
+												if (text.StartsWith("t"))
 												{
 													BaseDateTimeSection baseDateTimeSection8 = this.PSections.Add(typeof(AMPMSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
 													baseDateTimeSection8.SectionFormat = text;
@@ -2232,16 +2063,14 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 												else
 												{
 													BaseDateTimeSection baseDateTimeSection9 = this.PSections.Add(typeof(Separator), new SectionValueChangedHandler(this.section_SectionValueChanged));
-													string text2 = text;
-													string text3 = text2;
 													// Only ":" and "." are mapped to the culture's time
 													// and date separators. Other separator tokens are
 													// added without their Text being set here.
-													if (text3 != null)
+													if (text != null)
 													{
-														if (!(text3 == ":"))
+														if (!(text == ":"))
 														{
-															if (text3 == ".")
+															if (text == ".")
 															{
 																baseDateTimeSection9.Text = this.PValidationStyle.DateTimeValidationStyle.MyDateTimeFormat.DateSeparator;
 															}
@@ -2292,11 +2121,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			{
 				// Each section type steps by its own increment from the DateTime style. AM/PM and
 				// any other section types do not step.
-				bool flag = this._CurrentSection is YearSection;
-				if (flag)
+				if (this._CurrentSection is YearSection)
 				{
-					bool flag2 = increment;
-					if (flag2)
+					if (increment)
 					{
 						result = this._CurrentSection.Increment(this.PValidationStyle.DateTimeValidationStyle.YearIncrement);
 					}
@@ -2307,11 +2134,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				}
 				else
 				{
-					bool flag3 = this._CurrentSection is MonthSection;
-					if (flag3)
+					if (this._CurrentSection is MonthSection)
 					{
-						bool flag4 = increment;
-						if (flag4)
+						if (increment)
 						{
 							result = this._CurrentSection.Increment(this.PValidationStyle.DateTimeValidationStyle.MonthIncrement);
 						}
@@ -2322,11 +2147,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					}
 					else
 					{
-						bool flag5 = this._CurrentSection is DaySection;
-						if (flag5)
+						if (this._CurrentSection is DaySection)
 						{
-							bool flag6 = increment;
-							if (flag6)
+							if (increment)
 							{
 								result = this._CurrentSection.Increment(this.PValidationStyle.DateTimeValidationStyle.DayIncrement);
 							}
@@ -2337,11 +2160,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						}
 						else
 						{
-							bool flag7 = this._CurrentSection is HourSection;
-							if (flag7)
+							if (this._CurrentSection is HourSection)
 							{
-								bool flag8 = increment;
-								if (flag8)
+								if (increment)
 								{
 									result = this._CurrentSection.Increment(this.PValidationStyle.DateTimeValidationStyle.HourIncrement);
 								}
@@ -2352,11 +2173,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 							}
 							else
 							{
-								bool flag9 = this._CurrentSection is MinuteSection;
-								if (flag9)
+								if (this._CurrentSection is MinuteSection)
 								{
-									bool flag10 = increment;
-									if (flag10)
+									if (increment)
 									{
 										result = this._CurrentSection.Increment(this.PValidationStyle.DateTimeValidationStyle.MinuteIncrement);
 									}
@@ -2367,11 +2186,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 								}
 								else
 								{
-									bool flag11 = this._CurrentSection is SecondSection;
-									if (flag11)
+									if (this._CurrentSection is SecondSection)
 									{
-										bool flag12 = increment;
-										if (flag12)
+										if (increment)
 										{
 											result = this._CurrentSection.Increment(this.PValidationStyle.DateTimeValidationStyle.SecondIncrement);
 										}
@@ -2399,42 +2216,36 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		private void CheckValueChanged(object NewValue)
 		{
-			bool flag = false;
+			bool changed = false;
 			// Null and DBNull are compared by identity, because Equals cannot be called on a null
 			// last value.
-			bool flag2 = this.MyLastValue == null;
-			if (flag2)
+			if (this.MyLastValue == null)
 			{
-				bool flag3 = NewValue != null;
-				if (flag3)
+				if (NewValue != null)
 				{
-					flag = true;
+					changed = true;
 				}
 			}
 			else
 			{
-				bool flag4 = this.MyLastValue == DBNull.Value;
-				if (flag4)
+				if (this.MyLastValue == DBNull.Value)
 				{
-					bool flag5 = NewValue != DBNull.Value;
-					if (flag5)
+					if (NewValue != DBNull.Value)
 					{
-						flag = true;
+						changed = true;
 					}
 				}
 				else
 				{
 					// Values are compared with Equals, so a boxed double 5.0 and an int 5 count as
 					// a change.
-					bool flag6 = !this.MyLastValue.Equals(NewValue);
-					if (flag6)
+					if (!this.MyLastValue.Equals(NewValue))
 					{
-						flag = true;
+						changed = true;
 					}
 				}
 			}
-			bool flag7 = flag;
-			if (flag7)
+			if (changed)
 			{
 				// The value is recorded before the event is raised, so a handler that sets Value
 				// again sees an up-to-date baseline.
@@ -2445,13 +2256,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		protected void OnValueChanged()
 		{
-			bool flag = this.PValidationStyle.ValidationType == ValidationTypes.None;
-			if (flag)
+			if (this.PValidationStyle.ValidationType == ValidationTypes.None)
 			{
 				this.DoRefresh();
 			}
-			bool flag2 = this.ValueChanged != null;
-			if (flag2)
+			if (this.ValueChanged != null)
 			{
 				this.ValueChanged(this, EventArgs.Empty);
 			}
@@ -2462,8 +2271,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			bool result;
 			// Only Mask validation can be incomplete. Every other mode always reports a valid
 			// entry.
-			bool flag = this.PValidationStyle.ValidationType != ValidationTypes.Mask;
-			if (flag)
+			if (this.PValidationStyle.ValidationType != ValidationTypes.Mask)
 			{
 				result = true;
 			}
@@ -2490,8 +2298,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		{
 			// Only DropDown-type buttons open anything. Other button types are ignored without any
 			// effect.
-			bool flag = MyELEntryBoxButton.ButtonType == EntryBoxButtonTypes.DropDown;
-			if (flag)
+			if (MyELEntryBoxButton.ButtonType == EntryBoxButtonTypes.DropDown)
 			{
 				bool myDropDownActive = this.MyDropDownActive;
 				if (myDropDownActive)
