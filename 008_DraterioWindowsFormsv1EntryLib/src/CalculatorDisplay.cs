@@ -32,7 +32,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
             //Hook events
             CalculatorListControl1.TopIndexChangedEvent += new CalculatorListControl.TopIndexChanged(listControl1_TopIndexChangedEvent);
-            CalculatorListControl1.CantItemChangeEvent += new CalculatorListControl.CantItemChangeEventHandler(CalculatorListControl1_CantItemChangeEvent);
+            CalculatorListControl1.VisibleRowCountChangedEvent += new CalculatorListControl.VisibleRowCountChangedEventHandler(CalculatorListControl1_VisibleRowCountChangedEvent);
         }
 
         #endregion Members & Constructor
@@ -216,28 +216,28 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
         /// <summary>
         /// Moves the top row up by times rows; a negative count moves it down. The result is
-        /// clamped to 0..ItemCount-CantItems. For example, 20 items, 5 visible, top 3 and times -20
+        /// clamped to 0..ItemCount-VisibleRowCount. For example, 20 items, 5 visible, top 3 and times -20
         /// gives 15. If every item fits, top is 0.
         /// </summary>
         public void DoScrollTo(int times)
         {
             int newpos = CalculatorListControl1.TopIndex - times;
-            if (newpos < 0 || CalculatorListControl1.ItemCount - CalculatorListControl1.CantItems <= 0)
+            if (newpos < 0 || CalculatorListControl1.ItemCount - CalculatorListControl1.VisibleRowCount <= 0)
             {
                 newpos = 0;
             }
-            else if (newpos > CalculatorListControl1.ItemCount - CalculatorListControl1.CantItems)
+            else if (newpos > CalculatorListControl1.ItemCount - CalculatorListControl1.VisibleRowCount)
             {
-                newpos = CalculatorListControl1.ItemCount - CalculatorListControl1.CantItems;
+                newpos = CalculatorListControl1.ItemCount - CalculatorListControl1.VisibleRowCount;
             }
             CalculatorListControl1.TopIndex = newpos;
         }
 
         private void UpdateScroll()
         {
-            // CantItems is the number of rows that fit. When every item fits, the bar is hidden
+            // VisibleRowCount is the number of rows that fit. When every item fits, the bar is hidden
             // and its range is left as it was.
-            if (CalculatorListControl1.ItemCount <= CalculatorListControl1.CantItems)
+            if (CalculatorListControl1.ItemCount <= CalculatorListControl1.VisibleRowCount)
             {
                 vScrollBar.Visible = false;
                 if (CalculatorListControl1.TopIndex != 0)
@@ -246,17 +246,17 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             }
             vScrollBar.Visible = true;
             // Maximum is the last item index and LargeChange is the page size, so the largest
-            // reachable Value is ItemCount-CantItems. For example, 20 items with 5 visible gives
+            // reachable Value is ItemCount-VisibleRowCount. For example, 20 items with 5 visible gives
             // Maximum 19, LargeChange 5 and top values 0..15.
             vScrollBar.Maximum = CalculatorListControl1.ItemCount - 1;
-            vScrollBar.LargeChange = CalculatorListControl1.CantItems;
+            vScrollBar.LargeChange = CalculatorListControl1.VisibleRowCount;
             // After items are removed or rows are resized, pulls the top row back so the last page
             // stays full.
             if (CalculatorListControl1.TopIndex > CalculatorListControl1.ItemCount
-            - CalculatorListControl1.CantItems)
+            - CalculatorListControl1.VisibleRowCount)
             {
                 int max = CalculatorListControl1.ItemCount
-                - CalculatorListControl1.CantItems;
+                - CalculatorListControl1.VisibleRowCount;
                 CalculatorListControl1.TopIndex = max > 0 ? max : 0;
             }
         }
@@ -265,7 +265,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
         /// When the number of visible rows changes, such as on resize, the page size and range must
         /// be recomputed.
         /// </summary>
-        private void CalculatorListControl1_CantItemChangeEvent()
+        private void CalculatorListControl1_VisibleRowCountChangedEvent()
         {
             UpdateScroll();
         }

@@ -193,8 +193,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
         protected int MyItemHeight = 10;
         public delegate void TopIndexChanged(int top);
         internal event TopIndexChanged TopIndexChangedEvent;
-        public delegate void CantItemChangeEventHandler();
-        public event CantItemChangeEventHandler CantItemChangeEvent;
+        public delegate void VisibleRowCountChangedEventHandler();
+        public event VisibleRowCountChangedEventHandler VisibleRowCountChangedEvent;
         public CalculatorListControl()
         {
             // It is not selectable, so clicks never move focus into the tape; OnMouseDown passes
@@ -222,7 +222,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
             // One extra row past the visible count is drawn so a partly visible last row still
             // shows. The second condition stops at the end of the list.
-            for (int i = 0; i < CantItems + 1 && i + MyStartIndex < ItemCount; i++)
+            for (int i = 0; i < VisibleRowCount + 1 && i + MyStartIndex < ItemCount; i++)
             {
                 // maxwidth collects the widest text since the last total line, so the rule spans
                 // the run of entries it underlines.
@@ -274,12 +274,12 @@ namespace Draterio.Windows.Forms.v1.EntryLib
         protected override void OnSizeChanged(EventArgs e)
         {
             base.OnSizeChanged(e);
-            this.OnCantItemChangeEvent();
+            this.OnVisibleRowCountChangedEvent();
         }
-        protected virtual void OnCantItemChangeEvent()
+        protected virtual void OnVisibleRowCountChangedEvent()
         {
-            if (CantItemChangeEvent != null)
-                CantItemChangeEvent();
+            if (VisibleRowCountChangedEvent != null)
+                VisibleRowCountChangedEvent();
         }
         public int ItemHeight
         {
@@ -313,7 +313,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
                 }
             }
         }
-        internal int CantItems
+        internal int VisibleRowCount
         {
             get
             {
@@ -326,10 +326,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib
         public void ScrollToBottom()
         {
             // The view scrolls only when items run past the bottom. It then sets the top so the
-            // last CantItems items fill the view.
-            if (MyStartIndex + CantItems < ItemCount)
+            // last VisibleRowCount items fill the view.
+            if (MyStartIndex + VisibleRowCount < ItemCount)
             {
-                MyStartIndex = ItemCount - CantItems;
+                MyStartIndex = ItemCount - VisibleRowCount;
             }
             else
             {
