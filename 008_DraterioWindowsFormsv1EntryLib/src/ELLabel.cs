@@ -649,9 +649,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             PBackgroundImageStyle.Paint(e.Graphics, MyRect, this.RightToLeft,e.ClipRectangle);
 
             // Text and foreground image are laid out together inside the border's inner rectangle.
-            Rectangle MyInnserRect = PBorderStyle.GetInnerRectangle(MyRect);          
+            Rectangle MyInnerRect = PBorderStyle.GetInnerRectangle(MyRect);          
             RelationItemsRectangles MyElementsRectangles = PTextStyle.CalculateTextImageItemRectangle(e.Graphics, PTextStyle.Text,
-                                                                            PForegroundImageStyle.RealImageSize, MyInnserRect, this.RightToLeft, PForegroundImageStyle.ImageAlign);
+                                                                            PForegroundImageStyle.RealImageSize, MyInnerRect, this.RightToLeft, PForegroundImageStyle.ImageAlign);
             
             PForegroundImageStyle.Paint(e.Graphics, MyElementsRectangles.ImageRectangle, this.RightToLeft);
                        
