@@ -965,20 +965,20 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		/// </summary>
 		private int GetDayOfWeekPos(DayOfWeek day)
 		{
-			int i = (int)day;
-			int j = (int)firstDayOfWeek;
+			int dayIndex = (int)day;
+			int firstDay = (int)firstDayOfWeek;
 
-			if (j == 7) // Default
-				j = (int)Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek;
+			if (firstDay == (int)System.Windows.Forms.Day.Default)
+				firstDay = (int)Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek;
 			else
-				j = (j + 1) % 7;
+				firstDay = (firstDay + 1) % 7;
 
-			// Example: with j = 1, Sunday (0) gives 7 - (1 - 0) = 6, the column after Saturday (6)
+			// Example: with firstDay = 1, Sunday (0) gives 7 - (1 - 0) = 6, the column after Saturday (6)
 			// which gets 6 - 1 = 5.
-			if (i >= j) 
-				return i - j;
+			if (dayIndex >= firstDay) 
+				return dayIndex - firstDay;
 			else 
-				return 7 - (j - i);
+				return 7 - (firstDay - dayIndex);
 		}
 
 		/// <summary>
@@ -987,15 +987,15 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		/// </summary>
 		private void RotateHeaders()
 		{
-			int tmp = 0;
+			int firstDay = 0;
 
 			if (firstDayOfWeek == System.Windows.Forms.Day.Default)
 			{
-				tmp = (int)Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek;
+				firstDay = (int)Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek;
 			}
 			else
 			{
-				tmp = (int)firstDayOfWeek + 1;
+				firstDay = (int)firstDayOfWeek + 1;
 			}
 
 			FillHeaders();
@@ -1003,11 +1003,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			// original order.
 			string[] t = (string[])dayHeaders.Clone();
 
-			for (int i = tmp; i < 7; i++)
-				dayHeaders[i - tmp] = t[i];
+			for (int i = firstDay; i < 7; i++)
+				dayHeaders[i - firstDay] = t[i];
 
-			for (int i = 0; i < tmp; i ++)
-				dayHeaders[7 - tmp + i] = t[i];
+			for (int i = 0; i < firstDay; i ++)
+				dayHeaders[7 - firstDay + i] = t[i];
 		}
 	
 		private void DoShowToday(bool visible) 
