@@ -946,7 +946,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			{
 				case DayOfWeekAbbreviations.UseFirstLetter:
 					for (i = 0; i < 7; i++)
-						dayHeaders[i] = days[i].Substring(0,1).ToString().ToUpper();
+						dayHeaders[i] = days[i].Substring(0,1).ToUpper();
 					break;
 				case DayOfWeekAbbreviations.UseAbbreviatedName:
 					for (i = 0; i < 7; i++)
