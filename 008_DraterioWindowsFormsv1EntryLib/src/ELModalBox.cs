@@ -337,9 +337,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             set {
                 // Leaves the old manager before joining the new one, so only one manager ever
                 // lists this component.
-                if (PStyleManager != null) { PStyleManager.ExcludeClass((object)this); }
+                if (PStyleManager != null) { PStyleManager.ExcludeClass(this); }
                 PStyleManager = value;
-                if (PStyleManager != null) { PStyleManager.IncludeClass((object)this); } }
+                if (PStyleManager != null) { PStyleManager.IncludeClass(this); } }
         }
         KStyleManager PStyleManager;
 
