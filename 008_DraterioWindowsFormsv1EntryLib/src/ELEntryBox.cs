@@ -1627,24 +1627,24 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			for (sectionIndex = 0; sectionIndex < this.PSections.Count; sectionIndex++)
 			{
 				BaseDateTimeSection baseDateTimeSection = this.PSections[sectionIndex];
-				SizeF empty = SizeF.Empty;
+				SizeF textSize = SizeF.Empty;
 				// A four-digit year is measured with a fixed four-digit width so the layout does
 				// not shift as the year text changes.
 				if (baseDateTimeSection is YearSection && baseDateTimeSection.SectionFormat == "yyyy")
 				{
-					empty = e.Graphics.MeasureString("1234", this.Font);
+					textSize = e.Graphics.MeasureString("1234", this.Font);
 				}
 				else
 				{
-					empty = e.Graphics.MeasureString(baseDateTimeSection.Text, this.Font);
+					textSize = e.Graphics.MeasureString(baseDateTimeSection.Text, this.Font);
 				}
 				if (base.RightToLeft == RightToLeft.Yes)
 				{
-					b = Rectangle.FromLTRB(x - (int)Math.Ceiling((double)empty.Width), 0, x, (int)Math.Ceiling((double)empty.Height));
+					b = Rectangle.FromLTRB(x - (int)Math.Ceiling(textSize.Width), 0, x, (int)Math.Ceiling(textSize.Height));
 				}
 				else
 				{
-					b = Rectangle.FromLTRB(x, 0, x + (int)Math.Ceiling((double)empty.Width), (int)Math.Ceiling((double)empty.Height));
+					b = Rectangle.FromLTRB(x, 0, x + (int)Math.Ceiling(textSize.Width), (int)Math.Ceiling(textSize.Height));
 				}
 				baseDateTimeSection.Bounds = b;
 				if (baseDateTimeSection.Selected && this.Focused)
