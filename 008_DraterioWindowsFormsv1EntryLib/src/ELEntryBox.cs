@@ -665,8 +665,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						{
 							if (current.MyButtonRectangle.Contains(point) && current.MyControlState != Draterio.Windows.Forms.v1.Common.ControlStates.Hover)
 							{
-								bool mySelected2 = this.MySelected;
-								if (!mySelected2)
+								if (!this.MySelected)
 								{
 									base.Select();
 								}
@@ -677,8 +676,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 							}
 							if (current.MyButtonRectangle2.Contains(point) && current.MyControlState2 != Draterio.Windows.Forms.v1.Common.ControlStates.Hover)
 							{
-								bool mySelected3 = this.MySelected;
-								if (!mySelected3)
+								if (!this.MySelected)
 								{
 									base.Select();
 								}
@@ -838,8 +836,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						if (this.ButtonClick != null)
 						{
 							this.HideToolTip(current);
-							ELEntryBoxButtonClickEventArgs e2 = new ELEntryBoxButtonClickEventArgs(current, ELEntryBoxButtonParts.Top);
-							this.ButtonClick(this, e2);
+							ELEntryBoxButtonClickEventArgs clickArgs = new ELEntryBoxButtonClickEventArgs(current, ELEntryBoxButtonParts.Top);
+							this.ButtonClick(this, clickArgs);
 						}
 						if (this.MyDropDownButton != null)
 						{
@@ -868,8 +866,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						if (this.ButtonClick != null)
 						{
 							this.HideToolTip(current);
-							ELEntryBoxButtonClickEventArgs e3 = new ELEntryBoxButtonClickEventArgs(current, ELEntryBoxButtonParts.Bottom);
-							this.ButtonClick(this, e3);
+							ELEntryBoxButtonClickEventArgs clickArgs = new ELEntryBoxButtonClickEventArgs(current, ELEntryBoxButtonParts.Bottom);
+							this.ButtonClick(this, clickArgs);
 						}
 						if (this.MyDropDownButton != null)
 						{
@@ -1183,8 +1181,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						}
 						Graphics graphics = Graphics.FromImage(this.MyMaskedBitmap);
 						SolidBrush solidBrush = new SolidBrush(this.PEditBoxStyle.BackColor);
-						bool myEditBoxFlashState2 = this.MyEditBoxFlashState;
-						if (myEditBoxFlashState2)
+						if (this.MyEditBoxFlashState)
 						{
 							if (this.PVisualStyle == ControlVisualStyles.Office2K3)
 							{
@@ -1197,15 +1194,14 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						}
 						else
 						{
-							ControlStates myControlState2 = this.MyControlState;
-							ControlStates controlStates2 = myControlState2;
-							if (controlStates2 != ControlStates.None)
+							ControlStates controlState = this.MyControlState;
+							if (controlState != ControlStates.None)
 							{
-								if (controlStates2 != ControlStates.Disabled)
+								if (controlState != ControlStates.Disabled)
 								{
-									if (controlStates2 != ControlStates.Highlight)
+									if (controlState != ControlStates.Highlight)
 									{
-										if (controlStates2 == ControlStates.Focus)
+										if (controlState == ControlStates.Focus)
 										{
 											if (this.PEditBoxStyle.StateStyles.HoverStyle.BackColor != Color.Empty)
 											{
@@ -2008,61 +2004,61 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					// and "h" are both hour.
 					if (text.StartsWith("M"))
 					{
-						BaseDateTimeSection baseDateTimeSection = this.PSections.Add(typeof(MonthSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
-						baseDateTimeSection.SectionFormat = text;
+						BaseDateTimeSection monthSection = this.PSections.Add(typeof(MonthSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
+						monthSection.SectionFormat = text;
 					}
 					else
 					{
 						if (text.StartsWith("d"))
 						{
-							BaseDateTimeSection baseDateTimeSection2 = this.PSections.Add(typeof(DaySection), new SectionValueChangedHandler(this.section_SectionValueChanged));
-							baseDateTimeSection2.SectionFormat = text;
+							BaseDateTimeSection daySection = this.PSections.Add(typeof(DaySection), new SectionValueChangedHandler(this.section_SectionValueChanged));
+							daySection.SectionFormat = text;
 						}
 						else
 						{
 							if (text.StartsWith("y"))
 							{
-								BaseDateTimeSection baseDateTimeSection3 = this.PSections.Add(typeof(YearSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
-								baseDateTimeSection3.SectionFormat = text;
+								BaseDateTimeSection yearSection = this.PSections.Add(typeof(YearSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
+								yearSection.SectionFormat = text;
 							}
 							else
 							{
 								if (text.StartsWith("H"))
 								{
-									BaseDateTimeSection baseDateTimeSection4 = this.PSections.Add(typeof(HourSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
-									baseDateTimeSection4.SectionFormat = text;
+									BaseDateTimeSection hourSection = this.PSections.Add(typeof(HourSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
+									hourSection.SectionFormat = text;
 								}
 								else
 								{
 									if (text.StartsWith("h"))
 									{
-										BaseDateTimeSection baseDateTimeSection5 = this.PSections.Add(typeof(HourSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
-										baseDateTimeSection5.SectionFormat = text;
+										BaseDateTimeSection hourSection = this.PSections.Add(typeof(HourSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
+										hourSection.SectionFormat = text;
 									}
 									else
 									{
 										if (text.StartsWith("m"))
 										{
-											BaseDateTimeSection baseDateTimeSection6 = this.PSections.Add(typeof(MinuteSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
-											baseDateTimeSection6.SectionFormat = text;
+											BaseDateTimeSection minuteSection = this.PSections.Add(typeof(MinuteSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
+											minuteSection.SectionFormat = text;
 										}
 										else
 										{
 											if (text.StartsWith("s"))
 											{
-												BaseDateTimeSection baseDateTimeSection7 = this.PSections.Add(typeof(SecondSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
-												baseDateTimeSection7.SectionFormat = text;
+												BaseDateTimeSection secondSection = this.PSections.Add(typeof(SecondSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
+												secondSection.SectionFormat = text;
 											}
 											else
 											{
 												if (text.StartsWith("t"))
 												{
-													BaseDateTimeSection baseDateTimeSection8 = this.PSections.Add(typeof(AMPMSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
-													baseDateTimeSection8.SectionFormat = text;
+													BaseDateTimeSection amPmSection = this.PSections.Add(typeof(AMPMSection), new SectionValueChangedHandler(this.section_SectionValueChanged));
+													amPmSection.SectionFormat = text;
 												}
 												else
 												{
-													BaseDateTimeSection baseDateTimeSection9 = this.PSections.Add(typeof(Separator), new SectionValueChangedHandler(this.section_SectionValueChanged));
+													BaseDateTimeSection separator = this.PSections.Add(typeof(Separator), new SectionValueChangedHandler(this.section_SectionValueChanged));
 													// Only ":" and "." are mapped to the culture's time
 													// and date separators. Other separator tokens are
 													// added without their Text being set here.
@@ -2072,12 +2068,12 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 														{
 															if (text == ".")
 															{
-																baseDateTimeSection9.Text = this.PValidationStyle.DateTimeValidationStyle.MyDateTimeFormat.DateSeparator;
+																separator.Text = this.PValidationStyle.DateTimeValidationStyle.MyDateTimeFormat.DateSeparator;
 															}
 														}
 														else
 														{
-															baseDateTimeSection9.Text = this.PValidationStyle.DateTimeValidationStyle.MyDateTimeFormat.TimeSeparator;
+															separator.Text = this.PValidationStyle.DateTimeValidationStyle.MyDateTimeFormat.TimeSeparator;
 														}
 													}
 												}
