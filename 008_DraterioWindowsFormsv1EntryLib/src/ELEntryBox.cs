@@ -1011,17 +1011,17 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			bool firstRightButton = true;
 			foreach (ELEntryBoxButton current in this.PButtonStyle.Buttons)
 			{
-				Size size2 = current.TextStyle.CalculateTextImageContentSize(e.Graphics, current.ForegroundImageStyle.RealImageSize, base.RightToLeft);
+				Size contentSize = current.TextStyle.CalculateTextImageContentSize(e.Graphics, current.ForegroundImageStyle.RealImageSize, base.RightToLeft);
 				if (current.Text.Trim() != string.Empty)
 				{
-					size2.Width += size.Width - this.PEditBoxStyle.BorderStyle.GetInnerRectangle(new Rectangle(Point.Empty, size), this.MyEditBoxRectangle).Width;
+					contentSize.Width += size.Width - this.PEditBoxStyle.BorderStyle.GetInnerRectangle(new Rectangle(Point.Empty, size), this.MyEditBoxRectangle).Width;
 				}
-				Size size3 = new Size(size.Width, size.Height);
+				Size buttonSize = new Size(size.Width, size.Height);
 				// Only Standard buttons widen to fit their text and image. Spin and DropDown
 				// buttons keep the computed square-ish size.
-				if (current.ButtonType == EntryBoxButtonTypes.Standard && size3.Width < size2.Width)
+				if (current.ButtonType == EntryBoxButtonTypes.Standard && buttonSize.Width < contentSize.Width)
 				{
-					size3.Width = size2.Width;
+					buttonSize.Width = contentSize.Width;
 				}
 				if (base.RtlTranslateLeftRight(current.ButtonPosition) == LeftRightAlignment.Left)
 				{
@@ -1030,15 +1030,15 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						// A spin button is split vertically. With an odd height the bottom half
 						// takes the extra pixel: for example, height 17 gives a top of 8 and a
 						// bottom of 9.
-						current.MyButtonRectangle = new Rectangle(new Point(rectangle.Location.X, (rectangle.Size.Height - size3.Height) / 2 + rectangle.Location.Y), new Size(size3.Width, size3.Height / 2));
-						current.MyButtonRectangle2 = new Rectangle(new Point(rectangle.Location.X, (rectangle.Size.Height - size3.Height) / 2 + rectangle.Location.Y + size3.Height / 2), new Size(size3.Width, size3.Height - size3.Height / 2));
+						current.MyButtonRectangle = new Rectangle(new Point(rectangle.Location.X, (rectangle.Size.Height - buttonSize.Height) / 2 + rectangle.Location.Y), new Size(buttonSize.Width, buttonSize.Height / 2));
+						current.MyButtonRectangle2 = new Rectangle(new Point(rectangle.Location.X, (rectangle.Size.Height - buttonSize.Height) / 2 + rectangle.Location.Y + buttonSize.Height / 2), new Size(buttonSize.Width, buttonSize.Height - buttonSize.Height / 2));
 					}
 					else
 					{
-						current.MyButtonRectangle = new Rectangle(new Point(rectangle.Location.X, (rectangle.Size.Height - size3.Height) / 2 + rectangle.Location.Y), size3);
+						current.MyButtonRectangle = new Rectangle(new Point(rectangle.Location.X, (rectangle.Size.Height - buttonSize.Height) / 2 + rectangle.Location.Y), buttonSize);
 					}
-					rectangle.Size = new Size(rectangle.Size.Width - size3.Width - this.PButtonStyle.ButtonGap, rectangle.Size.Height);
-					rectangle.Location = new Point(rectangle.Location.X + size3.Width + this.PButtonStyle.ButtonGap, rectangle.Location.Y);
+					rectangle.Size = new Size(rectangle.Size.Width - buttonSize.Width - this.PButtonStyle.ButtonGap, rectangle.Size.Height);
+					rectangle.Location = new Point(rectangle.Location.X + buttonSize.Width + this.PButtonStyle.ButtonGap, rectangle.Location.Y);
 					e.Size = new Size(rectangle.Width, e.Size.Height);
 					e.Location = new Point(rectangle.Location.X, e.Location.Y);
 				}
@@ -1046,14 +1046,14 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				{
 					if (current.ButtonType == EntryBoxButtonTypes.Spin)
 					{
-						current.MyButtonRectangle = new Rectangle(new Point(rectangle.Location.X + rectangle.Size.Width - size3.Width - this.PButtonStyle.ButtonGap, (rectangle.Size.Height - size3.Height) / 2 + rectangle.Location.Y), new Size(size3.Width, size3.Height / 2));
-						current.MyButtonRectangle2 = new Rectangle(new Point(rectangle.Location.X + rectangle.Size.Width - size3.Width - this.PButtonStyle.ButtonGap, (rectangle.Size.Height - size3.Height) / 2 + rectangle.Location.Y + size3.Height / 2), new Size(size3.Width, size3.Height - size3.Height / 2));
+						current.MyButtonRectangle = new Rectangle(new Point(rectangle.Location.X + rectangle.Size.Width - buttonSize.Width - this.PButtonStyle.ButtonGap, (rectangle.Size.Height - buttonSize.Height) / 2 + rectangle.Location.Y), new Size(buttonSize.Width, buttonSize.Height / 2));
+						current.MyButtonRectangle2 = new Rectangle(new Point(rectangle.Location.X + rectangle.Size.Width - buttonSize.Width - this.PButtonStyle.ButtonGap, (rectangle.Size.Height - buttonSize.Height) / 2 + rectangle.Location.Y + buttonSize.Height / 2), new Size(buttonSize.Width, buttonSize.Height - buttonSize.Height / 2));
 					}
 					else
 					{
-						current.MyButtonRectangle = new Rectangle(new Point(rectangle.Location.X + rectangle.Size.Width - size3.Width - this.PButtonStyle.ButtonGap, (rectangle.Size.Height - size3.Height) / 2 + rectangle.Location.Y), size3);
+						current.MyButtonRectangle = new Rectangle(new Point(rectangle.Location.X + rectangle.Size.Width - buttonSize.Width - this.PButtonStyle.ButtonGap, (rectangle.Size.Height - buttonSize.Height) / 2 + rectangle.Location.Y), buttonSize);
 					}
-					rectangle.Size = new Size(rectangle.Size.Width - size3.Width - this.PButtonStyle.ButtonGap, rectangle.Size.Height);
+					rectangle.Size = new Size(rectangle.Size.Width - buttonSize.Width - this.PButtonStyle.ButtonGap, rectangle.Size.Height);
 					e.Size = new Size(rectangle.Width, e.Size.Height);
 				}
 				current.MyInnerRectangle = this.MyDistanceRectangle;
@@ -1405,32 +1405,32 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				{
 					this.Cursor = base.GetCurrentCursor(Point.Empty);
 					Rectangle myEditBoxRectangle = this.MyEditBoxRectangle;
-					Point point2 = base.PointToScreen(new Point(this.MyDropDownButton.MyButtonRectangle.Right, myEditBoxRectangle.Bottom));
+					Point menuLocation = base.PointToScreen(new Point(this.MyDropDownButton.MyButtonRectangle.Right, myEditBoxRectangle.Bottom));
 					if (this.MyDropDownButton.DropDownAlignment == LeftRightAlignment.Right)
 					{
 						if (base.RtlTranslateLeftRight(this.MyDropDownButton.ButtonPosition) == LeftRightAlignment.Right)
 						{
-							point2 = new Point(point2.X - this.MyDropDownButton.DropDownContextMenuStrip.Width, point2.Y);
+							menuLocation = new Point(menuLocation.X - this.MyDropDownButton.DropDownContextMenuStrip.Width, menuLocation.Y);
 						}
 						else
 						{
-							point2 = new Point(point2.X - this.MyDropDownButton.MyButtonRectangle.Width, point2.Y);
+							menuLocation = new Point(menuLocation.X - this.MyDropDownButton.MyButtonRectangle.Width, menuLocation.Y);
 						}
 					}
 					else
 					{
 						if (base.RtlTranslateLeftRight(this.MyDropDownButton.ButtonPosition) == LeftRightAlignment.Right)
 						{
-							point2 = new Point(point2.X - this.MyDropDownButton.MyButtonRectangle.Width, point2.Y);
+							menuLocation = new Point(menuLocation.X - this.MyDropDownButton.MyButtonRectangle.Width, menuLocation.Y);
 						}
 						else
 						{
-							point2 = new Point(point2.X - this.MyDropDownButton.DropDownContextMenuStrip.Width, point2.Y);
+							menuLocation = new Point(menuLocation.X - this.MyDropDownButton.DropDownContextMenuStrip.Width, menuLocation.Y);
 						}
 					}
 					this.MyDropDownActive = true;
 					this.MyDropDownButton.DropDownContextMenuStrip.Closed += new ToolStripDropDownClosedEventHandler(this.MyDropDownContextMenuStrip_Closed);
-					this.MyDropDownButton.DropDownContextMenuStrip.Show(point2);
+					this.MyDropDownButton.DropDownContextMenuStrip.Show(menuLocation);
 				}
 			}
 		}
