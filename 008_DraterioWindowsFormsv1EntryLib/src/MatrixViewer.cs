@@ -812,9 +812,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             {
                 for (int j = 0; j < cellMat.GetLength(1); j++)
                 {
-                    DateTime tmp = (DateTime)cellMat[i, j].Value;
+                    DateTime cellDate = (DateTime)cellMat[i, j].Value;
                     // Cells are matched by their short date text, so the time of day is ignored.
-                    if (tmp.ToShortDateString() == ((DateTime)val).ToShortDateString())
+                    if (cellDate.ToShortDateString() == ((DateTime)val).ToShortDateString())
                     {
                         switch (style)
                         {
@@ -1059,8 +1059,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
             Invalidate();
 
-            int r = 0;
-            int c = 0;
+            int column = 0;
+            int row = 0;
             int s = yI * cellMat.GetLength(1) + xI;
             int e = yF * cellMat.GetLength(1) + xF;
             // s and e are the unclamped indexes again; their order decides which clamped end the
@@ -1070,17 +1070,17 @@ namespace Draterio.Windows.Forms.v1.EntryLib
                 // Convert the clamped linear start index back to grid coordinates, using 7 columns
                 // per row; index 16 gives column 2, row 2. The Point carries the column in X and
                 // the row in Y.
-                r = start % 7;
-                c = (start - r) / 7;
+                column = start % 7;
+                row = (start - column) / 7;
             }
             else
             {
                 // With a forward drag the clamped end is the anchor the caller keeps; index 20
                 // with a limit of 7 from start 14 gives column 6, row 2.
-                r = end % 7;
-                c = (end - r) / 7;
+                column = end % 7;
+                row = (end - column) / 7;
             }
-            return new Point(r, c);
+            return new Point(column, row);
         }
 
         /// <summary>
