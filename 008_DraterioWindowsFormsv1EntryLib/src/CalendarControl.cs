@@ -264,11 +264,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			DrawCaptionArrow(e.Graphics, MyLeftArrowRectangle, System.Windows.Forms.LeftRightAlignment.Left);
 			DrawCaptionArrow(e.Graphics, MyRightArrowRectangle, System.Windows.Forms.LeftRightAlignment.Right);
 
-			int tmp = 0;
+			int headerLeft = 0;
 			Rectangle r;
 			if (weekNumbers) 
 			{
-				tmp = dayMatrixViewer.ColumnWidth;
+				headerLeft = dayMatrixViewer.ColumnWidth;
 				for (int i = 0; i < strWeekNumbers.Length; i++)
 				{
 					r = new Rectangle(0, dayMatrixViewer.Top + i * dayMatrixViewer.RowHeight, dayMatrixViewer.ColumnWidth, dayMatrixViewer.RowHeight);
@@ -280,12 +280,12 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 			for (int i = 0; i < 7; i++) 
 			{ 
-				r = new Rectangle(tmp + i * dayMatrixViewer.ColumnWidth, navigatorBarHeight, dayMatrixViewer.ColumnWidth + 2, dayMatrixViewer.RowHeight);
+				r = new Rectangle(headerLeft + i * dayMatrixViewer.ColumnWidth, navigatorBarHeight, dayMatrixViewer.ColumnWidth + 2, dayMatrixViewer.RowHeight);
 				e.Graphics.DrawString(dayHeaders[i], Font, SystemBrushes.ControlText, r, stringFormat);
 			} 
 			// The rule under the day headers starts past the week-number column when week numbers
 			// are shown.
-			e.Graphics.DrawLine(SystemPens.ControlText, tmp + 3, navigatorBarHeight + dayMatrixViewer.RowHeight + 2 ,
+			e.Graphics.DrawLine(SystemPens.ControlText, headerLeft + 3, navigatorBarHeight + dayMatrixViewer.RowHeight + 2 ,
 				Width - 5, navigatorBarHeight + dayMatrixViewer.RowHeight + 2); 
 		}
 
@@ -878,9 +878,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			// The grid always starts on the configured first day of the week at or before the 1st;
 			// example: if the 1st is a Wednesday and weeks start on Sunday, nFDM is 3 and the grid
 			// begins three days earlier.
-			DateTime t = new DateTime(d.Year, d.Month, 1); 
-			int nFDM = GetDayOfWeekPos(t.DayOfWeek); 
-			t = t.AddDays(-1 * nFDM); 
+			DateTime cellDate = new DateTime(d.Year, d.Month, 1); 
+			int nFDM = GetDayOfWeekPos(cellDate.DayOfWeek); 
+			cellDate = cellDate.AddDays(-1 * nFDM); 
 			firstMonthDayPos = nFDM;
 
 			// When the 1st falls on the first grid column a whole leading week of the previous
@@ -888,7 +888,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			// for trailing days of the prior month.
 			if (nFDM == 0)
 			{
-				t = t.AddDays(-7);
+				cellDate = cellDate.AddDays(-7);
 				firstMonthDayPos += 7;
 			}
 
@@ -902,16 +902,16 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				// Week numbers are computed from the first cell of each row with Monday as the
 				// week start, regardless of FirstDayOfWeek, using the current culture's calendar
 				// week rule.
-				int nWN = Thread.CurrentThread.CurrentCulture.Calendar.GetWeekOfYear(t, Thread.CurrentThread.CurrentCulture.DateTimeFormat.CalendarWeekRule, DayOfWeek.Monday);
+				int nWN = Thread.CurrentThread.CurrentCulture.Calendar.GetWeekOfYear(cellDate, Thread.CurrentThread.CurrentCulture.DateTimeFormat.CalendarWeekRule, DayOfWeek.Monday);
 				strWeekNumbers[i] = nWN.ToString();
 				for(int j = 0; j < 7; j++) 
 				{
-					dayMatrixViewer[i, j] = new MatrixCell(j, i, t.Day.ToString(), Font, t);
+					dayMatrixViewer[i, j] = new MatrixCell(j, i, cellDate.Day.ToString(), Font, cellDate);
 			
 					// A cell is active only when it lies inside the shown month and also within
 					// MinimumDate and MaximumDate; other cells keep the default brush and are not
 					// marked active.
-					if ((i1 >= firstMonthDayPos) && (i1 < lastMonthDayPos) && (t <= MaximumDate) && (t >= MinimumDate))
+					if ((i1 >= firstMonthDayPos) && (i1 < lastMonthDayPos) && (cellDate <= MaximumDate) && (cellDate >= MinimumDate))
 					{
 						dayMatrixViewer[i, j].Brush = SystemBrushes.ControlText;
 						dayMatrixViewer[i, j].ActiveDay = true;
@@ -919,18 +919,18 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 					// Annual bold keys are "month/day" without padding, so they must be built the
 					// same way here, in ReflectChanges and in the AnnuallyBoldedDates setter.
-					if (annuallyBoldedDates.ContainsKey(t.Month + "/" + t.Day))
+					if (annuallyBoldedDates.ContainsKey(cellDate.Month + "/" + cellDate.Day))
 						dayMatrixViewer[i, j].Bold = true;
 
-					if (boldedDates.ContainsKey(t.ToShortDateString()))
+					if (boldedDates.ContainsKey(cellDate.ToShortDateString()))
 						dayMatrixViewer[i, j].Bold = true;
 
 					// Monthly bold dates are keyed by the integer day of month, so day 31 matches
 					// only in months that have 31 days.
-					if (monthlyBoldedDates.ContainsKey(t.Day))
+					if (monthlyBoldedDates.ContainsKey(cellDate.Day))
 						dayMatrixViewer[i, j].Bold = true;
 					
-					t = t.AddDays(1);
+					cellDate = cellDate.AddDays(1);
 					i1++;
 				}
 			}
@@ -1001,13 +1001,13 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			FillHeaders();
 			// A copy is needed because the rotation writes into dayHeaders while still reading the
 			// original order.
-			string[] t = (string[])dayHeaders.Clone();
+			string[] unrotated = (string[])dayHeaders.Clone();
 
 			for (int i = firstDay; i < 7; i++)
-				dayHeaders[i - firstDay] = t[i];
+				dayHeaders[i - firstDay] = unrotated[i];
 
 			for (int i = 0; i < firstDay; i ++)
-				dayHeaders[7 - firstDay + i] = t[i];
+				dayHeaders[7 - firstDay + i] = unrotated[i];
 		}
 	
 		private void DoShowToday(bool visible) 
@@ -1132,14 +1132,14 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		/// </summary>
 		private void _selectorUpHandler(string current)
 		{
-			DateTime t = DateTime.Parse(current);
-			string[] strArr = new string[] {t.AddMonths(-1).ToString(yearMonthPattern), 
-											   t.ToString(yearMonthPattern),
-											   t.AddMonths(1).ToString(yearMonthPattern),	
-											   t.AddMonths(2).ToString(yearMonthPattern),
-											   t.AddMonths(3).ToString(yearMonthPattern),
-											   t.AddMonths(4).ToString(yearMonthPattern),
-											   t.AddMonths(5).ToString(yearMonthPattern)};
+			DateTime month = DateTime.Parse(current);
+			string[] strArr = new string[] {month.AddMonths(-1).ToString(yearMonthPattern), 
+											   month.ToString(yearMonthPattern),
+											   month.AddMonths(1).ToString(yearMonthPattern),	
+											   month.AddMonths(2).ToString(yearMonthPattern),
+											   month.AddMonths(3).ToString(yearMonthPattern),
+											   month.AddMonths(4).ToString(yearMonthPattern),
+											   month.AddMonths(5).ToString(yearMonthPattern)};
 			_selector.UpDateValues(strArr);
 		}
 	    
@@ -1149,14 +1149,14 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		/// </summary>
 		private void _selectorDownHandler(string current)
 		{
-			DateTime t = DateTime.Parse(current);
-			string[] strArr = new string[] {t.AddMonths(-5).ToString(yearMonthPattern), 
-											   t.AddMonths(-4).ToString(yearMonthPattern), 
-											   t.AddMonths(-3).ToString(yearMonthPattern), 
-											   t.AddMonths(-2).ToString(yearMonthPattern),
-											   t.AddMonths(-1).ToString(yearMonthPattern),	
-											   t.ToString(yearMonthPattern),
-											   t.AddMonths(1).ToString(yearMonthPattern)};
+			DateTime month = DateTime.Parse(current);
+			string[] strArr = new string[] {month.AddMonths(-5).ToString(yearMonthPattern), 
+											   month.AddMonths(-4).ToString(yearMonthPattern), 
+											   month.AddMonths(-3).ToString(yearMonthPattern), 
+											   month.AddMonths(-2).ToString(yearMonthPattern),
+											   month.AddMonths(-1).ToString(yearMonthPattern),	
+											   month.ToString(yearMonthPattern),
+											   month.AddMonths(1).ToString(yearMonthPattern)};
 			_selector.UpDateValues(strArr);
 		}
 
