@@ -123,23 +123,23 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             {
                 DateTime dt = DateTime.Now;
                 if (POwner.Value is DateTime) { dt = (DateTime)POwner.Value; }
-                string tmp = string.Empty;
+                string text = string.Empty;
                 // Outside editing, the text is taken from the owner's value, so it follows changes
                 // made by other sections.
                 if (!InEdit) //if not editing, return time's hour -> updates while typing dates
                 {
                     int hh = dt.Hour;
-                    tmp = hh.ToString();
+                    text = hh.ToString();
                     // Any format starting with a lowercase h shows a 12-hour clock. Hour 0 shows
                     // as 0, not 12.
-                    if (SectionFormat.StartsWith("h") && dt.Hour > 12) { tmp = (dt.Hour - 12).ToString(); }
+                    if (SectionFormat.StartsWith("h") && dt.Hour > 12) { text = (dt.Hour - 12).ToString(); }
                 }
                 else
                 {
-                    tmp = PText; //if editing, return internal stored value
+                    text = PText; //if editing, return internal stored value
                 }
-                if (SectionFormat.ToLower() == "hh") { tmp = tmp.PadLeft(2, '0'); }
-                return tmp;
+                if (SectionFormat.ToLower() == "hh") { text = text.PadLeft(2, '0'); }
+                return text;
             }
             set { base.Text = value; }
         }
@@ -226,31 +226,31 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             DateTime dt = DateTime.Now;
             if (POwner.Value is DateTime) { dt = (DateTime)POwner.Value; }
             // PText holds only digits here, but it must not be empty.
-            int tmp = int.Parse(PText);
+            int hour = int.Parse(PText);
             // Hour 0 is kept as typed. Example: typing "0" gives hour 0.
-            if (tmp < 0)
+            if (hour < 0)
             {
-                tmp = 1;
+                hour = 1;
                 PText = "1";
             }
-            else if (tmp > 24)
+            else if (hour > 24)
             {
                 //this is odd typing 2 then pressed 5... sshould be 25 but not allowed
                 //remove first char and set to 5
                 PText = PText.Substring(1, 1);
                 // Example: "25" keeps "5" and gives hour 5.
-                tmp = int.Parse(PText);
+                hour = int.Parse(PText);
             }
             try
             {
                 // The DateTime constructor throws for hour 24. That case is caught below and
                 // becomes midnight of the next day.
-                POwner.Value = new DateTime(dt.Year, dt.Month, dt.Day, tmp, dt.Minute, dt.Second);
+                POwner.Value = new DateTime(dt.Year, dt.Month, dt.Day, hour, dt.Minute, dt.Second);
             }
             catch
             {
                 //allow users to type 24 as valid... and cause a change to 00 next day
-                if (tmp == 24) { POwner.Value = new DateTime(dt.Year, dt.Month, dt.Day, 0, dt.Minute, dt.Second).AddDays(1); }
+                if (hour == 24) { POwner.Value = new DateTime(dt.Year, dt.Month, dt.Day, 0, dt.Minute, dt.Second).AddDays(1); }
             }
 
         }
