@@ -109,13 +109,13 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 				// The selected index is read before clearing so the selection events are raised
 				// only if something was selected.
-				int temp = POwner.SelectedIndex;
+				int oldSelectedIndex = POwner.SelectedIndex;
 
 				POwner.ClearInnerList();		
 
 				POwner.RefreshView( null, true);	
 
-				if(temp != -1)
+				if(oldSelectedIndex != -1)
 				{
 					OnChanged( true);
 				}

@@ -213,9 +213,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 							// Text is parsed and written back through the validator so the box
 							// shows the normalised form. Parse failures are swallowed and leave
 							// the old value.
-							object obj = this.PValidationStyle.MyCurrentValidator.Parse(value);
-							this.MyTextBox.Text = this.PValidationStyle.MyCurrentValidator.ToString(obj);
-							this.PValidationStyle.Value = obj;
+							object parsedValue = this.PValidationStyle.MyCurrentValidator.Parse(value);
+							this.MyTextBox.Text = this.PValidationStyle.MyCurrentValidator.ToString(parsedValue);
+							this.PValidationStyle.Value = parsedValue;
 						}
 					}
 					else
@@ -1612,7 +1612,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		private void OnMaskedPaint(PaintEventArgs e)
 		{
-			Rectangle b = Rectangle.Empty;
+			Rectangle sectionBounds = Rectangle.Empty;
 			int x = 0;
 			if (base.RightToLeft == RightToLeft.Yes)
 			{
@@ -1636,21 +1636,21 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				}
 				if (base.RightToLeft == RightToLeft.Yes)
 				{
-					b = Rectangle.FromLTRB(x - (int)Math.Ceiling(textSize.Width), 0, x, (int)Math.Ceiling(textSize.Height));
+					sectionBounds = Rectangle.FromLTRB(x - (int)Math.Ceiling(textSize.Width), 0, x, (int)Math.Ceiling(textSize.Height));
 				}
 				else
 				{
-					b = Rectangle.FromLTRB(x, 0, x + (int)Math.Ceiling(textSize.Width), (int)Math.Ceiling(textSize.Height));
+					sectionBounds = Rectangle.FromLTRB(x, 0, x + (int)Math.Ceiling(textSize.Width), (int)Math.Ceiling(textSize.Height));
 				}
-				baseDateTimeSection.Bounds = b;
+				baseDateTimeSection.Bounds = sectionBounds;
 				if (baseDateTimeSection.Selected && this.Focused)
 				{
-					e.Graphics.FillRectangle(SystemBrushes.Highlight, b);
+					e.Graphics.FillRectangle(SystemBrushes.Highlight, sectionBounds);
 					// Field text is drawn only when Value is a DateTime, so a null or non-date
 					// value shows just the separators.
 					if (this.Value is DateTime || baseDateTimeSection is Separator)
 					{
-						e.Graphics.DrawString(baseDateTimeSection.Text, this.Font, SystemBrushes.HighlightText, b, stringFormat);
+						e.Graphics.DrawString(baseDateTimeSection.Text, this.Font, SystemBrushes.HighlightText, sectionBounds, stringFormat);
 					}
 				}
 				else
@@ -1692,7 +1692,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					}
 					if (this.Value is DateTime || baseDateTimeSection is Separator)
 					{
-						e.Graphics.DrawString(baseDateTimeSection.Text, this.Font, solidBrush, b, stringFormat);
+						e.Graphics.DrawString(baseDateTimeSection.Text, this.Font, solidBrush, sectionBounds, stringFormat);
 					}
 					solidBrush.Dispose();
 				}
@@ -1700,11 +1700,11 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 				// right-to-left mode and rightwards from 0 otherwise.
 				if (base.RightToLeft == RightToLeft.Yes)
 				{
-					x -= b.Width;
+					x -= sectionBounds.Width;
 				}
 				else
 				{
-					x += b.Width;
+					x += sectionBounds.Width;
 				}
 			}
 			stringFormat.Dispose();
