@@ -649,34 +649,34 @@ namespace Draterio.Windows.Forms.v1.EntryLib
     {
       get
       {
-        double mininmum = Minimum == "" ? MinValue() : double.Parse(Minimum);
-        double cero = Math.Max(mininmum, 0);
+        double minimum = Minimum == "" ? MinValue() : double.Parse(Minimum);
+        double defaultValue = Math.Max(minimum, 0);
         switch (NumericType)
         {
           case NumericTypes.Byte:
-            return (byte)cero;
+            return (byte)defaultValue;
           case NumericTypes.Decimal:
-            return (decimal)cero;
+            return (decimal)defaultValue;
           case NumericTypes.Double:
-            return cero;
+            return defaultValue;
           case NumericTypes.Int16:
-            return (short)cero;
+            return (short)defaultValue;
           case NumericTypes.Int32:
-            return (int)cero;
+            return (int)defaultValue;
           case NumericTypes.Int64:
-            return (long)cero;
+            return (long)defaultValue;
           case NumericTypes.SByte:
-            return (sbyte)cero;
+            return (sbyte)defaultValue;
           case NumericTypes.Single:
-            return (float)cero;
+            return (float)defaultValue;
           case NumericTypes.UInt16:
-            return (ushort)cero;
+            return (ushort)defaultValue;
           case NumericTypes.UInt32:
-            return (uint)cero;
+            return (uint)defaultValue;
           case NumericTypes.UInt64:
-            return (ulong)cero;
+            return (ulong)defaultValue;
           default:
-            return cero;
+            return defaultValue;
         }
       }
     }
@@ -772,15 +772,14 @@ namespace Draterio.Windows.Forms.v1.EntryLib
       {
         if (FormatType == NumericFormatTypes.Currency || FormatType == NumericFormatTypes.Percent)
         {
-          string signo = FormatType == NumericFormatTypes.Currency ? MyNumberFormat.CurrencySymbol : MyNumberFormat.PercentSymbol;
-          if ((signo == null))
+          string currencySymbol = FormatType == NumericFormatTypes.Currency ? MyNumberFormat.CurrencySymbol : MyNumberFormat.PercentSymbol;
+          if ((currencySymbol == null))
           {
-            signo = "";
+            currencySymbol = "";
           }
           // The symbol placed by the culture pattern is removed and then added again, separated by
           // one space, on the side chosen by SymbolAlignment. InnerParse strips it from that same
           // side.
-          string currencySymbol = signo;
           if (ret.IndexOf(currencySymbol) >= 0)
             ret = ret.Remove(ret.IndexOf(currencySymbol), currencySymbol.Length);
           if ((SymbolAlignment == SymbolAlignment.BeforeValue))
