@@ -570,7 +570,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 		
 		internal void RecalculateLayout(bool measureOnly) 
         {
-            // For issue 514(Error when pass empty string to set RichLabel.Text property)
+            // Empty Text leaves the body without elements, and laying it out would fail.
 			if (PBodyElement.Container.Components.Count > 0)
 			{
 				using (Graphics graphics = this.CreateGraphics())
