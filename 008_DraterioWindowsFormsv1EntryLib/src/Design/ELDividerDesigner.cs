@@ -144,7 +144,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.Design
             if (this.Component.GetType().GetInterface("ISupportInitialize", true) != null)
                 ((ISupportInitialize)this.Component).EndInit();
 
-            this.RaiseComponentChanged(member, null, (object)null);
+            this.RaiseComponentChanged(member, null, null);
             // Commit only after the changed notification, so the transaction covers the whole
             // change. An exception before this point leaves the transaction uncommitted.
             pChangeColorTS.Commit();

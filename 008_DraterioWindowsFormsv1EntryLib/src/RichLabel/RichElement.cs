@@ -447,7 +447,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 				{
 					foreach (string AttributeKey in PAttributes.Keys)
 					{
-						buffer.AppendFormat("{0}='{1}' ", AttributeKey, (string)PAttributes[AttributeKey]);
+						buffer.AppendFormat("{0}='{1}' ", AttributeKey, PAttributes[AttributeKey]);
 					}
 				}
 
@@ -503,7 +503,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 				{
 					foreach (string attributeKey in PAttributes.Keys)
 					{
-						buffer.AppendFormat("{0}='{1}' ", attributeKey, (string)PAttributes[attributeKey]);
+						buffer.AppendFormat("{0}='{1}' ", attributeKey, PAttributes[attributeKey]);
 					}
 				}
 
