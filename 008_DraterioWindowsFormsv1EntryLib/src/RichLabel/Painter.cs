@@ -19,9 +19,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
             // used further below.
             InnerRichLabel parent = (InnerRichLabel)element.HostControl;
             ELRichLabelElementStyle Style = element.GetStyle();
-            // Never assigned, so the Dispose at the end does nothing.
-            Brush B = null;
-            Rectangle BoundsRectanlge = element.ClientRectangle;
+            Rectangle BoundsRectangle = element.ClientRectangle;
             // A background is painted only when a style exists and its paint type is not Nothing;
             // borders and the image are handled separately below.
             if (Style != null && Style.BackgroundStyle.PaintType != PaintTypes.Nothing)
@@ -30,15 +28,15 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
                 {
                     // Office2007 uses the drop-down background item in the Normal state, so a
                     // themed element looks like a menu drop-down.
-                    Style.BackgroundStyle.PaintOffice2007Background(g, BoundsRectanlge, Style.Office2007Scheme, Office2007BackgroundItem.ToolStripDropDownBackground, ControlStates.Normal);
+                    Style.BackgroundStyle.PaintOffice2007Background(g, BoundsRectangle, Style.Office2007Scheme, Office2007BackgroundItem.ToolStripDropDownBackground, ControlStates.Normal);
                 }
                 else if (Style.VisualStyle == ControlVisualStyles.Office2003)
                 {
-                    Style.BackgroundStyle.PaintOffice2003(g, BoundsRectanlge, Style.Office2003Scheme, ControlStates.Normal);
+                    Style.BackgroundStyle.PaintOffice2003(g, BoundsRectangle, Style.Office2003Scheme, ControlStates.Normal);
                 }
 
                 else
-                    Style.BackgroundStyle.Paint(g, BoundsRectanlge);
+                    Style.BackgroundStyle.Paint(g, BoundsRectangle);
             }
             // Borders are drawn even when the background paint type is Nothing.
             if (Style != null)
@@ -48,24 +46,24 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
                 int eBorderWidth = Style.LeftBorder.BorderWidth;
                 if (eBorderWidth > 0)
                 {
-                    DrawBorderLine(g, Style.LeftBorder, BoundsRectanlge.Left, BoundsRectanlge.Top, BoundsRectanlge.Left, BoundsRectanlge.Bottom);
+                    DrawBorderLine(g, Style.LeftBorder, BoundsRectangle.Left, BoundsRectangle.Top, BoundsRectangle.Left, BoundsRectangle.Bottom);
                 }
                 eBorderWidth = Style.TopBorder.BorderWidth;
                 if (eBorderWidth > 0)
                 {
-                    DrawBorderLine(g, Style.TopBorder, BoundsRectanlge.Left, BoundsRectanlge.Top, BoundsRectanlge.Right, BoundsRectanlge.Top);
+                    DrawBorderLine(g, Style.TopBorder, BoundsRectangle.Left, BoundsRectangle.Top, BoundsRectangle.Right, BoundsRectangle.Top);
                 }
                 eBorderWidth = Style.RightBorder.BorderWidth;
                 if (eBorderWidth > 0)
                 {
                     // Right and Bottom are one past the last pixel of the rectangle, so these
                     // lines lie just outside the client area.
-                    DrawBorderLine(g, Style.RightBorder, BoundsRectanlge.Right, BoundsRectanlge.Top, BoundsRectanlge.Right, BoundsRectanlge.Bottom);
+                    DrawBorderLine(g, Style.RightBorder, BoundsRectangle.Right, BoundsRectangle.Top, BoundsRectangle.Right, BoundsRectangle.Bottom);
                 }
                 eBorderWidth = Style.BottomBorder.BorderWidth;
                 if (eBorderWidth > 0)
                 {
-                    DrawBorderLine(g, Style.BottomBorder, BoundsRectanlge.Left, BoundsRectanlge.Bottom, BoundsRectanlge.Right, BoundsRectanlge.Bottom);
+                    DrawBorderLine(g, Style.BottomBorder, BoundsRectangle.Left, BoundsRectangle.Bottom, BoundsRectangle.Right, BoundsRectangle.Bottom);
                 }
             }
             // Background holds a file path; the image is loaded from disk on every paint.
@@ -77,14 +75,14 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
                     // also affects nothing else because borders were already drawn.
                     if (element is BodyElement)
                     {
-                        BoundsRectanlge.Offset(((BodyElement)element).PRightToLeftOffset, 0);
+                        BoundsRectangle.Offset(((BodyElement)element).PRightToLeftOffset, 0);
                     }
                     // Any failure to load or draw the image is swallowed, so a missing or invalid
                     // file simply shows no image.
                     System.Drawing.Image Img = Image.FromFile(element.Background);
                     // Drawn at its own pixel size from the top-left corner, with no scaling or
                     // clipping to the element bounds.
-                    g.DrawImage(Img, BoundsRectanlge.Left, BoundsRectanlge.Top, Img.Width, Img.Height);
+                    g.DrawImage(Img, BoundsRectangle.Left, BoundsRectangle.Top, Img.Width, Img.Height);
                     // Skipped when DrawImage throws, leaving the image undisposed until collected.
                     Img.Dispose();
                 }
@@ -92,7 +90,6 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
                 {
                 }
             }
-            if (B != null) B.Dispose();
         }
 
         private static void DrawBorderLine(Graphics g, ElementBorderStyle border, int x1, int y1, int x2, int y2)
