@@ -22,9 +22,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
 		#region API
 
-		public int Add(BaseDateTimeSection sectionsCollection)
+		public int Add(BaseDateTimeSection section)
 		{
-			return List.Add(sectionsCollection);
+			return List.Add(section);
 		}
 
 		/// <summary>
@@ -71,31 +71,31 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		/// <summary>
 		/// Matches by reference.
 		/// </summary>
-		public int IndexOf(BaseDateTimeSection sectionsCollection)
+		public int IndexOf(BaseDateTimeSection section)
 		{ 
 			for (int i = 0; i < List.Count; i++)
 			{
-				if (this[i] == sectionsCollection)
+				if (this[i] == section)
 				   return i;
 			}
 			return -1;
 		}
 
-		public void Insert(int index, BaseDateTimeSection sectionsCollection)
+		public void Insert(int index, BaseDateTimeSection section)
 		{
-		   List.Insert(index, sectionsCollection);
+		   List.Insert(index, section);
 		}
 
-		public void Remove(BaseDateTimeSection sectionsCollection)
+		public void Remove(BaseDateTimeSection section)
 		{
-			List.Remove(sectionsCollection);
+			List.Remove(section);
 		}
 
-		public BaseDateTimeSection Find(BaseDateTimeSection sectionsCollection)
+		public BaseDateTimeSection Find(BaseDateTimeSection section)
 		{
 			foreach(BaseDateTimeSection item in this)
 			{
-				if (item == sectionsCollection)
+				if (item == section)
 				{
 					return item;
 				}
@@ -104,9 +104,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 			return null;
 		}
 
-		public bool Contains(BaseDateTimeSection sectionsCollection)
+		public bool Contains(BaseDateTimeSection section)
 		{
-			return (Find(sectionsCollection) != null);
+			return (Find(section) != null);
 		}
 
 		public BaseDateTimeSection this[int index]
