@@ -143,8 +143,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 					// The text before the caret is trimmed and capitalized when it is empty or
 					// ends with a period. For example, "done. " trims to "done.", so the next key
 					// is made uppercase.
-					string MyString = text.Substring(0,caretPos).Trim();
-					if(MyString == "" || MyString.EndsWith("."))
+					string textBeforeCaret = text.Substring(0,caretPos).Trim();
+					if(textBeforeCaret == "" || textBeforeCaret.EndsWith("."))
 						keyChar = char.ToUpper(keyChar,CultureInfo.CurrentCulture);
 					else
 						keyChar = char.ToLower(keyChar,CultureInfo.CurrentCulture);
