@@ -138,13 +138,13 @@ namespace Draterio.Windows.Forms.v1.EntryLib
         {
             base.OnMouseMove(e);
             MyMousePositionY = e.Y;
-            int li;
+            int row;
             // Rows start one pixel below the border; with 13 px rows, Y = 28 gives (28 - 2) / 13 =
             // row 2.
-            if (e.Y == 2) { li = 0; } else { li = (e.Y - 2) / lItemHeight; }
+            if (e.Y == 2) { row = 0; } else { row = (e.Y - 2) / lItemHeight; }
             // Clamping keeps the highlighted row at the first or last item while the pointer is
             // outside the form, which is what lTimer_Tick tests to choose a scroll direction.
-            if (li >= lValues.Length) { li = lValues.Length - 1; } else if (li < 0) { li = 0; }
+            if (row >= lValues.Length) { row = lValues.Length - 1; } else if (row < 0) { row = 0; }
             if (e.Y < 0 || e.Y > Height)
             {
                 if (!lTimer.Enabled)
@@ -162,12 +162,12 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             {
                 if (lTimer.Enabled) { lTimer.Stop(); }
             }
-            if (lIndex != li)
+            if (lIndex != row)
             {
                 // Only the old and new rows are redrawn here through CreateGraphics, so there is
                 // no full repaint on each mouse move.
                 ClearSelected();
-                lIndex = li;
+                lIndex = row;
                 Graphics lGraphics = this.CreateGraphics();
 
                 lGraphics.FillRectangle(SystemBrushes.Highlight, new RectangleF(1, 1 + lItemHeight * lIndex, Width - 2, lItemHeight));
