@@ -37,11 +37,9 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 				sf.FormatFlags |= StringFormatFlags.NoWrap;
 				sf.FormatFlags |= StringFormatFlags.MeasureTrailingSpaces;
 
-				string text = Text;
-
-				SizeF SizeF = g.MeasureString(text, Font, new Point(0, 0), sf);
-				width = (int)SizeF.Width;
-				height = (int)SizeF.Height + 1;
+				SizeF size = g.MeasureString(Text, Font, new Point(0, 0), sf);
+				width = (int)size.Width;
+				height = (int)size.Height + 1;
 
 				Bounds = Rectangle.FromLTRB(0, 0, width, height);
 			}
