@@ -160,7 +160,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
           int msg = m.Msg;
           // While locked, WM_PAINT still reaches the base procedure; only its result is preset to
           // zero.
-          if (msg == 0xF) // WM_PAINT
+          if (msg == NativeWin32.WM_PAINT)
             m.Result = IntPtr.Zero;
         }
         base.WndProc(ref m);
@@ -172,7 +172,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
       /// </summary>
       public int GetLineStartIndex(int lineIndex)
       {
-        return NativeWin32.SendMessage(Handle, 0xBB, lineIndex, 0);
+        return NativeWin32.SendMessage(Handle, NativeWin32.EM_LINEINDEX, lineIndex, 0);
       }
     }
 
@@ -509,7 +509,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
         int selLength = rtfEditor.SelectionLength;
 
         Point scroll = new Point(0, 0);
-        NativeWin32.SendMessage(rtfEditor.Handle, 0x04dd, 0, ref scroll);
+        NativeWin32.SendMessage(rtfEditor.Handle, NativeWin32.EM_GETSCROLLPOS, 0, ref scroll);
         ColorizeLine(line, -1);
 
         rtfEditor.SelectionStart = selStart;
@@ -517,7 +517,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
         // Resets the typing color so that text entered next does not take the last keyword's
         // color.
         rtfEditor.SelectionColor = SystemColors.ControlText;
-        NativeWin32.SendMessage(rtfEditor.Handle, 0x04de, 0, ref scroll);
+        NativeWin32.SendMessage(rtfEditor.Handle, NativeWin32.EM_SETSCROLLPOS, 0, ref scroll);
 
 
         PRichEdit.LockPaint = false;
