@@ -85,15 +85,15 @@ namespace Draterio.Windows.Forms.v1.EntryLib.Design
 
 		private void MyQAMButton_MenuClicked(object sender, ToolStripItemClickedEventArgs e)
 		{
-			ELEntryBox entrBox;
+			ELEntryBox entryBox;
 			switch (e.ClickedItem.Name)
 			{
 				case "MnEditButtons":
 					// The menu hands back items by name only, so the name "MnEditButtons" given in
 					// CustomizeQuickAccessMenu must match this case exactly.
-					entrBox = (ELEntryBox)this.Control;
+					entryBox = (ELEntryBox)this.Control;
 					//We need to tell designer host this is happening via EditorServiceContext
-					EditorServiceContext.EditValue(this, entrBox.ButtonStyle, "Buttons");
+					EditorServiceContext.EditValue(this, entryBox.ButtonStyle, "Buttons");
 					break;
 			}
 		}
