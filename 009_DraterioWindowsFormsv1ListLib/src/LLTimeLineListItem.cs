@@ -216,7 +216,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                     }
                     else
                     {
-                        ParentTimeLineList.SelectedItems.RemoveWihoutOwner(this);
+                        ParentTimeLineList.SelectedItems.RemoveWithoutOwner(this);
                     }
                 }
                 DoRefresh();

@@ -60,7 +60,7 @@ namespace Draterio.Windows.Forms.v1.ListLib {
             this.List.Remove(item);
 
             if (item.Selected) {
-                this.MyOwner.SelectedItems.RemoveWihoutOwner(item);
+                this.MyOwner.SelectedItems.RemoveWithoutOwner(item);
             }
         }
 
@@ -74,7 +74,7 @@ namespace Draterio.Windows.Forms.v1.ListLib {
             }
         }
 
-        internal void RemoveWihoutOwner(LLTimeLineListItem item) {
+        internal void RemoveWithoutOwner(LLTimeLineListItem item) {
             this.List.Remove(item);
         }
 
@@ -137,7 +137,7 @@ namespace Draterio.Windows.Forms.v1.ListLib {
                 foreach (LLTimeLineListItem item in this.InnerList) {
                     // Selected is read while the owner link is set, so it comes from SelectedItems.
                     if (item.Selected) {
-                        this.MyOwner.SelectedItems.RemoveWihoutOwner(item);
+                        this.MyOwner.SelectedItems.RemoveWithoutOwner(item);
                     }
                     item.ParentTimeLineList = null;
                 }
