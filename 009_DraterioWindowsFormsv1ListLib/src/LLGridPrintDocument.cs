@@ -805,7 +805,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
         internal LLCarouselItemCollection(LLCarousel owner)
         {
             MyOwner = owner;
-            Parent = (IRefreshable)owner;
+            Parent = owner;
         }
 
         #endregion

@@ -36,7 +36,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 System.Reflection.ConstructorInfo MyConstructor = typeof(LLRichDataGridViewFilterDropDownStyle).GetConstructor(Type.EmptyTypes);
                 // Marked incomplete so the serializer also writes the changed properties after the
                 // constructor call.
-                return new InstanceDescriptor((MemberInfo)MyConstructor, null, false);
+                return new InstanceDescriptor(MyConstructor, null, false);
             }
             else if (destType == typeof(string))
             {

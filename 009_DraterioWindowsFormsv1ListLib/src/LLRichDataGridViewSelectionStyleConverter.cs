@@ -36,7 +36,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 System.Reflection.ConstructorInfo MyConstructor = typeof(LLRichDataGridViewSelectionStyle).GetConstructor(Type.EmptyTypes);
                 // No arguments and not complete, so the serializer writes the individual
                 // properties after construction.
-                return new InstanceDescriptor((MemberInfo)MyConstructor, null, false);
+                return new InstanceDescriptor(MyConstructor, null, false);
             }
             else if (destType == typeof(string))
             {
