@@ -310,12 +310,12 @@ namespace Draterio.Windows.Forms.v1.ListLib
             NewDataGridViewHeaderStateStyle.BackgroundGradientAngle = this.PBackgroundGradientAngle;
             // The blend entries are copied, so the copy and this style each hold their own
             // collection.
-            foreach (GradientBlend NewGradientBlend in this.PBackgroundGradientBlend)
+            foreach (GradientBlend MyGradientBlend in this.PBackgroundGradientBlend)
             {
-                GradientBlend MyGradientBlend = new GradientBlend();
-                MyGradientBlend.Factor = NewGradientBlend.Factor;
-                MyGradientBlend.Position = NewGradientBlend.Position;
-                NewDataGridViewHeaderStateStyle.BackgroundGradientBlend.Add(MyGradientBlend);
+                GradientBlend CloneGradientBlend = new GradientBlend();
+                CloneGradientBlend.Factor = MyGradientBlend.Factor;
+                CloneGradientBlend.Position = MyGradientBlend.Position;
+                NewDataGridViewHeaderStateStyle.BackgroundGradientBlend.Add(CloneGradientBlend);
             }
             NewDataGridViewHeaderStateStyle.BackgroundGradientEndColor = this.PBackgroundGradientEndColor;
             NewDataGridViewHeaderStateStyle.BackgroundGradientStartColor = this.PBackgroundGradientStartColor;
