@@ -17,8 +17,7 @@ namespace Draterio.Windows.Forms.v1.ListLib.Design
 		protected override string GetItemStyleXML(string ItemName)
 		{
 			// This designer supplies no item style XML, so callers always receive an empty string.
-			string Result = string.Empty;
-			return Result;
+			return string.Empty;
 		}
 	}
 }
