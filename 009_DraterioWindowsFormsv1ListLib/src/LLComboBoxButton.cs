@@ -467,16 +467,16 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			{
 				// In Office2007 the divider takes the colour of the more active half: Hover on
 				// either half wins over Pressed, and otherwise the upper half's state is used.
-				ControlStates YControlState = MyControlState;
+				ControlStates DividerControlState = MyControlState;
 				if (MyControlState == ControlStates.Hover || MyControlState2 == ControlStates.Hover) 
 				{
-					YControlState = ControlStates.Hover;
+					DividerControlState = ControlStates.Hover;
 				}
 				else if (MyControlState == ControlStates.Pressed || MyControlState2 == ControlStates.Pressed) 
 				{
-					YControlState = ControlStates.Pressed;
+					DividerControlState = ControlStates.Pressed;
 				}
-				DividerPen.Color = MyBorderStyle.GetOffice2007BorderColor(POffice2007Scheme, YControlState);
+				DividerPen.Color = MyBorderStyle.GetOffice2007BorderColor(POffice2007Scheme, DividerControlState);
 			}
 			else if (PVisualStyle == EditorButtonVisualStyles.Office2003) 
 			{
