@@ -278,7 +278,7 @@ namespace Draterio.Windows.Forms.v1.ListLib {
 
         private void BtnAdd_Click(object sender, EventArgs e) {
             try {
-                LstItems.Items.Add(ConvertStringToObjecType(TxtValue.Text));
+                LstItems.Items.Add(ConvertStringToObjectType(TxtValue.Text));
                 // The type and text are reset only after a successful add, so rejected input stays
                 // in place for correction and for the error message.
                 CboType.SelectedIndex = -1;
@@ -290,7 +290,7 @@ namespace Draterio.Windows.Forms.v1.ListLib {
             }
         }
 
-        private object ConvertStringToObjecType(string MyString) {
+        private object ConvertStringToObjectType(string MyString) {
             object returnType = null;
 
             if (MyString == null) {
