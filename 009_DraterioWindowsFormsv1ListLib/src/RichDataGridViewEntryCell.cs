@@ -91,9 +91,9 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			{
 				if((OwningColumn != null) && (OwningColumn is RichDataGridViewEntryColumn))
 				{
-					RichDataGridViewEntryColumn owningEntryCell = (RichDataGridViewEntryColumn)OwningColumn;
+					RichDataGridViewEntryColumn owningEntryColumn = (RichDataGridViewEntryColumn)OwningColumn;
 					
-					return(owningEntryCell.ValidationStyle.MyCurrentValidator.Default);
+					return(owningEntryColumn.ValidationStyle.MyCurrentValidator.Default);
 				}
 				
 				return(DBNull.Value);
@@ -121,25 +121,25 @@ namespace Draterio.Windows.Forms.v1.ListLib
 		protected override object GetFormattedValue(object value,int rowIndex,ref DataGridViewCellStyle cellStyle,TypeConverter valueTypeConverter,TypeConverter formattedValueTypeConverter,DataGridViewDataErrorContexts context)
 		{
 			//GetFormattedValue() overridden from DataGridViewCell
-			RichDataGridViewEntryColumn owningEntryCell = (RichDataGridViewEntryColumn)OwningColumn;
+			RichDataGridViewEntryColumn owningEntryColumn = (RichDataGridViewEntryColumn)OwningColumn;
 
 			if((value == null) || (value == DBNull.Value))
 			{
 				#region Validator is Mask Validation Type
 				
-				if(owningEntryCell.ValidationStyle.ValidationType == ValidationTypes.Mask)
+				if(owningEntryColumn.ValidationStyle.ValidationType == ValidationTypes.Mask)
 				{
 					return(string.Empty);
 				}
 				
 				#endregion
 				
-				return(owningEntryCell.ValidationStyle.MyCurrentValidator.GetDefString(value));
+				return(owningEntryColumn.ValidationStyle.MyCurrentValidator.GetDefString(value));
 			}
 			
 			#region Validator is Mask Validation Type
 			
-			if(owningEntryCell.ValidationStyle.ValidationType == ValidationTypes.Mask)
+			if(owningEntryColumn.ValidationStyle.ValidationType == ValidationTypes.Mask)
 			{
 				// This reads the value parameter passed in, not the cell's Value property.
 				return(value.ToString());
@@ -147,7 +147,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			
 			#endregion
 
-			return(owningEntryCell.ValidationStyle.MyCurrentValidator.ToString(value));
+			return(owningEntryColumn.ValidationStyle.MyCurrentValidator.ToString(value));
 		}
 	
 		#endregion
@@ -249,17 +249,17 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			//SetValue() overridden from DataGridViewCell
 			if((OwningColumn != null) && (OwningColumn is RichDataGridViewEntryColumn))
 			{
-				RichDataGridViewEntryColumn owningEntryCell = (RichDataGridViewEntryColumn)OwningColumn;
+				RichDataGridViewEntryColumn owningEntryColumn = (RichDataGridViewEntryColumn)OwningColumn;
 				
-				if(owningEntryCell.ValidationStyle.ValidationType == ValidationTypes.Mask)
+				if(owningEntryColumn.ValidationStyle.ValidationType == ValidationTypes.Mask)
 				{
-					owningEntryCell.ValidationStyle.MaskValidationStyle.PasteText(0,(value == null) || (value == DBNull.Value) ? string.Empty : value.ToString());
+					owningEntryColumn.ValidationStyle.MaskValidationStyle.PasteText(0,(value == null) || (value == DBNull.Value) ? string.Empty : value.ToString());
 					
-					value = owningEntryCell.ValidationStyle.Value.ToString();
+					value = owningEntryColumn.ValidationStyle.Value.ToString();
 				}
 				else
 				{
-					value = owningEntryCell.ValidationStyle.ValidateValue(value);
+					value = owningEntryColumn.ValidationStyle.ValidateValue(value);
 				}
 			}
 			
@@ -327,11 +327,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			//OnLeave() overridden from DataGridViewCell
 			base.OnLeave(rowIndex,throughMouseClick);
 			
-			RichDataGridViewEntryColumn owningEntryCell = (RichDataGridViewEntryColumn)OwningColumn;
+			RichDataGridViewEntryColumn owningEntryColumn = (RichDataGridViewEntryColumn)OwningColumn;
 			
-			if(owningEntryCell.ValidationStyle.TextBox != null)
+			if(owningEntryColumn.ValidationStyle.TextBox != null)
 			{
-				owningEntryCell.ValidationStyle.TextBox = null;
+				owningEntryColumn.ValidationStyle.TextBox = null;
 			}
 		}
 		
@@ -344,10 +344,10 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			//InitializeEditingControl() overridden from DataGridViewCell
 			base.InitializeEditingControl(rowIndex,initialFormattedValue,dataGridViewCellStyle);
 			
-			RichDataGridViewEntryColumn owningEntryCell = (RichDataGridViewEntryColumn)OwningColumn;
+			RichDataGridViewEntryColumn owningEntryColumn = (RichDataGridViewEntryColumn)OwningColumn;
 			
-			owningEntryCell.ValidationStyle.TextBox = DataGridView.EditingControl as KInnerTextBox;
-			owningEntryCell.ValidationStyle.Value = Value;
+			owningEntryColumn.ValidationStyle.TextBox = DataGridView.EditingControl as KInnerTextBox;
+			owningEntryColumn.ValidationStyle.Value = Value;
 		}
 
 		/// <summary>
@@ -357,7 +357,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 		protected override void Paint(System.Drawing.Graphics graphics,Rectangle clipBounds,Rectangle cellBounds,int rowIndex,DataGridViewElementStates cellState,object value,object formattedValue,string errorText,DataGridViewCellStyle cellStyle,DataGridViewAdvancedBorderStyle advancedBorderStyle,DataGridViewPaintParts paintParts)
 		{
 			//Paint() overridden from DataGridViewCell
-			RichDataGridViewEntryColumn owningEntryCell = (RichDataGridViewEntryColumn)OwningColumn;
+			RichDataGridViewEntryColumn owningEntryColumn = (RichDataGridViewEntryColumn)OwningColumn;
 
 			// An empty formatted value is passed so base draws only background, border and
 			// selection. The text is drawn by DrawCellForeground below.
@@ -370,7 +370,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				// Each shared column button is loaded with this cell's rectangles and states
 				// before drawing. Buttons belong to the column, so this must happen per cell each
 				// paint.
-				foreach(LLRichDataGridViewCellButton cellButton in owningEntryCell.CellButtonStyle.Buttons)
+				foreach(LLRichDataGridViewCellButton cellButton in owningEntryColumn.CellButtonStyle.Buttons)
 				{
 					LLRichDataGridViewCellButtonState state = GetButtonState(cellButton);
 					
@@ -393,18 +393,18 @@ namespace Draterio.Windows.Forms.v1.ListLib
 		internal void DrawCellForeground(Graphics graphics,Rectangle cellBounds,object value,object formattedValue,bool printing,bool forceIconDraw)
 		{
 			//Code To Draw The Image and Text
-			RichDataGridViewEntryColumn owningEntryCell = (RichDataGridViewEntryColumn)OwningColumn;
+			RichDataGridViewEntryColumn owningEntryColumn = (RichDataGridViewEntryColumn)OwningColumn;
 
 			int index = ImageIndex;
 			string key = ImageKey;
 			
 			// When the index is missing or out of range, the ImageKey is tried instead. A key not
 			// in the list, or no list, means no image.
-			if((owningEntryCell.ImageList == null) || (index <= -1) || (index >= owningEntryCell.ImageList.Images.Count))
+			if((owningEntryColumn.ImageList == null) || (index <= -1) || (index >= owningEntryColumn.ImageList.Images.Count))
 			{
-				if((owningEntryCell.ImageList != null) && (key != string.Empty) && owningEntryCell.ImageList.Images.ContainsKey(key))
+				if((owningEntryColumn.ImageList != null) && (key != string.Empty) && owningEntryColumn.ImageList.Images.ContainsKey(key))
 				{
-					index = owningEntryCell.ImageList.Images.IndexOfKey(key);
+					index = owningEntryColumn.ImageList.Images.IndexOfKey(key);
 				}
 				else
 				{
@@ -414,28 +414,28 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			
 			// The shared column TextStyle is rewritten from this cell's inherited style on every
 			// draw, because one TextStyle serves all cells of the column.
-			owningEntryCell.TextStyle.Font = InheritedStyle.Font;
-			owningEntryCell.TextStyle.TextAlign = DataGridViewContentAlignmentToContentAlignment(InheritedStyle.Alignment);
-			owningEntryCell.TextStyle.TextImageRelation = owningEntryCell.TextImageRelation;
-			owningEntryCell.TextStyle.TextWrap = false;
+			owningEntryColumn.TextStyle.Font = InheritedStyle.Font;
+			owningEntryColumn.TextStyle.TextAlign = DataGridViewContentAlignmentToContentAlignment(InheritedStyle.Alignment);
+			owningEntryColumn.TextStyle.TextImageRelation = owningEntryColumn.TextImageRelation;
+			owningEntryColumn.TextStyle.TextWrap = false;
 			
 			if(printing)
             {
-				owningEntryCell.TextStyle.UseCompatibleTextRendering = true;
+				owningEntryColumn.TextStyle.UseCompatibleTextRendering = true;
 			}
 			else
 			{
-				owningEntryCell.TextStyle.UseCompatibleTextRendering = false;
+				owningEntryColumn.TextStyle.UseCompatibleTextRendering = false;
 			}
 			
 			// With no image (index -1), an empty image size is passed, so the text gets the whole
 			// area.
-			RelationItemsRectangles relationRectanles = owningEntryCell.TextStyle.CalculateTextImageItemRectangle(graphics,
+			RelationItemsRectangles relationRectanles = owningEntryColumn.TextStyle.CalculateTextImageItemRectangle(graphics,
 			                                                                                                      formattedValue.ToString(),
-			                                                                                                      index == -1 ? Size.Empty : owningEntryCell.ImageList.ImageSize,
+			                                                                                                      index == -1 ? Size.Empty : owningEntryColumn.ImageList.ImageSize,
 			                                                                                                      cellBounds,
 			                                                                                                      DataGridView.RightToLeft,
-			                                                                                                      owningEntryCell.ImageAlignment);
+			                                                                                                      owningEntryColumn.ImageAlignment);
 
 			if(index > -1)
 			{
@@ -443,20 +443,20 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				{
 					// On screen, the image is skipped while this column is the first scrolling
 					// column and partly scrolled out of view, unless forceIconDraw is set.
-					if(forceIconDraw || (DataGridView.FirstDisplayedScrollingColumnIndex != owningEntryCell.Index) || (DataGridView.FirstDisplayedScrollingColumnHiddenWidth <= 0))
+					if(forceIconDraw || (DataGridView.FirstDisplayedScrollingColumnIndex != owningEntryColumn.Index) || (DataGridView.FirstDisplayedScrollingColumnHiddenWidth <= 0))
 					{
 						// Screen drawing always places the image MiddleLeft in its rectangle.
 						// Printing uses the column's ImageAlignment.
-						owningEntryCell.ImageList.Draw(graphics,GetImageLocation(relationRectanles.ImageRectangle,owningEntryCell.ImageList.ImageSize,ContentAlignment.MiddleLeft),index);
+						owningEntryColumn.ImageList.Draw(graphics,GetImageLocation(relationRectanles.ImageRectangle,owningEntryColumn.ImageList.ImageSize,ContentAlignment.MiddleLeft),index);
 					}
 				}
 				else
 				{
-					graphics.DrawImage(owningEntryCell.ImageList.Images[index],GetImageLocation(relationRectanles.ImageRectangle,owningEntryCell.ImageList.ImageSize,owningEntryCell.ImageAlignment));
+					graphics.DrawImage(owningEntryColumn.ImageList.Images[index],GetImageLocation(relationRectanles.ImageRectangle,owningEntryColumn.ImageList.ImageSize,owningEntryColumn.ImageAlignment));
 				}
 			}
 			
-			owningEntryCell.TextStyle.PaintWithText(graphics,relationRectanles.TextRectangle,DataGridView.RightToLeft,formattedValue.ToString());
+			owningEntryColumn.TextStyle.PaintWithText(graphics,relationRectanles.TextRectangle,DataGridView.RightToLeft,formattedValue.ToString());
 		}
 		
 		/// <summary>
@@ -514,9 +514,9 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			if(!MyDropDownActive)
 			{
 				bool Redraw = false;
-				RichDataGridViewEntryColumn owningEntryCell = (RichDataGridViewEntryColumn)OwningColumn;
+				RichDataGridViewEntryColumn owningEntryColumn = (RichDataGridViewEntryColumn)OwningColumn;
 				
-				foreach(LLRichDataGridViewCellButton MyButton in owningEntryCell.CellButtonStyle.Buttons)
+				foreach(LLRichDataGridViewCellButton MyButton in owningEntryColumn.CellButtonStyle.Buttons)
 				{
 					LLRichDataGridViewCellButtonState MyState = GetButtonState(MyButton);
 					
@@ -674,7 +674,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			if(ShouldDrawButtons())
 			{
 				bool Redraw = false;
-				RichDataGridViewEntryColumn owningEntryCell = (RichDataGridViewEntryColumn)OwningColumn;
+				RichDataGridViewEntryColumn owningEntryColumn = (RichDataGridViewEntryColumn)OwningColumn;
 				LLRichDataGridViewCellButtonClickEventArgs ButtonClickArgs = null;
 
 				ControlStates MyControlState = ControlStates.Hover;
@@ -684,7 +684,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 					MyControlState = ControlStates.Pressed;
 				}
 				
-				foreach(LLRichDataGridViewCellButton MyButton in owningEntryCell.CellButtonStyle.Buttons)
+				foreach(LLRichDataGridViewCellButton MyButton in owningEntryColumn.CellButtonStyle.Buttons)
 				{
 					LLRichDataGridViewCellButtonState MyState = GetButtonState(MyButton);
 					
@@ -754,30 +754,30 @@ namespace Draterio.Windows.Forms.v1.ListLib
 						// increment. The grid event below is still raised for every button click.
 						if(
 						   //Current Validation Type = Numeric
-						   (owningEntryCell.ValidationStyle.ValidationType == ValidationTypes.Numeric) &&
+						   (owningEntryColumn.ValidationStyle.ValidationType == ValidationTypes.Numeric) &&
 						   //Validator is not read only
-						   (owningEntryCell.ValidationStyle.ReadOnly == false) &&
+						   (owningEntryColumn.ValidationStyle.ReadOnly == false) &&
 						   //Increment does not equal 0
-						   (owningEntryCell.ValidationStyle.NumericValidationStyle.Increment != 0f)
+						   (owningEntryColumn.ValidationStyle.NumericValidationStyle.Increment != 0f)
 						  )
 						{
 							// In edit mode the live editing value is used, otherwise the stored
 							// cell value. Null or DBNull counts as 0, so from empty with increment
 							// 1 the down part gives -1.
-							object V = IsInEditMode ? owningEntryCell.ValidationStyle.Value : this.Value;
+							object V = IsInEditMode ? owningEntryColumn.ValidationStyle.Value : this.Value;
 							
-							V = (Convert.ToDouble((V == null) || (V == DBNull.Value) ? 0 : V) + (ButtonClickArgs.ButtonPart == LLRichDataGridViewCellButtonParts.Top ? owningEntryCell.ValidationStyle.NumericValidationStyle.Increment : -owningEntryCell.ValidationStyle.NumericValidationStyle.Increment));
+							V = (Convert.ToDouble((V == null) || (V == DBNull.Value) ? 0 : V) + (ButtonClickArgs.ButtonPart == LLRichDataGridViewCellButtonParts.Top ? owningEntryColumn.ValidationStyle.NumericValidationStyle.Increment : -owningEntryColumn.ValidationStyle.NumericValidationStyle.Increment));
 							
 							// With a Maximum set, the stepped value is kept only if the numeric
 							// validator accepts it, so steps past the range are dropped. Outside
 							// edit mode that path writes the cell value.
-							if(owningEntryCell.ValidationStyle.NumericValidationStyle.Maximum.Trim() != string.Empty)
+							if(owningEntryColumn.ValidationStyle.NumericValidationStyle.Maximum.Trim() != string.Empty)
 							{
-								if(owningEntryCell.ValidationStyle.NumericValidationStyle.Validate(V))
+								if(owningEntryColumn.ValidationStyle.NumericValidationStyle.Validate(V))
 								{
 									if(IsInEditMode)
 									{
-										owningEntryCell.ValidationStyle.Value = V;
+										owningEntryColumn.ValidationStyle.Value = V;
 									}
 									else
 									{
@@ -789,7 +789,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 							{
 								if(IsInEditMode)
 								{
-									owningEntryCell.ValidationStyle.Value = V;
+									owningEntryColumn.ValidationStyle.Value = V;
 								}
 								else
 								{
@@ -832,13 +832,13 @@ namespace Draterio.Windows.Forms.v1.ListLib
 		internal bool ShouldDrawButtons()
 		{
 			//ShouldDrawButtons() Determines the state of the cell to check if we should draw the buttons.
-			RichDataGridViewEntryColumn owningEntryCell = (RichDataGridViewEntryColumn)OwningColumn;
+			RichDataGridViewEntryColumn owningEntryColumn = (RichDataGridViewEntryColumn)OwningColumn;
 			
 			bool DrawButtons = true;
 			
 			#region Determines When Buttons Visible
 			
-			switch(owningEntryCell.CellButtonStyle.ButtonVisibility)
+			switch(owningEntryColumn.CellButtonStyle.ButtonVisibility)
 			{
 				case CellButtonVisibility.EditingCell:
 					
@@ -874,7 +874,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 		internal void PositionCellElements(Graphics MyGraphics,Rectangle MyCellBounds)
 		{
 			//PositionCellElements() goes through each button and positions the button rectangles
-			RichDataGridViewEntryColumn owningEntryCell = (RichDataGridViewEntryColumn)OwningColumn;
+			RichDataGridViewEntryColumn owningEntryColumn = (RichDataGridViewEntryColumn)OwningColumn;
 
 			int DefaultButtonWidth = 16;
 			
@@ -894,11 +894,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			
 			// The button height is ButtonSize.Height, capped to the available height. Zero or less
 			// means the full height.
-			if(owningEntryCell.CellButtonStyle.ButtonSize.Height > 0)
+			if(owningEntryColumn.CellButtonStyle.ButtonSize.Height > 0)
 			{
-				if(MyButtonRectangle.Height > owningEntryCell.CellButtonStyle.ButtonSize.Height)
+				if(MyButtonRectangle.Height > owningEntryColumn.CellButtonStyle.ButtonSize.Height)
 		        {
-					NormalSize.Height = owningEntryCell.CellButtonStyle.ButtonSize.Height;
+					NormalSize.Height = owningEntryColumn.CellButtonStyle.ButtonSize.Height;
 		        }
 				else
 				{
@@ -913,11 +913,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			// The width is compared to the available height, not the width, so buttons never grow
 			// wider than the row is tall. Without a set size they use 16 px, or the height when
 			// the row is shorter.
-			if(owningEntryCell.CellButtonStyle.ButtonSize.Width > 0)
+			if(owningEntryColumn.CellButtonStyle.ButtonSize.Width > 0)
 			{
-				if(MyButtonRectangle.Height > owningEntryCell.CellButtonStyle.ButtonSize.Width)
+				if(MyButtonRectangle.Height > owningEntryColumn.CellButtonStyle.ButtonSize.Width)
 	            {
-					NormalSize.Width = owningEntryCell.CellButtonStyle.ButtonSize.Width;
+					NormalSize.Width = owningEntryColumn.CellButtonStyle.ButtonSize.Width;
 				}
 				else
 				{
@@ -933,7 +933,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				NormalSize.Width = MyButtonRectangle.Height;
 	        }
 			
-			foreach(LLRichDataGridViewCellButton MyButton in owningEntryCell.CellButtonStyle.Buttons)
+			foreach(LLRichDataGridViewCellButton MyButton in owningEntryColumn.CellButtonStyle.Buttons)
 			{
 				LLRichDataGridViewCellButtonState MyState = GetButtonState(MyButton);
 				
@@ -975,8 +975,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
 					
 					// The remaining area starts after this button and its gap. For example, X 1
 					// with width 98, a 16 px button and a gap of 2 leave X 19 and width 80.
-					MyButtonRectangle.Size = new Size(MyButtonRectangle.Size.Width - MyRectangleSize.Width - owningEntryCell.CellButtonStyle.ButtonGap,MyButtonRectangle.Size.Height);
-					MyButtonRectangle.Location = new Point(MyButtonRectangle.Location.X + MyRectangleSize.Width + owningEntryCell.CellButtonStyle.ButtonGap,MyButtonRectangle.Location.Y);
+					MyButtonRectangle.Size = new Size(MyButtonRectangle.Size.Width - MyRectangleSize.Width - owningEntryColumn.CellButtonStyle.ButtonGap,MyButtonRectangle.Size.Height);
+					MyButtonRectangle.Location = new Point(MyButtonRectangle.Location.X + MyRectangleSize.Width + owningEntryColumn.CellButtonStyle.ButtonGap,MyButtonRectangle.Location.Y);
 					
 					MyReturnRectangle.Size = new Size(MyButtonRectangle.Width,MyReturnRectangle.Size.Height);
 					MyReturnRectangle.Location = new Point(MyButtonRectangle.Location.X,MyReturnRectangle.Location.Y);
@@ -991,20 +991,20 @@ namespace Draterio.Windows.Forms.v1.ListLib
 					{
 						// On the trailing side the gap is taken before the button, between it and
 						// the cell edge or the previous button.
-						MyState.UpRectangle = new Rectangle(new Point(MyButtonRectangle.Location.X + MyButtonRectangle.Size.Width - MyRectangleSize.Width - owningEntryCell.CellButtonStyle.ButtonGap,((MyButtonRectangle.Size.Height - MyRectangleSize.Height) / 2) + MyButtonRectangle.Location.Y),new Size(MyRectangleSize.Width,MyRectangleSize.Height / 2));
-						MyState.DownRectangle = new Rectangle(new Point(MyButtonRectangle.Location.X + MyButtonRectangle.Size.Width - MyRectangleSize.Width - owningEntryCell.CellButtonStyle.ButtonGap,((MyButtonRectangle.Size.Height - MyRectangleSize.Height) / 2) + MyButtonRectangle.Location.Y + (MyRectangleSize.Height / 2)),new Size(MyRectangleSize.Width,MyRectangleSize.Height - (MyRectangleSize.Height / 2)));
+						MyState.UpRectangle = new Rectangle(new Point(MyButtonRectangle.Location.X + MyButtonRectangle.Size.Width - MyRectangleSize.Width - owningEntryColumn.CellButtonStyle.ButtonGap,((MyButtonRectangle.Size.Height - MyRectangleSize.Height) / 2) + MyButtonRectangle.Location.Y),new Size(MyRectangleSize.Width,MyRectangleSize.Height / 2));
+						MyState.DownRectangle = new Rectangle(new Point(MyButtonRectangle.Location.X + MyButtonRectangle.Size.Width - MyRectangleSize.Width - owningEntryColumn.CellButtonStyle.ButtonGap,((MyButtonRectangle.Size.Height - MyRectangleSize.Height) / 2) + MyButtonRectangle.Location.Y + (MyRectangleSize.Height / 2)),new Size(MyRectangleSize.Width,MyRectangleSize.Height - (MyRectangleSize.Height / 2)));
 					}
 					#endregion
 					#region Other Buttons
 					
 					else
 					{
-						MyState.UpRectangle = new Rectangle(new Point(MyButtonRectangle.Location.X + MyButtonRectangle.Size.Width - MyRectangleSize.Width - owningEntryCell.CellButtonStyle.ButtonGap,((MyButtonRectangle.Size.Height - MyRectangleSize.Height) / 2) + MyButtonRectangle.Location.Y),MyRectangleSize);
+						MyState.UpRectangle = new Rectangle(new Point(MyButtonRectangle.Location.X + MyButtonRectangle.Size.Width - MyRectangleSize.Width - owningEntryColumn.CellButtonStyle.ButtonGap,((MyButtonRectangle.Size.Height - MyRectangleSize.Height) / 2) + MyButtonRectangle.Location.Y),MyRectangleSize);
 					}
 					#endregion
 					
 					// Only the width shrinks here, because the free area still starts at the left.
-					MyButtonRectangle.Size = new Size(MyButtonRectangle.Size.Width - MyRectangleSize.Width - owningEntryCell.CellButtonStyle.ButtonGap,MyButtonRectangle.Size.Height);
+					MyButtonRectangle.Size = new Size(MyButtonRectangle.Size.Width - MyRectangleSize.Width - owningEntryColumn.CellButtonStyle.ButtonGap,MyButtonRectangle.Size.Height);
 					
 					MyReturnRectangle.Size = new Size(MyButtonRectangle.Width,MyReturnRectangle.Size.Height);
 				}
@@ -1048,7 +1048,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 		void PrivateShowDropDown()
 		{
 			//PrivateShowDropDown() Shows the Drop Down for the CellEntry
-			RichDataGridViewEntryColumn owningEntryCell = (RichDataGridViewEntryColumn)OwningColumn;
+			RichDataGridViewEntryColumn owningEntryColumn = (RichDataGridViewEntryColumn)OwningColumn;
 			
 			//Raise The On Dropping Down Event
 			((LLRichDataGridView)DataGridView).RaiseOnDroppingDown(new LLRichDataGridViewCellButtonDropDownEventArgs(this,MyDropDownButton));
@@ -1099,8 +1099,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
 					
 					try
 					{
-						MyMonthCalendar.SelectionStart = IsInEditMode ? Convert.ToDateTime(owningEntryCell.ValidationStyle.Value) : Convert.ToDateTime(Value);
-						MyMonthCalendar.SelectionEnd = IsInEditMode ? Convert.ToDateTime(owningEntryCell.ValidationStyle.Value) : Convert.ToDateTime(Value);
+						MyMonthCalendar.SelectionStart = IsInEditMode ? Convert.ToDateTime(owningEntryColumn.ValidationStyle.Value) : Convert.ToDateTime(Value);
+						MyMonthCalendar.SelectionEnd = IsInEditMode ? Convert.ToDateTime(owningEntryColumn.ValidationStyle.Value) : Convert.ToDateTime(Value);
 
 					}
 					catch
@@ -1144,7 +1144,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 						{
 							// If the value does not convert to a date, the calendar value is set
 							// to null.
-							propertyInfo.SetValue(MyDropDownButton.DropDownControl,IsInEditMode ? Convert.ToDateTime(owningEntryCell.ValidationStyle.Value) : Convert.ToDateTime(Value),null);
+							propertyInfo.SetValue(MyDropDownButton.DropDownControl,IsInEditMode ? Convert.ToDateTime(owningEntryColumn.ValidationStyle.Value) : Convert.ToDateTime(Value),null);
 						}
 						catch
 						{
@@ -1167,7 +1167,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 						{
 							// If the value does not convert to a double, the calculator starts at
 							// 0.
-							propertyInfo.SetValue(MyDropDownButton.DropDownControl,IsInEditMode ? Convert.ToDouble(owningEntryCell.ValidationStyle.Value) : Convert.ToDouble(Value),null);
+							propertyInfo.SetValue(MyDropDownButton.DropDownControl,IsInEditMode ? Convert.ToDouble(owningEntryColumn.ValidationStyle.Value) : Convert.ToDouble(Value),null);
 						}
 						catch
 						{
@@ -1277,11 +1277,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			
 			MyMonthCalendar.DateSelected -= new DateRangeEventHandler(MyMonthCalendar_DateSelected);
 			
-			RichDataGridViewEntryColumn owningEntryCell = (RichDataGridViewEntryColumn)OwningColumn;
+			RichDataGridViewEntryColumn owningEntryColumn = (RichDataGridViewEntryColumn)OwningColumn;
 			
 			if(IsInEditMode)
 			{
-				owningEntryCell.ValidationStyle.Value = e.End;
+				owningEntryColumn.ValidationStyle.Value = e.End;
 			}
 			else
 			{
@@ -1423,7 +1423,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 		void DropDownCalendar_SelectionChanged(object sender,EventArgs e)
 		{
 			//DropDownCalendar_SelectionChanged() This is the handler for the Calendar DropDown Selection Changed Event
-			RichDataGridViewEntryColumn owningEntryCell = (RichDataGridViewEntryColumn)OwningColumn;
+			RichDataGridViewEntryColumn owningEntryColumn = (RichDataGridViewEntryColumn)OwningColumn;
 			
 			if(DataGridView.EditingControl != null)
 			{
@@ -1432,7 +1432,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			
 			try
 			{
-				if((owningEntryCell.ValidationStyle.ValidationType == ValidationTypes.DateTime) || (owningEntryCell.ValidationStyle.ValidationType == ValidationTypes.String))
+				if((owningEntryColumn.ValidationStyle.ValidationType == ValidationTypes.DateTime) || (owningEntryColumn.ValidationStyle.ValidationType == ValidationTypes.String))
 				{
 					PropertyInfo propertyInfo = sender.GetType().GetProperty("Value");
 					
@@ -1440,7 +1440,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 					{
 						if(IsInEditMode)
 						{
-							owningEntryCell.ValidationStyle.Value = propertyInfo.GetValue(sender,null);
+							owningEntryColumn.ValidationStyle.Value = propertyInfo.GetValue(sender,null);
 						}
 						else
 						{
@@ -1468,7 +1468,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 		void DropDownCalculator_OkButtonClick(object sender,EventArgs e)
 		{
 			//DropDownCalculator_OkButtonClick() This is the handler for the calculator OK Button
-			RichDataGridViewEntryColumn owningEntryCell = (RichDataGridViewEntryColumn)OwningColumn;
+			RichDataGridViewEntryColumn owningEntryColumn = (RichDataGridViewEntryColumn)OwningColumn;
 			
 			if(DataGridView.EditingControl != null)
 			{
@@ -1477,7 +1477,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			
 			try
 			{
-				if((owningEntryCell.ValidationStyle.ValidationType == ValidationTypes.Numeric) || (owningEntryCell.ValidationStyle.ValidationType == ValidationTypes.String))
+				if((owningEntryColumn.ValidationStyle.ValidationType == ValidationTypes.Numeric) || (owningEntryColumn.ValidationStyle.ValidationType == ValidationTypes.String))
 				{
 					PropertyInfo propertyInfo = sender.GetType().GetProperty("Value");
 					
@@ -1485,7 +1485,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 					{
 						if(IsInEditMode)
 						{
-							owningEntryCell.ValidationStyle.Value = propertyInfo.GetValue(sender,null);
+							owningEntryColumn.ValidationStyle.Value = propertyInfo.GetValue(sender,null);
 						}
 						else
 						{
