@@ -430,7 +430,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			
 			// With no image (index -1), an empty image size is passed, so the text gets the whole
 			// area.
-			RelationItemsRectangles relationRectanles = owningEntryColumn.TextStyle.CalculateTextImageItemRectangle(graphics,
+			RelationItemsRectangles relationRectangles = owningEntryColumn.TextStyle.CalculateTextImageItemRectangle(graphics,
 			                                                                                                      formattedValue.ToString(),
 			                                                                                                      index == -1 ? Size.Empty : owningEntryColumn.ImageList.ImageSize,
 			                                                                                                      cellBounds,
@@ -447,16 +447,16 @@ namespace Draterio.Windows.Forms.v1.ListLib
 					{
 						// Screen drawing always places the image MiddleLeft in its rectangle.
 						// Printing uses the column's ImageAlignment.
-						owningEntryColumn.ImageList.Draw(graphics,GetImageLocation(relationRectanles.ImageRectangle,owningEntryColumn.ImageList.ImageSize,ContentAlignment.MiddleLeft),index);
+						owningEntryColumn.ImageList.Draw(graphics,GetImageLocation(relationRectangles.ImageRectangle,owningEntryColumn.ImageList.ImageSize,ContentAlignment.MiddleLeft),index);
 					}
 				}
 				else
 				{
-					graphics.DrawImage(owningEntryColumn.ImageList.Images[index],GetImageLocation(relationRectanles.ImageRectangle,owningEntryColumn.ImageList.ImageSize,owningEntryColumn.ImageAlignment));
+					graphics.DrawImage(owningEntryColumn.ImageList.Images[index],GetImageLocation(relationRectangles.ImageRectangle,owningEntryColumn.ImageList.ImageSize,owningEntryColumn.ImageAlignment));
 				}
 			}
 			
-			owningEntryColumn.TextStyle.PaintWithText(graphics,relationRectanles.TextRectangle,DataGridView.RightToLeft,formattedValue.ToString());
+			owningEntryColumn.TextStyle.PaintWithText(graphics,relationRectangles.TextRectangle,DataGridView.RightToLeft,formattedValue.ToString());
 		}
 		
 		/// <summary>
@@ -764,24 +764,24 @@ namespace Draterio.Windows.Forms.v1.ListLib
 							// In edit mode the live editing value is used, otherwise the stored
 							// cell value. Null or DBNull counts as 0, so from empty with increment
 							// 1 the down part gives -1.
-							object V = IsInEditMode ? owningEntryColumn.ValidationStyle.Value : this.Value;
+							object MyValue = IsInEditMode ? owningEntryColumn.ValidationStyle.Value : this.Value;
 							
-							V = (Convert.ToDouble((V == null) || (V == DBNull.Value) ? 0 : V) + (ButtonClickArgs.ButtonPart == LLRichDataGridViewCellButtonParts.Top ? owningEntryColumn.ValidationStyle.NumericValidationStyle.Increment : -owningEntryColumn.ValidationStyle.NumericValidationStyle.Increment));
+							MyValue = (Convert.ToDouble((MyValue == null) || (MyValue == DBNull.Value) ? 0 : MyValue) + (ButtonClickArgs.ButtonPart == LLRichDataGridViewCellButtonParts.Top ? owningEntryColumn.ValidationStyle.NumericValidationStyle.Increment : -owningEntryColumn.ValidationStyle.NumericValidationStyle.Increment));
 							
 							// With a Maximum set, the stepped value is kept only if the numeric
 							// validator accepts it, so steps past the range are dropped. Outside
 							// edit mode that path writes the cell value.
 							if(owningEntryColumn.ValidationStyle.NumericValidationStyle.Maximum.Trim() != string.Empty)
 							{
-								if(owningEntryColumn.ValidationStyle.NumericValidationStyle.Validate(V))
+								if(owningEntryColumn.ValidationStyle.NumericValidationStyle.Validate(MyValue))
 								{
 									if(IsInEditMode)
 									{
-										owningEntryColumn.ValidationStyle.Value = V;
+										owningEntryColumn.ValidationStyle.Value = MyValue;
 									}
 									else
 									{
-										Value = V;
+										Value = MyValue;
 									}
 								}
 							}
@@ -789,11 +789,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
 							{
 								if(IsInEditMode)
 								{
-									owningEntryColumn.ValidationStyle.Value = V;
+									owningEntryColumn.ValidationStyle.Value = MyValue;
 								}
 								else
 								{
-									Value = V;
+									Value = MyValue;
 								}
 							}
 						}
