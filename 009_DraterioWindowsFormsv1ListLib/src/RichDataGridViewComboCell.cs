@@ -237,8 +237,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
 
             DataGridView.EditingControl.Bounds = new Rectangle(Point.Empty, MyPanelLocation.Size);
 
-            Rectangle Foo = DataGridView.EditingControl.Bounds;
-            if(Foo.Height != MyPanelLocation.Height)
+            Rectangle MyEditingControlBounds = DataGridView.EditingControl.Bounds;
+            if(MyEditingControlBounds.Height != MyPanelLocation.Height)
             {
                 // For example, a panel 24 high with a control that stays 20 high gives a Y of (24
                 // - 20) / 2 = 2.

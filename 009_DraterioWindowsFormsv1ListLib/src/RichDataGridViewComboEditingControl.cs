@@ -219,7 +219,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             }
 
             RichDataGridViewComboColumn DataGridViewComboColumn = (RichDataGridViewComboColumn)this.EditingControlDataGridView.Columns[EditingControlDataGridView.CurrentCell.ColumnIndex];
-            LLListBox ComboBox = DataGridViewComboColumn.MyListBox;
+            LLListBox MyListBox = DataGridViewComboColumn.MyListBox;
             // The search uses the text before the caret plus the typed character; any selected
             // completion tail is ignored, so typing "a" after "C" with "Draterio" shown selected
             // searches for "Ca".
@@ -229,13 +229,13 @@ namespace Draterio.Windows.Forms.v1.ListLib
             {
                 // The position is updated only while AutoComplete is on; with it off the last
                 // match is kept.
-                MyCurrentItemPosition = ComboBox.FindString(SearchString);
+                MyCurrentItemPosition = MyListBox.FindString(SearchString);
                 if (MyCurrentItemPosition > -1)
                 {
                     // On a match the whole item text is shown and the part not yet typed is
                     // selected, so the next keystroke replaces it; marking the key handled stops
                     // the text box from adding the character a second time.
-                    this.Text = Convert.ToString(ComboBox.Items[MyCurrentItemPosition].Value);
+                    this.Text = Convert.ToString(MyListBox.Items[MyCurrentItemPosition].Value);
                     this.SelectionStart = SearchString.Length;
                     this.SelectionLength = this.Text.Length - SearchString.Length;
                     e.Handled = true;

@@ -896,15 +896,15 @@ namespace Draterio.Windows.Forms.v1.ListLib
             // selection instead of searching.
             if (this.Value != null && this.Value != DBNull.Value && MyOwningColumn.ValueColumn != null && MyOwningColumn.DisplayColumn != null)
             {
-                object ComboColumn;
+                object CellValue;
                 foreach (DataGridViewRow Row in MyRichDropDown.DataGridView.Rows)
                 {
-                    ComboColumn = Row.Cells[MyOwningColumn.ValueColumn.Index].Value;
-                    if (ComboColumn != null && ComboColumn != DBNull.Value)
+                    CellValue = Row.Cells[MyOwningColumn.ValueColumn.Index].Value;
+                    if (CellValue != null && CellValue != DBNull.Value)
                     {
                         // Keys are compared by their ToString text. For example, an int 5 and a
                         // string "5" count as equal, and the first matching row wins.
-                        if (this.Value.ToString() == ComboColumn.ToString())
+                        if (this.Value.ToString() == CellValue.ToString())
                         {
                             Row.Selected = true;
                             break;
@@ -926,10 +926,10 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 // DisplayColumn is read without a null check, so callers must only pass a row when
                 // the column has a display column set. GetRowFromValue returns a row only in that
                 // case.
-                object ComboColumn = MyRow.Cells[MyOwningColumn.DisplayColumn.Index].Value;
-                if (ComboColumn != null && ComboColumn != System.DBNull.Value)
+                object CellValue = MyRow.Cells[MyOwningColumn.DisplayColumn.Index].Value;
+                if (CellValue != null && CellValue != System.DBNull.Value)
                 {
-                    ReturnValue = ComboColumn.ToString();
+                    ReturnValue = CellValue.ToString();
                 }
             }
             return ReturnValue;
@@ -944,13 +944,13 @@ namespace Draterio.Windows.Forms.v1.ListLib
                 // selecting it. Null means no column, no key or no match.
                 if (MyValue != null && MyValue != System.DBNull.Value && MyOwningColumn.ValueColumn != null && MyOwningColumn.DisplayColumn != null)
                 {
-                    object ComboColumn;
+                    object CellValue;
                     foreach (DataGridViewRow Row in MyRichDropDown.DataGridView.Rows)
                     {
-                        ComboColumn = Row.Cells[MyOwningColumn.ValueColumn.Index].Value;
-                        if (ComboColumn != null && ComboColumn != System.DBNull.Value)
+                        CellValue = Row.Cells[MyOwningColumn.ValueColumn.Index].Value;
+                        if (CellValue != null && CellValue != System.DBNull.Value)
                         {
-                            if (MyValue.ToString() == ComboColumn.ToString())
+                            if (MyValue.ToString() == CellValue.ToString())
                             {
                                 return Row;
                             }
