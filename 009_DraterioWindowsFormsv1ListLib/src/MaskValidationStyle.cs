@@ -317,8 +317,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
           // Any visible character
           case '&':
           case 'C':
-            int MyIndex = System.Text.Encoding.ASCII.GetBytes(key.ToString())[0];
-            if ((MyIndex>=32 && MyIndex<=126) || (MyIndex>=128 && MyIndex<=255))
+            int MyCharCode = System.Text.Encoding.ASCII.GetBytes(key.ToString())[0];
+            if ((MyCharCode>=32 && MyCharCode<=126) || (MyCharCode>=128 && MyCharCode<=255))
               CanInsert = true;
             break;
         }
@@ -347,7 +347,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
       
       if(PIsMasked)
       {
-        bool WilExist;
+        bool CharExists;
         char MyMaskChar;
 
         // Insert literal string base on Mask. If char in LiteralString not match the Mask
@@ -355,7 +355,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
         for (int i = 0; i < PMask.Length; i++)
         {
           int MyPos = ResultBuilder.Length;
-          WilExist = (MyPos < PLiteralString.Length);
+          CharExists = (MyPos < PLiteralString.Length);
           MyMaskChar = PMask[i];
 
           // A backslash at the very end of the mask appends nothing.
@@ -370,7 +370,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             switch (MyMaskChar)
             {
                 case '0':
-                    if (WilExist)
+                    if (CharExists)
                     {
                         if (Char.IsDigit(PLiteralString[MyPos]))
                             ResultBuilder.Append(PLiteralString[MyPos]);
@@ -383,7 +383,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                     break;
                 case '9':
                 case '#':
-                    if (WilExist)
+                    if (CharExists)
                     {
                         if ((Char.IsDigit(PLiteralString[MyPos]) || PLiteralString[MyPos] == ' '))
                             ResultBuilder.Append(PLiteralString[MyPos]);
@@ -396,7 +396,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                     break;
                 case 'A':
                 case 'a':
-                    if (WilExist)
+                    if (CharExists)
                     {
                         if (Char.IsLetterOrDigit(PLiteralString[MyPos]))
                             ResultBuilder.Append(PLiteralString[MyPos]);
@@ -409,7 +409,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
                     break;
                 case 'L':
                 case '?':
-                    if (WilExist)
+                    if (CharExists)
                     {
                         if (Char.IsLetter(PLiteralString[MyPos]))
                             ResultBuilder.Append(PLiteralString[MyPos]);
@@ -422,10 +422,10 @@ namespace Draterio.Windows.Forms.v1.ListLib
                     break;
                 case '&':
                 case 'C':
-                    if (WilExist)
+                    if (CharExists)
                     {
-                        byte MyIndex = System.Text.Encoding.ASCII.GetBytes(PLiteralString)[MyPos];
-                        if ((MyIndex >= 32 && MyIndex <= 126) || (MyIndex >= 128 && MyIndex <= 255))
+                        byte MyCharCode = System.Text.Encoding.ASCII.GetBytes(PLiteralString)[MyPos];
+                        if ((MyCharCode >= 32 && MyCharCode <= 126) || (MyCharCode >= 128 && MyCharCode <= 255))
                             ResultBuilder.Append(PLiteralString[MyPos]);
                         else
                             ResultBuilder.Append(INTERNAL_PROMPT_CHAR);
@@ -587,8 +587,8 @@ namespace Draterio.Windows.Forms.v1.ListLib
             break;
           case '&':
           case 'C':
-            byte MyIndex = System.Text.Encoding.ASCII.GetBytes(MyChar.ToString())[0];
-            if ((MyChar != INTERNAL_PROMPT_CHAR) && ((MyIndex >= 32 && MyIndex <= 126) || (MyIndex >= 128 && MyIndex <= 255)))
+            byte MyCharCode = System.Text.Encoding.ASCII.GetBytes(MyChar.ToString())[0];
+            if ((MyChar != INTERNAL_PROMPT_CHAR) && ((MyCharCode >= 32 && MyCharCode <= 126) || (MyCharCode >= 128 && MyCharCode <= 255)))
               MyValid = true;
             if ((MyMaskChar == 'C') && (MyChar == INTERNAL_PROMPT_CHAR))
               MyValid = true;
