@@ -425,9 +425,9 @@ namespace Draterio.Windows.Forms.v1.ListLib
                     PThousandSeparator == "" &&
                     PDecimalDigits == -1 &&
                     PCurrencySymbol == "" &&
-                (int)PFormatType == 0 &&
+                PFormatType == NumericFormatTypes.General &&
                 PAllowParenthesess == false &&
-                (int)PEditType == 0 &&
+                PEditType == EditTypes.General &&
                 PMaximum == "" &&
                 PMinimum == "" &&
                 PSymbolAlignment == Draterio.Windows.Forms.v1.ListLib.SymbolAlignment.AfterValue &&
@@ -750,7 +750,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             {
                 case NumericTypes.Byte: return (double)Byte.MaxValue;
                 case NumericTypes.Decimal: return (double)Decimal.MaxValue;
-                case NumericTypes.Double: return (double)Double.MaxValue;
+                case NumericTypes.Double: return Double.MaxValue;
                 case NumericTypes.Int16: return (double)Int16.MaxValue;
                 case NumericTypes.Int32: return (double)Int32.MaxValue;
                 case NumericTypes.Int64: return (double)Int64.MaxValue;
@@ -769,7 +769,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             {
                 case NumericTypes.Byte: return (double)Byte.MinValue;
                 case NumericTypes.Decimal: return (double)Decimal.MinValue;
-                case NumericTypes.Double: return (double)Double.MinValue;
+                case NumericTypes.Double: return Double.MinValue;
                 case NumericTypes.Int16: return (double)Int16.MinValue;
                 case NumericTypes.Int32: return (double)Int32.MinValue;
                 case NumericTypes.Int64: return (double)Int64.MinValue;
