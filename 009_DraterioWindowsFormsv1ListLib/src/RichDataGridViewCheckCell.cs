@@ -155,11 +155,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
                     // Stroke width follows box width; a 9-pixel box gives width 3 and a bend point
                     // 2 pixels from the left (9 / 5 * 2), integer maths throughout.
                     myPen.Width = cBox.Width / 3;
-                    int intp = cBox.Width / 5 * 2;
+                    int bendX = cBox.Width / 5 * 2;
 
                     graphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias;
-                    graphics.DrawLine(myPen, new Point(cBox.Right, cBox.Top), new Point(cBox.Left + intp, cBox.Bottom));
-                    graphics.DrawLine(myPen, new Point(cBox.Left + intp, cBox.Bottom), new Point(cBox.Left, cBox.Bottom - cBox.Height / 2));
+                    graphics.DrawLine(myPen, new Point(cBox.Right, cBox.Top), new Point(cBox.Left + bendX, cBox.Bottom));
+                    graphics.DrawLine(myPen, new Point(cBox.Left + bendX, cBox.Bottom), new Point(cBox.Left, cBox.Bottom - cBox.Height / 2));
                     // Smoothing is put back so later painting on the shared Graphics is not
                     // antialiased.
                     graphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.Default;

@@ -208,12 +208,12 @@ namespace Draterio.Windows.Forms.v1.ListLib
 					if (this.DataGridView.RightToLeft == RightToLeft.Yes)
 						Format.FormatFlags |= StringFormatFlags.DirectionRightToLeft;
 					
-					SolidBrush SB = new SolidBrush(this.InheritedStyle.ForeColor);
+					SolidBrush TextBrush = new SolidBrush(this.InheritedStyle.ForeColor);
 					
 					graphics.DrawString(Text, this.InheritedStyle.Font, 
-					                    SB, cellBounds, Format);
+					                    TextBrush, cellBounds, Format);
 					Format.Dispose();
-					SB.Dispose();
+					TextBrush.Dispose();
 					return;
 				}
 				

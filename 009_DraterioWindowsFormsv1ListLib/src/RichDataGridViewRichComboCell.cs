@@ -648,7 +648,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
         {
             RichDataGridViewRichComboColumn MyOwningColumn=(RichDataGridViewRichComboColumn)this.OwningColumn;
             LLRichComboBoxDropDown MyRichDropDown = MyOwningColumn.MyRichDropDown;
-            Rectangle r1 = EntryRectangle;
+            Rectangle MyEntryRectangle = EntryRectangle;
             int RowsToView;
             // The list height is sized for at most MaxDropDownItems rows, or fewer when the list
             // holds fewer. For example, with 12 rows and a maximum of 8, 8 rows are shown.
@@ -666,7 +666,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
             {
                 // An empty list still gets one entry-height row plus any visible header and
                 // footer, so it does not collapse to nothing.
-                MyRichDropDown.Height = r1.Height + (MyRichDropDown.HeaderStyle.Visible ? MyRichDropDown.HeaderStyle.Height : 0) + (MyRichDropDown.FooterStyle.Visible ? MyRichDropDown.FooterStyle.Height : 0);
+                MyRichDropDown.Height = MyEntryRectangle.Height + (MyRichDropDown.HeaderStyle.Visible ? MyRichDropDown.HeaderStyle.Height : 0) + (MyRichDropDown.FooterStyle.Visible ? MyRichDropDown.FooterStyle.Height : 0);
             }
             else
             {
@@ -684,21 +684,21 @@ namespace Draterio.Windows.Forms.v1.ListLib
 
             if (MyOwningColumn.DropDownSize.Width == 0)
             {
-                MyRichDropDown.Width = r1.Width;
-                int vw = 0;
+                MyRichDropDown.Width = MyEntryRectangle.Width;
+                int MyVisibleColumnsWidth = 0;
                 foreach (DataGridViewColumn MyColumn in MyRichDropDown.DataGridView.Columns)
                 {
                     if (MyColumn.Visible)
                     {
-                        vw += MyColumn.Width;
+                        MyVisibleColumnsWidth += MyColumn.Width;
                     }
                 }
-                if (vw > 0)
+                if (MyVisibleColumnsWidth > 0)
                 {
                     // This replaces the entry width with the sum of the visible column widths. A
                     // scroll bar width plus 3 is added only when rows exceed the visible count.
                     // With no visible columns, the entry width is kept.
-                    MyRichDropDown.Width += vw + (MyRichDropDown.DataGridView.Rows.Count > RowsToView ? SystemInformation.VerticalScrollBarWidth + 3 : 0) - r1.Width;
+                    MyRichDropDown.Width += MyVisibleColumnsWidth + (MyRichDropDown.DataGridView.Rows.Count > RowsToView ? SystemInformation.VerticalScrollBarWidth + 3 : 0) - MyEntryRectangle.Width;
                 }
             }
             else
@@ -711,14 +711,14 @@ namespace Draterio.Windows.Forms.v1.ListLib
             if (this.RtlTranslateLeftRight(MyOwningColumn.ButtonStyle.ButtonPosition) == LeftRightAlignment.Right)
             {
                 //Show Drop DOwn Aligned To The Left
-                MyScreenLocation = DataGridView.PointToScreen(new Point(r1.Left, r1.Bottom));
+                MyScreenLocation = DataGridView.PointToScreen(new Point(MyEntryRectangle.Left, MyEntryRectangle.Bottom));
                 MyScreenLocation = this.UpdateScreenLocation(MyScreenLocation, MyRichDropDown.Size);
                 MyRichDropDown.Location = MyScreenLocation;
             }
             else
             {
                 //Show Drop DOwn Aligned To The Right
-                Point MyScreenLocation1 = DataGridView.PointToScreen(new Point(r1.Right, r1.Bottom));
+                Point MyScreenLocation1 = DataGridView.PointToScreen(new Point(MyEntryRectangle.Right, MyEntryRectangle.Bottom));
                 // Here the list's right edge lines up with the entry's right edge, so its left
                 // edge is the screen X minus the list width.
                 MyScreenLocation1 = UpdateScreenLocation(new Point(MyScreenLocation1.X - MyRichDropDown.Width, MyScreenLocation1.Y), MyRichDropDown.Size);
