@@ -718,11 +718,11 @@ namespace Draterio.Windows.Forms.v1.ListLib
             else
             {
                 //Show Drop DOwn Aligned To The Right
-                Point MyScreenLocation1 = DataGridView.PointToScreen(new Point(MyEntryRectangle.Right, MyEntryRectangle.Bottom));
+                MyScreenLocation = DataGridView.PointToScreen(new Point(MyEntryRectangle.Right, MyEntryRectangle.Bottom));
                 // Here the list's right edge lines up with the entry's right edge, so its left
                 // edge is the screen X minus the list width.
-                MyScreenLocation1 = UpdateScreenLocation(new Point(MyScreenLocation1.X - MyRichDropDown.Width, MyScreenLocation1.Y), MyRichDropDown.Size);
-                MyRichDropDown.Location = MyScreenLocation1;
+                MyScreenLocation = UpdateScreenLocation(new Point(MyScreenLocation.X - MyRichDropDown.Width, MyScreenLocation.Y), MyRichDropDown.Size);
+                MyRichDropDown.Location = MyScreenLocation;
             }
             //Now Reset the Selection to the Current DataGridViewValue
             this.SetRichDropDownValue();
