@@ -38,12 +38,12 @@ namespace Draterio.Windows.Forms.v1.ListLib.Design
 
     private void PredefinedControlStyle( object sender, System.EventArgs e )
     {
-      FrmPredefinedStylePicker DemoForm =new FrmPredefinedStylePicker();
-      if( DemoForm.ShowDialog() == System.Windows.Forms.DialogResult.OK)
+      FrmPredefinedStylePicker StylePicker =new FrmPredefinedStylePicker();
+      if( StylePicker.ShowDialog() == System.Windows.Forms.DialogResult.OK)
       {
         // The index follows the order of entries in the picker's list. Any other index, including
         // -1 for no selection, applies nothing.
-        switch(DemoForm.CboPredefinedStyles.SelectedIndex)
+        switch(StylePicker.CboPredefinedStyles.SelectedIndex)
         {
           case 0 : ApplyItemStyle(Properties.Resources.RichDataGridViewCheckColumn_Office2007ModernBlue);  break;
           case 1 : ApplyItemStyle(Properties.Resources.RichDataGridViewCheckColumn_Office2007ClassicBlue);  break;
@@ -60,7 +60,7 @@ namespace Draterio.Windows.Forms.v1.ListLib.Design
         }
       }  
       // Disposed on every path, whether the dialog returned OK or not.
-      DemoForm.Dispose();        
+      StylePicker.Dispose();        
     }
     private void EditControlStyle( object sender, System.EventArgs e )
     {
