@@ -135,7 +135,7 @@ CREATE TABLE [ExcludedWords] (
 CONSTRAINT [PK_ExcludedWords] PRIMARY KEY ([id])
 );
 GO
-/* Read by sp_s_ColumnWidths: one row per column of the tagged-files grid after the hidden id (MainForm.37). */
+/* Read by sp_s_ColumnWidths: one row per column of the tagged-files grid after the hidden id (MainForm.TaggedGrids.vb). */
 CREATE TABLE [ColumnDisplay] (
 [id] INT IDENTITY (1, 1) NOT NULL,
 [ColumnName] VARCHAR (50) NULL,
