@@ -276,16 +276,16 @@ Partial Public Class Form1
         Dim DS As System.Data.DataSet
         DS = Server.GetDataSet(Q)
         For Each Row As DataRow In DS.Tables(0).Rows
-            Dim ITM As New ELListBoxItem
-            ITM.Key = Row("id")
-            ITM.Value = Row("connection_name")
+            Dim lbItem As New ELListBoxItem
+            lbItem.Key = Row("id")
+            lbItem.Value = Row("connection_name")
             ' This makes one lookup per connection. A non-empty result is taken to mean a
             ' UsersToConnections row exists, and the item is shown checked.
             Dim rs As String = Server.DBLookup("id", "UsersToConnections", "user_id=" & lbExistingUsers2.SelectedKey & " And connection_id =" & Row("id"), "", True)
             If rs.Length > 0 Then
-                ITM.CheckState = CheckState.Checked
+                lbItem.CheckState = CheckState.Checked
             End If
-            lbUserDatabaseAccess.Items.Add(ITM)
+            lbUserDatabaseAccess.Items.Add(lbItem)
         Next
     End Sub
     Private Sub lbExistingUsers2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbExistingUsers2.SelectedIndexChanged

@@ -42,7 +42,7 @@ Public Class DatabaseNotFound
         Dim objCN As Object
         Dim objSP As Object
         Dim objParam As Object
-        Dim myPrincipalY As WindowsPrincipal
+        Dim myPrincipal As WindowsPrincipal
 
         ' This is the first pass only. DatabaseNotFound_Shown runs after Load and sets Enabled
         ' again from SQL.cn and the edition flags, so its result is the one the user sees.
@@ -67,8 +67,8 @@ Public Class DatabaseNotFound
 
         ' Strips the domain prefix from the Windows account name, e.g. "DOMAIN\jsmith": InStr
         ' gives 7, so Mid from 8 yields "jsmith".
-        myPrincipalY = New System.Security.Principal.WindowsPrincipal(System.Security.Principal.WindowsIdentity.GetCurrent())
-        sUserID = myPrincipalY.Identity.Name
+        myPrincipal = New System.Security.Principal.WindowsPrincipal(System.Security.Principal.WindowsIdentity.GetCurrent())
+        sUserID = myPrincipal.Identity.Name
         'get the user ID from the login
         nStart = InStr(sUserID, "\")
         If nStart > 0 Then
@@ -125,11 +125,11 @@ Public Class DatabaseNotFound
             Dim obj As Object
 
 
-            Dim myPrincipalY As WindowsPrincipal
+            Dim myPrincipal As WindowsPrincipal
 
 
-            myPrincipalY = New System.Security.Principal.WindowsPrincipal(System.Security.Principal.WindowsIdentity.GetCurrent())
-            sUserID = myPrincipalY.Identity.Name
+            myPrincipal = New System.Security.Principal.WindowsPrincipal(System.Security.Principal.WindowsIdentity.GetCurrent())
+            sUserID = myPrincipal.Identity.Name
             'get the user ID from the login
             nStart = InStr(sUserID, "\")
             If nStart > 0 Then

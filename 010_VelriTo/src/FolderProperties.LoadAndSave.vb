@@ -376,18 +376,18 @@ Partial Public Class FolderProperties
 
         Dim sSQL As String
         sSQL = ""
-        Dim dCB1 As DataGridViewCheckBoxCell
-        Dim dCB2 As DataGridViewCheckBoxCell
-        Dim dCB3 As DataGridViewCheckBoxCell
-        Dim dCB4 As DataGridViewCheckBoxCell
-        Dim dCB5 As DataGridViewCheckBoxCell
-        Dim dText As DataGridViewTextBoxCell
-        Dim dText2 As DataGridViewTextBoxCell
-        Dim sDB As Object
-        sDB = Nothing
-        sDB = New SQLServer
-        sDB.ConnectionString = _cnSQLServer
-        ds = sDB.GetDataSet("Select id, userid, canRead, canEdit, canDelete, canAddSubFolders, canAddFiles " & _
+        Dim canReadCell As DataGridViewCheckBoxCell
+        Dim canEditCell As DataGridViewCheckBoxCell
+        Dim canDeleteCell As DataGridViewCheckBoxCell
+        Dim canAddSubFoldersCell As DataGridViewCheckBoxCell
+        Dim canAddFilesCell As DataGridViewCheckBoxCell
+        Dim UserIDCell As DataGridViewTextBoxCell
+        Dim UserNameCell As DataGridViewTextBoxCell
+        Dim oDB As Object
+        oDB = Nothing
+        oDB = New SQLServer
+        oDB.ConnectionString = _cnSQLServer
+        ds = oDB.GetDataSet("Select id, userid, canRead, canEdit, canDelete, canAddSubFolders, canAddFiles " & _
             "from Category_Access Where categoryid = " & FolderID)
         Dim iUserId As Integer
         Dim iCount As Integer
@@ -397,44 +397,44 @@ Partial Public Class FolderProperties
 
         ' Builds one grid row per access entry. Cells are added in column order: id, name, read,
         ' edit, delete, add subfolders, add files.
-        For Each dr7 As DataRow In ds.Tables(0).Rows
-            dText = New DataGridViewTextBoxCell
-            dText2 = New DataGridViewTextBoxCell
-            dCB1 = New DataGridViewCheckBoxCell
-            dCB2 = New DataGridViewCheckBoxCell
-            dCB3 = New DataGridViewCheckBoxCell
-            dCB4 = New DataGridViewCheckBoxCell
-            dCB5 = New DataGridViewCheckBoxCell
-            sDB.ConnectionString = _cnMaster
+        For Each drAccess As DataRow In ds.Tables(0).Rows
+            UserIDCell = New DataGridViewTextBoxCell
+            UserNameCell = New DataGridViewTextBoxCell
+            canReadCell = New DataGridViewCheckBoxCell
+            canEditCell = New DataGridViewCheckBoxCell
+            canDeleteCell = New DataGridViewCheckBoxCell
+            canAddSubFoldersCell = New DataGridViewCheckBoxCell
+            canAddFilesCell = New DataGridViewCheckBoxCell
+            oDB.ConnectionString = _cnMaster
             ' Deleted users return no row, so their access entries add nothing to the grid.
-            sSQL = "Select id, last_name + ', ' + first_name as full_name from Users Where (Deleted = 0 or Deleted is null) and id=" & dr7.Item("userid").ToString
+            sSQL = "Select id, last_name + ', ' + first_name as full_name from Users Where (Deleted = 0 or Deleted is null) and id=" & drAccess.Item("userid").ToString
             ' The outer loop keeps enumerating the access rows it started with; reassigning ds
             ' does not change that.
-            ds = sDB.GetDataSet(sSQL)
+            ds = oDB.GetDataSet(sSQL)
             iCount = ds.Tables(0).Rows.Count
 
             For Each dr As DataRow In ds.Tables(0).Rows
                 iUserId = dr.Item("id")
                 sFullName = dr.Item("full_name").ToString
-                dText.Value = iUserId
-                dText2.Value = sFullName
+                UserIDCell.Value = iUserId
+                UserNameCell.Value = sFullName
                 ' A null flag throws on conversion, and that row's remaining boxes then stay
                 ' unchecked.
                 Try
-                    If dr7.Item("canRead") Then
-                        dCB1.Value = True
+                    If drAccess.Item("canRead") Then
+                        canReadCell.Value = True
                     End If
-                    If dr7.Item("canEdit") Then
-                        dCB2.Value = True
+                    If drAccess.Item("canEdit") Then
+                        canEditCell.Value = True
                     End If
-                    If dr7.Item("canDelete") Then
-                        dCB3.Value = True
+                    If drAccess.Item("canDelete") Then
+                        canDeleteCell.Value = True
                     End If
-                    If dr7.Item("canAddSubFolders") Then
-                        dCB4.Value = True
+                    If drAccess.Item("canAddSubFolders") Then
+                        canAddSubFoldersCell.Value = True
                     End If
-                    If dr7.Item("canAddFiles") Then
-                        dCB5.Value = True
+                    If drAccess.Item("canAddFiles") Then
+                        canAddFilesCell.Value = True
                     End If
 
                 Catch ex As Exception
@@ -444,13 +444,13 @@ Partial Public Class FolderProperties
 
                 Dim dRow As DataGridViewRow
                 dRow = New DataGridViewRow
-                dRow.Cells.Add(dText)
-                dRow.Cells.Add(dText2)
-                dRow.Cells.Add(dCB1)
-                dRow.Cells.Add(dCB2)
-                dRow.Cells.Add(dCB3)
-                dRow.Cells.Add(dCB4)
-                dRow.Cells.Add(dCB5)
+                dRow.Cells.Add(UserIDCell)
+                dRow.Cells.Add(UserNameCell)
+                dRow.Cells.Add(canReadCell)
+                dRow.Cells.Add(canEditCell)
+                dRow.Cells.Add(canDeleteCell)
+                dRow.Cells.Add(canAddSubFoldersCell)
+                dRow.Cells.Add(canAddFilesCell)
 
                 Try
                     dgvUsers.Rows.Add(dRow)

@@ -21,18 +21,18 @@ Partial Public Class MainForm
 
         Dim _CategoryPKID As Integer = 0
         Dim sp As Object = Nothing
-        Dim pms As Object = Nothing
+        Dim oParam As Object = Nothing
 
-        ' sp and pms are declared as Object, so every member call below is late bound. A
+        ' sp and oParam are declared as Object, so every member call below is late bound. A
         ' misspelled member only fails at run time, where the exception is caught and the function
         ' returns 0.
         If _SQLEdition = SQLDatabaseType.VistaDB Then
             sp = New VistaDBStoredProcs()
             sp.ConnectionString = _gCN
             If _SQLEdition = SQLDatabaseType.VistaDB Then
-                pms = New VistaDBStoredProcs.VistadbParams()
+                oParam = New VistaDBStoredProcs.VistadbParams()
             Else
-                pms = New SQLdbParams()
+                oParam = New SQLdbParams()
             End If
         Else
 
@@ -40,7 +40,7 @@ Partial Public Class MainForm
             ' The server path uses a separate connection string and SqlDbType, while the embedded
             ' path uses _gCN and DbType.Int32.
             sp.ConnectionString = _cnSQLServer
-            pms = New SQLdbParams()
+            oParam = New SQLdbParams()
         End If
 
         Try
@@ -48,72 +48,72 @@ Partial Public Class MainForm
 
             If _SQLEdition = SQLDatabaseType.VistaDB Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
-                    pms.ColumnDataType = DbType.Int32
+                    oParam.ColumnDataType = DbType.Int32
                 Else
-                    pms.ColumnDataType = SqlDbType.Int
+                    oParam.ColumnDataType = SqlDbType.Int
                 End If
             Else
 
-                pms.ColumnDataType = SqlDbType.Int
+                oParam.ColumnDataType = SqlDbType.Int
             End If
-            pms.ParamName = "@FileID"
-            pms.SourceColumn = "binary_file_id"
-            pms.ColumnDataValue = iBinaryFilePKID
-            sp.Add(pms)
+            oParam.ParamName = "@FileID"
+            oParam.SourceColumn = "binary_file_id"
+            oParam.ColumnDataValue = iBinaryFilePKID
+            sp.Add(oParam)
 
             If _SQLEdition = SQLDatabaseType.VistaDB Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
-                    pms = New VistaDBStoredProcs.VistadbParams()
+                    oParam = New VistaDBStoredProcs.VistadbParams()
                 Else
-                    pms = New SQLdbParams()
+                    oParam = New SQLdbParams()
                 End If
             Else
 
-                pms = New SQLdbParams()
+                oParam = New SQLdbParams()
             End If
             If _SQLEdition = SQLDatabaseType.VistaDB Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
-                    pms.ColumnDataType = DbType.Int32
+                    oParam.ColumnDataType = DbType.Int32
                 Else
-                    pms.ColumnDataType = SqlDbType.Int
+                    oParam.ColumnDataType = SqlDbType.Int
                 End If
             Else
 
-                pms.ColumnDataType = SqlDbType.Int
+                oParam.ColumnDataType = SqlDbType.Int
             End If
-            pms.ParamName = "@CatID"
-            pms.SourceColumn = "categoryid"
-            pms.ColumnDataValue = intCategoryID
-            sp.Add(pms)
+            oParam.ParamName = "@CatID"
+            oParam.SourceColumn = "categoryid"
+            oParam.ColumnDataValue = intCategoryID
+            sp.Add(oParam)
 
             If _SQLEdition = SQLDatabaseType.VistaDB Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
-                    pms = New VistaDBStoredProcs.VistadbParams()
+                    oParam = New VistaDBStoredProcs.VistadbParams()
                 Else
-                    pms = New SQLdbParams()
+                    oParam = New SQLdbParams()
                 End If
             Else
 
-                pms = New SQLdbParams()
+                oParam = New SQLdbParams()
             End If
             If _SQLEdition = SQLDatabaseType.VistaDB Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
-                    pms.ColumnDataType = DbType.Int32
+                    oParam.ColumnDataType = DbType.Int32
                 Else
-                    pms.ColumnDataType = SqlDbType.Int
+                    oParam.ColumnDataType = SqlDbType.Int
                 End If
             Else
 
-                pms.ColumnDataType = SqlDbType.Int
+                oParam.ColumnDataType = SqlDbType.Int
             End If
             ' This parameter only receives the new link key from the procedure. Its value starts
             ' as Nothing and is never sent as input.
-            pms.Direction = ParameterDirection.Output
-            pms.ParamName = "@ReturnID"
-            pms.SourceColumn = "id"
-            pms.ColumnDataValue = Nothing
+            oParam.Direction = ParameterDirection.Output
+            oParam.ParamName = "@ReturnID"
+            oParam.SourceColumn = "id"
+            oParam.ColumnDataValue = Nothing
 
-            sp.Add(pms)
+            sp.Add(oParam)
             ' The call runs after all three parameters have been added, with the output parameter
             ' added last.
             Dim _pkid As ArrayList = sp.ExecuteQuery()
@@ -147,21 +147,21 @@ Partial Public Class MainForm
         ' Despite its name, this variable holds the key of the new attachment-to-file link.
         Dim _CategoryPKID As Integer = 0
         Dim sp As Object = Nothing
-        Dim pms As Object = Nothing
+        Dim oParam As Object = Nothing
 
         If _SQLEdition = SQLDatabaseType.VistaDB Then
             sp = New VistaDBStoredProcs()
             sp.ConnectionString = _gCN
             If _SQLEdition = SQLDatabaseType.VistaDB Then
-                pms = New VistaDBStoredProcs.VistadbParams()
+                oParam = New VistaDBStoredProcs.VistadbParams()
             Else
-                pms = New SQLdbParams()
+                oParam = New SQLdbParams()
             End If
         Else
 
             sp = New SQLStoredProcedures()
             sp.ConnectionString = _cnSQLServer
-            pms = New SQLdbParams()
+            oParam = New SQLdbParams()
         End If
 
         Try
@@ -169,72 +169,72 @@ Partial Public Class MainForm
 
             If _SQLEdition = SQLDatabaseType.VistaDB Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
-                    pms.ColumnDataType = DbType.Int32
+                    oParam.ColumnDataType = DbType.Int32
                 Else
-                    pms.ColumnDataType = SqlDbType.Int
+                    oParam.ColumnDataType = SqlDbType.Int
                 End If
             Else
 
-                pms.ColumnDataType = SqlDbType.Int
+                oParam.ColumnDataType = SqlDbType.Int
             End If
             ' The file parameter is added before the attachment parameter, which is the reverse of
             ' the argument order in this method's signature.
-            pms.ParamName = "@FileID"
-            pms.SourceColumn = "binary_file_id"
-            pms.ColumnDataValue = iBinaryFilePKID
-            sp.Add(pms)
+            oParam.ParamName = "@FileID"
+            oParam.SourceColumn = "binary_file_id"
+            oParam.ColumnDataValue = iBinaryFilePKID
+            sp.Add(oParam)
 
             If _SQLEdition = SQLDatabaseType.VistaDB Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
-                    pms = New VistaDBStoredProcs.VistadbParams()
+                    oParam = New VistaDBStoredProcs.VistadbParams()
                 Else
-                    pms = New SQLdbParams()
+                    oParam = New SQLdbParams()
                 End If
             Else
 
-                pms = New SQLdbParams()
+                oParam = New SQLdbParams()
             End If
             If _SQLEdition = SQLDatabaseType.VistaDB Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
-                    pms.ColumnDataType = DbType.Int32
+                    oParam.ColumnDataType = DbType.Int32
                 Else
-                    pms.ColumnDataType = SqlDbType.Int
+                    oParam.ColumnDataType = SqlDbType.Int
                 End If
             Else
 
-                pms.ColumnDataType = SqlDbType.Int
+                oParam.ColumnDataType = SqlDbType.Int
             End If
-            pms.ParamName = "@AttachmentID"
-            pms.SourceColumn = "email_file_id"
-            pms.ColumnDataValue = iEmailAttachmentPKID
-            sp.Add(pms)
+            oParam.ParamName = "@AttachmentID"
+            oParam.SourceColumn = "email_file_id"
+            oParam.ColumnDataValue = iEmailAttachmentPKID
+            sp.Add(oParam)
 
             If _SQLEdition = SQLDatabaseType.VistaDB Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
-                    pms = New VistaDBStoredProcs.VistadbParams()
+                    oParam = New VistaDBStoredProcs.VistadbParams()
                 Else
-                    pms = New SQLdbParams()
+                    oParam = New SQLdbParams()
                 End If
             Else
 
-                pms = New SQLdbParams()
+                oParam = New SQLdbParams()
             End If
             If _SQLEdition = SQLDatabaseType.VistaDB Then
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
-                    pms.ColumnDataType = DbType.Int32
+                    oParam.ColumnDataType = DbType.Int32
                 Else
-                    pms.ColumnDataType = SqlDbType.Int
+                    oParam.ColumnDataType = SqlDbType.Int
                 End If
             Else
 
-                pms.ColumnDataType = SqlDbType.Int
+                oParam.ColumnDataType = SqlDbType.Int
             End If
-            pms.Direction = ParameterDirection.Output
-            pms.ParamName = "@ReturnID"
-            pms.SourceColumn = "id"
-            pms.ColumnDataValue = Nothing
+            oParam.Direction = ParameterDirection.Output
+            oParam.ParamName = "@ReturnID"
+            oParam.SourceColumn = "id"
+            oParam.ColumnDataValue = Nothing
 
-            sp.Add(pms)
+            sp.Add(oParam)
             Dim _pkid As ArrayList = sp.ExecuteQuery()
             For Each o In _pkid
                 ' Same parsing as when linking to a category: the text after "id=" is converted,

@@ -367,7 +367,7 @@ Partial Public Class MainForm
 
         Dim myProcess As System.Diagnostics.Process
         Dim allProcesses() As System.Diagnostics.Process
-        Dim bol As Boolean = False
+        Dim bExists As Boolean = False
         Dim strExtension As String = ""
         allProcesses = System.Diagnostics.Process.GetProcesses
         Dim i As Integer
@@ -376,11 +376,11 @@ Partial Public Class MainForm
 
             ' The match is exact and case-sensitive, and ProcessName carries no ".exe".
             If myProcess.ProcessName = strProcessToKill Then
-                bol = True
+                bExists = True
                 Exit For
             End If
         Next
-        Return bol
+        Return bExists
     End Function
     Private Sub killProcess(ByRef strProcessToKill As String)
         If _traceIt Then Tracer(Nothing)

@@ -31,13 +31,13 @@ Partial Public Class MainForm
                 dbSql = New SQLServer
                 dbSql.ConnectionString = modConnectionString._cnSQLServer
             End If
-            Dim dbBic = Nothing
+            Dim dbBinary = Nothing
             If modCommon._SQLEdition = SQLDatabaseType.VistaDB Then
-                dbBic = New VistaDBBinary(16384)
-                dbBic.ConnectionString = modConnectionString._gCN
+                dbBinary = New VistaDBBinary(16384)
+                dbBinary.ConnectionString = modConnectionString._gCN
             Else
-                dbBic = New SQLServerDBBinary
-                dbBic.ConnectionString = modConnectionString._cnSQLServer
+                dbBinary = New SQLServerDBBinary
+                dbBinary.ConnectionString = modConnectionString._cnSQLServer
             End If
             _DownloadDirectory = modCommon._tempPath
             If _DownloadDirectory = "" Then Exit Sub
@@ -59,7 +59,7 @@ Partial Public Class MainForm
                                           "")
 
                 If _DownloadDirectory.Length > 0 Then
-                    dbBic.RetrieveBLOBFromDB(RowID, _DownloadDirectory + FileName)
+                    dbBinary.RetrieveBLOBFromDB(RowID, _DownloadDirectory + FileName)
                     ' A launch error is caught here so the remaining selected files are still
                     ' opened.
                     Try

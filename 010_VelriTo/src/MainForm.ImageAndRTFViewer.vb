@@ -118,16 +118,16 @@ Partial Public Class MainForm
             ' Path.GetFileName drops any folder part of the stored name, so the file is written
             ' directly inside _tempPath. _tempPath is joined without a separator, so it must
             ' already end with one.
-            Dim sPath12 As String = _tempPath & Path.GetFileName(sFileName)
+            Dim sTempFilePath As String = _tempPath & Path.GetFileName(sFileName)
 
             'Write bytearray to DiskFile
             Dim bytData() As Byte = byteArray
             ' FileMode.Create overwrites a file of the same name left by an earlier view.
-            Using oFileStream As New FileStream(sPath12, FileMode.Create)
+            Using oFileStream As New FileStream(sTempFilePath, FileMode.Create)
                 oFileStream.Write(bytData, 0, bytData.Length)
             End Using
             ' The viewer receives the temporary file path as its only argument.
-            System.Diagnostics.Process.Start(Application.StartupPath & "\" & "DocumentViewer.exe", sPath12)
+            System.Diagnostics.Process.Start(Application.StartupPath & "\" & "DocumentViewer.exe", sTempFilePath)
         Catch ex As Exception
         Finally
             ' Runs on success, on the early exit for large files and after any error. Errors in
@@ -205,14 +205,14 @@ Partial Public Class MainForm
                 sFileName = oSQLText.DBLookup("File_Name + File_Ext", "BinaryEmailInfo", "id=" & _SelectedEmailAttachmentPKID, "")
             End If
 
-            Dim sPath12 As String = _tempPath & Path.GetFileName(sFileName)
+            Dim sTempFilePath As String = _tempPath & Path.GetFileName(sFileName)
 
             'Write bytearray to DiskFile
             Dim bytData() As Byte = byteArray
-            Using oFileStream As New FileStream(sPath12, FileMode.Create)
+            Using oFileStream As New FileStream(sTempFilePath, FileMode.Create)
                 oFileStream.Write(bytData, 0, bytData.Length)
             End Using
-            System.Diagnostics.Process.Start(Application.StartupPath & "\" & "DocumentViewer.exe", sPath12)
+            System.Diagnostics.Process.Start(Application.StartupPath & "\" & "DocumentViewer.exe", sTempFilePath)
 
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -41,7 +41,7 @@ Partial Public Class MainForm
 
         Dim dLastModified As Date
         Dim lFileLen As Long
-        Dim otb As RichTextBox
+        Dim rtbFile As RichTextBox
         Dim odoc As Document
 
         Dim ofd As OpenFileDialog
@@ -150,9 +150,9 @@ Partial Public Class MainForm
 
                                 End Try
 
-                                otb = New RichTextBox
-                                otb.LoadFile(sOriginalFileLocation & sFileName)
-                                TEXTFILE = otb.Text
+                                rtbFile = New RichTextBox
+                                rtbFile.LoadFile(sOriginalFileLocation & sFileName)
+                                TEXTFILE = rtbFile.Text
 
                             ElseIf sFileExt = ".htm" Or sFileExt = ".html" Or sFileExt = ".mht" Then
                                 Try
@@ -268,9 +268,9 @@ Partial Public Class MainForm
 
                             End Try
 
-                            otb = New RichTextBox
-                            otb.LoadFile(sOriginalFileLocation & sFileName)
-                            TEXTFILE = otb.Text
+                            rtbFile = New RichTextBox
+                            rtbFile.LoadFile(sOriginalFileLocation & sFileName)
+                            TEXTFILE = rtbFile.Text
 
                         ElseIf sFileExt = ".htm" Or sFileExt = ".html" Or sFileExt = ".mht" Then
                             Try

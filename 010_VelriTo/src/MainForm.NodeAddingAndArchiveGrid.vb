@@ -108,13 +108,13 @@ Partial Public Class MainForm
         Try
             Try
 
-                Dim dattr As DataRowView = TryCast(MyNode.DataItem, DataRowView)
-                Dim id As Integer = CInt(dattr("id"))
+                Dim drvNode As DataRowView = TryCast(MyNode.DataItem, DataRowView)
+                Dim id As Integer = CInt(drvNode("id"))
                 ' Flags are compared as text. A Boolean column gives "True" or "False", DBNull
                 ' gives "", and any other spelling counts as not set.
-                Dim isCheckBox As String = dattr("isCheckBox").ToString
-                Dim isRadioButton As String = dattr("isRadioButton").ToString
-                Dim isChecked As String = dattr("isChecked").ToString
+                Dim isCheckBox As String = drvNode("isCheckBox").ToString
+                Dim isRadioButton As String = drvNode("isRadioButton").ToString
+                Dim isChecked As String = drvNode("isChecked").ToString
 
                 ' ---- show the checkboxes and radio buttons always
                 MyNode.ShowCheck = True

@@ -298,7 +298,7 @@ Partial Public Class MainForm
         Dim sNodeKey As String = "New Folder"
         Dim newID As Integer = 0
         Dim bInsertFirst As Boolean = True
-        Dim SD As Draterio.Windows.Forms.v1.NavigationLib.NLTreeNode = New Draterio.Windows.Forms.v1.NavigationLib.NLTreeNode
+        Dim newTopNode As Draterio.Windows.Forms.v1.NavigationLib.NLTreeNode = New Draterio.Windows.Forms.v1.NavigationLib.NLTreeNode
         Dim al As ArrayList
         Dim sID As String
 
@@ -402,21 +402,21 @@ Partial Public Class MainForm
 
         ' Any failure above is swallowed, so the node is still added even when the insert or the
         ' parse failed. In that case its key is 0.
-        SD.Key = newID
-        SD.Text = sNodeKey
+        newTopNode.Key = newID
+        newTopNode.Text = sNodeKey
 
         ' This uses the same index that was stored as @NodeImageIndex, so the tree matches the
         ' database.
-        SD.Image = TreeView_ImageList.Images(_DefaultIconForTopNode)
+        newTopNode.Image = TreeView_ImageList.Images(_DefaultIconForTopNode)
 
-        SD.ShowCheck = False
+        newTopNode.ShowCheck = False
 
-        NlTreeView1.Nodes.Add(SD)
+        NlTreeView1.Nodes.Add(newTopNode)
 
         NlTreeView1.Refresh()
 
         ' The new node becomes the selection, and its text is copied to ElLabel3.
-        NlTreeView1.SelectedNode = SD
+        NlTreeView1.SelectedNode = newTopNode
 
         ElLabel3.Text = NlTreeView1.SelectedNode.Text
 

@@ -47,13 +47,13 @@ Partial Public Class MainForm
             outlookMsg.Save(sEmailFileName)
 
             Dim Attch As OutlookStorage.Attachment
-            Dim bytessss() As Byte
+            Dim attachmentBytes() As Byte
             Dim writeStream As FileStream
             For Each Attch In outlookMsg.Attachments
-                bytessss = Attch.Data
+                attachmentBytes = Attch.Data
                 writeStream = File.Create(System.IO.Path.GetFileName(Attch.Filename))
 
-                writeStream.Write(bytessss, 0, bytessss.Length)
+                writeStream.Write(attachmentBytes, 0, attachmentBytes.Length)
 
                 ' Only the base name goes through RemoveIllegalChars; the original extension is
                 ' appended unchanged.
@@ -315,10 +315,10 @@ Partial Public Class MainForm
             SQLServer.Add(params)
 
             ' Here ExecuteNonQuery returns a DataSet, and only the first row is read.
-            Dim datasetX As DataSet = SQLServer.ExecuteNonQuery
+            Dim dsResult As DataSet = SQLServer.ExecuteNonQuery
             Dim idExists As Boolean = False
             Dim iRowCount As Integer = 0
-            For Each dr As DataRow In datasetX.Tables(0).Rows
+            For Each dr As DataRow In dsResult.Tables(0).Rows
                 idExists = True
                 retVal = dr("id")
                 Exit For

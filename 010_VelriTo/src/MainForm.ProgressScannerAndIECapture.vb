@@ -195,10 +195,10 @@ Partial Public Class MainForm
                         ' is shown as the item value.
                         strName = Replace(strName, "/", "_")
                         Dim siteUri As New Uri(IE.LocationURL)
-                        Dim LLL As New LLListBoxItem
-                        LLL.Value = strName
-                        LLL.Description = IE.LocationURL
-                        Me.fIEBrowserTabSelection.lbIE.Items.Add(LLL)
+                        Dim tabItem As New LLListBoxItem
+                        tabItem.Value = strName
+                        tabItem.Description = IE.LocationURL
+                        Me.fIEBrowserTabSelection.lbIE.Items.Add(tabItem)
 
                     End If
                 End If

@@ -657,16 +657,16 @@ Public Class VistaDBBinary
                 ' 2 Fill the dataset
                 daBinary.Fill(dstBinary, "BinaryFileInfo")
                 ' 3 Get data
-                Dim drwStuff As DataRow
+                Dim drwRecord As DataRow
 
                 ' The row with this id must already exist. Rows(0) throws on an empty result, and
                 ' the inner catch swallows that, so nothing is saved.
-                drwStuff = dstBinary.Tables("BinaryFileInfo").Rows(0)
+                drwRecord = dstBinary.Tables("BinaryFileInfo").Rows(0)
                 Dim sFileNameOnly As String
                 sFileNameOnly = FileNameOnlyFromFullPath(sFilePathName)
                 Dim sFileExt As String
                 sFileExt = FileExtensionOnlyFromFullPath(sFilePathName)
-                drwStuff("thumbnail") = bytThumbnail
+                drwRecord("thumbnail") = bytThumbnail
                 ' 4 Update the database. Note the use of the CommandBuilder to automatically generate
                 '   the required SQL statements
                 daBinary.Update(dstBinary, "BinaryFileInfo")
@@ -747,16 +747,16 @@ Public Class VistaDBBinary
                             DataAdapter.Fill(DataSet1, "BookFiles")
 
                             ' 3 Get data
-                            Dim drwStuff As DataRow
+                            Dim drwRecord As DataRow
 
-                            drwStuff = DataSet1.Tables("BookFiles").Rows(0)
+                            drwRecord = DataSet1.Tables("BookFiles").Rows(0)
 
-                            drwStuff("FileName") = FileNameOnlyFromFullPath(sFilePathName)
+                            drwRecord("FileName") = FileNameOnlyFromFullPath(sFilePathName)
                             ' FileSize records the true file length, while BinaryFile gets the
                             ' one-byte-longer array.
-                            drwStuff("FileSize") = iFileLength
-                            drwStuff("Description") = "Modify this description"
-                            drwStuff("BinaryFile") = MyData
+                            drwRecord("FileSize") = iFileLength
+                            drwRecord("Description") = "Modify this description"
+                            drwRecord("BinaryFile") = MyData
 
                             ' 4 Update the database. Note the use of the CommandBuilder to automatically generate
                             '   the required SQL statements
@@ -1042,22 +1042,22 @@ Public Class VistaDBBinary
                 ' 2 Fill the dataset
                 daBinary.Fill(dstBinary, "BinaryFileInfo")
                 ' 3 Get data
-                Dim drwStuff As DataRow
+                Dim drwRecord As DataRow
 
-                drwStuff = dstBinary.Tables("BinaryFileInfo").Rows(0)
+                drwRecord = dstBinary.Tables("BinaryFileInfo").Rows(0)
                 Dim sFileNameOnly As String
                 sFileNameOnly = FileNameOnlyFromFullPath(sFilePathName)
                 Dim sFileExt As String
                 sFileExt = FileExtensionOnlyFromFullPath(sFilePathName)
                 sFileNameOnly = Replace(sFileNameOnly, sFileExt, "")
-                drwStuff("File_Name") = sFileNameOnly
-                drwStuff("File_ext") = sFileExt
-                drwStuff("file_size") = iFileLength
+                drwRecord("File_Name") = sFileNameOnly
+                drwRecord("File_ext") = sFileExt
+                drwRecord("file_size") = iFileLength
                 ' The upload time is the local clock at save time.
-                drwStuff("Date_Uploaded") = Now
+                drwRecord("Date_Uploaded") = Now
                 ' The blob includes the extra trailing byte from the array above. file_size holds
                 ' the true file length.
-                drwStuff("document_blob") = bytBinary
+                drwRecord("document_blob") = bytBinary
                 ' 4 Update the database. Note the use of the CommandBuilder to automatically generate
                 '   the required SQL statements
                 daBinary.Update(dstBinary, "BinaryFileInfo")
@@ -1114,15 +1114,15 @@ Public Class VistaDBBinary
                 ' 2 Fill the dataset
                 daBinary.Fill(dstBinary, "BinaryEmailInfo")
                 ' 3 Get data
-                Dim drwStuff As DataRow
+                Dim drwRecord As DataRow
 
-                drwStuff = dstBinary.Tables("BinaryEmailInfo").Rows(0)
+                drwRecord = dstBinary.Tables("BinaryEmailInfo").Rows(0)
                 Dim sFileNameOnly As String
                 sFileNameOnly = FileNameOnlyFromFullPath(sFilePathName)
                 Dim sFileExt As String
                 sFileExt = FileExtensionOnlyFromFullPath(sFilePathName)
                 ' Only document_blob is set. The other columns of the email row keep their values.
-                drwStuff("document_blob") = bytBinary
+                drwRecord("document_blob") = bytBinary
                 ' 4 Update the database. Note the use of the CommandBuilder to automatically generate
                 '   the required SQL statements
                 daBinary.Update(dstBinary, "BinaryEmailInfo")
@@ -1161,14 +1161,14 @@ Public Class VistaDBBinary
 
         daBinary.Fill(dstBinary, "BinaryFileInfo")
         ' create a data row
-        Dim drwStuff As DataRow
+        Dim drwRecord As DataRow
         ' Get the first data row
-        drwStuff = dstBinary.Tables("BinaryFileInfo").Rows(0)
+        drwRecord = dstBinary.Tables("BinaryFileInfo").Rows(0)
         ' Get the file name
-        TempFileName = drwStuff("File_Name").ToString & drwStuff("File_Ext").ToString
+        TempFileName = drwRecord("File_Name").ToString & drwRecord("File_Ext").ToString
         Dim bytBinaryData As [Byte]()
         ' The array is the same size as the file
-        bytBinaryData = CType(drwStuff("document_blob"), Byte())
+        bytBinaryData = CType(drwRecord("document_blob"), Byte())
         Dim lngSize As Long
         'get its size
         lngSize = UBound(bytBinaryData)
@@ -1215,12 +1215,12 @@ Public Class VistaDBBinary
 
         daBinary.Fill(dstBinary, "BinaryFileInfo")
         ' create a data row
-        Dim drwStuff As DataRow
+        Dim drwRecord As DataRow
         ' Get the first data row
-        drwStuff = dstBinary.Tables("BinaryFileInfo").Rows(0)
+        drwRecord = dstBinary.Tables("BinaryFileInfo").Rows(0)
         Dim bytBinaryData As [Byte]()
         ' The array is the same size as the file
-        bytBinaryData = CType(drwStuff("document_blob"), Byte())
+        bytBinaryData = CType(drwRecord("document_blob"), Byte())
 
         ' The caller gets the stored array as it is, including the trailing byte that SaveBLOBToDB
         ' adds.
@@ -1247,12 +1247,12 @@ Public Class VistaDBBinary
 
         daBinary.Fill(dstBinary, "BinaryEmailInfo")
         ' create a data row
-        Dim drwStuff As DataRow
+        Dim drwRecord As DataRow
         ' Get the first data row
-        drwStuff = dstBinary.Tables("BinaryEmailInfo").Rows(0)
+        drwRecord = dstBinary.Tables("BinaryEmailInfo").Rows(0)
         Dim bytBinaryData As [Byte]()
         ' The array is the same size as the file
-        bytBinaryData = CType(drwStuff("document_blob"), Byte())
+        bytBinaryData = CType(drwRecord("document_blob"), Byte())
 
         ByteData = bytBinaryData
 

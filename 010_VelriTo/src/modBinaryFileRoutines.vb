@@ -47,8 +47,8 @@ Module modBinaryFileRoutines
                 'inc version number to 1 if version = .9
                 '********************************************************
                 Dim dTemp1 As Decimal = 0
-                Dim ste As String = sVersionNo.ToString(System.Globalization.CultureInfo.InvariantCulture)
-                dTemp1 = Decimal.Parse(ste, System.Globalization.CultureInfo.InvariantCulture)
+                Dim sVersion As String = sVersionNo.ToString(System.Globalization.CultureInfo.InvariantCulture)
+                dTemp1 = Decimal.Parse(sVersion, System.Globalization.CultureInfo.InvariantCulture)
                 ' The fallback parses with the invariant culture, so "1.5" still reads as one and
                 ' a half where the local decimal mark is a comma. The result is formatted again
                 ' with the current culture.
