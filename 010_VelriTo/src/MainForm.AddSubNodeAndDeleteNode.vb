@@ -33,7 +33,6 @@ Partial Public Class MainForm
         Dim keyRet As String = ""
         Dim sNewNodeText As String = "New Folder"
         Dim newNode As New Draterio.Windows.Forms.v1.NavigationLib.NLTreeNode
-        Dim TVD As New Draterio.Windows.Forms.v1.NavigationLib.NLTreeNode
 
         Dim iParentID As Integer = 0
         Dim bAddedByUserID As Boolean = True
@@ -42,7 +41,6 @@ Partial Public Class MainForm
         ' add subnode
         '------------------------------------------------------------------------------
         Try
-            TVD = NlTreeView1.SelectedNode
             iParentID = NlTreeView1.SelectedNode.Key
             ' iID holds the parent key here and is overwritten with the new node's key after the
             ' insert.

@@ -208,14 +208,12 @@ Partial Public Class MainForm
             Dim VersionNo As String = "1.0"
 
             Try
-                Dim IVal As Decimal = 0
                 ' This parses the string with the invariant culture, but Double.ToString formats
                 ' it with the current culture. For "1.0" the stored text becomes "1". If parsing
                 ' fails, the message is shown and "1.0" is kept.
-                Dim svs As String = VersionNo.ToString(System.Globalization.CultureInfo.InvariantCulture)
-                Dim XX As Decimal = Decimal.Parse(svs, System.Globalization.CultureInfo.InvariantCulture)
-                Dim zz As Double = Convert.ToDouble(XX)
-                VersionNo = zz.ToString()
+                Dim dVersion As Decimal = Decimal.Parse(VersionNo, System.Globalization.CultureInfo.InvariantCulture)
+                Dim dblVersion As Double = Convert.ToDouble(dVersion)
+                VersionNo = dblVersion.ToString()
             Catch ex As Exception
                 MsgBox(ex.Message)
             End Try

@@ -217,9 +217,7 @@ Partial Public Class MainForm
             Dim version As String = "1.0"
             '======================================================
             Try
-                Dim aVersionString As Decimal = 0
-                Dim aVersionNo As String = version.ToString(System.Globalization.CultureInfo.InvariantCulture)
-                Dim aVersionBase As Decimal = Decimal.Parse(aVersionNo, System.Globalization.CultureInfo.InvariantCulture)
+                Dim aVersionBase As Decimal = Decimal.Parse(version, System.Globalization.CultureInfo.InvariantCulture)
                 Dim dblDocVersion As Double
                 dblDocVersion = CDbl(aVersionBase)
                 ' The Decimal 1.0 becomes the Double 1, and Double.ToString drops the trailing

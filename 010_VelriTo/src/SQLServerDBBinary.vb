@@ -192,12 +192,12 @@ Public Class SQLServerDBBinary
                 End Try
             Finally
                 If (Not (gmvDocListCmd Is Nothing)) Then
-                    DirectCast(gmvDocListCmd, System.IDisposable).Dispose()
+                    gmvDocListCmd.Dispose()
                 End If
             End Try
         Finally
             If (Not (MiraVioConnection Is Nothing)) Then
-                DirectCast(MiraVioConnection, System.IDisposable).Dispose()
+                MiraVioConnection.Dispose()
             End If
         End Try
     End Sub
@@ -289,12 +289,12 @@ Public Class SQLServerDBBinary
                 End Try
             Finally
                 If (Not (dtCommand Is Nothing)) Then
-                    DirectCast(dtCommand, System.IDisposable).Dispose()
+                    dtCommand.Dispose()
                 End If
             End Try
         Finally
             If (Not (MiraVioConnection Is Nothing)) Then
-                DirectCast(MiraVioConnection, System.IDisposable).Dispose()
+                MiraVioConnection.Dispose()
             End If
         End Try
     End Sub
@@ -311,7 +311,6 @@ Public Class SQLServerDBBinary
         Dim gdsDL As New DataSet
         Dim MiraVioConnection As SqlClient.SqlConnection
         Dim gmvDocListDA As SqlClient.SqlDataAdapter
-        Dim bblobSign() As Byte
         Dim dr As DataRow
 
         MiraVioConnection = New SqlClient.SqlConnection(m_strConnection)
@@ -322,17 +321,16 @@ Public Class SQLServerDBBinary
                 MiraVioConnection.Open()
                 gmvDocListDA.Fill(gdsDL, "BinaryEmailInfo")
                 dr = gdsDL.Tables("BinaryEmailInfo").Rows(0)
-                bblobSign = dr("document_blob")
-                ByteData = bblobSign
+                ByteData = dr("document_blob")
 
             Finally
                 If (gmvDocListDA Is Nothing) = False Then
-                    DirectCast(gmvDocListDA, System.IDisposable).Dispose()
+                    gmvDocListDA.Dispose()
                 End If
             End Try
         Finally
             If Not (MiraVioConnection Is Nothing) Then
-                DirectCast(MiraVioConnection, System.IDisposable).Dispose()
+                MiraVioConnection.Dispose()
             End If
         End Try
         RaiseEvent RetrieveBLOBFromDBasByteCompleted()
@@ -350,7 +348,6 @@ Public Class SQLServerDBBinary
         Dim gdsDL As New DataSet
         Dim MiraVioConnection As SqlClient.SqlConnection
         Dim gmvDocListDA As SqlClient.SqlDataAdapter
-        Dim bblobSign() As Byte
         Dim dr As DataRow
 
         MiraVioConnection = New SqlClient.SqlConnection(m_strConnection)
@@ -361,17 +358,16 @@ Public Class SQLServerDBBinary
                 MiraVioConnection.Open()
                 gmvDocListDA.Fill(gdsDL, "BinaryFileInfo")
                 dr = gdsDL.Tables("BinaryFileInfo").Rows(0)
-                bblobSign = dr("document_blob")
-                ByteData = bblobSign
+                ByteData = dr("document_blob")
 
             Finally
                 If Not (gmvDocListDA Is Nothing) Then
-                    DirectCast(gmvDocListDA, System.IDisposable).Dispose()
+                    gmvDocListDA.Dispose()
                 End If
             End Try
         Finally
             If Not (MiraVioConnection Is Nothing) Then
-                DirectCast(MiraVioConnection, System.IDisposable).Dispose()
+                MiraVioConnection.Dispose()
             End If
         End Try
         RaiseEvent RetrieveBLOBFromDBasByteCompleted()
