@@ -125,21 +125,21 @@ Public Class DocumentViewer
         If UCase(sFileExt) = ".RTF" Then
             isText = True
         End If
-        Dim iDoc As Boolean = False
+        Dim isOfficeDocument As Boolean = False
         If UCase(sFileExt) = ".DOC" Then
-            iDoc = True
+            isOfficeDocument = True
         End If
         If UCase(sFileExt) = ".DOCX" Then
-            iDoc = True
+            isOfficeDocument = True
         End If
         If UCase(sFileExt) = ".XLS" Then
-            iDoc = True
+            isOfficeDocument = True
         End If
         If UCase(sFileExt) = ".XLSX" Then
-            iDoc = True
+            isOfficeDocument = True
         End If
         If UCase(sFileExt) = ".PPT" Then
-            iDoc = True
+            isOfficeDocument = True
         End If
         Dim isWebPage As Boolean = False
         If UCase(sFileExt) = ".MHT" Then
@@ -336,17 +336,15 @@ Public Class DocumentViewer
     ''' Returns the text with each character outside ASCII replaced by a question mark, so "café"
     ''' becomes "caf?". Both strings are also written to the console.
     ''' </summary>
-    Public Shared Function ConvertTextToUNICODE(ByVal sOriginalText As String) As String
+    Public Shared Function ConvertTextToASCII(ByVal sOriginalText As String) As String
 
-        Dim sUnicodeString As String = ""
-        Dim sInputString As String = sOriginalText
         ' Convert a Unicode string to an encoded ASCII string. 
 
         Dim ASCIIEncdg As System.Text.Encoding = System.Text.Encoding.ASCII
         Dim UnicodeEncdg As System.Text.Encoding = System.Text.Encoding.Unicode
 
         ' Convert the string into a byte array.
-        Dim inputBytes As Byte() = UnicodeEncdg.GetBytes(sInputString)
+        Dim inputBytes As Byte() = UnicodeEncdg.GetBytes(sOriginalText)
         ' Perform the conversion from one encoding to the other.
         Dim ascii_bytes As Byte() = System.Text.Encoding.Convert( _
                     UnicodeEncdg, ASCIIEncdg, inputBytes)
@@ -357,11 +355,10 @@ Public Class DocumentViewer
         ASCIIEncdg.GetChars(ascii_bytes, 0, ascii_bytes.Length, _
                                       ascii_chars, 0)
         Dim ascii_string As New String(ascii_chars)
-        sUnicodeString = ascii_string
 
-        System.Console.WriteLine("Original string: {0}", sInputString)
+        System.Console.WriteLine("Original string: {0}", sOriginalText)
         System.Console.WriteLine("Ascii converted string: {0}", ascii_string)
-        Return sUnicodeString
+        Return ascii_string
 
     End Function
 
@@ -371,6 +368,6 @@ Public Class DocumentViewer
     Public Delegate Sub RetrieveBLOBFromDBasByteCompletedEventHandler()
 
     Private Sub Label1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ConvertTextToUNICODE(RichTextViewer.Text)
+        ConvertTextToASCII(RichTextViewer.Text)
     End Sub
 End Class
