@@ -240,7 +240,7 @@ Partial Public Class MainForm
                 'GridFiles_RowEnter event is able to fire before grids loaded when program starts this
                 'causes an error. This is a safe method of determining if the required control is loaded that also
                 'eliminates errors.
-                If ElTab1.SelectedTabPageIndex = 0 Then
+                If ElTab1.SelectedTabPageIndex = enumTabPages.Files Then
                     LoadBinaryFileInfo()
 
                     ' The archive grid is reloaded only when version control is on and its tab is

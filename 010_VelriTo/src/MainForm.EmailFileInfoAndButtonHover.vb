@@ -87,10 +87,10 @@ Partial Public Class MainForm
             End If
             ' Details and the viewer toggle run only while ElTab1 shows page index 1. On any other
             ' page only the tags for the row are loaded.
-            If ElTab1.SelectedTabPageIndex = 1 Then
+            If ElTab1.SelectedTabPageIndex = enumTabPages.Email Then
                 ToggleDocumentViewerEnabled(".msg")
             End If
-            If ElTab1.SelectedTabPageIndex = 1 Then
+            If ElTab1.SelectedTabPageIndex = enumTabPages.Email Then
                 LoadBinaryEmailFileInfo(GridEmail)
             End If
             LoadTagsForEmail(GridEmail)
@@ -420,10 +420,10 @@ Partial Public Class MainForm
             Catch ex As Exception
             End Try
             ' For this grid the detail load is tied to ElTab1 page index 3.
-            If ElTab1.SelectedTabPageIndex = 3 Then
+            If ElTab1.SelectedTabPageIndex = enumTabPages.AllEmail Then
                 ToggleDocumentViewerEnabled(".msg")
             End If
-            If ElTab1.SelectedTabPageIndex = 3 Then
+            If ElTab1.SelectedTabPageIndex = enumTabPages.AllEmail Then
                 LoadBinaryEmailFileInfo(GridAllEmail)
             End If
             LoadTagsForEmail(GridAllEmail)

@@ -49,7 +49,7 @@ Partial Public Class MainForm
 
 
             ' Tab page 1 is the Email tab, whose caption is set at the end of this method.
-            If ElTab1.SelectedTabPageIndex = 1 Then
+            If ElTab1.SelectedTabPageIndex = enumTabPages.Email Then
                 ClearBinaryFileInfo()
             End If
 

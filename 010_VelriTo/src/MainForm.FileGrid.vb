@@ -206,9 +206,9 @@ Partial Public Class MainForm
 
             ' The tags panel follows the active tab: page 0 shows document tags and page 1 shows
             ' email tags.
-            If Me.ElTab1.SelectedTabPageIndex = 0 Then
+            If Me.ElTab1.SelectedTabPageIndex = enumTabPages.Files Then
                 LoadTagsForDocument(Me.GridFiles)
-            ElseIf Me.ElTab1.SelectedTabPageIndex = 1 Then
+            ElseIf Me.ElTab1.SelectedTabPageIndex = enumTabPages.Email Then
                 LoadTagsForEmail(Me.GridEmail)
             End If
 

@@ -242,14 +242,14 @@ Partial Public Class MainForm
 
             ' E-mail drops are handed to the e-mail grid with its tab selected.
             If _DropType = DropDataTypes.Email Then
-                ElTab1.SelectedTabPageIndex = 1
+                ElTab1.SelectedTabPageIndex = enumTabPages.Email
                 gridEmail_DragDrop(sender, e)
                 Exit Sub
             End If
 
             If _DropType = DropDataTypes.Email Then
                 MsgBox("Please select the Email Tab to drag n drop email from Microsoft Outlook.", MsgBoxStyle.Information, "Illegal Action")
-                ElTab1.SelectedTabPageIndex = 1
+                ElTab1.SelectedTabPageIndex = enumTabPages.Email
             Else ' File
                 If e.Data.GetDataPresent(DataFormats.FileDrop) Then
                     Try
@@ -296,7 +296,7 @@ Partial Public Class MainForm
 
             Me.Refresh()
             ' The files grid reloads only when its tab is showing.
-            If ElTab1.SelectedTabPageIndex = 0 Then LoadBinaryFileInfo()
+            If ElTab1.SelectedTabPageIndex = enumTabPages.Files Then LoadBinaryFileInfo()
 
 
         Catch ex As Exception

@@ -240,7 +240,7 @@ Partial Public Class MainForm
     Private Sub MainForm_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         If _traceIt Then Tracer(Nothing)
         ' The grid is reloaded on resize only while the first tab is selected.
-        If ElTab1.SelectedTabPageIndex = 0 Then
+        If ElTab1.SelectedTabPageIndex = enumTabPages.Files Then
             LoadGrid()
             GridFiles.DoRefresh()
         End If

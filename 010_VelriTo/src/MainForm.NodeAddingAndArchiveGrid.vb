@@ -51,9 +51,9 @@ Partial Public Class MainForm
         End If
         Try
             _SelectedNode = e.Node
-            If ElTab1.SelectedTabPageIndex = 0 Then
+            If ElTab1.SelectedTabPageIndex = enumTabPages.Files Then
                 Me.LoadTagsForDocument(Me.GridFiles)
-            ElseIf ElTab1.SelectedTabPageIndex = 1 Then
+            ElseIf ElTab1.SelectedTabPageIndex = enumTabPages.Email Then
                 Me.LoadTagsForEmail(Me.GridEmail)
             End If
         Catch ex As Exception
@@ -504,9 +504,9 @@ Partial Public Class MainForm
                 txtOwner.Text = GetOwnerNameForFile(SelectedFileIDInGrid)
             End If
             ' Tags are reloaded the same way as when a tree node is added.
-            If ElTab1.SelectedTabPageIndex = 0 Then
+            If ElTab1.SelectedTabPageIndex = enumTabPages.Files Then
                 LoadTagsForDocument(GridFiles)
-            ElseIf ElTab1.SelectedTabPageIndex = 1 Then
+            ElseIf ElTab1.SelectedTabPageIndex = enumTabPages.Email Then
                 LoadTagsForEmail(GridEmail)
             End If
             Me.Refresh()

@@ -197,7 +197,7 @@ Partial Public Class MainForm
             Tracer(Nothing)
         End If
 
-        If ElTab1.SelectedTabPageIndex = 0 Then
+        If ElTab1.SelectedTabPageIndex = enumTabPages.Files Then
             Try
                 ElTab2.TabPages(1).Visible = True
             Catch ex As Exception

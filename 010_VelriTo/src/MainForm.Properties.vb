@@ -61,7 +61,7 @@ Partial Public Class MainForm
         ' The tagged page is hidden and the first tab selected, so the view does not stay on a
         ' page that is no longer visible.
         ElTabPage6.Visible = False
-        ElTab1.SelectedTabPageIndex = 0
+        ElTab1.SelectedTabPageIndex = enumTabPages.Files
     End Sub
 
     ''' <summary>

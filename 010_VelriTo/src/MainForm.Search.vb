@@ -11,7 +11,7 @@ Partial Public Class MainForm
             MsgBox("You must enter a key word to search for", MsgBoxStyle.Information, "No key word supplied.")
             Exit Sub
         End If
-        ElTab1.SelectedTabPageIndex = 4
+        ElTab1.SelectedTabPageIndex = enumTabPages.FoundDocuments
         Dim whereClause1 As String = ""
         Dim Sql As String
         Sql = "SELECT BinaryFileInfo.id, BinaryFileInfo.title, BinaryFileInfo.description, BinaryFileInfo.file_name, BinaryFileInfo.file_ext, BinaryFileInfo.date_uploaded, BinaryFileInfo.file_size, BinaryFileInfo.version "

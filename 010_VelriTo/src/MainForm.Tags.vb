@@ -18,7 +18,7 @@ Partial Public Class MainForm
 
         ' Tab indices decide which grid is read: 0 and 2 hold files, 1 and 3 hold e-mails, and 4
         ' is the search tab, whose sub-tab picks files or e-mails.
-        If ElTab1.SelectedTabPageIndex = 0 Then
+        If ElTab1.SelectedTabPageIndex = enumTabPages.Files Then
 
             ' The file list is rebuilt only on the file tabs; on e-mail tabs it keeps its previous
             ' contents and arrEmailIDS is passed on instead.
@@ -37,7 +37,7 @@ Partial Public Class MainForm
                 'and not an error.
             End Try
 
-        ElseIf ElTab1.SelectedTabPageIndex = 1 Then
+        ElseIf ElTab1.SelectedTabPageIndex = enumTabPages.Email Then
             'Collect the Email IDs of the selected Files
             Try
                 ' E-mail grids keep the ID in cell 1, not cell 0. Reading the first row before the
@@ -52,7 +52,7 @@ Partial Public Class MainForm
 
             End Try
 
-        ElseIf ElTab1.SelectedTabPageIndex = 2 Then
+        ElseIf ElTab1.SelectedTabPageIndex = enumTabPages.AllFiles Then
 
             Try
                 id = GridAllFiles.SelectedRows(0).Cells(0).Value
@@ -65,7 +65,7 @@ Partial Public Class MainForm
 
             End Try
 
-        ElseIf ElTab1.SelectedTabPageIndex = 3 Then
+        ElseIf ElTab1.SelectedTabPageIndex = enumTabPages.AllEmail Then
             'Collect the Email IDs of the selected Files
             Try
                 id = GridAllEmail.SelectedRows(0).Cells(1).Value
@@ -77,7 +77,7 @@ Partial Public Class MainForm
 
             End Try
 
-        ElseIf ElTab1.SelectedTabPageIndex = 4 Then
+        ElseIf ElTab1.SelectedTabPageIndex = enumTabPages.FoundDocuments Then
 
             If ElTab5.SelectedTabPageIndex = 0 Then
                 Try
@@ -115,15 +115,15 @@ Partial Public Class MainForm
 
         ' Exactly one of BinaryFileID and BinaryEmailID is non-zero, so the editor can tell files
         ' from e-mails.
-        If ElTab1.SelectedTabPageIndex = 0 Or ElTab1.SelectedTabPageIndex = 2 Then
+        If ElTab1.SelectedTabPageIndex = enumTabPages.Files Or ElTab1.SelectedTabPageIndex = enumTabPages.AllFiles Then
             fTagMainenance.SelectedPKIDs = _SelectedPKIDS
             fTagMainenance.BinaryEmailID = 0
             fTagMainenance.BinaryFileID = id
-        ElseIf ElTab1.SelectedTabPageIndex = 1 Or ElTab1.SelectedTabPageIndex = 3 Then
+        ElseIf ElTab1.SelectedTabPageIndex = enumTabPages.Email Or ElTab1.SelectedTabPageIndex = enumTabPages.AllEmail Then
             fTagMainenance.SelectedPKIDs = arrEmailIDS
             fTagMainenance.BinaryFileID = 0
             fTagMainenance.BinaryEmailID = id
-        ElseIf ElTab1.SelectedTabPageIndex = 4 Then
+        ElseIf ElTab1.SelectedTabPageIndex = enumTabPages.FoundDocuments Then
             If ElTab5.SelectedTabPageIndex = 0 Then
                 fTagMainenance.SelectedPKIDs = _SelectedPKIDS
                 fTagMainenance.BinaryEmailID = 0
@@ -148,8 +148,8 @@ Partial Public Class MainForm
         ' Closing and reloading happen only while the box is open; the reference is dropped so the
         ' next header click starts with a fresh editor.
         If ElModalBox1.IsShowing Then
-            If ElTab1.SelectedTabPageIndex = 0 Then LoadTagsForDocument(GridFiles)
-            If ElTab1.SelectedTabPageIndex = 1 Then LoadTagsForEmail(GridEmail)
+            If ElTab1.SelectedTabPageIndex = enumTabPages.Files Then LoadTagsForDocument(GridFiles)
+            If ElTab1.SelectedTabPageIndex = enumTabPages.Email Then LoadTagsForEmail(GridEmail)
 
             ElModalBox1.Close()
             If fTagMainenance IsNot Nothing Then
@@ -162,8 +162,8 @@ Partial Public Class MainForm
 
         ' Tags are reloaded again after LoadTagsListBox, so this runs even when the box was
         ' already closed.
-        If ElTab1.SelectedTabPageIndex = 0 Then LoadTagsForDocument(GridFiles)
-        If ElTab1.SelectedTabPageIndex = 1 Then LoadTagsForEmail(GridEmail)
+        If ElTab1.SelectedTabPageIndex = enumTabPages.Files Then LoadTagsForDocument(GridFiles)
+        If ElTab1.SelectedTabPageIndex = enumTabPages.Email Then LoadTagsForEmail(GridEmail)
 
     End Sub
 

@@ -142,7 +142,7 @@ Partial Public Class MainForm
 
     Private Sub SetMaximumFileSizeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetMaximumFileSizeToolStripMenuItem.Click
         ElTabPage6.Visible = True
-        ElTab1.SelectedTabPageIndex = 6
+        ElTab1.SelectedTabPageIndex = enumTabPages.Settings
     End Sub
 
     ''' <summary>
@@ -166,7 +166,7 @@ Partial Public Class MainForm
             & "', WarnOnParseFailure = " & nWarn & ", MaxPDFSize=" & Str(Val(txtMaxPDFSize.Text)) & " Where id = 1"
         DB.ExecuteNonQuery(sSQL)
         ElTabPage6.Visible = False
-        ElTab1.SelectedTabPageIndex = 0
+        ElTab1.SelectedTabPageIndex = enumTabPages.Files
     End Sub
 
     ''' <summary>
@@ -191,7 +191,7 @@ Partial Public Class MainForm
 
 
     Private Sub btnCloseMaxFileSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCloseMaxFileSize.Click, btnCloseParseFailure.Click
-        ElTab1.SelectedTabPageIndex = 0
+        ElTab1.SelectedTabPageIndex = enumTabPages.Files
     End Sub
 
     Private Sub chkWarnOnParsingFailure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkWarnOnParsingFailure.Click
@@ -214,7 +214,7 @@ Partial Public Class MainForm
             & "', WarnOnParseFailure = " & nWarn & ", MaxPDFSize=" & Str(Val(txtMaxPDFSize.Text)) & " Where id = 1"
         DB.ExecuteNonQuery(sSQL)
         ElTabPage6.Visible = False
-        ElTab1.SelectedTabPageIndex = 0
+        ElTab1.SelectedTabPageIndex = enumTabPages.Files
     End Sub
 
     Private Sub ElButton3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ElButton3.Click
