@@ -226,13 +226,13 @@ Partial Public Class MainForm
         If bFoldersExist And Not bFilesExist Then eDropType = DroppedType.Folder
         If Not bFoldersExist And bFilesExist Then eDropType = DroppedType.FilesOnly
         If bFoldersExist And bFilesExist Then eDropType = DroppedType.FolderAndFiles
-        Dim Pl As Integer = 0
+        Dim iLastBackslash As Integer = 0
         Dim sRootDir As String = ""
 
         If eDropType = DroppedType.FolderAndFiles Then
 
-            Pl = InstrLast(file_names(0), "\")
-            sRootDir = Mid(file_names(0), 1, Pl)
+            iLastBackslash = InstrLast(file_names(0), "\")
+            sRootDir = Mid(file_names(0), 1, iLastBackslash)
             For Each s As String In file_names
                 ' Loose files are stored directly under the target node before any dropped
                 ' folder is processed.
@@ -358,11 +358,11 @@ Partial Public Class MainForm
 
         Dim sName As String
         Dim sExtension As String
-        Dim bd As Object = Nothing
+        Dim oBinaryDB As Object = Nothing
 
         If _SQLEdition = SQLDatabaseType.VistaDB Then
-            bd = New VistaDBBinary(16384)
-            bd.ConnectionString = _gCN
+            oBinaryDB = New VistaDBBinary(16384)
+            oBinaryDB.ConnectionString = _gCN
         Else
             oSQLServerBinary = New SQLServerDBBinary
             oSQLServerBinary.ConnectionString = _cnSQLServer
@@ -403,10 +403,10 @@ Partial Public Class MainForm
                         AssignBinaryFileToCategory(iNodeNewAsset, iNodeID)
 
                         ' This branch tests _bUseSQLServer, but the writer above was chosen by
-                        ' _SQLEdition. The two flags must agree, because bd is Nothing on the
+                        ' _SQLEdition. The two flags must agree, because oBinaryDB is Nothing on the
                         ' server path.
                         If Not _bUseSQLServer Then
-                            bd.SaveBLOBToDB(iNodeNewAsset, sFile)
+                            oBinaryDB.SaveBLOBToDB(iNodeNewAsset, sFile)
                         Else
                             oSQLServerBinary.SaveBLOBToDB(iNodeNewAsset, sFile, "id", "BinaryFileInfo", "document_blob")
                         End If

@@ -25,13 +25,13 @@ Partial Public Class MainForm
             End If
 
             'CHECK EM.. DISPLAY CORRESPONDING FILES
-            Dim s As Object = Nothing
+            Dim oSQLText As Object = Nothing
             If _SQLEdition = SQLDatabaseType.VistaDB Then
-                s = New VistaDBSQLText
-                s.ConnectionString = _gCN
+                oSQLText = New VistaDBSQLText
+                oSQLText.ConnectionString = _gCN
             Else
-                s = New SQLServer
-                s.ConnectionString = _cnSQLServer
+                oSQLText = New SQLServer
+                oSQLText.ConnectionString = _cnSQLServer
             End If
 
             'GET THE FILE NAME CORRESPONDING TO THE FOLDER
@@ -92,7 +92,7 @@ Partial Public Class MainForm
 
                 ' Repaints the form before the blocking query so the UI is not left half drawn.
                 Me.Refresh()
-                dt = s.GetDataTable(sSQL)
+                dt = oSQLText.GetDataTable(sSQL)
 
                 'SET THE PROPERTIES FOR THE GRID
                 GridTaggedFiles.SuspendLayout()
@@ -268,13 +268,13 @@ Partial Public Class MainForm
             If _bLoadingCategoryExplorer Then Exit Sub 'this prevents a double call to the database when loading the category explorer
 
             'CHECK EM.. DISPLAY CORRESPONDING FILES
-            Dim s As Object = Nothing
+            Dim oSQLText As Object = Nothing
             If _SQLEdition = SQLDatabaseType.VistaDB Then
-                s = New VistaDBSQLText
-                s.ConnectionString = _gCN
+                oSQLText = New VistaDBSQLText
+                oSQLText.ConnectionString = _gCN
             Else
-                s = New SQLServer
-                s.ConnectionString = _cnSQLServer
+                oSQLText = New SQLServer
+                oSQLText.ConnectionString = _cnSQLServer
             End If
 
             'GET THE FILE NAME CORRESPONDING TO THE FOLDER
@@ -329,7 +329,7 @@ Partial Public Class MainForm
                 Dim dt As DataTable = Nothing
 
                 Me.Refresh()
-                dt = s.GetDataTable(sSQL)
+                dt = oSQLText.GetDataTable(sSQL)
 
                 'SET THE PROPERTIES FOR THE GRID
                 GridTaggedEmails.SuspendLayout()
