@@ -71,7 +71,7 @@ Public Class DeleteUser
 
 
         ' The row is flagged, not removed, so the user stays in Users.
-        sqls = "UPDATE Users SET Deleted = 1, deleted_by = " & _userid & ", date_deleted = '" & Now() & "' Where id = " & DeletingUserID
+        sqls = "UPDATE Users SET Deleted = 1, deleted_by = " & _userid & ", date_deleted = '" & Now().ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "' Where id = " & DeletingUserID
 
         db.ExecuteNonQuery(sqls)
 
