@@ -248,7 +248,7 @@ Partial Class Form1
         Me.txtSAPassword2.Font = New System.Drawing.Font("Verdana", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSAPassword2.Location = New System.Drawing.Point(225, 34)
         Me.txtSAPassword2.Margin = New System.Windows.Forms.Padding(0)
-        Me.txtSAPassword2.Multiline = True
+        Me.txtSAPassword2.Multiline = False
         Me.txtSAPassword2.Name = "txtSAPassword2"
         Me.txtSAPassword2.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         Me.txtSAPassword2.Size = New System.Drawing.Size(206, 35)
@@ -452,7 +452,7 @@ Partial Class Form1
         Me.ElLabel20.TabIndex = 13
         Me.ElLabel20.TabStop = False
         Me.ElLabel20.TextStyle.Font = New System.Drawing.Font("Verdana", 10.2!)
-        Me.ElLabel20.TextStyle.Text = "Database Log File"
+        Me.ElLabel20.TextStyle.Text = "Backup Location"
         '
         'ElLabel16
         '
