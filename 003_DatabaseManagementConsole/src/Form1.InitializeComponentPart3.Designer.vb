@@ -239,7 +239,7 @@ Partial Class Form1
         Me.txtSAPassword3.Font = New System.Drawing.Font("Verdana", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSAPassword3.Location = New System.Drawing.Point(226, 34)
         Me.txtSAPassword3.Margin = New System.Windows.Forms.Padding(0)
-        Me.txtSAPassword3.Multiline = True
+        Me.txtSAPassword3.Multiline = False
         Me.txtSAPassword3.Name = "txtSAPassword3"
         Me.txtSAPassword3.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         Me.txtSAPassword3.Size = New System.Drawing.Size(207, 35)
