@@ -234,9 +234,9 @@ Partial Public Class Form1
         cmdString &= "-- Add the parameters for the stored procedure here " & vbCrLf
         cmdString &= "@ID int output " & vbCrLf
         cmdString &= ", @BranchID int " & vbCrLf
-        ' @DeptName is declared varchar(50) while DepartmentName holds 150 characters. A longer
-        ' value passed here is cut to 50 characters when it is bound to the parameter.
-        cmdString &= ", @DeptName varchar(50) " & vbCrLf
+        ' @DeptName is declared varchar(150), the same length as DepartmentName, so a name of
+        ' up to 150 characters is stored whole.
+        cmdString &= ", @DeptName varchar(150) " & vbCrLf
         cmdString &= "AS " & vbCrLf
         cmdString &= "BEGIN " & vbCrLf
         cmdString &= "-- SET NOCOUNT ON added to prevent extra result sets from " & vbCrLf
@@ -527,7 +527,7 @@ Partial Public Class Form1
         cmdString &= "SET NOCOUNT ON; " & vbCrLf
         cmdString &= " " & vbCrLf
         cmdString &= "-- Insert statements for procedure here " & vbCrLf
-        cmdString &= "SELECT canModifyDBOptions From Users Where id = @UserID " & vbCrLf
+        cmdString &= "SELECT canAccessDBOptions From Users Where id = @UserID " & vbCrLf
         cmdString &= "END " & vbCrLf
         arrScript.Add(cmdString)
 
@@ -781,9 +781,9 @@ Partial Public Class Form1
         cmdString &= "-- Add the parameters for the stored procedure here " & vbCrLf
         cmdString &= "@ID int " & vbCrLf
         cmdString &= ", @BranchID int " & vbCrLf
-        ' The same 50-character limit as in sp_i_Departments applies here, against a 150-character
+        ' As in sp_i_Departments, @DeptName has the same 150-character length as the
         ' column.
-        cmdString &= ", @DeptName VarChar(50) " & vbCrLf
+        cmdString &= ", @DeptName VarChar(150) " & vbCrLf
         cmdString &= "AS " & vbCrLf
         cmdString &= "BEGIN " & vbCrLf
         cmdString &= "-- SET NOCOUNT ON added to prevent extra result sets from " & vbCrLf
