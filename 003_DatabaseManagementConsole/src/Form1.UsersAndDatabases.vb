@@ -42,7 +42,7 @@ Partial Public Class Form1
         Dim cnConnectionStr As String = ""
 
         Dim Server As New SQLServer
-        ' Any exception ends the whole operation with no message. Statements already run are not
+        ' Any exception ends the whole operation with a message. Statements already run are not
         ' undone, so a failure after the loop leaves the database created but not registered.
         Try
             If DocumentDBAlreadyExists() = False Then
@@ -101,7 +101,7 @@ Partial Public Class Form1
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Database Creation Failed")
         End Try
     End Sub
 
@@ -136,7 +136,7 @@ Partial Public Class Form1
         If lbExistingUsers.Items.Count > 0 Then
             lbExistingUsers.Items(0).Selected = True
             ' This keeps _SelectedUserPKID in step with the preselected first user.
-            ' GetDatabasesForUser uses it to decide whether to run.
+            ' Save uses it to decide between insert and update.
             _SelectedUserPKID = lbExistingUsers.SelectedKey
             lbExistingUsers2.Items(0).Selected = True
         End If
@@ -200,8 +200,10 @@ Partial Public Class Form1
 
     Private Sub btnAddUser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddUser.Click
         ' A PKID of 0 puts the form in new-user mode, and Save then inserts. chkAdministrator and
-        ' its Tag are left as they were for the previous user.
+        ' its Tag are reset to not an administrator.
         _SelectedUserPKID = 0
+        chkAdministrator.Checked = False
+        chkAdministrator.Tag = "False"
         txtWindowsLogin.Text = ""
         txtWindowsLogin.Tag = ""
         txtFirstName.Text = ""
@@ -262,9 +264,9 @@ Partial Public Class Form1
         GetDatabasesForUser()
     End Sub
     Private Sub GetDatabasesForUser()
-        ' The guard tests _SelectedUserPKID, which follows lbExistingUsers. The lookup below uses
-        ' lbExistingUsers2. When the guard exits, the list keeps its previous items.
-        If _SelectedUserPKID = 0 Then
+        ' The guard and the lookup below both use lbExistingUsers2. When the guard exits, the
+        ' list keeps its previous items.
+        If lbExistingUsers2.SelectedKey < 1 Then
             Exit Sub
         End If
         _cnSQLServer = "Data Source=" & txtServerName4.Text & ";Initial Catalog=MDDConnections;User Id=sa;Password=" & txtSAPassword4.Text & ";"
