@@ -187,7 +187,8 @@ Partial Public Class Form1
                 ' The log file is copied only after the data file copied without error.
                 If Not bCopyFailure Then File.Copy(Me.txtLogLocation.Text, strDBLogBackupLocation)
             Catch ex As Exception
-
+                sErrMsg = ex.Message
+                bCopyFailure = True
             End Try
 
             If bCopyFailure Then
