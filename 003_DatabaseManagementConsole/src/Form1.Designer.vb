@@ -578,7 +578,7 @@ Partial Class Form1
         Me.txtSAPassword.Font = New System.Drawing.Font("Verdana", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSAPassword.Location = New System.Drawing.Point(294, 34)
         Me.txtSAPassword.Margin = New System.Windows.Forms.Padding(0)
-        Me.txtSAPassword.Multiline = True
+        Me.txtSAPassword.Multiline = False
         Me.txtSAPassword.Name = "txtSAPassword"
         Me.txtSAPassword.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         Me.txtSAPassword.Size = New System.Drawing.Size(173, 34)
