@@ -242,7 +242,7 @@ Partial Class Login
         Me.txtSAPassword.Font = New System.Drawing.Font("Verdana", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSAPassword.Location = New System.Drawing.Point(331, 83)
         Me.txtSAPassword.Margin = New System.Windows.Forms.Padding(0)
-        Me.txtSAPassword.Multiline = True
+        Me.txtSAPassword.Multiline = False
         Me.txtSAPassword.Name = "txtSAPassword"
         Me.txtSAPassword.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         Me.txtSAPassword.Size = New System.Drawing.Size(378, 34)
