@@ -189,7 +189,9 @@ Public Class SQLServer : Implements IDisposable
             Try
                 conn.Open()
             Catch ex As SqlException
+                _Errors.Add(ex.Message)
             Catch ex As Exception
+                _Errors.Add(ex.Message)
             End Try
         Else
 
@@ -219,6 +221,7 @@ Public Class SQLServer : Implements IDisposable
         Dim strRetVal As String = ""
 
         strQuery = ""
+        _Errors.Clear()
 
         strQuery = "Select " + vFieldName + " FROM " + vTableName + " WHERE " + vWhereClause + " "
         If vOrderBy.Length > 0 Then strQuery += "ORDER BY " + vOrderBy
@@ -277,6 +280,7 @@ Public Class SQLServer : Implements IDisposable
         Dim ds As DataSet = New DataSet("tabledata")
 
         strQuery = ""
+        _Errors.Clear()
         strQuery = "Select " + vFieldName + " FROM " + vTableName
         If vWhereClause.Length > 0 Then strQuery += " WHERE " + vWhereClause + " "
         If vOrderBy.Length > 0 Then strQuery += "ORDER BY " + vOrderBy
@@ -1020,6 +1024,7 @@ Public Class SQLServer : Implements IDisposable
                 Catch ex As Exception
                     _Errors.Add(ex.Message)
                 Finally
+                    If IsNothing(writer) = False Then writer.Close()
                 End Try
 
             End Using
@@ -1147,6 +1152,7 @@ Public Class SQLServer : Implements IDisposable
         Dim bytes() As Byte
         Dim reader As BinaryReader
         Dim lngBufSize As Integer
+        Dim stream As FileStream = Nothing
         Using conn As SqlConnection = New SqlConnection(_strConnection)
 
             Using cmd As SqlCommand = New SqlCommand("SET NOCOUNT ON;" & "UPDATE " & DatabaseTableName & " SET " & DatabaseImageFieldName & " = 0x0 " & "WHERE id=" & vPKID & ";" & "SELECT @Pointer=TEXTPTR(" & DatabaseImageFieldName & ")" & " FROM " & DatabaseTableName & " WHERE " & PrimaryKeyFieldName & " = " & vPKID & "", conn)
@@ -1171,7 +1177,7 @@ Public Class SQLServer : Implements IDisposable
 
                     ParamBytes = cmdWriteText.Parameters.Add("@Bytes", SqlDbType.Binary, lngBufSize)
 
-                    Dim stream As FileStream = New FileStream(SourceFilePath, FileMode.Open, FileAccess.Read)
+                    stream = New FileStream(SourceFilePath, FileMode.Open, FileAccess.Read)
 
                     reader = New BinaryReader(stream)
 
@@ -1223,6 +1229,7 @@ Public Class SQLServer : Implements IDisposable
                 Catch ex As Exception
                     _Errors.Add(ex.Message)
                 Finally
+                    If IsNothing(stream) = False Then stream.Close()
                 End Try
             End Using
         End Using
@@ -1583,6 +1590,8 @@ Public Class SQLServer : Implements IDisposable
         ParamPtr.Direction = ParameterDirection.Output
         cmdTextPtr.Parameters.Add(ParamPtr)
         cmdTextPtr.ExecuteNonQuery()
+        cmdTextPtr.Dispose()
+        conn.Dispose()
 
         'create update command with updatetext
         strSQL = "UPDATETEXT " & DatabaseTableName & "." & DatabaseImageFieldName & " ? ? ? WITH LOG ?"
@@ -1676,6 +1685,8 @@ Public Class SQLServer : Implements IDisposable
 
 
         cmdTextPtr.ExecuteNonQuery()
+        cmdTextPtr.Dispose()
+        If IsInTransaction() = False Then conn.Dispose()
 
         If ParamPtr.Value Is DBNull.Value Then
 
