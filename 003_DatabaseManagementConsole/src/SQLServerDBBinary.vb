@@ -53,6 +53,7 @@ Public Class SQLServerDBBinary
     ''' </summary>
     Public Sub RetrieveBLOBFromDB(ByVal vPKID As Integer, ByVal DestFilePath As String, ByVal PrimaryKeyFieldName As String,
             ByVal DatabaseTableName As String, ByVal DatabaseImageFieldName As String)
+        _progress_size = 0
         Dim SQLdata As Object = Nothing
         SQLdata = New SQLServer
         With SQLdata
@@ -77,6 +78,8 @@ Public Class SQLServerDBBinary
             Using dbCmd As New SqlCommand("SELECT @Pointer=TEXTPTR(" + imageFieldName +
             "), @Length=DataLength(" + imageFieldName + ") FROM " + tableName + " WHERE " + keyFieldName + " = " & vPKID & "", dbConn)
 
+                Dim m_dbReader As SqlDataReader = Nothing
+                Dim fs As FileStream = Nothing
                 Try
                     Dim oSize As Integer = 0
                     'SqlText Buffer
@@ -96,7 +99,7 @@ Public Class SQLServerDBBinary
                     dbConn.Open()
                     dbCmd.ExecuteNonQuery()
 
-                    If dbCmd.Parameters("@Pointer").Value Is Nothing Then
+                    If dbCmd.Parameters("@Pointer").Value Is Nothing OrElse IsDBNull(dbCmd.Parameters("@Pointer").Value) OrElse IsDBNull(dbCmd.Parameters("@Length").Value) Then
                         dbConn.Close()
                         Return
                     End If
@@ -108,8 +111,7 @@ Public Class SQLServerDBBinary
                     Dim oParameter As SqlParameter = dbReadCmd.Parameters.Add("@Offset", SqlDbType.Int)
                     Dim sParameter As SqlParameter = dbReadCmd.Parameters.Add("@Size", SqlDbType.Int)
 
-                    Dim m_dbReader As SqlDataReader
-                    Dim fs As FileStream = New FileStream(DestFilePath, FileMode.Create, FileAccess.Write)
+                    fs = New FileStream(DestFilePath, FileMode.Create, FileAccess.Write)
                     Dim bytChunk() As Byte
                     Dim SetOffset As Integer = 0
                     oParameter.Value = SetOffset
@@ -138,7 +140,7 @@ Public Class SQLServerDBBinary
                         fs.Write(bytChunk, 0, Convert.ToInt32(sParameter.Value))
                         SetOffset += Convert.ToInt32(sParameter.Value)
                         oParameter.Value = SetOffset
-                        _progress_size = _progress_size + oBufferSize
+                        _progress_size = _progress_size + Convert.ToInt32(sParameter.Value)
                         RaiseEvent ProgressStatusChanged()
 
                     Loop While SetOffset < Convert.ToInt32(dbCmd.Parameters("@Length").Value)
@@ -164,6 +166,13 @@ Public Class SQLServerDBBinary
 
                 Catch exp As SqlException
                     _Errors.Add(exp.Message)
+                Finally
+                    If Not IsNothing(m_dbReader) AndAlso Not m_dbReader.IsClosed Then
+                        m_dbReader.Close()
+                    End If
+                    If Not IsNothing(fs) Then
+                        fs.Close()
+                    End If
                 End Try
 
             End Using
@@ -200,6 +209,7 @@ Public Class SQLServerDBBinary
               & "SELECT @Pointer=TEXTPTR(" + imageFieldName _
               & ") FROM " + tableName + " WHERE " + keyFieldName + " = " & vPKID & "", dbConn)
 
+                Dim fs As FileStream = Nothing
                 Try
                     Dim Size As Integer
                     Size = _buffer_size
@@ -226,7 +236,7 @@ Public Class SQLServerDBBinary
                         dbWrtCmd.Parameters.Add("@Bytes", SqlDbType.Binary, Size)
 
                     'open file and read from binary reader
-                    Dim fs As FileStream = New FileStream(SourceFilePath, FileMode.Open, FileAccess.Read)
+                    fs = New FileStream(SourceFilePath, FileMode.Open, FileAccess.Read)
                     Dim dbReader As BinaryReader = New BinaryReader(fs)
                     Dim SetBase As Integer = 0
                     oParameter.Value = SetBase
@@ -277,6 +287,10 @@ Public Class SQLServerDBBinary
                     End If
                 Catch exp As SqlException
                     _Errors.Add(exp.Message)
+                Finally
+                    If Not IsNothing(fs) Then
+                        fs.Close()
+                    End If
                 End Try
             End Using
         End Using
