@@ -630,10 +630,11 @@ Public Class SQLStoredProcedures
                         Me._Errors.Add(ex.Message)
                         RaiseEvent QueryFinishedWithErrors()
                     Catch ex2 As Exception
-                        ' Unlike the other catch blocks, a non-SQL exception here records the
-                        ' message without raising QueryFinishedWithErrors. Callers relying on the
-                        ' event see no signal for it.
+                        ' As in the other catch blocks, a non-SQL exception here records the
+                        ' message and raises QueryFinishedWithErrors. Callers relying on the
+                        ' event see the signal for it.
                         Me._Errors.Add(ex2.Message)
+                        RaiseEvent QueryFinishedWithErrors()
                     Finally
                         If Me.IsInTransaction() = False Then
                             myConnection.Close()
