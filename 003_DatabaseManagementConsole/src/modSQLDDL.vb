@@ -1263,10 +1263,9 @@ Module modSQLDDL
 
         sDDL = "CREATE PROCEDURE [dbo].[sp_s_GetCategoryIdByFileName] " & vbCrLf
         sDDL = sDDL & "@ParentID int " & vbCrLf
-        ' @NodeText holds 150 characters while node_text holds 250. A longer argument is cut to
-        ' 150 characters when it is passed in, so it can match only a stored name equal to those
-        ' first 150 characters.
-        sDDL = sDDL & ",@NodeText varchar(150)	 " & vbCrLf
+        ' @NodeText holds 250 characters, the same as node_text, so any stored name can be
+        ' matched in full.
+        sDDL = sDDL & ",@NodeText varchar(250)	 " & vbCrLf
         sDDL = sDDL & "AS " & vbCrLf
         sDDL = sDDL & "BEGIN " & vbCrLf
         ' Both branches return the same rows when @ParentID is 0. Only categories whose deleted
