@@ -22,7 +22,7 @@ Friend Class CloneDB
 
         DBFolder = txtDatabaseFolder.Text
 
-        If Mid(DBFolder, Len(DBFolder) - 1, 1) <> "\" Then
+        If Mid(DBFolder, Len(DBFolder), 1) <> "\" Then
             DBFolder = DBFolder & "\"
         End If
 
@@ -35,7 +35,7 @@ Friend Class CloneDB
         End If
 
         Try
-            If Mid(DBName, Len(DBName) - 4, 4) <> ".vdb4" Then
+            If Mid(DBName, Len(DBName) - 4, 5) <> ".vdb4" Then
                 DBName = DBName & ".vdb4"
             End If
         Catch ex As Exception
@@ -44,18 +44,17 @@ Friend Class CloneDB
 
         FullDBName = DBFolder & DBName
 
-        CloneDatabase(txtDatabaseFolder.Text, txtDatabaseName.Text)
+        DBCreated = False
+        CloneDatabase(DBFolder.Substring(0, DBFolder.Length - 1), DBName.Substring(0, DBName.Length - 5))
 
         Application.DoEvents()
 
-        If System.IO.File.Exists(FullDBName) Then
+        If DBCreated AndAlso System.IO.File.Exists(FullDBName) Then
             My.Settings.ConnectionString = FullDBName
             My.Settings.Save()
             modConnectionString._gCN = My.Settings.ConnectionString
             RaiseEvent DatabaseCreated()
         End If
-
-        RaiseEvent DatabaseCreated()
 
     End Sub
 
@@ -96,9 +95,8 @@ Friend Class CloneDB
         If System.IO.File.Exists(oDBPath) Then
 
             If MsgBox("This database already exists." & vbCrLf & "Are you sure you want to overwrite it with a new database?", MsgBoxStyle.YesNo, "Warning!") = MsgBoxResult.Yes Then
-                ' On overwrite the file is filled from the embedded MyDocumentsDB resource, not
-                ' copied from the current database.
-                System.IO.File.WriteAllBytes(oDBPath, My.Resources.MyDocumentsDB)
+                ' On overwrite the file is replaced with a copy of the current database.
+                System.IO.File.Copy(_gCN, oDBPath, True)
 
                 ' A fresh GUID is made on each call, so no two clones share the DatabaseInfo
                 ' identifier.
@@ -120,6 +118,7 @@ Friend Class CloneDB
                     My.Settings.ConnectionString = oDBPath
                     My.Settings.Save()
                     modConnectionString._gCN = My.Settings.ConnectionString
+                    DBCreated = True
                 End If
 
             End If
@@ -145,6 +144,7 @@ Friend Class CloneDB
                 My.Settings.ConnectionString = oDBPath
                 My.Settings.Save()
                 modConnectionString._gCN = My.Settings.ConnectionString
+                DBCreated = True
             End If
 
         End If
