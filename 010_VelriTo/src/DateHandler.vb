@@ -44,7 +44,7 @@ Public Class DateHandler
 
     End Function
     Friend Function calculateAge(ByVal birthDate As Date) As String
-        Dim daysAgo As Short = CShort(Date.Now.Subtract(birthDate).TotalDays)
+        Dim daysAgo As Integer = CInt(Math.Floor(Date.Now.Subtract(birthDate).TotalDays))
         Dim yearsAgo, nowYear, bornYear As Short
         Dim nowMonth, bornMonth As Short
         nowYear = CShort(DateTime.Now.Year)
