@@ -46,7 +46,7 @@ Public Class DeleteNodeDialog
         End If
 
 
-        Dim li As Integer = 0
+        Dim li As Long = 0
 
         Dim prCommand As String = ""
         Dim chldCat As String = ""
@@ -57,7 +57,13 @@ Public Class DeleteNodeDialog
         selNode = MainForm.NlTreeView1.SelectedNode
         Dim catID As Integer = CInt(selNode.Key)
 
-        For Each cat As String In selNode.Nodes.RecursiveKeys
+        Dim allCats As New List(Of String)
+        allCats.Add(catID.ToString)
+        For Each subCat As String In selNode.Nodes.RecursiveKeys
+            allCats.Add(subCat)
+        Next
+
+        For Each cat As String In allCats
             chldCat = cat
 
             Try
@@ -83,12 +89,12 @@ Public Class DeleteNodeDialog
                     ' A category with no files gives an empty sum, which is skipped rather than
                     ' added.
                     If Not myrow.Item("SumFileSize").ToString = "" Then
-                        li += myrow.Item("SumFileSize")
+                        li += CLng(myrow.Item("SumFileSize"))
                     End If
                 Next
 
             Catch ex As Exception
-
+                Throw
             End Try
         Next
 
