@@ -31,7 +31,13 @@ Partial Public Class Dialog1
         End If
 
         Dim DBFile As String = txtDatabaseFolder.Text & "\" & txtDatabaseName.Text
+        Dim WasCreated As Boolean = DBCreated
+        DBCreated = False
         CreateDatabase(txtDatabaseFolder.Text, txtDatabaseName.Text)
+        If Not DBCreated Then
+            DBCreated = WasCreated
+            Exit Sub
+        End If
 
         'Add new DBGUId to SQLTEXT database.
         Dim GUId As Guid = Guid.NewGuid
@@ -47,7 +53,7 @@ Partial Public Class Dialog1
         End If
 
         ' For VistaDB this stamps whichever file CreateDatabase last set as the connection. That
-        ' is the kept file if the user declined to overwrite it. Only the DatabaseInfo row with id
+        ' is only reached when CreateDatabase wrote a new file. Only the DatabaseInfo row with id
         ' 1 is updated.
         SQLTEXT.ExecuteNonQuery("Update DatabaseInfo Set DBGUID = '" & GUId.ToString & "' Where id = 1")
     End Sub
@@ -107,13 +113,15 @@ Partial Public Class Dialog1
                       "Are you sure you want to overwrite it with a new database?", MsgBoxStyle.YesNo, "Warning!") = MsgBoxResult.Yes Then
                 ' WriteAllBytes replaces the whole existing file with the built-in template bytes.
                 System.IO.File.WriteAllBytes(oDBFile, My.Resources.MyDocumentsDB)
+            Else
+                Exit Sub
             End If
         Else
             System.IO.File.WriteAllBytes(oDBFile, My.Resources.MyDocumentsDB)
         End If
 
-        ' This check runs after both branches, so a file the user chose to keep still becomes the
-        ' saved connection and raises DatabaseCreated.
+        ' This check runs only after a file was written, so a file the user chose to keep never
+        ' becomes the saved connection or raises DatabaseCreated.
         If System.IO.File.Exists(oDBFile) Then
             My.Settings.ConnectionString = oDBFile
             My.Settings.Save()
