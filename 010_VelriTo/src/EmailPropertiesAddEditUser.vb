@@ -49,7 +49,7 @@ Public Class EmailPropertiesAddEditUser
 
                 ' A row is inserted only when this lookup returns an empty string, so users who
                 ' already have access are skipped, not duplicated.
-                Dim id As String = oData.DBLookUp("id", "BinaryEmailInfo_Access", "userid=" & Me.lbUsers.CheckedItems(x).Key.ToString & " AND BinaryEmailInfo_id = " & Me.oGrid.Rows(0).Cells(1).Value, "")
+                Dim id As String = oData.DBLookUp("id", "BinaryEmailInfo_Access", "userid=" & Me.lbUsers.CheckedItems(x).Key.ToString & " AND BinaryEmailInfo_id = " & Me.oGrid.SelectedRows(0).Cells(1).Value, "")
                 If id = "" Then
                     sChk = "Insert Into BinaryEmailInfo_Access (BinaryEmailInfo_id, userid, canRead) Values (" & Me.oGrid.SelectedRows(0).Cells(1).Value & "," & Me.lbUsers.CheckedItems(x).Key.ToString & ",1)"
                     oData.ExecuteNonQuery(sChk)
