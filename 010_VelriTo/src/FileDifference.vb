@@ -59,12 +59,12 @@ Public Class FileDifference
         Dim differences As New List(Of FileDifference)
         Dim total1, total2 As Integer
 
-        ' The same path twice gives an empty list, not Nothing.
+        ' The same path twice gives Nothing, as for identical files.
         If file1 <> file2 Then
             ' A missing file gives Nothing, the same result as identical files.
             If File.Exists(file1) AndAlso File.Exists(file2) Then
-                Using f1 As New FileStream(file1, FileMode.Open)
-                    Using f2 As New FileStream(file2, FileMode.Open)
+                Using f1 As New FileStream(file1, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+                    Using f2 As New FileStream(file2, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                         ' Reading stops only when file 1 ends, so bytes of file 2 past that length
                         ' are never compared. A shorter file 2 reads as -1, which shows as
                         ' 0xffffffff.
@@ -87,6 +87,8 @@ Public Class FileDifference
             Else
                 differences = Nothing
             End If
+        Else
+            differences = Nothing
         End If
 
 
