@@ -104,7 +104,7 @@ Public Class FileHelper
                             Else
                                 oSP.ColumnDataType = SqlDbType.Int
                             End If
-                            oSP.Direction = ParameterDirection.Output
+                            oSP.Direction = ParameterDirection.Input
                             oSP.ParamName = "@BinaryFileID"
                             oSP.SourceColumn = "binary_file_id"
                             oSP.ColumnDataValue = iItemPKD
@@ -179,7 +179,7 @@ Public Class FileHelper
                         Else
                             oSP.ColumnDataType = SqlDbType.Int
                         End If
-                        oSP.Direction = ParameterDirection.Output
+                        oSP.Direction = ParameterDirection.Input
                         oSP.ParamName = "@BinaryFileID"
                         oSP.SourceColumn = "binary_file_id"
                         oSP.ColumnDataValue = iItemPKD
@@ -195,7 +195,7 @@ Public Class FileHelper
                         Else
                             oSP.ColumnDataType = SqlDbType.Int
                         End If
-                        oSP.Direction = ParameterDirection.Output
+                        oSP.Direction = ParameterDirection.Input
                         oSP.ParamName = "@CatID"
                         oSP.SourceColumn = "categoryid"
                         oSP.ColumnDataValue = vSelectedNode
@@ -391,13 +391,12 @@ Public Class FileHelper
                 .Add(oSPRecent)
                 Dim arrResults As ArrayList = Nothing
                 Dim strSplit As String
-                ' A failed query is swallowed here, which leaves arrResults as Nothing. The For
-                ' Each below then raises on Nothing, so the outer Catch still shows the dialog and
-                ' the function returns 0.
+                ' A failed query is passed on to the outer Catch, which shows the dialog with the
+                ' original exception, and the function returns 0.
                 Try
                     arrResults = .ExecuteQuery
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 ' Each result entry has the form "id=<number>". Stripping "id=" and converting
                 ' gives the new key, so "id=42" returns 42. If several entries come back, the last
