@@ -40,9 +40,11 @@ Partial Public Class FileProperties
         If _SQLEdition <> SQLDatabaseType.VistaDB Then
             sFileOwner = dbSQLText.DBLookUp("added_by", "BinaryFileInfo", "id=" & Me.oGrid.SelectedRows(0).Cells(0).Value, "")
             dbSQLText.ConnectionString = _cnMaster
-            strSQL = dbSQLText.DBLookUp("last_name + ', ' + first_name as full_name", "Users", "id=" & sFileOwner, "")
-            txtFileOwnerName.Text = strSQL
-            If CDbl(sFileOwner) = _UserID And _ProVersion Then 'Only the file owner can change file ownership..only do this in pro version
+            If sFileOwner <> "" Then
+                strSQL = dbSQLText.DBLookUp("last_name + ', ' + first_name as full_name", "Users", "id=" & sFileOwner, "")
+                txtFileOwnerName.Text = strSQL
+            End If
+            If sFileOwner = _UserID.ToString And _ProVersion Then 'Only the file owner can change file ownership..only do this in pro version
                 elBoxChangeOwnership.Enabled = True
             Else
                 elBoxChangeOwnership.Enabled = False
@@ -51,7 +53,7 @@ Partial Public Class FileProperties
             ElTab1.TabPages(2).Visible = False
             If _EnterpriseVersion Then
 
-                If CDbl(sFileOwner) = _UserID Then
+                If sFileOwner = _UserID.ToString Then
                     elBoxChangeOwnership.Enabled = True
                     ElTab1.TabPages(1).Visible = True
                     ElTab1.TabPages(2).Visible = True
@@ -60,7 +62,7 @@ Partial Public Class FileProperties
                 End If
             End If
             If _ProVersion Then
-                If CDbl(sFileOwner) = _UserID Then
+                If sFileOwner = _UserID.ToString Then
                     LoadUsers()
                     ElTab1.TabPages(1).Visible = True
                 End If
