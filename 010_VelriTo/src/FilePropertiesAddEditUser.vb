@@ -37,15 +37,15 @@ Friend Class FilePropertiesAddEditUser
             Dim sSQL As String = ""
             For f As Integer = 0 To Me.lbUsers.CheckedItems.Count - 1
                 oDB.ConnectionString = _cnSQLServer
-                ' Only the first selected file is checked, so a user who already has access to it
-                ' gets no rows for any selected file. oGrid must have at least one selected row.
-                Dim sID As String = oDB.DBLookUp("id", "BinaryFileInfo_Access", "userid=" & Me.lbUsers.CheckedItems(f).Key.ToString & " AND binaryfileinfo_id = " & oGrid.SelectedRows(0).Cells(0).Value, "")
-                If sID = "" Then
-                    For i As Integer = 0 To oGrid.SelectedRows.Count - 1
+                ' Each selected file is checked, so rows are added only for files the user
+                ' does not already have access to.
+                For i As Integer = 0 To oGrid.SelectedRows.Count - 1
+                    Dim sID As String = oDB.DBLookUp("id", "BinaryFileInfo_Access", "userid=" & Me.lbUsers.CheckedItems(f).Key.ToString & " AND binaryfileinfo_id = " & oGrid.SelectedRows(i).Cells(0).Value, "")
+                    If sID = "" Then
                         sSQL = "Insert Into BinaryFileInfo_Access (binaryfileinfo_id, userid, canRead) Values (" & oGrid.SelectedRows(i).Cells(0).Value & "," & Me.lbUsers.CheckedItems(f).Key.ToString & ",1)"
                         oDB.ExecuteNonQuery(sSQL)
-                    Next
-                End If
+                    End If
+                Next
             Next f
             RaiseEvent DataChanged()
         End If
