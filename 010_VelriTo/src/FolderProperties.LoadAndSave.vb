@@ -93,7 +93,8 @@ Partial Public Class FolderProperties
                             Exit For
                         End If
                     Next
-                Else
+                End If
+                If iOwnerIndex <> -1 Then
                     cboUsers.Items.Item(iOwnerIndex).Selected = True
                 End If
             End If
@@ -306,6 +307,14 @@ Partial Public Class FolderProperties
                 ' RecursiveKeys yields the keys of every node below this folder's tree node. Each
                 ' one gets the same new owner as the folder itself.
                 Dim aKeys() = TreeViewNode.Nodes.RecursiveKeys()
+                If chkFileOwnership.Checked = True Then
+                    dt = SQLServer.GetDataSet("SELECT binary_file_id from BinaryFilesToCategories where CategoryID =" & FolderID)
+                    For Each drFolder As DataRow In dt.Tables(0).Rows
+                        sSQL = "Update BinaryFileInfo SET Added_By = " & cboUsers.SelectedKey.ToString & _
+                               " Where id = " & drFolder.Item("binary_file_id").ToString
+                        SQLServer.ExecuteNonQuery(sSQL)
+                    Next
+                End If
                 Dim key As Object
                 For Each key In aKeys
                     Dim obj As New Draterio.Windows.Forms.v1.NavigationLib.NLTreeNode
@@ -313,7 +322,7 @@ Partial Public Class FolderProperties
                    " Where id = " & key
                     SQLServer.ExecuteNonQuery(sSQL)
                     If chkFileOwnership.Checked = True Then
-                        dt = SQLServer.GetDataSet("SELECT binary_file_id from BinaryFilesToCategories where CategoryID =" & FolderID)
+                        dt = SQLServer.GetDataSet("SELECT binary_file_id from BinaryFilesToCategories where CategoryID =" & key)
                         Dim dr As DataRow
                         For Each dr In dt.Tables(0).Rows
                             sSQL = "Update BinaryFileInfo SET Added_By = " & cboUsers.SelectedKey.ToString & _
