@@ -120,7 +120,7 @@ Partial Public Class FolderProperties
         Dim strSQL As String = ""
         Dim ParentID As String = obj.DBLookUp("Parent_id", "Categories", "id=" & iCategoryID, "")
         If ParentID <> "" And ParentID <> "0" Then
-            Dim AccessID As String = obj.DBLookUp("id", "category_access", "categoryid=" & iCategoryID & " AND userid=" & iUserID, "")
+            Dim AccessID As String = obj.DBLookUp("id", "category_access", "categoryid=" & ParentID & " AND userid=" & iUserID, "")
             If AccessID = "" Then
                 strSQL = "Insert Into category_access (categoryid, userid, canRead) Values (" & ParentID & "," & iUserID.ToString & ",1)"
                 obj.ExecuteNonQuery(strSQL)
