@@ -15,7 +15,7 @@ Public Class FolderPropertiesAddEditUser
     End Sub
 
     Private Sub btnSave_Click(sender As System.Object, e As System.EventArgs) Handles btnSave.Click
-        ' Any exception is swallowed and the dialog still closes. Rows inserted before the failure
+        ' Any exception is reported and the dialog stays open. Rows inserted before the failure
         ' stay in place.
         Try
             Dim objData As Object = Nothing
@@ -36,7 +36,7 @@ Public Class FolderPropertiesAddEditUser
                     objData.ConnectionString = _cnSQLServer
 
                     'Check if Folder does not exist for User
-                    sUserID = objData.DBLookUp("id", "Users", "id=" & lbUsers.CheckedItems(i).Key.ToString, "")
+                    sUserID = objData.DBLookUp("id", "category_access", "categoryid=" & FolderID & " AND userid=" & lbUsers.CheckedItems(i).Key.ToString, "")
                     If sUserID = "" Then
 
                         'Add Folder to User
@@ -66,7 +66,8 @@ Public Class FolderPropertiesAddEditUser
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         End Try
 
         RaiseEvent CloseClicked()
