@@ -41,9 +41,10 @@ Friend Module MD5Hash
     Friend Function CompareFiles(ByVal FirstFile As String, ByVal SecondFile As String) As Boolean
         Dim ReturnValue As Boolean = False
         Try
-            ' ReadFile returns an empty string for a file it cannot read, so two unreadable files
-            ' count as equal.
-            If ReadFile(FirstFile) = ReadFile(SecondFile) Then
+            ' ReadFile returns an empty string for a file it cannot read, so an empty result never
+            ' counts as a match.
+            Dim FirstHash As String = ReadFile(FirstFile)
+            If FirstHash <> "" AndAlso FirstHash = ReadFile(SecondFile) Then
                 ReturnValue = True
             Else
                 ReturnValue = False
@@ -62,7 +63,7 @@ Friend Module MD5Hash
             Dim enc As New ASCIIEncoding
             ' get the bytes from file 1
             Dim md5 As New System.Security.Cryptography.MD5CryptoServiceProvider()
-            Dim bytes1 As Byte() = enc.GetBytes(myData.ToString)
+            Dim bytes1 As Byte() = myData
             Dim hash1 As String = enc.GetString(md5.ComputeHash(bytes1))
             Dim Match As Boolean = True
             ' get the bytes from file 2
@@ -112,21 +113,22 @@ Friend Module MD5Hash
             ' get the bytes from the file
             Dim md5 As New System.Security.Cryptography.MD5CryptoServiceProvider()
 
-            ' Without a FileAccess argument the file is opened for reading and writing, so a
-            ' read-only file fails here.
-            Dim reader As New System.IO.FileStream(Path, IO.FileMode.Open)
-            Dim sr As New System.IO.StreamReader(reader)
-            ' The text is re-encoded as ASCII, so every non-ASCII character becomes '?' before
-            ' hashing.
-            Dim bytes1 As Byte() = enc.GetBytes(sr.ReadToEnd)
-            Dim hash As String
-            ' Decoding the 16 hash bytes as ASCII turns each byte above 127 into '?', so the
-            ' result is not a hex string.
-            hash = enc.GetString(md5.ComputeHash(bytes1))
-            sr.Close()
-            reader.Close()
+            ' The file is opened for reading only, so a read-only file can be hashed.
+            Using reader As New System.IO.FileStream(Path, IO.FileMode.Open, IO.FileAccess.Read)
+                Using sr As New System.IO.StreamReader(reader)
+                    ' The text is re-encoded as ASCII, so every non-ASCII character becomes '?' before
+                    ' hashing. The stored HashData values are made this way, so it stays.
+                    Dim bytes1 As Byte() = enc.GetBytes(sr.ReadToEnd)
+                    Dim hash As String
+                    ' Decoding the 16 hash bytes as ASCII turns each byte above 127 into '?', so the
+                    ' result is not a hex string.
+                    hash = enc.GetString(md5.ComputeHash(bytes1))
+                    sr.Close()
+                    reader.Close()
 
-            ReturnValue = hash
+                    ReturnValue = hash
+                End Using
+            End Using
         Catch ex As Exception
             ' These three failures return an empty string without any dialog.
             If InStr(ex.Message, "System.OutOfMemoryException") > 0 Then
