@@ -255,12 +255,12 @@ Partial Public Class MainForm
             End If
 
         Catch ex As Exception
-            '-- Do Nothing Here As The User Will Be Told One Way Or The Other Through 
-            '-- The Calling Procedure So Just Ignore The Bull Here
+            '-- Return 0 Here As The User Will Be Told One Way Or The Other Through 
+            '-- The Calling Procedure
+            iBinaryID = 0
         End Try
 
-        ' Errors caught above are silent. The returned id is whatever iBinaryID held when the
-        ' error occurred.
+        ' Errors caught above are silent. After an error the returned id is 0.
         UpdateFormProgressMessage("Working...", "Completing File Operations", sFile, "...", My.Resources.Analyzing)
         '*-- Return Notation Of The Binary File ID Just Inserted ---*
         retVal = iBinaryID
