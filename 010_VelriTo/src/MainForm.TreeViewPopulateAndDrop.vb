@@ -94,7 +94,7 @@ Partial Public Class MainForm
                     End If
                 End If
             Catch ex As Exception
-
+                Throw
             End Try
         End If
     End Sub
@@ -225,7 +225,7 @@ Partial Public Class MainForm
                 End Try
 
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "Category Explorer", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Finally
 
 
@@ -514,6 +514,8 @@ Partial Public Class MainForm
                     If Not Me.ElModalBox1.IsShowing Then
                         Me.ElModalBox1.Show(Me, fMessages)
                     End If
+
+                    ElTab1.TabPages(7).Visible = False
 
                     Exit Sub
                 End If
