@@ -12,7 +12,7 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Moves the dragged category under the selected one with sp_u_MoveFilesToCategory. Any error
-    ''' from the call is swallowed, and the tree and grids are rebuilt and the drag flag cleared
+    ''' from the call is shown to the user, and the tree and grids are rebuilt and the drag flag cleared
     ''' whether or not the move happened.
     ''' </summary>
     Private Sub fMoveNodeDialog_MoveNodeClicked() Handles fMoveNodeDialog.MoveNodeClicked
@@ -85,6 +85,7 @@ Partial Public Class MainForm
             oStoredProcedures.Add(FileParams)
             oStoredProcedures.ExecuteNonQuery()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
         '********************************************************************************
         'repopulate treeview with categories from database using Stored Procedure
@@ -242,7 +243,7 @@ Partial Public Class MainForm
             FileParams.ParamName = "@NodeText"
             FileParams.SourceColumn = "node_text"
             'node text = folder name
-            FileParams.ColumnDataValue = IO.Path.GetFileNameWithoutExtension(sFolderName)
+            FileParams.ColumnDataValue = IO.Path.GetFileName(sFolderName)
             oStoredProcedures.Add(FileParams)
 
             Dim ds As DataSet = oStoredProcedures.ExecuteNonQuery
