@@ -100,6 +100,7 @@ Partial Public Class MainForm
                 sSQL = sSQL & "INNER JOIN dbo.Category_Access ON dbo.Categories.id = dbo.Category_Access.categoryid " & vbNewLine
                 sSQL = sSQL & "WHERE " & vbNewLine
                 sSQL = sSQL & "(dbo.Category_Access.userid = " & _UserID & ") " & vbNewLine
+                sSQL = sSQL & "AND (dbo.Categories.deleted = 0 OR dbo.Categories.deleted IS NULL) " & vbNewLine
             End If
 
             Dim dSet As DataSet = SqlText.GetDataSet(sSQL)
