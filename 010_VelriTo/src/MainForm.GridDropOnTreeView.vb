@@ -252,10 +252,11 @@ Partial Public Class MainForm
                 Next
             End If
         Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message, "Copy or Move", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
         End Try
         ' Reselects the target category by key and then reloads the list, so the grid shows that
         ' category's contents. Both steps also run after a failure caught above, because the Catch
-        ' is empty and execution falls through to here.
+        ' shows the error and execution falls through to here.
         NlTreeView1.SelectedNode = NlTreeView1.FindNodeByKey(_SelectedNodePKID)
         LoadGrid()
     End Sub
