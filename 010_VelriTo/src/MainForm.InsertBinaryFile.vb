@@ -100,14 +100,14 @@ Partial Public Class MainForm
             SP.Direction = ParameterDirection.Input
             SP.ParamName = "@FullFileName"
             SP.SourceColumn = "title"
-            ' The default title is the name with single quotes doubled, followed by the extension.
-            ' For example, "Q3's plan" and ".pdf" give "Q3''s plan.pdf". This default is neither
+            ' The default title is the name followed by the extension.
+            ' For example, "Q3's plan" and ".pdf" give "Q3's plan.pdf". This default is neither
             ' trimmed nor cut to length.
-            Dim sFullFileName As String = Replace(FileNameOnly, "'", "''") & FileNameExtension
-            ' A non-empty sTitle replaces the default title. It is cut to 250 characters after its
-            ' quotes are doubled, so each doubled quote counts twice toward that limit.
+            Dim sFullFileName As String = FileNameOnly & FileNameExtension
+            ' A non-empty sTitle replaces the default title. It is trimmed and cut to 250
+            ' characters.
             If sTitle.Length > 0 Then
-                sFullFileName = Replace(sTitle, "'", "''")
+                sFullFileName = sTitle
                 sFullFileName = Trim(sFullFileName)
                 sFullFileName = Mid(sFullFileName, 1, 250)
             End If
@@ -133,8 +133,7 @@ Partial Public Class MainForm
             SP.Direction = ParameterDirection.Input
             SP.ParamName = "@FileNameOnly"
             SP.SourceColumn = "file_name"
-            ' The plain file name is sent as given, without the quote doubling that the title
-            ' gets.
+            ' The plain file name is sent as given.
             SP.ColumnDataValue = FileNameOnly
             SQL.Add(SP)
 
