@@ -354,7 +354,7 @@ Partial Public Class MainForm
 #End Region
             vReturn = newParentID
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         ' Callers should treat 0 as "no record created", since an empty result list and any
         ' exception both leave vReturn at 0.
