@@ -405,13 +405,16 @@ Partial Public Class MainForm
             Me.btnSaveFileDetails.Enabled = False
             Me.btnSaveFileDetails.Enabled = False
 
-            ' Exits early only when the grid has no rows at all.
+            ' Exits early when no row is selected, including when the grid has no rows at all.
             If GridFiles.SelectedRows.Count = 0 Then
 
                 ' no row selected
+                _bLoadingBinaryInfo = False
+                Me.btnSaveFileDetails.ResumeLayout()
                 If GridFiles.RowCount = 0 Then
                     Exit Sub
                 End If
+                Exit Sub
 
             End If
 
@@ -514,7 +517,10 @@ Partial Public Class MainForm
             _bLoadingBinaryInfo = False
 
         Catch ex As Exception
-
+            _bLoadingBinaryInfo = False
+            Me.btnSaveFileDetails.ResumeLayout()
+            HandledExceptionManager.EmailError = False
+            HandledExceptionManager.ShowDialog("LoadBinaryFileInfo()", "txtHowUserAffected.Text", "txtWhatUserCanDo.Text", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, HandledExceptionManager.UserErrorDefaultButton.Button1)
         End Try
 
     End Sub
