@@ -93,9 +93,8 @@ Partial Public Class MainForm
                 _MaxFileSize = row("MaxFileSize")
                 _PreventOrWarnOnMaxFileSize = row("MaxFileSizeSetting")
                 ' Maximum must be set before Value, because a TrackBar throws when Value is
-                ' outside Minimum..Maximum. A stored size above 500 raises here, and the outer
-                ' Catch then skips the rest of the load.
-                Me.TrackBar1.Maximum = 500
+                ' outside Minimum..Maximum. A stored size above 500 raises Maximum to that size.
+                Me.TrackBar1.Maximum = Math.Max(500, _MaxFileSize)
                 Me.TrackBar1.Value = _MaxFileSize
                 txtMaxFileSize.Text = _MaxFileSize.ToString
                 ' W means warn, P means prevent and A means always add. Any other code leaves the
@@ -257,11 +256,11 @@ Partial Public Class MainForm
         If _traceIt = True Then
             Tracer(Nothing)
         End If
-        ' Replace changes every ".enc" in the path, e.g. C:\Docs\Files.enc becomes
+        ' Only the file extension changes, e.g. C:\Docs\Files.enc becomes
         ' C:\Docs\Files.vdb4.
-        Dim sDecryptedDBName As String = Replace(_gCN, ".enc", ".vdb4")
+        Dim sDecryptedDBName As String = Path.ChangeExtension(_gCN, ".vdb4")
         If File.Exists(sDecryptedDBName) Then
-            _gCN = Replace(_gCN, ".enc", ".vdb4")
+            _gCN = sDecryptedDBName
             My.Settings.ConnectionString = _gCN
             My.Settings.Save()
         End If
@@ -275,7 +274,7 @@ Partial Public Class MainForm
         fEncrypt_CloseClicked()
         ' Reloads only when the path no longer points at an encrypted file and the file is
         ' present.
-        If InStr(_gCN, ".enc") = 0 And File.Exists(_gCN) Then
+        If FileExtensionOnlyFromFullPath(_gCN) <> ".enc" And File.Exists(_gCN) Then
             LoadDatabase()
         End If
     End Sub
