@@ -200,6 +200,7 @@ Partial Public Class MainForm
             intKey = NlTreeView1.SelectedNode.Key
         Catch ex As Exception
             MsgBox("No folder selected.", MsgBoxStyle.Information, "Illegal Action")
+            ElTab1.TabPages(7).Visible = False
             Exit Sub
         End Try
 
@@ -220,6 +221,7 @@ Partial Public Class MainForm
                     If strResults <> "True" Then
                         MsgBox("You do not have permission to add files to this folder!", MsgBoxStyle.Information, "Illegal Action")
                         e.Effect = DragDropEffects.None
+                        ElTab1.TabPages(7).Visible = False
                         Exit Sub
                     End If
                 End If
@@ -330,8 +332,10 @@ Partial Public Class MainForm
                 _DropType = DropDataTypes.Files
                 e.Effect = DragDropEffects.Copy
             ElseIf e.Data.GetDataPresent("FileGroupDescriptor") Then
+                _DropType = DropDataTypes.Files
                 e.Effect = DragDropEffects.All
             ElseIf e.Data.GetDataPresent("UniformResourceLocator") Then ' capture grab image
+                _DropType = DropDataTypes.Files
                 e.Effect = DragDropEffects.Link
                 e.Effect = DragDropEffects.Copy
             Else
