@@ -239,12 +239,15 @@ Partial Public Class MainForm
         If _traceIt = True Then
             Tracer(Nothing)
         End If
-        ' Any failure in adding or loading is silently ignored.
+        ' Any failure in adding or loading is reported to the user.
         Try
             AddTopLevelNode()
             LoadFolderProperties()
         Catch ex As Exception
-
+            HandledExceptionManager.EmailError = False
+            HandledExceptionManager.ShowDialog("AddTopLevelNodeToolStripMenuItem1_Click()", _
+                "The new folder may not have been added.", _
+                "Refresh the folder tree and try again.", ex, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
 
@@ -357,7 +360,15 @@ Partial Public Class MainForm
             fDeleteNodeDialog_CloseClicked()
 
         Catch ex As Exception
-
+            If Not fDeleteNodeDialog Is Nothing Then
+                fDeleteNodeDialog.packProgressBar.Animate = False
+                fDeleteNodeDialog.btnPack.Enabled = True
+                fDeleteNodeDialog.btnClose.Enabled = True
+            End If
+            HandledExceptionManager.EmailError = False
+            HandledExceptionManager.ShowDialog("fDeleteNodeDialog_DeleteNodeClicked()", _
+                "The folder may have been deleted only in part.", _
+                "Refresh the folder tree to see what is left, then try again.", ex, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
     Private Sub fDeleteNodeDialog_CloseClicked() Handles fDeleteNodeDialog.CloseClicked
