@@ -35,14 +35,16 @@ Partial Public Class MainForm
         Dim index As Integer
         Dim value, m_baseDirectory As String
         Dim iSignImageIndex As Integer
+        Dim oOldImage As Object = Nothing
 
         Try
-            ' The icon changes on screen before the database call. If the call fails, the tree
-            ' shows the new icon while the stored index keeps the old one.
+            ' The icon changes on screen before the database call. If the call fails, the old
+            ' icon is put back and the error is shown.
+            oOldImage = NlTreeView1.SelectedNode.Image
             NlTreeView1.SelectedNode.Image = TreeView_ImageList.Images(fTreeViewImageSelection.ImageKey)
             m_baseDirectory = ""
             value = NlTreeView1.SelectedNode.Text
-            ' The node key must convert to an integer. Otherwise CInt throws, the catch swallows
+            ' The node key must convert to an integer. Otherwise CInt throws, the catch reports
             ' it, and nothing is written.
             index = CInt(NlTreeView1.SelectedNode.Key)
             iSignImageIndex = 0
@@ -96,6 +98,8 @@ Partial Public Class MainForm
             pStoredProcedures.ExecuteNonQuery()
 
         Catch ex As Exception
+            If NlTreeView1.SelectedNode IsNot Nothing Then NlTreeView1.SelectedNode.Image = oOldImage
+            MessageBox.Show(Me, ex.Message)
 
         End Try
 
@@ -155,6 +159,7 @@ Partial Public Class MainForm
             NlTreeView1.EndUpdate()
 
         Catch ex As Exception
+            NlTreeView1.EndUpdate()
 
         End Try
 
@@ -173,6 +178,7 @@ Partial Public Class MainForm
             NlTreeView1.EndUpdate()
 
         Catch ex As Exception
+            NlTreeView1.EndUpdate()
 
         End Try
 
@@ -198,7 +204,7 @@ Partial Public Class MainForm
 
             ElModalBox1.Show(Me, fProgressStatus)
 
-            ' This needs a selected node. Without one the exception is swallowed, and Finally
+            ' This needs a selected node. Without one the exception is reported, and Finally
             ' still closes the progress box.
             fProgressStatus.ProgressMajorMax = NlTreeView1.SelectedNode.Nodes.RecursiveCount
             fProgressStatus.CurrentActionText = "Preparing to extract files..."
@@ -258,6 +264,7 @@ Partial Public Class MainForm
             End If
 
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message)
 
         Finally
 
@@ -397,11 +404,12 @@ Partial Public Class MainForm
             newID = CInt(sID)
 
         Catch ex As Exception
-
+            MessageBox.Show(Me, ex.Message)
+            Exit Sub
         End Try
 
-        ' Any failure above is swallowed, so the node is still added even when the insert or the
-        ' parse failed. In that case its key is 0.
+        ' Any failure above is reported and ends the method, so the node is added only when the
+        ' insert and the parse succeeded.
         newTopNode.Key = newID
         newTopNode.Text = sNodeKey
 
