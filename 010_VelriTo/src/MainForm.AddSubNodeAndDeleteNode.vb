@@ -143,6 +143,7 @@ Partial Public Class MainForm
             keyRet = Replace(keyRet, "id=", "", 1, -1)
             iID = CInt(keyRet)
         Catch ex As Exception
+            iID = 0
         End Try
         ' The tree node is added only when iID is positive. With no selected node, reading its Key
         ' throws before iID is set, so iID stays 0 and nothing is added.
@@ -307,6 +308,7 @@ Partial Public Class MainForm
             End If
             counter = counter + 1
         Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
         ' These steps run whether or not the delete succeeded. They reset the dialog and rebuild
         ' the tree and grids, so the display is reloaded from the database rather than from the
