@@ -148,6 +148,7 @@ Partial Public Class MainForm
                 System.IO.Directory.CreateDirectory(TargetSubFolder)
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -217,6 +218,7 @@ Partial Public Class MainForm
                 Next
             End With
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -316,6 +318,7 @@ Partial Public Class MainForm
                 Next
             End With
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
