@@ -109,7 +109,7 @@ Partial Public Class MainForm
 
       ' The path is passed to the viewer unquoted, so a space would split it into two arguments.
       ' For example, "my report.pdf" becomes "my_report.pdf".
-      sFileName = Replace(sFileName, " ", "_")
+      sFileName = Replace(Path.GetFileName(sFileName), " ", "_")
       ' _tempPath is joined directly, so it must already end with a separator.
       Dim sFullPath As String = _tempPath & sFileName
 
@@ -125,6 +125,7 @@ Partial Public Class MainForm
 
       Refresh()
     Catch ex As Exception
+      MessageBox.Show(ex.Message)
 
     End Try
 
