@@ -194,8 +194,8 @@ Partial Public Class MainForm
         ElTab1.SelectedTabPageIndex = enumTabPages.Files
     End Sub
 
-    Private Sub chkWarnOnParsingFailure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkWarnOnParsingFailure.Click
-        IIf(chkWarnOnParsingFailure.Checked, _WarnOnParseFailure, _WarnOnParseFailure - False)
+    Private Sub chkWarnOnParsingFailure_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkWarnOnParsingFailure.CheckedChanged
+        _WarnOnParseFailure = chkWarnOnParsingFailure.Checked
     End Sub
 
     Private Sub ElButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ElButton4.Click
@@ -389,19 +389,21 @@ Partial Public Class MainForm
             fProgressStatus.CurrentActionText = "Please wait while your document database is restored"
             ElModalBox1.Show(Me, fProgressStatus)
         End If
-        ' _gCN is used as the database file path here. The check has to run before the delete
-        ' below, or the live file would be removed with no source left to copy from.
-        If fRestoreFromBackup.PreviousDB = _gCN Then
+        ' _gCN is used as the database file path here. The check has to run before the copy
+        ' below, since a file cannot be copied onto itself.
+        If String.Equals(fRestoreFromBackup.PreviousDB, _gCN, StringComparison.OrdinalIgnoreCase) Then
             MsgBox("You cannot restore the existing database from itself." & vbCrLf & "Select an earlier backuped up file instead.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Action denied")
             fRestoreFromBackup_CloseClicked()
             Exit Sub
         End If
-        ' File.Copy without overwrite throws when the target exists, so the current file is
-        ' deleted first.
-        If File.Exists(_gCN) Then
-            File.Delete(_gCN)
-        End If
-        File.Copy(fRestoreFromBackup.PreviousDB, _gCN)
+        ' File.Copy overwrites the current file, which is left in place if the copy fails.
+        Try
+            File.Copy(fRestoreFromBackup.PreviousDB, _gCN, True)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+            fRestoreFromBackup_CloseClicked()
+            Exit Sub
+        End Try
         ' Reloads the application from the restored file.
         LoadDatabase()
 
