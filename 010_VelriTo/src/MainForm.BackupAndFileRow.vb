@@ -262,13 +262,14 @@ Partial Public Class MainForm
     Public Shared Sub SaveMemoryStream(ByVal ms As MemoryStream, ByVal FileName As String)
         If _traceIt Then Tracer(Nothing)
         Try
-            Dim fs As FileStream = File.OpenWrite(FileName)
-            ' WriteTo writes the stream's whole buffer whatever its current Position.
-            ms.WriteTo(fs)
-            fs.Flush()
-            fs.Close()
+            Using fs As FileStream = File.Create(FileName)
+                ' WriteTo writes the stream's whole buffer whatever its current Position.
+                ms.WriteTo(fs)
+                fs.Flush()
+                fs.Close()
+            End Using
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -426,7 +427,7 @@ Partial Public Class MainForm
 
             LoadGrid()
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
