@@ -19,7 +19,7 @@ Partial Public Class MainForm
         If _EnterpriseVersion And _SQLEdition <> SQLDatabaseType.VistaDB Then
             Sql += "LEFT OUTER JOIN  BinaryFileInfo_Access ON BinaryFileInfo.id = BinaryFileInfo_Access.binaryfileinfo_id "
         End If
-        Sql += "Where "
+        Sql += "Where ("
 
         Sql += "(Contents " & fSearchCriterion.LikeEquals & " '%" & Replace(fSearchCriterion.SearchText, "'", "''") & "%' "
         Sql += "or Title " & fSearchCriterion.LikeEquals & " '%" & Replace(fSearchCriterion.SearchText, "'", "''") & "%' "
@@ -50,6 +50,7 @@ Partial Public Class MainForm
             Sql += "or File_Name " & fSearchCriterion.LikeEquals4 & " '%" & Replace(fSearchCriterion.SearchText4, "'", "''") & "%' "
             Sql += "or Description " & fSearchCriterion.LikeEquals4 & " '%" & Replace(fSearchCriterion.SearchText4, "'", "''") & "%') "
         End If
+        Sql += ") "
         If _EnterpriseVersion And _SQLEdition <> SQLDatabaseType.VistaDB Then
             Sql += "AND (BinaryFileInfo.deleted = 0 OR BinaryFileInfo.deleted IS NULL) " 'If deleted is 0 then the user is viewing files they have not yet deleted (put in recycle bin)
             Sql += "AND ((BinaryFileInfo_Access.canRead = 1) AND (BinaryFileInfo_Access.UserID = " & _UserID & ") OR (BinaryFileInfo.added_by = " & _UserID & "))"
@@ -112,6 +113,8 @@ Partial Public Class MainForm
             End Try
 
         Catch ex As Exception
+            HandledExceptionManager.EmailError = False
+            HandledExceptionManager.ShowDialog("fSearchCriterion_SearchClicked()", "The file search could not be completed, so the file results may be missing.", "Try the search again. If the problem continues, check the database connection.", ex, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
 
@@ -124,7 +127,7 @@ Partial Public Class MainForm
             If _EnterpriseVersion And _SQLEdition <> SQLDatabaseType.VistaDB Then
                 Sql += "LEFT OUTER JOIN  BinaryEmailInfo_Access ON BinaryEmailInfo.id = BinaryEmailInfo_Access.BinaryEmailInfo_id "
             End If
-            Sql += "Where "
+            Sql += "Where ("
             Sql += "(Subject " & fSearchCriterion.LikeEquals & " '%" & Replace(fSearchCriterion.SearchText, "'", "''") & "%' "
             Sql += "or contents " & fSearchCriterion.LikeEquals & " '%" & Replace(fSearchCriterion.SearchText, "'", "''") & "%' "
             Sql += "or Recipients " & fSearchCriterion.LikeEquals & " '%" & Replace(fSearchCriterion.SearchText, "'", "''") & "%' "
@@ -154,6 +157,7 @@ Partial Public Class MainForm
                 Sql += "or FromEmail " & fSearchCriterion.LikeEquals4 & " '%" & Replace(fSearchCriterion.SearchText4, "'", "''") & "%') "
             End If
 
+            Sql += ") "
             If _EnterpriseVersion And _SQLEdition <> SQLDatabaseType.VistaDB Then
                 Sql += "AND (BinaryEmailInfo.deleted = 0 OR BinaryEmailInfo.deleted IS NULL) " 'If deleted is 0 then the user is viewing emails they have not yet deleted (put in recycle bin)
                 Sql += "AND ((BinaryEmailInfo_Access.canRead = 1) AND (BinaryEmailInfo_Access.UserID = " & _UserID & ") OR (BinaryEmailInfo.added_by = " & _UserID & "))"
@@ -214,7 +218,7 @@ Partial Public Class MainForm
 
                 Catch ex As Exception
                     HandledExceptionManager.EmailError = False
-                    HandledExceptionManager.ShowDialog("LoadEmailGrid()", "txtHowUserAffected.Text", "txtWhatUserCanDo.Text", ex, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    HandledExceptionManager.ShowDialog("LoadEmailGrid()", "The email search results could not be displayed correctly.", "Try the search again. If the problem continues, restart the application.", ex, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End Try
 
                 Dim emailsIsEmpty As Boolean = False 'I Dont need to know here if emails are == 0 as this is really how many emails are currently displayed not how many exist in the database
@@ -224,6 +228,8 @@ Partial Public Class MainForm
             Catch ex As Exception
             End Try
         Catch ex As Exception
+            HandledExceptionManager.EmailError = False
+            HandledExceptionManager.ShowDialog("fSearchCriterion_SearchClicked()", "The email search could not be completed, so the email results may be missing.", "Try the search again. If the problem continues, check the database connection.", ex, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
         GridSearchEmail.EndInit()
         GridSearchEmail.ResumeLayout()
