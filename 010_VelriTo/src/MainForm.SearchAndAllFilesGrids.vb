@@ -306,12 +306,14 @@ Partial Public Class MainForm
                     GridAllFiles.Columns(1).Width = 350
                 End If
                 If dt1.Rows.Count > 0 Then
-                    GridAllFiles.SelectedRows(0).Selected = True
+                    GridAllFiles.Rows(0).Selected = True
                 End If
 
             Catch ex As Exception
+                ExceptionHandlerLibrary.HandledExceptionManager.ShowDialog("LoadGridAllFiles()", "The file list could not be fully set up.", "Try selecting the folder again.", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ExceptionHandlerLibrary.HandledExceptionManager.UserErrorDefaultButton.Default)
             End Try
         Catch ex As Exception
+            ExceptionHandlerLibrary.HandledExceptionManager.ShowDialog("LoadGridAllFiles()", "The file list could not be loaded.", "Try selecting the folder again.", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ExceptionHandlerLibrary.HandledExceptionManager.UserErrorDefaultButton.Default)
         End Try
         GridAllFiles.EndInit()
 
