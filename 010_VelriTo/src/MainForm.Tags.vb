@@ -191,6 +191,11 @@ Partial Public Class MainForm
         If _traceIt Then
             Tracer(Nothing)
         End If
+        ' RowEnter fires before the selection moves, so the details are read once it has settled.
+        Me.BeginInvoke(New MethodInvoker(AddressOf ShowTaggedRowDetails))
+    End Sub
+
+    Private Sub ShowTaggedRowDetails()
         Dim ext As String
         Try
             ' With no selected row this throws, and the outer Catch skips the whole update.
