@@ -62,7 +62,7 @@ Partial Public Class MainForm
                     End If
                 End If
 
-                sSQL += "WHERE         " & CrLf
+                sSQL += "WHERE (         " & CrLf
                 Dim k As Integer
                 k = 0
                 ' k walks CheckedItems in the same order as the loop, so only the first checked
@@ -75,6 +75,8 @@ Partial Public Class MainForm
                     End If
                     k += 1
                 Next
+                If k = 0 Then sSQL += "1 = 0 "
+                sSQL += ") " & CrLf
 
                 If _SQLEdition <> SQLDatabaseType.VistaDB Then
                     If _EnterpriseVersion = True Then
@@ -164,7 +166,7 @@ Partial Public Class MainForm
                 End Try
 
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message)
             End Try
             ' EndInit and ResumeLayout sit outside the outer Try, so the BeginInit and
             ' SuspendLayout above are always paired even if the query fails.
@@ -302,7 +304,7 @@ Partial Public Class MainForm
                 ' Unlike the files query, this join is added for every edition.
                 sSQL += "LEFT OUTER JOIN BinaryEmailInfo_Access ON BinaryEmailInfo.id = BinaryEmailInfo_Access.binaryEmailinfo_id "
 
-                sSQL += "WHERE "
+                sSQL += "WHERE ("
                 Dim k As Integer
                 k = 0
                 For Each item As Draterio.Windows.Forms.v1.EntryLib.ELListBoxItem In lbTagList.CheckedItems
@@ -313,6 +315,8 @@ Partial Public Class MainForm
                     End If
                     k += 1
                 Next
+                If k = 0 Then sSQL += "1 = 0 "
+                sSQL += ") "
 
                 ' Rows are sorted newest first only on this enterprise server path. Otherwise the
                 ' database decides the order.
@@ -392,7 +396,7 @@ Partial Public Class MainForm
                 End Try
 
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message)
             End Try
             GridTaggedEmails.EndInit()
             GridTaggedEmails.ResumeLayout()
