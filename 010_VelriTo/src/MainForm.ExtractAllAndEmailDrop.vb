@@ -453,11 +453,13 @@ Partial Public Class MainForm
                 fileName = fileDescriptors(x)
                 Dim fs As IO.MemoryStream = fileContents(x)
 
-                ' Every dropped stream is parsed as a message before its extension is checked.
-                ' Anything that is not ".msg" is only disposed, never stored.
-                Dim oMessage As New OutlookStorage.Message(fs)
+                ' Only a dropped stream whose name ends in ".msg" is parsed as a message and stored.
+                ' Anything else is skipped.
+                Dim oMessage As OutlookStorage.Message = Nothing
+                Try
 
                 If System.IO.Path.GetExtension(fileName) = ".msg" Then
+                    oMessage = New OutlookStorage.Message(fs)
                     Dim strSubject As String
                     Dim strBodyText As String
                     Dim strSenderEmailAddress As String
@@ -515,6 +517,7 @@ Partial Public Class MainForm
                         ShowProgress(intFilesProcessed, intFilesToBeProcessed, _tempPath & fileName)
 
                         '----------CALL AddEmail()
+                        iMessageID = 0
                         Try
 
                             ' An existing email is matched only on subject plus send date. A match
@@ -568,8 +571,10 @@ Partial Public Class MainForm
 
                 End If
 
-                oMessage.Dispose()
+                Finally
+                If Not oMessage Is Nothing Then oMessage.Dispose()
                 If Not oMessage Is Nothing Then oMessage = Nothing
+                End Try
             Next 'file name
             If Not mydata Is Nothing Then mydata = Nothing
             'now reload data because it may have been added or updated
@@ -588,6 +593,14 @@ Partial Public Class MainForm
             intFilesProcessed = 0
             _intTotalFilesProcessed = 0
         Catch ex As Exception
+            If ElModalBox1.IsShowing = True Then
+                ElModalBox1.Close()
+            End If
+
+            intFilesToBeProcessed = 0
+            _intTotalFilesInFolders = 0
+            intFilesProcessed = 0
+            _intTotalFilesProcessed = 0
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Critical Error")
         End Try
         ElTab1.TabPages(7).Visible = False
