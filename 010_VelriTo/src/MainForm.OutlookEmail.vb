@@ -51,7 +51,8 @@ Partial Public Class MainForm
             Dim writeStream As FileStream
             For Each Attch In outlookMsg.Attachments
                 attachmentBytes = Attch.Data
-                writeStream = File.Create(System.IO.Path.GetFileName(Attch.Filename))
+                writeStream = File.Create(RemoveIllegalChars(System.IO.Path.GetFileNameWithoutExtension(Attch.Filename)) & System.IO.Path.GetExtension(Attch.Filename))
+                Try
 
                 writeStream.Write(attachmentBytes, 0, attachmentBytes.Length)
 
@@ -68,7 +69,9 @@ Partial Public Class MainForm
                 ' directory separator.
                 System.IO.File.WriteAllBytes(_tempPath & TempAttachmentFileName, Attch.Data)
 
-                writeStream.Close()
+                Finally
+                    writeStream.Close()
+                End Try
                 If Not writeStream Is Nothing Then writeStream = Nothing
 
             Next Attch
@@ -127,10 +130,10 @@ Partial Public Class MainForm
                         ' Single quotes are doubled so a value such as "it's" does not end the SQL
                         ' string literal early.
                         SqlQuery += "'" & Replace(sSubject, "'", "''") & "'"
-                        ' Description keeps the first 250 characters of the escaped body, and
+                        ' Description keeps the first 250 characters of the body, escaped, and
                         ' Contents keeps all of it. For example, a 400-character body stores 250
                         ' in Description.
-                        SqlQuery += ",'" & Mid(Replace(sContents, "'", "''"), 1, 250) & "'"
+                        SqlQuery += ",'" & Replace(Mid(sContents, 1, 250), "'", "''") & "'"
                         SqlQuery += ",'" & Replace(sContents, "'", "''") & "'"
                         SqlQuery += ",'" & Replace(FileName, "'", "''") & "'"
                         SqlQuery += ",'" & Replace(sFileExt, "'", "''") & "'"
@@ -153,7 +156,7 @@ Partial Public Class MainForm
 
                         SqlQuery += "("
                         SqlQuery += "'" & Replace(sSubject, "'", "''") & "'"
-                        SqlQuery += ",'" & Mid(Replace(sContents, "'", "''"), 1, 250) & "'"
+                        SqlQuery += ",'" & Replace(Mid(sContents, 1, 250), "'", "''") & "'"
                         SqlQuery += ",'" & Replace(sContents, "'", "''") & "'"
                         SqlQuery += ",'" & Replace(FileName, "'", "''") & "'"
                         SqlQuery += ",'" & Replace(sFileExt, "'", "''") & "'"
