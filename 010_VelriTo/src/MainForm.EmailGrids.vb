@@ -93,11 +93,12 @@ Partial Public Class MainForm
                             ep.Add(p)
                         End If
 
-                    ' If the query fails, the error is ignored and dt stays Nothing. The grid is
+                    ' If the query fails, the error is reported and dt stays Nothing. The grid is
                     ' then left without data.
                     dt = CType(ep.GetDataTable, DataTable)
                 Catch ex As Exception
-
+                    ExceptionHandlerLibrary.HandledExceptionManager.EmailError = False
+                    HandledExceptionManager.ShowDialog("LoadEmailGrid()", "txtHowUserAffected.Text", "txtWhatUserCanDo.Text", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, HandledExceptionManager.UserErrorDefaultButton.Default)
                 End Try
 
                 GridEmail.SuspendLayout()
