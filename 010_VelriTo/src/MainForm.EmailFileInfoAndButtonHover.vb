@@ -112,7 +112,7 @@ Partial Public Class MainForm
 
         Try
             ' _bLoadingBinaryInfo is True while the detail fields are being filled and is reset to
-            ' False only at the end of the Try block.
+            ' False when loading ends, stops early or fails.
             _bLoadingBinaryInfo = True
             btnSaveFileDetails.SuspendLayout()
             btnSaveFileDetails.Enabled = False
@@ -123,6 +123,8 @@ Partial Public Class MainForm
             ' leaves the fields cleared by ClearBinaryFileInfo.
             If oGrid.SelectedRows.Count() = 0 Then
                 If oGrid.RowCount = 0 Then
+                    btnSaveFileDetails.ResumeLayout()
+                    _bLoadingBinaryInfo = False
                     Exit Sub
                 End If
             End If
@@ -170,6 +172,8 @@ Partial Public Class MainForm
             btnSaveFileDetails.ResumeLayout()
             _bLoadingBinaryInfo = False
         Catch ex As Exception
+            btnSaveFileDetails.ResumeLayout()
+            _bLoadingBinaryInfo = False
         End Try
 
     End Sub
@@ -366,10 +370,10 @@ Partial Public Class MainForm
         If e.RowIndex < 0 OrElse e.ColumnIndex <> 0 Then
             'do nothing
         Else ' retrieve the image
-            _show = Me.GridTaggedEmails.Rows(e.RowIndex).Cells(2).Value.ToString
+            _show = Convert.ToString(Me.GridTaggedEmails.Rows(e.RowIndex).Cells(2).Value)
         End If
 
-        Select Case _show
+        Select Case _show <> "" AndAlso CBool(_show)
             Case True
                 e.Value = My.Resources.Clip
             Case Else
@@ -506,11 +510,14 @@ Partial Public Class MainForm
 
         oNode = Me.NlTreeView1.FindNodeByKey(nCat)
         If oNode Is Nothing Then
+            Dim oFound As NLTreeNode = Nothing
             For Each oNode In Me.NlTreeView1.Nodes()
                 If oNode.Key = nCat Then
-                    Return
+                    oFound = oNode
+                    Exit For
                 End If
             Next oNode
+            oNode = oFound
         End If
 
         ' A top-level node has no ParentNode, so this call can throw. The catch lets expansion and
