@@ -75,6 +75,8 @@ Partial Public Class MainForm
                 End If
             Next
         Catch ex As Exception
+            HandledExceptionManager.EmailError = False
+            HandledExceptionManager.ShowDialog("gridTagged_CellMouseDoubleClick()", "txtHowUserAffected.Text", "txtWhatUserCanDo.Text", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, HandledExceptionManager.UserErrorDefaultButton.Default)
         End Try
     End Sub
 
@@ -101,7 +103,7 @@ Partial Public Class MainForm
         btnSaveFileDetails.Enabled = False
         Try
             Dim strFileType As String
-            strFileType = GridSearchEmail.SelectedRows(0).Cells(4).Value
+            strFileType = GridSearchEmail.Rows(e.RowIndex).Cells(4).Value
             _SelectedRow = e.RowIndex
             _DbFileName = GridSearchEmail.Rows(_SelectedRow).Cells(1).Value
 
@@ -168,6 +170,7 @@ Partial Public Class MainForm
 
 
                 Me.GridSearchEmail.Rows(0).Selected = True
+                _SelectedRow = 0
                 Try
                     _SelectedGrid = Me.GridSearchEmail
                     _DbFileName = GridSearchEmail.Rows(_SelectedRow).Cells(1).Value
