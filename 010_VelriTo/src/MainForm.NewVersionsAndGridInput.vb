@@ -114,9 +114,10 @@ Partial Public Class MainForm
                         If sDocumentExtension = ".txt" Or sDocumentExtension = ".eml" Then
                             sFileText = modCommon.GetFileContents(sDocumentLocation & sDocumentFileName, "")
                         ElseIf sDocumentExtension = ".rtf" Then
-                            Dim oRichTextBox As New System.Windows.Forms.RichTextBox
-                            oRichTextBox.LoadFile(sDocumentLocation & sDocumentFileName)
-                            sFileText = oRichTextBox.Text
+                            Using oRichTextBox As New System.Windows.Forms.RichTextBox
+                                oRichTextBox.LoadFile(sDocumentLocation & sDocumentFileName)
+                                sFileText = oRichTextBox.Text
+                            End Using
                         ElseIf sDocumentExtension = ".htm" Or sDocumentExtension = ".html" Or sDocumentExtension = ".mht" Then
                             Dim sHTMLText As String = ""
                             sHTMLText = modCommon.GetFileContents(sDocumentLocation & sDocumentFileName, "")
@@ -183,7 +184,7 @@ Partial Public Class MainForm
             End If
         Else
             'file does exist. check file to see if it's the same...
-            If System.IO.File.Exists(sDocumentLocation & sDocumentFileName) Then
+            If System.IO.File.Exists(sDocumentLocation & sDocumentFileName) AndAlso New System.IO.FileInfo(sDocumentLocation & sDocumentFileName).Length <= Integer.MaxValue Then
                 Dim oFileinfo As New System.IO.FileInfo(sDocumentLocation & sDocumentFileName)
                 Dim nFileSize As Integer = oFileinfo.Length
                 Dim dFileDate As Date = oFileinfo.LastWriteTime
@@ -196,9 +197,10 @@ Partial Public Class MainForm
                     If sDocumentExtension = ".txt" Or sDocumentExtension = ".eml" Then
                         sFileText = modCommon.GetFileContents(sDocumentLocation & sDocumentFileName, "")
                     ElseIf sDocumentExtension = ".rtf" Then
-                        Dim oRichTextBox As New System.Windows.Forms.RichTextBox
-                        oRichTextBox.LoadFile(sDocumentLocation & sDocumentFileName)
-                        sFileText = oRichTextBox.Text
+                        Using oRichTextBox As New System.Windows.Forms.RichTextBox
+                            oRichTextBox.LoadFile(sDocumentLocation & sDocumentFileName)
+                            sFileText = oRichTextBox.Text
+                        End Using
                     ElseIf sDocumentExtension = ".htm" Or sDocumentExtension = ".html" Or sDocumentExtension = ".mht" Then
                         Dim sHTMLText As String = ""
                         sHTMLText = modCommon.GetFileContents(sDocumentLocation & sDocumentFileName, "")
@@ -344,6 +346,9 @@ Partial Public Class MainForm
 
         Next
 
+        ' oDS still holds the rows of the last folder counted above. The root files were already
+        ' analyzed, so these rows are cleared and each subfolder is handled in the loop below.
+        oDS.Clear()
         For Each orow As DataRow In oDS.Tables(0).Rows
             iBinaryFileid = orow("binary_file_id")
             Call GetLatestVersionForNodeKey(iNodeCategoryKey, iBinaryFileid)
