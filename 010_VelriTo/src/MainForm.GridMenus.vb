@@ -88,6 +88,7 @@ Partial Public Class MainForm
 
             HideFormProgress()
         Catch ex As Exception
+            HideFormProgress()
             HandledExceptionManager.EmailError = False
             HandledExceptionManager.ShowDialog("ExtractSelectedFiles()", "txtHowUserAffected.Text" _
                                                , "txtWhatUserCanDo.Text" _
@@ -256,7 +257,7 @@ Partial Public Class MainForm
                 ' reports it.
                 Dim sFileName As String = oBinary.DBLookup("File_Name + File_Ext", "BinaryEmailInfo", "id=" & CInt(oGrid.SelectedRows(i).Cells(1).Value), "")
                 sFileName = Path.GetFileName(sFileName)
-                Dim sTempFileName As String = System.IO.Path.GetTempFileName
+                Dim sTempFileName As String = System.IO.Path.GetRandomFileName
                 sTempFileName = System.IO.Path.GetFileNameWithoutExtension(sTempFileName) & ".msg"
 
                 If _DownloadDirectory.Length > 0 Then
@@ -402,7 +403,10 @@ Partial Public Class MainForm
             End If
 
         Catch ex As Exception
-
+            HandledExceptionManager.EmailError = False
+            HandledExceptionManager.ShowDialog("DeleteSelectedEmailFiles()", "txtHowUserAffected.Text" _
+                                               , "txtWhatUserCanDo.Text" _
+                                               , ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Finally
 
         End Try
