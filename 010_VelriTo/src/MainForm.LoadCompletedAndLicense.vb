@@ -109,9 +109,13 @@ Partial Public Class MainForm
             Me.Refresh()
             Try
 
-                fDatabaseNotFound = New DatabaseNotFound
-                fDatabaseNotFound.TopLevel = False
-                ElModalBox1.Show(Me, fDatabaseNotFound)
+                If File.Exists(_gCN) Then
+                    LoadDatabase()
+                Else
+                    fDatabaseNotFound = New DatabaseNotFound
+                    fDatabaseNotFound.TopLevel = False
+                    ElModalBox1.Show(Me, fDatabaseNotFound)
+                End If
             Catch ex As Exception
                 HandledExceptionManager.EmailError = False
                 HandledExceptionManager.ShowDialog("CloseClicked()", _
