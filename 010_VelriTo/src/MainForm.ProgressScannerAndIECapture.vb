@@ -34,8 +34,8 @@ Partial Public Class MainForm
         If _traceIt = True Then Tracer(Nothing)
         Try
             If Not (Me.fProgressStatus Is Nothing) Then
-                Me.fProgressStatus.lblCurrentAction.ForegroundImageStyle.Image = My.Resources.Analyzing
-                Me.fProgressStatus.HeaderText = "Working..."
+                Me.fProgressStatus.lblCurrentAction.ForegroundImageStyle.Image = ActionImage
+                Me.fProgressStatus.HeaderText = sHeaderText
                 Me.fProgressStatus.CurrentActionText = sCurrentAction
                 Me.fProgressStatus.FileInformation.Text = sFileInformation
                 Me.fProgressStatus.FooterText = sFooterText
@@ -85,10 +85,10 @@ Partial Public Class MainForm
         Try
             ' On completion, the progress box is hidden and the taskbar indicator is cleared and
             ' set back to zero.
-            If ProgValue = 0 And _OS = "Windows 7" Then
+            If ProgValue = 0 Then
                 HideFormProgress()
-                Me.SetTaskbarProgressState(Windows7Taskbar.ThumbnailProgressState.Normal)
-                Me.SetTaskbarProgressState(Windows7Taskbar.ThumbnailProgressState.NoProgress)
+                If _OS = "Windows 7" Then Me.SetTaskbarProgressState(Windows7Taskbar.ThumbnailProgressState.Normal)
+                If _OS = "Windows 7" Then Me.SetTaskbarProgressState(Windows7Taskbar.ThumbnailProgressState.NoProgress)
                 If _OS = "Windows 7" Then Me.SetTaskbarProgress(0)
             Else
 
@@ -270,8 +270,10 @@ Partial Public Class MainForm
         Dim sTempMHTDocPath As String
         ' GetTempFileName creates a unique empty .tmp file on disk. Its name, without .tmp, is
         ' reused as the base of the .mht path under _tempPath. A path like ...\Temp\tmp4A2.tmp
-        ' becomes _tempPath & "tmp4A2.mht".
-        sTempMHTDocPath = _tempPath & FileNameOnlyFromFullPath(Replace(System.IO.Path.GetTempFileName, ".tmp", "")) & ".mht"
+        ' becomes _tempPath & "tmp4A2.mht". The empty .tmp file is then removed.
+        Dim sTempFileName As String = System.IO.Path.GetTempFileName
+        File.Delete(sTempFileName)
+        sTempMHTDocPath = _tempPath & FileNameOnlyFromFullPath(Replace(sTempFileName, ".tmp", "")) & ".mht"
         If _CancelUpload = True Then
             Me.ElModalBox1.Close()
             Exit Sub
@@ -534,6 +536,7 @@ Partial Public Class MainForm
         If _traceIt = True Then Tracer(Nothing)
         Dim strFireFoxPath As String = GetURLFromFireFox()
         Dim Comma As Integer = InStr(strFireFoxPath, """,")
+        If Comma < 2 Then Exit Sub
         Dim strURL As String = Mid(strFireFoxPath, 2, Comma - 2)
         SaveWebPageToMHT(strURL)
     End Sub
