@@ -127,7 +127,9 @@ Partial Public Class MainForm
         Me.Refresh()
         ' Path.GetTempFileName creates an empty .tmp file and returns its full path. Only its base
         ' name is kept, so ...\Temp\tmp1A2B.tmp becomes _tempPath & "tmp1A2B.mht".
-        sNewWebPageName = _tempPath & modCommon.FileNameOnlyFromFullPath(Replace(Path.GetTempFileName, ".tmp", "")) & ".mht"
+        Dim sTempFileName As String = Path.GetTempFileName
+        sNewWebPageName = _tempPath & modCommon.FileNameOnlyFromFullPath(Replace(sTempFileName, ".tmp", "")) & ".mht"
+        File.Delete(sTempFileName)
 
         If _CancelUpload Then
             ElModalBox1.Close()
@@ -429,7 +431,7 @@ Partial Public Class MainForm
 
         If _traceIt Then Tracer(Nothing)
 
-        Dim ddeClient As NDde.Client.DdeClient
+        Dim ddeClient As NDde.Client.DdeClient = Nothing
         Dim sURL As String
         sURL = ""
 
@@ -445,6 +447,8 @@ Partial Public Class MainForm
 
         Catch ex As System.Exception
             Application.DoEvents()
+        Finally
+            If ddeClient IsNot Nothing Then ddeClient.Dispose()
         End Try
 
         Return sURL
@@ -632,9 +636,9 @@ Partial Public Class MainForm
             fProgressStatus.AnimationOff()
 
             Dim di As New IO.DirectoryInfo(FileDropFileNames(0))
-            ' The recursive file count is stored before the walk starts. GetFiles throws if a
-            ' subfolder cannot be read, and nothing here catches it.
-            _intTotalFilesInFolders = Directory.GetFiles(FileDropFileNames(0), "*.*", SearchOption.AllDirectories).Length
+            ' The recursive file count is stored before the walk starts. Subfolders that cannot
+            ' be read are left out of the count.
+            _intTotalFilesInFolders = CountReadableFiles(FileDropFileNames(0))
             WorkWithDirectory(0, di, FileDropFileNames(0))
 
             iFolderNumber = _SelectedNodePKID
@@ -653,5 +657,20 @@ Partial Public Class MainForm
         End If
 
     End Sub
+
+    Private Function CountReadableFiles(ByVal sFolder As String) As Integer
+        Dim iCount As Integer = 0
+        Try
+            iCount = Directory.GetFiles(sFolder).Length
+        Catch ex As UnauthorizedAccessException
+        End Try
+        Try
+            For Each sSubFolder As String In Directory.GetDirectories(sFolder)
+                iCount += CountReadableFiles(sSubFolder)
+            Next
+        Catch ex As UnauthorizedAccessException
+        End Try
+        Return iCount
+    End Function
 
 End Class

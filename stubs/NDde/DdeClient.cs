@@ -7,7 +7,7 @@ using System.Linq;
 
 namespace NDde.Client
 {
-    public class DdeClient
+    public class DdeClient : IDisposable
     {
         readonly string _service, _topic;
         string _page;
@@ -34,5 +34,7 @@ namespace NDde.Client
             if (_page == null) throw new InvalidOperationException("The client is not connected.");
             _page = null;
         }
+
+        public void Dispose() { _page = null; }
     }
 }
