@@ -149,18 +149,21 @@ Partial Public Class MainForm
 
                         gdba.ExecuteNonQuery()
                     Catch ex As Exception
-
+                        MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
                     End Try
                 Else
-                    ' Exit Sub still runs the Finally block, but skips HideFormProgress and the
-                    ' tree and grid reload below.
+                    ' Exit Sub still runs the Finally block, but skips the tree and grid reload
+                    ' below.
+                    _blnDraggingNode = False
+                    HideFormProgress()
                     Exit Sub
                 End If
             End If
             ' Cleared so the next drop is not taken as a node move.
             _blnDraggingNode = False
         Catch ex As Exception
-
+            _blnDraggingNode = False
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
         Finally
             ' Taskbar errors are swallowed so they cannot stop the progress form from being
             ' hidden.
@@ -272,8 +275,7 @@ Partial Public Class MainForm
 
     Private Sub NlTreeView1_NodeEdited(ByVal sender As System.Object, ByVal e As Draterio.Windows.Forms.v1.NavigationLib.NLTreeViewEventArgs) Handles NlTreeView1.NodeEdited
         If _traceIt Then Tracer(Nothing)
-        ' Save errors are swallowed, so the tree keeps the new text even when the database update
-        ' fails.
+        ' Save errors are reported by NodeEdited, which puts the previous text back on the node.
         Try
             NodeEdited()
         Catch ex As Exception
@@ -342,7 +344,8 @@ Partial Public Class MainForm
             ' The header label is updated only after the update call returns without an error.
             Me.ElLabel3.Text = NlTreeView1.SelectedNode.Text
         Catch ex As Exception
-
+            NlTreeView1.SelectedNode.Text = CStr(NlTreeView1.SelectedNode.Tag)
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
         End Try
     End Sub
 
