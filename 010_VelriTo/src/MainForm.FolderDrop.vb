@@ -251,21 +251,22 @@ Partial Public Class MainForm
                     ReDim Preserve aDropped(iTot)
                     aDropped(iTot) = s
 
+                    Dim iFolderNodeID As Integer = iOriginalNodeID
                     Dim sResult As String = db.DBLookup("id", "categories", "parent_id = " & iOriginalNodeID & " and node_text = '" & Replace(Path.GetFileName(s), "'", "''") & "'", "")   ' use parent and folder name to find row
 
                     ' directory may have already been added ... use existing parent_id
                     If IsNumeric(sResult) Then
                         If CInt(sResult) > 0 Then
-                            _SelectedNodePKID = CInt(sResult)
+                            iFolderNodeID = CInt(sResult)
                         End If
                     Else
-                        iOriginalNodeID = FH.InsertNewCategory(Path.GetFileName(s), iOriginalNodeID)
+                        iFolderNodeID = FH.InsertNewCategory(Path.GetFileName(s), iOriginalNodeID)
                     End If
 
                     ' Now update its files
-                    AddUpdateFilesInFolders(iOriginalNodeID, s)
+                    AddUpdateFilesInFolders(iFolderNodeID, s)
 
-                    ProcessFolders(iOriginalNodeID, aDropped)
+                    ProcessFolders(iFolderNodeID, New String() {s})
 
                 End If
             Next
@@ -279,7 +280,7 @@ Partial Public Class MainForm
 
                 ' directory may have already been added ... use existing parent_id
                 If IsNumeric(sResult) Then
-                    If CInt(sResult) > 0 Then _SelectedNodePKID = CInt(sResult)
+                    If CInt(sResult) > 0 Then iOriginalNodeID = CInt(sResult)
                 Else
                     iOriginalNodeID = FH.InsertNewCategory(Path.GetFileName(NodeText), _SelectedNodePKID)
                 End If
@@ -324,23 +325,24 @@ Partial Public Class MainForm
             For Each child As DirectoryInfo In children.GetDirectories()
                 ' Get this directory's files
                 Dim sChildFolder As String = child.FullName
+                Dim iChildNodeID As Integer = iNodeID
                 Dim sResult As String = db.DBLookup("id", "categories", "parent_id = " & iNodeID & " and node_text = '" & Replace(child.Name, "'", "''") & "'", "")   ' use parent and folder name to find row
 
                 ' directory may have already been added ... use existing parent_id
                 If IsNumeric(sResult) Then
                     If CInt(sResult) > 0 Then
-                        _SelectedNodePKID = CInt(sResult)
+                        iChildNodeID = CInt(sResult)
                     End If
                 Else
-                    iNodeID = FH.InsertNewCategory(Path.GetFileName(child.Name), iNodeID)
+                    iChildNodeID = FH.InsertNewCategory(Path.GetFileName(child.Name), iNodeID)
                 End If
 
-                AddUpdateFilesInFolders(iNodeID, sChildFolder)
+                AddUpdateFilesInFolders(iChildNodeID, sChildFolder)
 
                 ' A folder with no subfolders gives an empty array here. The nested call then
                 ' throws on file_names(0), and its own Catch ends that branch.
                 Dim aChildren() As String = Directory.GetDirectories(sChildFolder, "*.*")
-                ProcessFolders(iNodeID, aChildren)
+                ProcessFolders(iChildNodeID, aChildren)
             Next
         Catch ex As Exception
 
@@ -350,8 +352,8 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Stores the top-level files of MyFolder under iNodeID. New files are inserted with their
-    ''' blob, and files already stored are updated. Any exception ends the folder without a
-    ''' message.
+    ''' blob, and files already stored are updated. An exception on a file skips that file
+    ''' without a message.
     ''' </summary>
     Private Sub AddUpdateFilesInFolders(ByVal iNodeID As Integer, ByVal MyFolder As String)
         If modCommon._traceIt Then Tracer(Nothing)
@@ -379,6 +381,7 @@ Partial Public Class MainForm
             sFiles = Directory.GetFiles(MyFolder, "*.*")
 
             For Each sFile As String In sFiles
+              Try
 
                 If File.Exists(sFile) Then
 
@@ -387,8 +390,8 @@ Partial Public Class MainForm
 
                     fi = New FileInfo(sFile)
                     ' FileInfo.Length is a Long, so a file over 2,147,483,647 bytes overflows
-                    ' this Integer. The Catch below then ends the loop for the rest of this
-                    ' folder.
+                    ' this Integer. The Catch below then skips this file and the loop goes
+                    ' on with the next one.
                     iFileSize = fi.Length
                     dtFileLastWrite = fi.LastWriteTime
 
@@ -415,6 +418,8 @@ Partial Public Class MainForm
                         UpdateArchiveExistingFile(iNodeID, iNodeNewAsset, sFile, dtFileLastWrite, "")
                     End If
                 End If
+              Catch exFile As Exception
+              End Try
             Next
 
         Catch ex As Exception
