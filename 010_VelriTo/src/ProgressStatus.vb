@@ -61,6 +61,7 @@ Public Class ProgressStatus
             Return _HeaderText
         End Get
         Set(ByVal value As String)
+            _HeaderText = value
             ElRichPanel1.HeaderText = value
         End Set
     End Property
@@ -70,6 +71,7 @@ Public Class ProgressStatus
             Return _FooterText
         End Get
         Set(ByVal value As String)
+            _FooterText = value
             ElRichPanel1.FooterText = value
         End Set
     End Property
@@ -79,6 +81,7 @@ Public Class ProgressStatus
             Return _CurrentAction
         End Get
         Set(ByVal value As eCurrentAction)
+            _CurrentAction = value
             Dim Text As String = ""
 
             Select Case value
@@ -126,6 +129,7 @@ Public Class ProgressStatus
             Return _ProgressMajorMaxVisible
         End Get
         Set(ByVal value As Boolean)
+            _ProgressMajorMaxVisible = value
             elProgressMajor.Visible = value
         End Set
     End Property
@@ -208,6 +212,7 @@ Public Class ProgressStatus
             Return CInt(_CancelButtonVisible)
         End Get
         Set(ByVal value As Integer)
+            _CancelButtonVisible = CBool(value)
             ElButton1.Visible = CBool(value)
         End Set
     End Property
