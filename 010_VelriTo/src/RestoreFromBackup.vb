@@ -102,7 +102,7 @@ Public Class RestoreFromBackup
     End Sub
 
     Private Sub btnSelect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelect.Click
-        Dim e2 As New OpenFileDialog
+        Using e2 As New OpenFileDialog
         e2.FileName = "*.vdb4"
         e2.Multiselect = False
         e2.InitialDirectory = _BackupFolder
@@ -123,5 +123,6 @@ Public Class RestoreFromBackup
                 End If
             End If
         End If
+        End Using
     End Sub
 End Class
