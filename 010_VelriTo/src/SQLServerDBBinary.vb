@@ -87,6 +87,7 @@ Public Class SQLServerDBBinary
     ''' parameter.
     ''' </summary>
     Public Sub RetrieveBLOBFromDB(ByVal vPKID As Integer, ByVal DestFilePath As String, ByVal PrimaryKeyFieldName As String, ByVal DatabaseTableName As String, ByVal DatabaseImageFieldName As String)
+        _progress_size = 0
         Dim mydb As Object = Nothing
         Dim s As String = ""
         If _SQLEdition = SQLDatabaseType.VistaDB Then
@@ -112,7 +113,7 @@ Public Class SQLServerDBBinary
         Dim dtOffset As SqlClient.SqlParameter
         Dim dtOffsetCounter As Integer
         Dim dtSize As SqlClient.SqlParameter
-        Dim oFileStream As FileStream
+        Dim oFileStream As FileStream = Nothing
         Dim TextReadSize As Integer
         Dim ByteArr() As Byte
 
@@ -189,6 +190,12 @@ Public Class SQLServerDBBinary
 
                 Catch sqlException As System.Data.SqlClient.SqlException
                     _Errors.Add(sqlException.Message)
+                    If gmvDocListDataReader IsNot Nothing Then
+                        gmvDocListDataReader.Close()
+                    End If
+                    If oFileStream IsNot Nothing Then
+                        oFileStream.Close()
+                    End If
                 End Try
             Finally
                 If (Not (gmvDocListCmd Is Nothing)) Then
@@ -217,7 +224,9 @@ Public Class SQLServerDBBinary
 
             ' The column is first set to the single byte 0x0 because TEXTPTR of a NULL value is
             ' NULL, and UPDATETEXT needs a valid pointer.
-            Dim dtCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand("SET NOCOUNT ON;UPDATE " & DatabaseTableName & " SET " & DatabaseImageFieldName & " = 0x0 WHERE id=@PKID;SELECT @Pointer=TEXTPTR(" & DatabaseImageFieldName & ") FROM " & DatabaseTableName & " WHERE " & PrimaryKeyFieldName & " = @PKID", MiraVioConnection)
+            Dim dtCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand("SET NOCOUNT ON;UPDATE " & DatabaseTableName & " SET " & DatabaseImageFieldName & " = 0x0 WHERE " & PrimaryKeyFieldName & " = @PKID;SELECT @Pointer=TEXTPTR(" & DatabaseImageFieldName & ") FROM " & DatabaseTableName & " WHERE " & PrimaryKeyFieldName & " = @PKID", MiraVioConnection)
+            Dim oFileStream As FileStream = Nothing
+            Dim oBinaryReader As BinaryReader = Nothing
             Try
                 Try
                     Dim TextReadSize As Integer
@@ -227,8 +236,6 @@ Public Class SQLServerDBBinary
                     Dim dtOffset As SqlClient.SqlParameter
                     Dim dtOffsetCounter As Integer
                     Dim dtOffsetSize As SqlClient.SqlParameter
-                    Dim oFileStream As FileStream
-                    Dim oBinaryReader As BinaryReader
                     Dim oBuffer As Byte()
                     TextReadSize = _buffer_size
                     dtScalar = dtCommand.Parameters.Add("@Pointer", SqlDbType.VarBinary, 100)
@@ -286,6 +293,12 @@ Public Class SQLServerDBBinary
 
                 Catch sqlException As System.Data.SqlClient.SqlException
                     _Errors.Add(sqlException.Message)
+                    If oBinaryReader IsNot Nothing Then
+                        oBinaryReader.Close()
+                    End If
+                    If oFileStream IsNot Nothing Then
+                        oFileStream.Close()
+                    End If
                 End Try
             Finally
                 If (Not (dtCommand Is Nothing)) Then
