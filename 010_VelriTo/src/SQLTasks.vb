@@ -27,7 +27,7 @@ Public Class SQLTasks
             Return _RemoteServerBackupPath
         End Get
         Set(ByVal value As String)
-            _RemoteServerBackupPath = ""
+            _RemoteServerBackupPath = value
         End Set
     End Property
 
@@ -36,7 +36,7 @@ Public Class SQLTasks
             Return _DatabaseName
         End Get
         Set(ByVal value As String)
-            _DatabaseName = ""
+            _DatabaseName = value
         End Set
     End Property
     Public Property ServerName() As String
@@ -44,7 +44,7 @@ Public Class SQLTasks
             Return _ServerName
         End Get
         Set(ByVal value As String)
-            _ServerName = ""
+            _ServerName = value
         End Set
     End Property
     Public Property ConnectionString() As String
