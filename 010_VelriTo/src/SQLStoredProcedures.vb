@@ -480,6 +480,7 @@ Imports System.Data.OleDb
                         RaiseEvent QueryFinishedWithErrors()
                     Catch exception As Exception
                         _Errors.Add(exception.Message)
+                        RaiseEvent QueryFinishedWithErrors()
                     Finally
                         If Not IsInTransaction() Then
                             connection.Close()
