@@ -551,7 +551,7 @@ Partial Class ScannerForm
         Me.TableLayoutPanel6.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
         Me.TableLayoutPanel6.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
         Me.TableLayoutPanel6.Controls.Add(Me.btnFlip, 0, 1)
-        Me.TableLayoutPanel6.Controls.Add(Me.btnRemoveCurrent, 0, 1)
+        Me.TableLayoutPanel6.Controls.Add(Me.btnRemoveCurrent, 1, 1)
         Me.TableLayoutPanel6.Controls.Add(Me.cmdRotateRight, 1, 0)
         Me.TableLayoutPanel6.Controls.Add(Me.cmdRotateLeft, 0, 0)
         Me.TableLayoutPanel6.Dock = System.Windows.Forms.DockStyle.Fill
