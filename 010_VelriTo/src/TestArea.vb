@@ -19,12 +19,14 @@ Public Class TestArea
             Catch ex As Exception
                 ' Marks the fetch as failed so nothing is saved to the archive file below.
                 parseError = True
-                ' Only messages recorded in p.Exceptions are shown; if none were recorded, the
-                ' failure gives no message.
+                ' Messages recorded in p.Exceptions are shown; if none were recorded, the
+                ' exception's own message is shown.
                 If p.Exceptions.Count > 0 Then
                     For Each a As String In p.Exceptions.ToArray
                         MsgBox(a.ToString, MsgBoxStyle.Exclamation, "Error while parsing")
                     Next
+                Else
+                    MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error while parsing")
                 End If
             End Try
         Catch ex As Exception
