@@ -35,7 +35,7 @@ Public Class Updates
         Dim sFileContents As String = ""
 
         Try
-            Dim Client As WebClient = New WebClient()
+            Using Client As WebClient = New WebClient()
 
             sURL = modCommon.sURL
             ' Takes the text after the last "/", e.g. "a/b/setup.msi" gives "setup.msi"; with no
@@ -63,14 +63,19 @@ Public Class Updates
             End If
 
             Me.Close()
+            End Using
 
 
         Catch ex As HttpListenerException
             ' On failure Close is skipped, so the window stays open.
             Console.WriteLine("Error accessing " & sURL & " - " & ex.Message)
+            Me.ResumeLayout()
+            lblMessage.Text = "Error accessing " & sURL & " - " & ex.Message
 
         Catch ex As Exception
             Console.WriteLine("Error accessing " & sURL & " - " & ex.Message)
+            Me.ResumeLayout()
+            lblMessage.Text = "Error accessing " & sURL & " - " & ex.Message
         End Try
 
     End Sub
