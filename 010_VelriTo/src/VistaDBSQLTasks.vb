@@ -250,6 +250,12 @@ Imports VistaDB.Provider
         MyBase.New()
     End Sub 'New
 
+    Private Shared Function ToDbType(ByVal sqlType As SqlDbType) As DbType
+        Dim objSqlParam As New System.Data.SqlClient.SqlParameter()
+        objSqlParam.SqlDbType = sqlType
+        Return objSqlParam.DbType
+    End Function
+
     Protected Overrides Sub OnValidate(ByVal value As Object)
         MyBase.OnValidate(value)
 
@@ -324,7 +330,7 @@ Imports VistaDB.Provider
                             objVistaDBParam.ParameterName = objCustomParams.ParamName
                             objVistaDBParam.Direction = objCustomParams.Direction
                             objVistaDBParam.SourceColumn = objCustomParams.SourceColumn
-                            objVistaDBParam.DbType = objCustomParams.ColumnDataType
+                            objVistaDBParam.DbType = ToDbType(objCustomParams.ColumnDataType)
                             objVistaDBParam.Value = objCustomParams.ColumnDataValue
                             objVistaDBCommand.Parameters.Add(objVistaDBParam)
                         Next
@@ -399,7 +405,7 @@ Imports VistaDB.Provider
                             objVistaDBParam.ParameterName = objTempParam.ParamName
                             objVistaDBParam.Direction = objTempParam.Direction
                             objVistaDBParam.SourceColumn = objTempParam.SourceColumn
-                            objVistaDBParam.DbType = objTempParam.ColumnDataType
+                            objVistaDBParam.DbType = ToDbType(objTempParam.ColumnDataType)
                             objVistaDBParam.Value = objTempParam.ColumnDataValue
                             objVistaDBCommand.Parameters.Add(objVistaDBParam)
                         Next
@@ -614,8 +620,9 @@ End Class
     Public Sub PackDatabase()
         Try
             VistaDBConnection.ClearAllPools()
-            Dim _chVistaDBDDA As IVistaDBDDA = VistaDBEngine.Connections.OpenDDA()
-            _chVistaDBDDA.PackDatabase(_RemoteServerVDBPath, Nothing, False, Nothing)
+            Using _chVistaDBDDA As IVistaDBDDA = VistaDBEngine.Connections.OpenDDA()
+                _chVistaDBDDA.PackDatabase(_RemoteServerVDBPath, Nothing, False, Nothing)
+            End Using
         Catch vistaException As Exception
             MsgBox(vistaException.Message)
         End Try
