@@ -106,6 +106,7 @@ Public Class VistaDBSQLText
                 objDA.Fill(objDS, "tabledata")
                 For Each objDR In objDS.Tables(0).Rows
                     strRetval = objDR(0).ToString()
+                    Exit For
                 Next
                 RaiseEvent QueryFinishedSuccessfully()
             End Using
@@ -126,6 +127,7 @@ Public Class VistaDBSQLText
     End Function
     Public Function GetDataSet(ByVal vSQL As String) As DataSet
         Dim objDSOrig As DataSet = Nothing
+        _Errors.Clear()
         Dim objDS As New DataSet
         Dim vdbConnectionStringBuilder As VistaDBConnectionStringBuilder
         Try
@@ -139,7 +141,8 @@ Public Class VistaDBSQLText
                 objDA.Fill(objDS, "tabledata")
                 objDSOrig = objDS.Copy()
             End Using
-        Catch
+        Catch ex As Exception
+            _Errors.Add(ex.Message)
         Finally
             VistaDBConnection.ClearAllPools()
             If _Errors.Count > 0 And _DisplayErrorDialog Then DisplayErrors(_Errors, vSQL)
@@ -149,6 +152,7 @@ Public Class VistaDBSQLText
     End Function
     Public Function GetDataTable(ByVal vSQL As String) As DataTable
         Dim objReturnTable As DataTable = Nothing
+        _Errors.Clear()
         Dim objDS As New DataSet
         Dim objDT As New DataTable
         Try
@@ -166,6 +170,7 @@ Public Class VistaDBSQLText
                 objReturnTable = objDT.Copy
             End Using
         Catch ex As Exception
+            _Errors.Add(ex.Message)
         Finally
             VistaDBConnection.ClearAllPools()
             If _Errors.Count > 0 And _DisplayErrorDialog Then DisplayErrors(_Errors, vSQL)
@@ -176,6 +181,7 @@ Public Class VistaDBSQLText
     Public Function ExecuteQuery(ByVal vSQL As String) As Boolean
 
         Dim blnReturn As Boolean = False
+        _Errors.Clear()
         Try
             Dim vdbConnectionStringBuilder As VistaDBConnectionStringBuilder = New VistaDBConnectionStringBuilder
             vdbConnectionStringBuilder.DataSource = m_strConnection
@@ -244,9 +250,8 @@ Public Class VistaDBSQLText
                             _RecordsAffected = objComm.ExecuteNonQuery
                             If _RecordsAffected > 0 Then
                                 blnReturn = True
-                            Else
-                                RaiseEvent QueryFinishedSuccessfully()
                             End If
+                            RaiseEvent QueryFinishedSuccessfully()
                         Catch exVDB As VistaDBException
                             _Errors.Add(exVDB.ErrorCode)
                             _Errors.Add(exVDB.Message)
