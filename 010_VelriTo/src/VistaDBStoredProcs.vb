@@ -202,8 +202,8 @@ Public Class VistaDBStoredProcs
         '
         ' Prevents adding to the collection.
         '
-        Public Overloads Sub Add( _
-           ByVal _Param As VistaDBStoredProcs _
+        Public Overrides Overloads Sub Add( _
+           ByVal _Param As VistaDBStoredProcs.VistadbParams _
         )
             Throw New NotSupportedException(ERROR_STRING)
         End Sub
@@ -219,14 +219,14 @@ Public Class VistaDBStoredProcs
         '
         ' Prevents clearing the collection.
         '
-        Protected Overloads Sub OnClear()
+        Protected Overrides Sub OnClear()
             Throw New NotSupportedException(ERROR_STRING)
         End Sub
         '
         ' Prevents inserting into the collection.
         '
 
-        Protected Overloads Sub OnInsert( _
+        Protected Overrides Sub OnInsert( _
            ByVal index As Integer, _
            ByVal value As Object _
         )
@@ -237,7 +237,7 @@ Public Class VistaDBStoredProcs
         ' Prevents removing objects from 
         ' the collection.
         '
-        Protected Overloads Sub OnRemove( _
+        Protected Overrides Sub OnRemove( _
            ByVal index As Integer, _
            ByVal value As Object _
         )
@@ -248,7 +248,7 @@ Public Class VistaDBStoredProcs
         ' Prevents modifying objects in 
         ' the collection.
         '
-        Protected Overloads Sub OnSet( _
+        Protected Overrides Sub OnSet( _
            ByVal index As Integer, _
            ByVal oldValue As Object, _
            ByVal newValue As Object _
