@@ -2,6 +2,7 @@ Imports System.IO
 Public Class WordAndPhraseParser
 
     Dim termCountList As List(Of TermCount)
+    Dim bCountingInProgress As Boolean = False
 
     Private Sub DemoOneForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The form is made an MDI child of MainForm as soon as it loads.
@@ -13,6 +14,9 @@ Public Class WordAndPhraseParser
     ''' one row per kept word for each document.
     ''' </summary>
     Private Sub CountOccurencesButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CountAllWordsButton.Click
+        If bCountingInProgress Then Exit Sub
+        bCountingInProgress = True
+        Try
         Dim iNumberOfExcludedWords As Integer = 0
         Dim _sqlHelper As Object = Nothing
         ' The helper is late-bound through Object, so the same calls work for both VistaDB and SQL
@@ -41,6 +45,7 @@ Public Class WordAndPhraseParser
         dsDocuments = _sqlHelper.GetDataSet("Select id, title, description, contents from binaryfileinfo Where Contents IS NOT NULL")
 
         If dsDocuments Is Nothing = False Then
+            ElProgress1.Value = 0
             ElProgress1.Maximum = dsDocuments.Tables(0).Rows.Count
             For Each dr As DataRow In dsDocuments.Tables(0).Rows
                 Dim documentid As Integer = CInt(dr("id"))
@@ -168,6 +173,9 @@ Public Class WordAndPhraseParser
                 Application.DoEvents()
             Next 'file in DataSet of document contents
         End If
+        Finally
+            bCountingInProgress = False
+        End Try
     End Sub
 
     ''' <summary>
