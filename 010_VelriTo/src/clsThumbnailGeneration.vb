@@ -8,6 +8,10 @@ Public Class ShellInterop
     Public Shared Function SHGetDesktopFolder(<Out()> ByRef ppshf As IShellFolder) As Integer
     End Function
 
+    <DllImport("gdi32.dll")> _
+    Friend Shared Function DeleteObject(ByVal hObject As IntPtr) As Boolean
+    End Function
+
 End Class
 Module ThumbnailGeneration
 
@@ -41,16 +45,16 @@ Module ThumbnailGeneration
 
         ' The Size of the image 
         Dim sz As New SIZE
-        ' The requested extraction size is 500 by 500 pixels.
-        sz.cx = 500
-        sz.cy = 500
+        ' The requested extraction size is longestEdge by longestEdge pixels.
+        sz.cx = longestEdge
+        sz.cy = longestEdge
 
         ' Get location and extract image 
         Dim flags As IEIFLAG = IEIFLAG.IEIFLAG_ORIGSIZE Or IEIFLAG.IEIFLAG_QUALITY
 
         Dim strBuf As IntPtr
         Dim bufsize As Integer = 200
-        strBuf = Marshal.AllocHGlobal(bufsize)
+        strBuf = Marshal.AllocHGlobal(bufsize * 2)
 
         Dim bmp As New IntPtr
         Try
@@ -68,7 +72,9 @@ Module ThumbnailGeneration
         Marshal.FreeCoTaskMem(itemPidl)
 
         If Not bmp.Equals(IntPtr.Zero) Then
-            Return Image.FromHbitmap(bmp)
+            Dim img As Image = Image.FromHbitmap(bmp)
+            ShellInterop.DeleteObject(bmp)
+            Return img
         Else : Return Nothing
         End If
 
