@@ -37,7 +37,7 @@ Module modBinaryFileRoutines
         sNewVersion = "1.0"
         Try
             'it might just work in straight math without having to parse the values
-            sNewVersion = (CDbl(sVersionNo) + 0.1).ToString
+            sNewVersion = (Double.Parse(If(sVersionNo, "0"), System.Globalization.NumberStyles.Float) + 0.1).ToString
         Catch ex As Exception
             ErrOccured = True
         End Try
@@ -279,7 +279,11 @@ Module modBinaryFileRoutines
             'move it from the current file to the archive table
 
             clsSQL.StoredProcedureName = "sp_s_GetBinaryFileInfo"
-            clsDbP.ColumnDataType = SqlDbType.Int
+            If _SQLEdition = SQLDatabaseType.VistaDB Then
+                clsDbP.ColumnDataType = DbType.Int32
+            Else
+                clsDbP.ColumnDataType = SqlDbType.Int
+            End If
             clsDbP.Direction = ParameterDirection.Input
             clsDbP.ParamName = "@FileID"
             clsDbP.SourceColumn = "id"
