@@ -353,6 +353,7 @@ Module modCommon
             HandledExceptionManager.EmailError = False
             HandledExceptionManager.ShowDialog("GenerateThumbnailOfImage()", "txtHowUserAffected.Text", "txtWhatUserCanDo.Text", ex)
         Finally
+            If Source IsNot Nothing Then Source.Dispose()
         End Try
 
     End Function
@@ -387,10 +388,11 @@ Module modCommon
     Friend Function parseUsingPDFBox(ByVal input As String) As String
         'Resides in Modules/modCommon.vb
         Dim s As String = ""
+        Dim pddoc As org.pdfbox.pdmodel.PDDocument = Nothing
 
         Try
             'parse the PDF using PDFBox framework
-            Dim pddoc As org.pdfbox.pdmodel.PDDocument = org.pdfbox.pdmodel.PDDocument.load(input)
+            pddoc = org.pdfbox.pdmodel.PDDocument.load(input)
             Dim stripper As New org.pdfbox.util.PDFTextStripper
             s = stripper.getText(pddoc)
         Catch ex As Exception
@@ -398,6 +400,8 @@ Module modCommon
                 MsgBox(("Unable to parse PDF: " + input + vbCrLf + "This file could not be parsed to extract the text for search purposes." & vbCrLf & "Please make a note of this file." & vbCrLf & "You may want to copy and paste the contents into the Description/Keywords area so this file can be found by a Key Word Search."), _
                                     MsgBoxStyle.Information, "PDF Parse Failed")
             End If
+        Finally
+            If pddoc IsNot Nothing Then pddoc.close()
         End Try
 
         Return s
@@ -522,11 +526,10 @@ Module modCommon
         Dim returnImage As Image = Nothing
         If _traceIt Then Tracer()
         Try
-            Using ms As New MemoryStream(myByteArray, 0, myByteArray.Length)
+            Dim ms As New MemoryStream(myByteArray, 0, myByteArray.Length)
                 ms.Write(myByteArray, 0, myByteArray.Length)
                 Dim bm As Image = Image.FromStream(ms, True)
                 returnImage = bm
-            End Using
 
         Catch ex As Exception
             HandledExceptionManager.EmailError = False
@@ -1095,7 +1098,7 @@ Module modCommon
         With OS
             Select Case .Platform
 
-                Case PlatformID.Win32S
+                Case PlatformID.Win32Windows
                     Select Case .Version.Minor
                         Case 0
                             g_OS = "Windows 95"
@@ -1149,6 +1152,10 @@ Module modCommon
             Dim myStream As IO.Stream = myAssembly.GetManifestResourceStream("VelriTo.dsoframer.ocx")
 
             Dim oDLLPath As String = "C:\Windows\dsoframer.ocx"
+            If myStream IsNot Nothing Then
+                If Not File.Exists(oDLLPath) Then File.WriteAllBytes(oDLLPath, StreamToMemory(myStream).ToArray())
+                myStream.Close()
+            End If
 
             Dim registerCmd As New System.Diagnostics.ProcessStartInfo("regsvr32", "/s " & oDLLPath)
             System.Diagnostics.Process.Start(registerCmd)

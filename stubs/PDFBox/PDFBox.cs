@@ -14,6 +14,8 @@ namespace org.pdfbox.pdmodel
 
         /// <summary>Reads the whole file, so the file is not held open.</summary>
         public static PDDocument load(string fileName) => new PDDocument { Pdf = PdfDocument.Open(File.ReadAllBytes(fileName)) };
+
+        public void close() { Pdf.Dispose(); }
     }
 }
 
