@@ -9,8 +9,14 @@ Module modFileHandling
 
         If filePathOne = filePathTwo Then Return True
 
-        Dim fs As New IO.FileStream(filePathOne, IO.FileMode.Open)
-        Dim fs2 As New IO.FileStream(filePathTwo, IO.FileMode.Open)
+        Dim fs As New IO.FileStream(filePathOne, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+        Dim fs2 As IO.FileStream = Nothing
+        Try
+            fs2 = New IO.FileStream(filePathTwo, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+        Catch
+            fs.Close()
+            Throw
+        End Try
 
         If fs.Length <> fs2.Length Then
             fs.Close()
