@@ -613,7 +613,7 @@ Module modSQLDBRoutines
             strSQL = strSQL + "FROM              " & vbCrLf
             strSQL = strSQL + "BinaryFilesToCategories   " & vbCrLf
             strSQL = strSQL + "INNER JOIN BinaryFileInfo ON BinaryFilesToCategories.binary_file_id = BinaryFileInfo.id   " & vbCrLf
-            strSQL = strSQL + "LEFT OUTER JOIN BinaryFileInfo_Access ON BinaryFilesToCategories.binary_file_id = .BinaryFileInfo_Access.binaryfileinfo_id  " & vbCrLf
+            strSQL = strSQL + "LEFT OUTER JOIN BinaryFileInfo_Access ON BinaryFilesToCategories.binary_file_id = .BinaryFileInfo_Access.binaryfileinfo_id AND BinaryFileInfo_Access.UserID = @UserID  " & vbCrLf
             strSQL = strSQL + "WHERE   " & vbCrLf
             strSQL = strSQL + "(BinaryFileInfo.deleted = 0 OR BinaryFileInfo.deleted IS NULL)   " & vbCrLf
             strSQL = strSQL + "AND (BinaryFilesToCategories.CategoryID = @CategoryID)  " & vbCrLf
@@ -647,7 +647,7 @@ Module modSQLDBRoutines
             strSQL = strSQL + "Categories LEFT OUTER JOIN Category_Access ON Categories.id = Category_Access.categoryid  " & vbCrLf
             strSQL = strSQL + "WHERE    " & vbCrLf
             strSQL = strSQL + "(Categories.deleted = 0 OR dbo.Categories.deleted IS NULL)   " & vbCrLf
-            strSQL = strSQL + "AND (Categories.Added_by = @UserID) OR ((Category_Access.userid = @UserID) AND (Category_Access.canRead = 1))  " & vbCrLf
+            strSQL = strSQL + "AND ((Categories.Added_by = @UserID) OR ((Category_Access.userid = @UserID) AND (Category_Access.canRead = 1)))  " & vbCrLf
             strSQL = strSQL + "ORDER BY Categories.node_text  " & vbCrLf
             strSQL = strSQL + "END  " & vbCrLf
             cmdX.ExecuteNonQuery(strSQL)
@@ -754,9 +754,6 @@ Module modSQLDBRoutines
             cmdX.ExecuteNonQuery(strSQL)
 
             strSQL = "ALTER TABLE [BinaryEmailInfo] ADD  CONSTRAINT [DF_BinaryEmailInfo_Deleted]  DEFAULT ((0)) FOR [Deleted];"
-            cmdX.ExecuteNonQuery(strSQL)
-
-            strSQL = "ALTER TABLE [BinaryEmailInfo] ADD date_deleted smalldatetime NULL;"
             cmdX.ExecuteNonQuery(strSQL)
 
             strSQL = "ALTER TABLE [BinaryEmailInfo] ADD date_deleted smalldatetime NULL;"
@@ -1102,6 +1099,7 @@ Module modSQLDBRoutines
         ' This line is reached only if no statement threw. There is no Try block, so an exception
         ' from any ExecuteNonQuery passes straight to the caller and skips this message.
         oProgressStatus.CurrentActionText = "Database schema update has completed"
+        bolSuccess = True
 
         Return bolSuccess
     End Function 'UpgradeSQLDB
