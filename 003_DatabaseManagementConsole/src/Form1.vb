@@ -103,7 +103,7 @@ Partial Public Class Form1
         Me.txtSAPassword4.Font = New System.Drawing.Font("Verdana", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSAPassword4.Location = New System.Drawing.Point(226, 34)
         Me.txtSAPassword4.Margin = New System.Windows.Forms.Padding(0)
-        Me.txtSAPassword4.Multiline = True
+        Me.txtSAPassword4.Multiline = False
         Me.txtSAPassword4.Name = "txtSAPassword4"
         Me.txtSAPassword4.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         Me.txtSAPassword4.Size = New System.Drawing.Size(207, 35)
