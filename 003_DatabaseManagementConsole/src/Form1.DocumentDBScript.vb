@@ -1230,10 +1230,9 @@ Partial Public Class Form1
 
         sScript = "CREATE PROCEDURE [dbo].[sp_s_GetCategoryIdByFileName] " & vbCrLf
         sScript &= "@ParentID int " & vbCrLf
-        ' Stored procedure varchar parameters truncate longer arguments without an error. A name
-        ' over 150 characters is cut before the comparison and cannot match a longer stored
-        ' node_text.
-        sScript &= ",@NodeText varchar(150)	 " & vbCrLf
+        ' @NodeText holds 250 characters, the same as node_text, so any stored name can be
+        ' matched in full.
+        sScript &= ",@NodeText varchar(250)	 " & vbCrLf
         sScript &= "AS " & vbCrLf
         sScript &= "BEGIN " & vbCrLf
         sScript &= "if @ParentID = 0 " & vbCrLf
