@@ -388,6 +388,7 @@ Public Class SQLServer : Implements IDisposable
         Dim ds As DataSet
         Dim _retDs As DataSet = Nothing
         ds = New DataSet("tabledata")
+        _Errors.Clear()
 
         Using conn As SqlConnection = New SqlConnection(_strConnection)
             Using cmd As SqlCommand = New SqlCommand(vSQL, conn)
@@ -426,6 +427,7 @@ Public Class SQLServer : Implements IDisposable
         Dim ds As DataSet
         Dim _retDs As DataSet = Nothing
         ds = New DataSet("tabledata")
+        _Errors.Clear()
 
         Using conn As OleDbConnection = New OleDbConnection(_strConnection)
             Using cmd As OleDbCommand = New OleDbCommand(vSQL, conn)
