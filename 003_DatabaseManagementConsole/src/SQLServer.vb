@@ -1891,6 +1891,8 @@ Public Class SQLServer : Implements IDisposable
                 Catch ex As SqlClient.SqlException
                     _Errors.Add(ex.Message)
 
+                Finally
+                    If IsNothing(writer) = False Then writer.Close()
                 End Try
 
 
@@ -1904,6 +1906,7 @@ Public Class SQLServer : Implements IDisposable
 
         Dim lngBufferSize As Integer
 
+        Dim stream As FileStream = Nothing
         Using conn As SqlConnection = New SqlConnection(_strConnection)
 
             Using cmd As SqlCommand = New SqlCommand("SET NOCOUNT ON;UPDATE " & DatabaseTableName & " SET " & DatabaseImageFieldName & " = 0x0 " & "WHERE " & PrimaryKeyFieldName & "=" & vPKID & ";SELECT @Pointer=TEXTPTR(" & DatabaseImageFieldName & ") FROM " & DatabaseTableName & " WHERE " & PrimaryKeyFieldName & " = " & vPKID & "", conn)
@@ -1933,7 +1936,7 @@ Public Class SQLServer : Implements IDisposable
 
                     ParamBytes = cmdWriteText.Parameters.Add("@Bytes", SqlDbType.Binary, lngBufferSize)
 
-                    Dim stream As FileStream = New FileStream(SourceFilePath, FileMode.Open, FileAccess.Read)
+                    stream = New FileStream(SourceFilePath, FileMode.Open, FileAccess.Read)
                     Dim reader As BinaryReader
                     reader = New BinaryReader(stream)
 
@@ -1986,6 +1989,8 @@ Public Class SQLServer : Implements IDisposable
 
                 Catch ex As SqlClient.SqlException
                     _Errors.Add(ex.Message)
+                Finally
+                    If IsNothing(stream) = False Then stream.Close()
                 End Try
 
             End Using
