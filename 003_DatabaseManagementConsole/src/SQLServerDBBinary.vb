@@ -259,7 +259,7 @@ Public Class SQLServerDBBinary
                         ' Exceptions thrown by ProgressStatusChanged handlers are ignored so that
                         ' a failing handler does not stop the upload.
                         Try
-                            _progress_size = _progress_size + Size
+                            _progress_size = SetBase
                             RaiseEvent ProgressStatusChanged()
                         Catch ex As Exception
 
