@@ -167,6 +167,22 @@ Public Class JobTests
         End Using
     End Sub
 
+    ' A user added right after an administrator was shown is saved as no administrator.
+    <Fact>
+    Public Sub UserAddedAfterAnAdministratorIsNoAdministrator()
+        Using u As User = sql.LogIn()
+            sql.Rows("MDDConnections", "Insert Into Users (windows_login, first_name, last_name, IsAdministrator) Values (@p0, @p0, @p0, 1)", "boss")
+            u.Form.btnGetUsers.PerformClick()
+            u.Form.lbExistingUsers.SelectedValue = "boss, boss"
+            Assert.True(u.Form.chkAdministrator.Checked)
+            u.Form.btnAddUser.PerformClick()
+            u.Form.txtWindowsLogin.Text = "newbie"
+            u.Form.txtLastName.Text = "newbie"
+            u.Form.btnSaveUserInfo.PerformClick()
+            Assert.Equal(False, sql.Rows("MDDConnections", "Select IsAdministrator From Users Where windows_login = @p0", "newbie").Rows(0)(0))
+        End Using
+    End Sub
+
     ' Saved again after a new user, the first user of the list stays as it was: the list bound anew loads the user it
     ' shows.
     <Fact>
