@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Globalization
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text.RegularExpressions
@@ -219,6 +220,27 @@ Public Class JobTests
             For Each table As String In {"BinaryFileInfo", "BinaryEmailInfo", "BinaryFilesArchive", "Categories"}
                 Assert.Equal(ids(1).ToString(), sql.Rows("Docs", "Select Max(Added_By) From " & table).Rows(0)(0).ToString())
             Next
+        End Using
+    End Sub
+
+    ' Deleted under a culture whose dates the server does not read (German), the user gets today as its deletion date.
+    <Fact>
+    Public Sub UserDeletedUnderAnotherCultureGetsTodayAsDeletionDate()
+        Using u As User = sql.LogIn()
+            sql.Rows("MDDConnections", "Insert Into Users (windows_login, first_name, last_name) Values (@p0, @p0, @p0); Insert Into Users (windows_login, first_name, last_name) Values (@p1, @p1, @p1)", "leaver", "taker")
+            u.Form.btnGetUsers.PerformClick()
+            u.Form.lbExistingUsers.SelectedValue = "leaver, leaver"
+            u.Form.btnDeleteUser.PerformClick()
+            Dim d As DeleteUser = CType(ConsoleTests.Showing(u.Form), DeleteUser)
+            d.cboUsers.SelectedValue = "taker, taker"
+            Dim culture As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+            Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+            Try
+                d.btnDelete.PerformClick()
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
+            Assert.Equal(Date.Today, CDate(sql.Rows("MDDConnections", "Select date_deleted From Users Where windows_login = @p0", "leaver").Rows(0)(0)).Date)
         End Using
     End Sub
 
