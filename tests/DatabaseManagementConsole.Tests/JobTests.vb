@@ -260,6 +260,21 @@ Public Class JobTests
         End Using
     End Sub
 
+    ' After Add User on the users tab, the access list still follows the user chosen on the access tab.
+    <Fact>
+    Public Sub AccessListFollowsTheUserChosenAfterAddUser()
+        Using u As User = sql.LogIn()
+            Dim ids As Integer() = (From l In {"granted", "refused"} Select CInt(sql.Rows("MDDConnections", "Insert Into Users (windows_login, first_name, last_name) Values (@p0, @p0, @p0); Select SCOPE_IDENTITY()", l).Rows(0)(0))).ToArray()
+            sql.Rows("MDDConnections", "Insert Into UsersToConnections (windows_login, user_id, connection_id) Select 'granted', @p0, id From Connections Where Connection_Name = 'Docs alias'", ids(0))
+            u.Form.btnUserAccess.PerformClick()
+            u.Form.lbExistingUsers2.SelectedValue = "refused, refused"
+            u.Form.btnAddUser.PerformClick()
+            u.Form.lbExistingUsers2.SelectedValue = "granted, granted"
+            Dim docs As ELListBoxItem = u.Form.lbUserDatabaseAccess.Items.Cast(Of ELListBoxItem)().Single(Function(i) CStr(i.Value) = "Docs alias")
+            Assert.Equal(CheckState.Checked, docs.CheckState)
+        End Using
+    End Sub
+
     ' The connection text is built and tested on the server, then encrypted into SQL.cn in the folder chosen; 010's
     ' DatabaseNotFound reads it back with its own key.
     <Fact>
