@@ -321,6 +321,24 @@ Public Class JobTests
         End Using
     End Sub
 
+    ' A log file that cannot be copied (a copy of that name is already there) is reported, not called a complete backup.
+    <Fact>
+    Public Sub BackupWhoseLogCopyFailsSaysSo()
+        Dim folder As String = Path.Combine(sql.Folder, "logbackups")
+        Dim day As String = Path.Combine(folder, Now.Year & "_" & Now.Month & "_" & Now.Day)
+        Directory.CreateDirectory(day)
+        File.WriteAllText(Path.Combine(day, "Docs_log.ldf"), "")
+        Using u As User = sql.LogIn()
+            u.Form.btnGetAllDatabases.PerformClick()
+            u.Form.lbDatabasesForBackup.SelectedValue = "Docs"
+            u.Form.txtBackupLocation.Text = folder
+            u.Form.btnBackupDB.PerformClick()
+            Assert.Contains(u.Said, Function(m) m.StartsWith("How to fix this error: "))
+            Assert.DoesNotContain(u.Said, Function(m) m.StartsWith("Backup Complete"))
+            Assert.Equal(1, sql.Rows("Docs", "Select * From DatabaseInfo").Rows.Count)
+        End Using
+    End Sub
+
     ' A deleted document database is dropped (its files go) and its Connections and UsersToConnections rows removed.
     <Fact>
     Public Sub DeletedDocumentDatabaseIsDroppedAndUnregistered()
