@@ -198,6 +198,37 @@ Public Class DatabaseJobsTests
         Assert.Null(Member(f, "fDialog1"))
     End Sub
 
+    ' Dialog1 on the name of a database that exists, answered No to overwriting: that file keeps
+    ' its DBGUID and the open database stays open.
+    <Fact>
+    Public Sub NewDatabaseDeclinedOverAnExistingOneLeavesItAlone()
+        Dim sDB As String = UpgradedDatabase(), sFolder As String = NewDirectory()
+        Dim sHome As String = Path.Combine(sFolder, "Home.vdb4")
+        File.Copy(UpgradedDatabase(), sHome)
+        Dim sGuid As String = Value(sHome, "SELECT DBGUID FROM DatabaseInfo")
+        Dim f As MainForm = Start(sDB)
+        f.btnCreateNewDB.PerformClick()
+        Dim d As Dialog1 = CType(Member(f, "fDialog1"), Dialog1)
+        d.txtDatabaseFolder.Text = sFolder
+        d.txtDatabaseName.Text = "Home"
+        answer.Stop()
+        Using no As New Timer With {.Interval = 200}
+            AddHandler no.Tick, Sub()
+                                    For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(b) b.GetType().Name = "MessageBoxForm").ToList()
+                                        Messages.Add(box.Text)
+                                        box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "No").PerformClick()
+                                    Next
+                                End Sub
+            no.Start()
+            d.ElButton1.PerformClick()
+        End Using
+        answer.Start()
+        Assert.Contains("Warning!", Messages)
+        Assert.Equal(sGuid, Value(sHome, "SELECT DBGUID FROM DatabaseInfo"))
+        Assert.Equal(sDB, modConnectionString._gCN)
+        Assert.Equal(sDB, f.lblDatabaseLocation.Text)
+    End Sub
+
     ' Backup asks for a folder when none is set, keeps it in the database and copies the open
     ' file there.
     <Fact>
