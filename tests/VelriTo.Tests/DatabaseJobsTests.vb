@@ -289,6 +289,26 @@ Public Class DatabaseJobsTests
         Assert.Null(Member(f, "fCloneDB"))
     End Sub
 
+    ' Clone onto a database that exists, its name typed with the extension, asks first and puts a
+    ' copy of the open database with its folders in its place.
+    <Fact>
+    Public Sub CloneOverAnExistingDatabaseCopiesTheOpenOne()
+        Dim sDB As String = UpgradedDatabase(), sFolder As String = NewDirectory()
+        AddFolder(sDB, "Projects")
+        Dim sClone As String = Path.Combine(sFolder, "Copy1.vdb4")
+        File.WriteAllBytes(sClone, VelriTo.My.Resources.MyDocumentsDB)
+        Dim f As MainForm = Start(sDB)
+        f.CopyDatabaseToolStripMenuItem.PerformClick()
+        Dim clone As CloneDB = CType(Member(f, "fCloneDB"), CloneDB)
+        clone.txtDatabaseFolder.Text = sFolder
+        clone.txtDatabaseName.GetTextBox().Text = "Copy1.vdb4"
+        clone.ElButton1.PerformClick()
+        Assert.Contains(Messages, Function(m) m.StartsWith("Warning!: This database already exists."))
+        Assert.Equal(sClone, Path.GetFullPath(modConnectionString._gCN.Replace("\", "/")))
+        Assert.Equal("Projects", Value(sClone, "SELECT node_text FROM Categories WHERE parent_id = 0 ORDER BY id DESC"))
+        Assert.Equal(New String() {sClone}, Directory.GetFiles(sFolder))
+    End Sub
+
     ' Compact packs the open file behind Form2's progress bar, gives back the space of deleted
     ' rows and shows the new size.
     <Fact>
