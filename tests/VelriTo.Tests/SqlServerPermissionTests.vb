@@ -71,6 +71,33 @@ Public Class SqlServerPermissionTests
         RunAs(2, db, Sub(f) Assert.Equal("Shared", String.Join(",", From n As TreeNode In Tree(f).Nodes Select n.Text)))
     End Sub
 
+    ' Folder properties: Ann gives Bob a folder twice, which adds one row, and passes the folder to him with its
+    ' sub-folder and the files of both.
+    <Fact>
+    Public Sub AFolderGivenTwiceHasOneRowAndItsOwnershipPassesWithSubFoldersAndFiles()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Top", "t.txt", "t")
+        File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(sDir, "Sub")).FullName, "u.txt"), "u")
+        RunAs(1, db, Sub(f)
+                         DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                         ClickNode(f, Node(f, "Top"))
+                         f.PropertiesToolStripMenuItem.PerformClick()
+                         Dim props As FolderProperties = CType(Member(f, "fFolderProperties"), FolderProperties)
+                         For i As Integer = 1 To 2
+                             props.btnAddUsers.PerformClick()
+                             AddBob(Member(props, "fFolderPropertiesAddEditUsers"))
+                         Next
+                         Assert.Equal("Top|2", server.Rows(db, "SELECT c.node_text, a.userid FROM Category_Access a JOIN Categories c ON c.id = a.categoryid"))
+                         props.chkIncludeSubFolders.Checked = True
+                         props.chkFileOwnership.Checked = True
+                         props.cboUsers.SelectedIndex = 1
+                         props.btnChangeOwnership.PerformClick()
+                         props.btnClose2.PerformClick()
+                     End Sub)
+        Assert.Equal("Sub|2;Top|2", server.Rows(db, "SELECT node_text, added_by FROM Categories WHERE node_text IN ('Top', 'Sub') ORDER BY 1"))
+        Assert.Equal("t|2;u|2", server.Rows(db, "SELECT file_name, added_by FROM BinaryFileInfo ORDER BY 1"))
+    End Sub
+
     ' File and e-mail properties: Ann gives Bob two files and an e-mail, changes his rights on one file and the e-mail
     ' and takes the other file away; Bob's grids of the folder show what he keeps.
     <Fact>
