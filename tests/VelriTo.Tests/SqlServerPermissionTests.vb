@@ -143,6 +143,46 @@ Public Class SqlServerPermissionTests
                      End Sub)
     End Sub
 
+    ' Ann gives Bob file a, then files a and b together, and e-mail 1, then e-mail 2: each gets one row. A file whose
+    ' owner was taken away shows its properties with no owner.
+    <Fact>
+    Public Sub RightsGoToEachSelectedFileAndTheSelectedEmailAndAFileWithNoOwnerShowsItsProperties()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha", "b.txt", "beta")
+        RunAs(1, db, Sub(f)
+                         DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                         ClickNode(f, Node(f, "Docs"))
+                         For Each rows As Integer() In {({0}), ({0, 1})}
+                             SelectRow(f.GridFiles, 0)
+                             f.GridFiles.Rows(rows.Last()).Selected = True
+                             f.GridFiles_Properties.PerformClick()
+                             Dim props As FileProperties = CType(Member(f, "fFileProperties"), FileProperties)
+                             props.btnAddUsers.PerformClick()
+                             AddBob(Member(props, "fFilePropertiesAddEditUser"))
+                             props.btnClose.PerformClick()
+                         Next
+                         Assert.Equal("a|2;b|2", server.Rows(db, "SELECT f.file_name, a.UserID FROM BinaryFileInfo_Access a JOIN BinaryFileInfo f ON f.id = a.binaryfileinfo_id ORDER BY 1"))
+                         EmailWebScanHelpTests.DropOnEmailGrid(f, {"Note.msg", "Memo.msg"}, {EmailWebScanHelpTests.MakeMsg("Note"), EmailWebScanHelpTests.MakeMsg("Memo")})
+                         For i As Integer = 0 To 1
+                             f.GridEmail.ClearSelection()
+                             f.GridEmail.Rows(i).Selected = True
+                             f.EmailPropertiesAccessToolStripMenuItem.PerformClick()
+                             Dim mail As EmailProperties = CType(Member(f, "fEmailProperties"), EmailProperties)
+                             mail.btnAddUsers.PerformClick()
+                             AddBob(Member(mail, "fEmailPropertiesAddEditUser"))
+                             mail.btnClose.PerformClick()
+                         Next
+                         Assert.Equal("Memo|2;Note|2", server.Rows(db, "SELECT e.Subject, a.UserID FROM BinaryEmailInfo_Access a JOIN BinaryEmailInfo e ON e.id = a.BinaryEmailInfo_id ORDER BY 1"))
+                         server.Exec(db, "UPDATE BinaryFileInfo SET added_by = NULL")
+                         SelectRow(f.GridFiles, 0)
+                         f.GridFiles_Properties.PerformClick()
+                         Dim owned As FileProperties = CType(Member(f, "fFileProperties"), FileProperties)
+                         Assert.Equal("", owned.txtFileOwnerName.Text)
+                         Assert.False(owned.elBoxChangeOwnership.Enabled)
+                         owned.btnClose.PerformClick()
+                     End Sub)
+    End Sub
+
     ' Ownership: Ann passes a file to Bob from the file grid's Change Ownership; it leaves her folder's grid and shows in
     ' Bob's. She passes an e-mail to him from its Properties.
     <Fact>
