@@ -28,6 +28,18 @@ Public Class HashAndSelectionTests
         End Using
     End Sub
 
+    ' The hash stored for a file whose text is not all ASCII is the one earlier versions stored:
+    ' that of the text with each such character read as "?".
+    <Fact>
+    Public Sub TheHashOfANonAsciiFileIsTheOneEarlierVersionsStored()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "caf" & ChrW(&HE9) & vbLf)
+        RunProgram(Sub(f)
+                       f.UseVersionControlToolStripMenuItem.PerformClick()
+                       DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                       Assert.Equal("3F 6D 3F 3F 3F 3F 3F 17 56 3F 3F 3F 3F 3F 23 1D", String.Join(" ", From c In Rows("SELECT HashData FROM BinaryFileInfo") Select AscW(c).ToString("X2")))
+                   End Sub)
+    End Sub
+
     ' Files dropped on a folder other than the selected one select it: the tree and the file grid
     ' show the drop folder with the file, and the files dropped on the grid go there. The tab strip
     ' is repainted with the folder's file count.
