@@ -83,6 +83,8 @@ Partial Public Class Dialog1
                     System.IO.File.Delete(oDBFile)
                     System.IO.File.Move(UseDBName, oDBFile)
                 End If
+            Else
+                Exit Sub
             End If
         Else
             System.IO.File.Copy(MyDBName, UseDBName)
