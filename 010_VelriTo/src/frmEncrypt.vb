@@ -104,7 +104,7 @@ Public Class frmEncrypt
                 _bWasEncrypted = True
                 ' For "C:\docs\db.enc" this gives "C:\docs\db.vdb4"; a ".vdb4" path is left
                 ' unchanged.
-                _gCN = Replace(filePath, ".enc", ".vdb4")
+                _gCN = IO.Path.Combine(FolderFromFileName(filePath), Replace(GetFileName(filePath), ".enc", ".vdb4"))
 
                 RaiseEvent EncryptionCompleted()
 
