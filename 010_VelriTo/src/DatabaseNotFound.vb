@@ -371,9 +371,9 @@ Public Class DatabaseNotFound
 
                         End If
 
-                        ' Only paths without ".enc" anywhere in them become the default connection
+                        ' Only paths whose extension is not ".enc" become the default connection
                         ' and raise DatabaseChanged from this branch.
-                        If InStr(_gCN, ".enc") = 0 Then
+                        If FileExtensionOnlyFromFullPath(_gCN) <> ".enc" Then
                             My.Settings.ConnectionString = ofd.FileName
                             My.Settings.Save()
                             _bUseSQLServer = False
@@ -598,7 +598,7 @@ Public Class DatabaseNotFound
 
                 End If
 
-                If InStr(_gCN, ".enc") = 0 Then
+                If FileExtensionOnlyFromFullPath(_gCN) <> ".enc" Then
                     My.Settings.ConnectionString = ofd.FileName
                     My.Settings.Save()
                     _gCN = My.Settings.ConnectionString
