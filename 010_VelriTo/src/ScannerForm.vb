@@ -156,7 +156,7 @@ Public Class ScannerForm
 
                 strFileName = _tempPath & txtFileName.Text
                 DynamicDotNetTwain1.SaveAsBMP(strFileName, DynamicDotNetTwain1.CurrentImageIndexInBuffer)
-                CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, Replace(txtDesc.Text, "'", "''"), "", "")
+                CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, txtDesc.Text, "", "")
                 UpdateDescription(CurrentKey, Replace(txtDesc.Text, "'", "''"))
                 DynamicDotNetTwain1.CloseSource()
                 RaiseEvent ScanCompleted()
@@ -169,7 +169,7 @@ Public Class ScannerForm
 
                     strFileName = _tempPath & txtFileName.Text
                     DynamicDotNetTwain1.SaveAsJPEG(strFileName, DynamicDotNetTwain1.CurrentImageIndexInBuffer)
-                    CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, Replace(txtDesc.Text, "'", "''"), "", "")
+                    CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, txtDesc.Text, "", "")
                     UpdateDescription(CurrentKey, Replace(txtDesc.Text, "'", "''"))
 
                     DynamicDotNetTwain1.CloseSource()
@@ -182,7 +182,7 @@ Public Class ScannerForm
 
                         strFileName = _tempPath & txtFileName.Text
                         DynamicDotNetTwain1.SaveAsPNG(strFileName, DynamicDotNetTwain1.CurrentImageIndexInBuffer)
-                        CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, Replace(txtDesc.Text, "'", "''"), "", "")
+                        CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, txtDesc.Text, "", "")
                         UpdateDescription(CurrentKey, Replace(txtDesc.Text, "'", "''"))
                         DynamicDotNetTwain1.CloseSource()
                         RaiseEvent ScanCompleted()
@@ -195,7 +195,7 @@ Public Class ScannerForm
 
                             strFileName = _tempPath & txtFileName.Text
                             DynamicDotNetTwain1.SaveAllAsMultiPageTIFF(strFileName)
-                            CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, Replace(txtDesc.Text, "'", "''"), "", "")
+                            CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, txtDesc.Text, "", "")
                             UpdateDescription(CurrentKey, Replace(txtDesc.Text, "'", "''"))
                             DynamicDotNetTwain1.CloseSource()
                             RaiseEvent ScanCompleted()
@@ -207,7 +207,7 @@ Public Class ScannerForm
 
                                 strFileName = _tempPath & txtFileName.Text
                                 DynamicDotNetTwain1.SaveAllAsPDF(strFileName)
-                                CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, Replace(txtDesc.Text, "'", "''"), "", "")
+                                CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, txtDesc.Text, "", "")
                                 UpdateDescription(CurrentKey, Replace(txtDesc.Text, "'", "''"))
                                 DynamicDotNetTwain1.CloseSource()
                                 DynamicDotNetTwain1.CloseSourceManager()
@@ -261,7 +261,7 @@ Public Class ScannerForm
 
                 strFileName = _tempPath & txtFileName.Text
                 DynamicDotNetTwain1.SaveAsBMP(strFileName, DynamicDotNetTwain1.CurrentImageIndexInBuffer)
-                CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, Replace(txtDesc.Text, "'", "''"), "", "")
+                CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, txtDesc.Text, "", "")
                 UpdateDescription(CurrentKey, Replace(txtDesc.Text, "'", "''"))
                 DynamicDotNetTwain1.CloseSource()
                 RaiseEvent ScanCompleted()
@@ -274,7 +274,7 @@ Public Class ScannerForm
 
                     strFileName = _tempPath & txtFileName.Text
                     DynamicDotNetTwain1.SaveAsJPEG(strFileName, DynamicDotNetTwain1.CurrentImageIndexInBuffer)
-                    CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, Replace(txtDesc.Text, "'", "''"), "", "")
+                    CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, txtDesc.Text, "", "")
                     UpdateDescription(CurrentKey, Replace(txtDesc.Text, "'", "''"))
 
                     DynamicDotNetTwain1.CloseSource()
@@ -287,7 +287,7 @@ Public Class ScannerForm
 
                         strFileName = _tempPath & txtFileName.Text
                         DynamicDotNetTwain1.SaveAsPNG(strFileName, DynamicDotNetTwain1.CurrentImageIndexInBuffer)
-                        CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, Replace(txtDesc.Text, "'", "''"), "", "")
+                        CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, txtDesc.Text, "", "")
                         UpdateDescription(CurrentKey, Replace(txtDesc.Text, "'", "''"))
                         DynamicDotNetTwain1.CloseSource()
                         RaiseEvent ScanCompleted()
@@ -300,7 +300,7 @@ Public Class ScannerForm
 
                             strFileName = _tempPath & txtFileName.Text
                             DynamicDotNetTwain1.SaveAllAsMultiPageTIFF(strFileName)
-                            CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, Replace(txtDesc.Text, "'", "''"), "", "")
+                            CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, txtDesc.Text, "", "")
                             UpdateDescription(CurrentKey, Replace(txtDesc.Text, "'", "''"))
                             DynamicDotNetTwain1.CloseSource()
                             RaiseEvent ScanCompleted()
@@ -314,7 +314,7 @@ Public Class ScannerForm
 
                                     strFileName = _tempPath & txtFileName.Text
                                     DynamicDotNetTwain1.SaveAllAsPDF(strFileName)
-                                    CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, Replace(txtDesc.Text, "'", "''"), "", "")
+                                    CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, txtDesc.Text, "", "")
                                     UpdateDescription(CurrentKey, Replace(txtDesc.Text, "'", "''"))
                                     DynamicDotNetTwain1.CloseSource()
                                     DynamicDotNetTwain1.CloseSourceManager()
@@ -326,7 +326,7 @@ Public Class ScannerForm
 
                                     strFileName = _tempPath & txtFileName.Text
                                     DynamicDotNetTwain1.SaveAllAsPDF(strFileName)
-                                    CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, Replace(txtDesc.Text, "'", "''"), "", "")
+                                    CurrentKey = MainForm.AddUpdateSingleFilesToFolders(_selectedNodeID, strFileName, txtDesc.Text, "", "")
                                     UpdateDescription(CurrentKey, Replace(txtDesc.Text, "'", "''"))
                                     DynamicDotNetTwain1.CloseSource()
                                     DynamicDotNetTwain1.CloseSourceManager()
