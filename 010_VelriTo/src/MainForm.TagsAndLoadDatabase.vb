@@ -399,8 +399,8 @@ Partial Public Class MainForm
                 _PreventOrWarnOnMaxFileSize = odr("MaxFileSizeSetting")
 
                 ' TrackBar.Value throws ArgumentOutOfRangeException when the stored size falls
-                ' outside Minimum..Maximum, and Maximum is 100 here. The Catch below then shows
-                ' the message and the rest of the load is skipped.
+                ' outside Minimum..Maximum, so a stored size above 100 raises Maximum to that size.
+                TrackBar1.Maximum = Math.Max(100, _MaxFileSize)
                 TrackBar1.Value = _MaxFileSize
                 txtMaxFileSize.Text = _MaxFileSize.ToString
 
@@ -421,8 +421,8 @@ Partial Public Class MainForm
                 chkWarnOnParsingFailure.Checked = odr("WarnOnParseFailure")
                 _WarnOnParseFailure = odr("WarnOnParseFailure")
                 _MaxPDFFileSize = odr("MaxPDFSize")
-                ' The same range rule applies to TrackBarPDFSize, whose range is not set in this
-                ' method.
+                ' The same range rule applies to TrackBarPDFSize, whose designer Maximum is 100.
+                TrackBarPDFSize.Maximum = Math.Max(100, _MaxPDFFileSize)
                 TrackBarPDFSize.Value = _MaxPDFFileSize
             Next
 
