@@ -97,6 +97,18 @@ Public Class FolderJobsTests
                    End Sub)
     End Sub
 
+    ' A file whose name holds an apostrophe keeps it in its title, and dropped again on its folder
+    ' it is not added twice.
+    <Fact>
+    Public Sub AFileNamedWithAnApostropheIsStoredOnce()
+        Dim a As String = Path.Combine(NewFolder("Docs", "Bob's.txt", "alpha"), "Bob's.txt")
+        RunProgram(Sub(f)
+                       DropOnNode(f, Node(f, "~ Unfiled Documents"), FileDrop(a))
+                       DropOnNode(f, Node(f, "~ Unfiled Documents"), FileDrop(a))
+                       Assert.Equal("Bob's.txt", Rows("SELECT title FROM BinaryFileInfo"))
+                   End Sub)
+    End Sub
+
     ' After a folder's files load, the file grid's horizontal scroll bar lies along its bottom edge,
     ' inside its border (each load of the grid since the start ends its BeginInit and SuspendLayout).
     <Fact>
