@@ -388,6 +388,26 @@ Public Class DatabaseJobsTests
         Assert.Equal("Secret,~ Unfiled Documents", Folders(f))
     End Sub
 
+    ' An .enc kept in a folder whose name holds ".enc" comes back beside itself and opens.
+    <Fact>
+    Public Sub EncryptedDatabaseInAFolderNamedDotEncOpens()
+        Dim sDB As String = Path.Combine(Directory.CreateDirectory(Path.Combine(NewDirectory(), "Vault.enc")).FullName, "db.vdb4")
+        File.Move(UpgradedDatabase(), sDB)
+        AddFolder(sDB, "Secret")
+        Dim routines As New EncryptionRoutines
+        routines.Initialise(routines.GenerateHash("password1"))
+        routines.TransformFile(sDB, Path.ChangeExtension(sDB, ".enc"), True)
+        File.Delete(sDB)
+        Dim f As MainForm = Start(sDB)
+        Chosen = Path.ChangeExtension(sDB, ".enc")
+        CType(Member(f, "fDatabaseNotFound"), DatabaseNotFound).btnClose.PerformClick()
+        Dim dec As frmEncrypt = CType(Member(f, "fEncrypt"), frmEncrypt)
+        dec.tbPass.Text = "password1"
+        dec.bEncrypt.PerformClick()
+        Assert.Equal(sDB, f.lblDatabaseLocation.Text)
+        Assert.Equal("Secret,~ Unfiled Documents", Folders(f))
+    End Sub
+
     ' The settings tab's size rule, PDF size and parse warning, and version control, are kept in
     ' the database and shown again at the next start.
     <Fact>
