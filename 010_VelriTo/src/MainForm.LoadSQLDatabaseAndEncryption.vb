@@ -121,7 +121,8 @@ Partial Public Class MainForm
                     HideFormProgress()
                 End If
                 _MaxPDFFileSize = row("MaxPDFSize")
-                ' Same range rule as above. This TrackBar keeps its designer Maximum.
+                ' Same range rule as above, with the designer Maximum of 100.
+                TrackBarPDFSize.Maximum = Math.Max(100, _MaxPDFFileSize)
                 TrackBarPDFSize.Value = _MaxPDFFileSize
             Next
             ' The tab indexes are positional, so reordering the tab pages changes what gets
