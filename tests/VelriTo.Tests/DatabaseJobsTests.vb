@@ -429,6 +429,21 @@ Public Class DatabaseJobsTests
         Assert.Equal("Version Control: On", f.lblVersionControl.Text)
     End Sub
 
+    ' A PDF size typed in its box beyond the slider's 100 is kept, and at the next start the
+    ' database still opens with its folders.
+    <Fact>
+    Public Sub APDFSizeAboveTheSlidersRangeIsKeptAndTheDatabaseOpens()
+        Dim sDB As String = UpgradedDatabase()
+        AddFolder(sDB, "Projects")
+        Dim f As MainForm = Start(sDB)
+        f.SetMaximumFileSizeToolStripMenuItem.PerformClick()
+        f.txtMaxPDFSize.Text = "150"
+        f.btnSaveExitMaxFileSize.PerformClick()
+        f.Close()
+        f = Start(sDB)
+        Assert.Equal("150,Projects,~ Unfiled Documents", f.TrackBarPDFSize.Value & "," & Folders(f))
+    End Sub
+
     ' Import Tags lists the tags of the database chosen and adds those the open one lacks.
     <Fact>
     Public Sub ImportTagsAddsTheTagsTheOpenDatabaseLacks()
