@@ -74,7 +74,7 @@ Partial Public Class MainForm
             End If
             Dim oStreamReader As StreamReader = Nothing
             ' No separator is added here, so _tempPath needs its trailing backslash.
-            sFilePath = _tempPath & sFilename
+            sFilePath = _tempPath & Path.GetFileName(sFilename)
             Dim bytes As Byte() = bytBlob
             ' Create a FileStream object to write a stream to a file.
             Using fileStream As FileStream = New FileStream(sFilePath, FileMode.Create)
