@@ -34,7 +34,11 @@ Partial Public Class MainForm
     Private Sub GridSearch_RowEnter(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles GridSearchFiles.RowEnter
 
         If _traceIt Then Tracer(Nothing)
+        ' RowEnter fires before the selection moves, so the details are read once it has settled.
+        Me.BeginInvoke(New MethodInvoker(AddressOf ShowSearchRowDetails))
+    End Sub
 
+    Private Sub ShowSearchRowDetails()
         ' if .MSG add to Email Extract Tab
         Try
             ' Read the extension before anything else; with no selected row this throws, and the
@@ -335,6 +339,11 @@ Partial Public Class MainForm
 
     Private Sub gridAllFiles_RowEnter(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles GridAllFiles.RowEnter
         If _traceIt Then Tracer(Nothing)
+        ' RowEnter fires before the selection moves, so the details are read once it has settled.
+        Me.BeginInvoke(New MethodInvoker(AddressOf ShowAllFilesRowDetails))
+    End Sub
+
+    Private Sub ShowAllFilesRowDetails()
         Try
             Dim s As String = GridAllFiles.SelectedRows(0).Cells(4).Value
             Try
