@@ -444,6 +444,17 @@ Public Class DatabaseJobsTests
         Assert.Equal("150,Projects,~ Unfiled Documents", f.TrackBarPDFSize.Value & "," & Folders(f))
     End Sub
 
+    ' A click on the parse warning's box takes effect at once, before the settings are saved.
+    <Fact>
+    Public Sub AClickOnTheParseWarningBoxTakesEffectAtOnce()
+        Dim f As MainForm = Start(UpgradedDatabase())
+        f.SetMaximumFileSizeToolStripMenuItem.PerformClick()
+        For i As Integer = 1 To 2
+            ClickControl(f.chkWarnOnParsingFailure)
+            Assert.Equal(f.chkWarnOnParsingFailure.Checked, modCommon._WarnOnParseFailure)
+        Next
+    End Sub
+
     ' Import Tags lists the tags of the database chosen and adds those the open one lacks.
     <Fact>
     Public Sub ImportTagsAddsTheTagsTheOpenDatabaseLacks()
