@@ -215,6 +215,26 @@ Public Class SqlServerPermissionTests
                      End Sub)
     End Sub
 
+    ' Search: Bob's search for two texts joined by OR finds only the file of Ann's that he may read.
+    <Fact>
+    Public Sub SearchFindsOnlyTheFilesTheUserMayRead()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha", "b.txt", "beta")
+        RunAs(1, db, Sub(f) DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5)))
+        server.Exec(db, "INSERT INTO BinaryFileInfo_Access (UserID, binaryfileinfo_id, canRead) SELECT 2, id, 1 FROM BinaryFileInfo WHERE file_name = 'a'")
+        RunAs(2, db, Sub(f)
+                         f.btnSearch.PerformClick()
+                         Dim form As SearchCriterion = CType(Member(f, "fSearchCriterion"), SearchCriterion)
+                         Dim boxes As List(Of TextBox) = form.Controls.OfType(Of TextBox)().ToList()
+                         boxes(0).Text = "beta"
+                         boxes(1).Text = "alpha"
+                         form.Controls.OfType(Of ComboBox)().ToList()(1).Text = "OR"
+                         form.AcceptButton.PerformClick()
+                         If Member(f, "fSearchCriterion") IsNot Nothing Then CType(Member(form, "btnClose"), Button).PerformClick()
+                         Assert.Equal("a", Names(f.GridSearchFiles))
+                     End Sub)
+    End Sub
+
     ' Check-out: Bob, who may check the file in and out, opens it to edit and it is checked out to him; when his editor
     ' ends with the file changed, the new version is stored and the file checked in. Checked out to him again, Ann's grid
     ' shows it so and a new version she drops is refused.
