@@ -392,10 +392,10 @@ Partial Public Class MainForm
         If e.RowIndex < 0 OrElse e.ColumnIndex <> 0 Then
             'do nothing
         Else ' retrieve the image
-            _show = Me.GridAllEmail.Rows(e.RowIndex).Cells(2).Value.ToString
+            _show = Convert.ToString(Me.GridAllEmail.Rows(e.RowIndex).Cells(2).Value)
         End If
 
-        Select Case _show
+        Select Case _show <> "" AndAlso CBool(_show)
             Case True
                 e.Value = My.Resources.Clip
             Case Else
@@ -440,10 +440,10 @@ Partial Public Class MainForm
         If e.RowIndex < 0 OrElse e.ColumnIndex <> 0 Then
             'do nothing
         Else ' retrieve the image
-            _show = Me.GridSearchEmail.Rows(e.RowIndex).Cells(2).Value.ToString
+            _show = Convert.ToString(Me.GridSearchEmail.Rows(e.RowIndex).Cells(2).Value)
         End If
 
-        Select Case _show
+        Select Case _show <> "" AndAlso CBool(_show)
             Case True
                 e.Value = My.Resources.Clip
             Case Else
