@@ -240,6 +240,26 @@ Public Class SqlServerModeTests
                               End Sub)
     End Sub
 
+    ' With two tags ticked, the tag filter leaves out a deleted document whatever tag it carries.
+    <Fact>
+    Public Sub TagFilterOfTwoTagsLeavesOutDeletedDocuments()
+        Dim db As String = server.NewDocumentDatabase()
+        server.Exec(db, "INSERT INTO Tags (TagName) VALUES ('Urgent')")
+        server.Exec(db, "INSERT INTO Tags (TagName) VALUES ('Soon')")
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha", "b.txt", "beta")
+        server.RunProgram(db, Sub(f)
+                                  DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                                  server.Exec(db, "INSERT INTO TagsToBinaryFiles (TagID, BinaryFileID) SELECT t.id, f.id FROM Tags t, BinaryFileInfo f WHERE f.file_name = 'a' OR t.TagName = 'Soon'")
+                                  ClickNode(f, Node(f, "Docs"))
+                                  SelectRow(f.GridFiles, RowOf(f.GridFiles, "a"))
+                                  f.GridFiles_DeleteSelected.PerformClick()
+                                  For Each i As Draterio.Windows.Forms.v1.EntryLib.ELListBoxItem In f.lbTagList.Items
+                                      i.CheckState = CheckState.Checked
+                                  Next
+                                  Assert.Equal("b", String.Join(",", From r In f.GridTaggedFiles.Rows.Cast(Of DataGridViewRow)() Select CStr(r.Cells(3).Value)))
+                              End Sub)
+    End Sub
+
     ' A file of more than one 256 KB piece goes into the server in pieces and comes back byte for byte.
     <Fact>
     Public Sub LargeFileComesBackByteForByte()
