@@ -133,6 +133,17 @@ Public Class EmailWebScanHelpTests
         Assert.Equal("Note;ann@example.org;To: Bob To; CC: Cy Copy; |Quarterly report;ann@example.org;To: Bob To; CC: Cy Copy; ", shown)
     End Sub
 
+    ' A message whose body has an apostrophe as its 250th character, where the description is cut, is stored.
+    <Fact>
+    Public Sub EmailWithAnApostropheWhereTheDescriptionEndsIsStored()
+        Dim subject As String = New String("x"c, 241) & "'s"
+        RunProgram(Sub(f)
+                       ClickNode(f, Node(f, "~ Unfiled Documents"))
+                       DropOnEmailGrid(f, {"Long.msg"}, {MakeMsg(subject)})
+                       Assert.Equal(subject, Rows("SELECT Subject FROM BinaryEmailInfo"))
+                   End Sub)
+    End Sub
+
     ' The e-mail grids' menus: open writes the message to the temp folder and hands it to xdg-open (the
     ' test's own, first in PATH, records it), export to the folder chosen, properties shows it, select all
     ' selects it, delete removes it after the confirm.
