@@ -153,6 +153,7 @@ Partial Public Class MainForm
                                 rtbFile = New RichTextBox
                                 rtbFile.LoadFile(sOriginalFileLocation & sFileName)
                                 TEXTFILE = rtbFile.Text
+                                rtbFile.Dispose()
 
                             ElseIf sFileExt = ".htm" Or sFileExt = ".html" Or sFileExt = ".mht" Then
                                 Try
@@ -271,6 +272,7 @@ Partial Public Class MainForm
                             rtbFile = New RichTextBox
                             rtbFile.LoadFile(sOriginalFileLocation & sFileName)
                             TEXTFILE = rtbFile.Text
+                            rtbFile.Dispose()
 
                         ElseIf sFileExt = ".htm" Or sFileExt = ".html" Or sFileExt = ".mht" Then
                             Try
