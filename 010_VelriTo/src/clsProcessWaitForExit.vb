@@ -97,6 +97,7 @@ Public Class clsProcessWaitForExit
                     Dim t As New RichTextBox
                     t.LoadFile(_FileName)
                     contents = t.Text
+                    t.Dispose()
                 ElseIf BinaryFormat = ".htm" Or BinaryFormat = ".html" Or BinaryFormat = ".mht" Then
                     Dim html As String = GetFileContents(_FileName)
                     ' The lazy match with (.|\n) also strips tags that span line breaks.
