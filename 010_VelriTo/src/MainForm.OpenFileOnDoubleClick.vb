@@ -289,6 +289,7 @@ Partial Public Class MainForm
 
 
         Catch ex As Exception
+            HideFormProgress()
             HandledExceptionManager.EmailError = False
             HandledExceptionManager.ShowDialog("OpenFileOnDoubleClick()", "txtHowUserAffected.Text", "txtWhatUserCanDo.Text", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, HandledExceptionManager.UserErrorDefaultButton.Default)
 
