@@ -223,6 +223,9 @@ Public Class WordAndPhraseParser
     ''' ContentWordsAndPhrases first, so its rows are added to whatever is already stored.
     ''' </summary>
     Private Sub btnAddToExclusionList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddToExclusionList.Click
+        If bCountingInProgress Then Exit Sub
+        bCountingInProgress = True
+        Try
         Dim iNumberOfExcludedWords As Integer = 0
         Dim _sqlHelper As Object = Nothing
         If _SQLEdition = SQLDatabaseType.VistaDB Then
@@ -245,6 +248,7 @@ Public Class WordAndPhraseParser
         dsDocuments = _sqlHelper.GetDataSet("Select id, title, contents from binaryfileinfo Where Contents IS NOT NULL")
 
         If dsDocuments Is Nothing = False Then
+            ElProgress1.Value = 0
             ElProgress1.Maximum = dsDocuments.Tables(0).Rows.Count
             For Each dr As DataRow In dsDocuments.Tables(0).Rows
                 Dim documentid As Integer = CInt(dr("id"))
@@ -344,5 +348,8 @@ Public Class WordAndPhraseParser
                 Application.DoEvents()
             Next 'file in DataSet of document contents
         End If
+        Finally
+            bCountingInProgress = False
+        End Try
     End Sub
 End Class
