@@ -786,7 +786,7 @@ Module modSQLDBRoutines
             strSQL = strSQL + "FROM   " & vbCrLf
             strSQL = strSQL + "EmailFilesToCategories   " & vbCrLf
             strSQL = strSQL + "INNER JOIN BinaryEmailInfo ON EmailFilesToCategories.email_file_id = BinaryEmailInfo.id   " & vbCrLf
-            strSQL = strSQL + "LEFT OUTER JOIN BinaryEmailInfo_Access ON EmailFilesToCategories.email_file_id = BinaryEmailInfo_Access.BinaryEmailInfo_id  " & vbCrLf
+            strSQL = strSQL + "LEFT OUTER JOIN BinaryEmailInfo_Access ON EmailFilesToCategories.email_file_id = BinaryEmailInfo_Access.BinaryEmailInfo_id AND BinaryEmailInfo_Access.UserID = @UserID  " & vbCrLf
             strSQL = strSQL + "WHERE   " & vbCrLf
             strSQL = strSQL + "(BinaryEmailInfo.deleted = 0 OR BinaryEmailInfo.deleted IS NULL)   " & vbCrLf
             strSQL = strSQL + "AND (EmailFilesToCategories.CategoryID = @CategoryID)   " & vbCrLf
@@ -827,7 +827,7 @@ Module modSQLDBRoutines
             strSQL = strSQL + ", BinaryEmailInfo.version " & vbCrLf
             strSQL = strSQL + "FROM             " & vbCrLf
             strSQL = strSQL + "BinaryEmailInfo  " & vbCrLf
-            strSQL = strSQL + "LEFT OUTER JOIN BinaryEmailInfo_Access ON BinaryEmailInfo.id = BinaryEmailInfo_Access.BinaryEmailInfo_id " & vbCrLf
+            strSQL = strSQL + "LEFT OUTER JOIN BinaryEmailInfo_Access ON BinaryEmailInfo.id = BinaryEmailInfo_Access.BinaryEmailInfo_id AND BinaryEmailInfo_Access.UserID = @UserID " & vbCrLf
             strSQL = strSQL + "WHERE         " & vbCrLf
             strSQL = strSQL + "(BinaryEmailInfo.deleted = 0 OR BinaryEmailInfo.deleted IS NULL)  " & vbCrLf
             strSQL = strSQL + "AND ((BinaryEmailInfo_Access.canRead = 1) AND (BinaryEmailInfo_Access.UserID = @UserID) OR (BinaryEmailInfo.Added_By = @UserID)) " & vbCrLf
@@ -859,7 +859,7 @@ Module modSQLDBRoutines
             strSQL = strSQL & ", BinaryFileInfo.version  " & vbCrLf
             strSQL = strSQL & "FROM           " & vbCrLf
             strSQL = strSQL & "BinaryFileInfo   " & vbCrLf
-            strSQL = strSQL & "LEFT OUTER JOIN BinaryFileInfo_Access ON BinaryFileInfo.id = .BinaryFileInfo_Access.binaryfileinfo_id  " & vbCrLf
+            strSQL = strSQL & "LEFT OUTER JOIN BinaryFileInfo_Access ON BinaryFileInfo.id = .BinaryFileInfo_Access.binaryfileinfo_id AND BinaryFileInfo_Access.UserID = @UserID  " & vbCrLf
             strSQL = strSQL & "WHERE " & vbCrLf
             strSQL = strSQL & "(BinaryFileInfo.deleted = 0 OR BinaryFileInfo.deleted IS NULL) " & vbCrLf
             strSQL = strSQL & "AND ((BinaryFileInfo_Access.canRead = 1 AND BinaryFileInfo_Access.UserID = @UserID) OR (BinaryFileInfo.added_by = @UserID))   " & vbCrLf
@@ -902,7 +902,7 @@ Module modSQLDBRoutines
             strSQL = strSQL + "FROM               " & vbCrLf
             strSQL = strSQL + "BinaryFilesToCategories    " & vbCrLf
             strSQL = strSQL + "INNER JOIN BinaryFileInfo ON BinaryFilesToCategories.binary_file_id = BinaryFileInfo.id    " & vbCrLf
-            strSQL = strSQL + "LEFT OUTER JOIN BinaryFileInfo_Access ON BinaryFilesToCategories.binary_file_id = .BinaryFileInfo_Access.binaryfileinfo_id   " & vbCrLf
+            strSQL = strSQL + "LEFT OUTER JOIN BinaryFileInfo_Access ON BinaryFilesToCategories.binary_file_id = .BinaryFileInfo_Access.binaryfileinfo_id AND BinaryFileInfo_Access.UserID = @UserID   " & vbCrLf
             strSQL = strSQL + "WHERE    " & vbCrLf
             strSQL = strSQL + "(BinaryFileInfo.deleted = 0 OR BinaryFileInfo.deleted IS NULL)    " & vbCrLf
             strSQL = strSQL + "AND (BinaryFilesToCategories.CategoryID = @CategoryID)   " & vbCrLf
@@ -929,7 +929,7 @@ Module modSQLDBRoutines
             strSQL = strSQL + "FROM               " & vbCrLf
             strSQL = strSQL + "BinaryFilesToCategories    " & vbCrLf
             strSQL = strSQL + "INNER JOIN BinaryFileInfo ON BinaryFilesToCategories.binary_file_id = BinaryFileInfo.id    " & vbCrLf
-            strSQL = strSQL + "LEFT OUTER JOIN BinaryFileInfo_Access ON BinaryFilesToCategories.binary_file_id = .BinaryFileInfo_Access.binaryfileinfo_id   " & vbCrLf
+            strSQL = strSQL + "LEFT OUTER JOIN BinaryFileInfo_Access ON BinaryFilesToCategories.binary_file_id = .BinaryFileInfo_Access.binaryfileinfo_id AND BinaryFileInfo_Access.UserID = @UserID   " & vbCrLf
             strSQL = strSQL + "WHERE    " & vbCrLf
             strSQL = strSQL + "(BinaryFileInfo.deleted = 0 OR BinaryFileInfo.deleted IS NULL)    " & vbCrLf
             strSQL = strSQL + "AND (BinaryFilesToCategories.CategoryID = @CategoryID)   " & vbCrLf
@@ -1044,7 +1044,7 @@ Module modSQLDBRoutines
             strSQL = strSQL + "Categories LEFT OUTER JOIN Category_Access ON Categories.id = Category_Access.categoryid   " & vbCrLf
             strSQL = strSQL + "WHERE     " & vbCrLf
             strSQL = strSQL + "(Categories.deleted = 0 OR dbo.Categories.deleted IS NULL)    " & vbCrLf
-            strSQL = strSQL + "AND (Categories.Added_by = @UserID) OR ((Category_Access.userid = @UserID) AND (Category_Access.canRead = 1))   " & vbCrLf
+            strSQL = strSQL + "AND ((Categories.Added_by = @UserID) OR ((Category_Access.userid = @UserID) AND (Category_Access.canRead = 1)))   " & vbCrLf
             strSQL = strSQL + "ORDER BY Categories.node_text   " & vbCrLf
             strSQL = strSQL + "END " & vbCrLf
             strSQL = strSQL + "ELSE " & vbCrLf
