@@ -423,6 +423,7 @@ Public Class VistaDBBinary
             ' Whatever the source format, the bytes are re-encoded as PNG before they are stored.
             ' Image.FromFile keeps the source file locked while theImage exists.
             theImage.Save(imageMemoryStream, ImageFormat.Png)
+            theImage.Dispose()
 
             'Serialise theImage To the array of bytes imageBytes
             imageBytes = imageMemoryStream.ToArray()
@@ -703,6 +704,7 @@ Public Class VistaDBBinary
                 ' The thumbnail is 150 × 150. An empty name or a failed load returns Nothing after
                 ' the message.
                 EmailThumbnail = currEmail.GetThumbnailImage(150, 150, Nothing, IntPtr.Zero)
+                currEmail.Dispose()
                 Return EmailThumbnail
             End If
         Catch
