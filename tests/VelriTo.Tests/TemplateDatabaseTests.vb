@@ -72,4 +72,17 @@ Public Class TemplateDatabaseTests
         Assert.Equal("0 0 0", String.Join(" ", From t In {"BinaryFileInfo", "BinaryFilesArchive", "BinaryFilesToCategories"} Select Value(sDB, "SELECT COUNT(*) FROM " & t)))
     End Sub
 
+    ' A version stored with a point, as a machine with an English locale writes it, is read as a
+    ' decimal where the decimal mark is a comma: 1.1 becomes 1.2, not 11.1.
+    <Fact>
+    Public Sub VersionWithAPointIsIncrementedUnderACommaLocale()
+        Dim saved As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.Equal((1.2).ToString(), IncrementVersionNumber("1.1"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = saved
+        End Try
+    End Sub
+
 End Class
