@@ -183,6 +183,27 @@ Public Class SqlServerPermissionTests
                      End Sub)
     End Sub
 
+    ' An e-mail of Ann's that two other users may read is listed once in her folder's and her all e-mail grids.
+    <Fact>
+    Public Sub AnEmailSharedWithTwoUsersIsListedOnceForItsOwner()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Docs")
+        RunAs(1, db, Sub(f)
+                         DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                         ClickNode(f, Node(f, "Docs"))
+                         EmailWebScanHelpTests.DropOnEmailGrid(f, {"Note.msg"}, {EmailWebScanHelpTests.MakeMsg("Note")})
+                     End Sub)
+        For Each id As Integer In {2, 3}
+            server.Exec(db, "INSERT INTO BinaryEmailInfo_Access (UserID, BinaryEmailInfo_id, canRead) VALUES (@p0, 1, 1)", id)
+        Next
+        RunAs(1, db, Sub(f)
+                         ClickNode(f, Node(f, "Docs"))
+                         For Each grid As DataGridView In {f.GridEmail, f.GridAllEmail}
+                             Assert.Equal("Note", String.Join(",", From r In grid.Rows.Cast(Of DataGridViewRow)() Select CStr(r.Cells(4).Value)))
+                         Next
+                     End Sub)
+    End Sub
+
     ' Ownership: Ann passes a file to Bob from the file grid's Change Ownership; it leaves her folder's grid and shows in
     ' Bob's. She passes an e-mail to him from its Properties.
     <Fact>
