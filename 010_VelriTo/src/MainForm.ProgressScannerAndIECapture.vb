@@ -410,7 +410,9 @@ Partial Public Class MainForm
         Application.DoEvents()
         Me.Refresh()
         Dim sTempMHTDocPath As String
-        sTempMHTDocPath = _tempPath & FileNameOnlyFromFullPath(Replace(System.IO.Path.GetTempFileName, ".tmp", "")) & ".mht"
+        Dim sTempFileName As String = System.IO.Path.GetTempFileName
+        File.Delete(sTempFileName)
+        sTempMHTDocPath = _tempPath & FileNameOnlyFromFullPath(Replace(sTempFileName, ".tmp", "")) & ".mht"
         If _CancelUpload = True Then
             Me.ElModalBox1.Close()
             Exit Sub
