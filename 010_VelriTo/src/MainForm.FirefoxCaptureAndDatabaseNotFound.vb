@@ -323,7 +323,9 @@ Partial Public Class MainForm
             sGoodFileNameWebAddress = Replace(sGoodFileNameWebAddress, " ", "_")
             ' The .mht name comes from a unique temp file name, e.g. tmp1A2B.tmp gives
             ' tmp1A2B.mht.
-            sGoodFileNameWebAddress = FileNameOnlyFromFullPath(Replace(Path.GetTempFileName, ".tmp", ""))
+            Dim sTempFileName As String = Path.GetTempFileName
+            sGoodFileNameWebAddress = FileNameOnlyFromFullPath(Replace(sTempFileName, ".tmp", ""))
+            File.Delete(sTempFileName)
 
             sNewWebPageName = _tempPath & sGoodFileNameWebAddress & ".mht"
 
