@@ -179,9 +179,9 @@ Public Class EmailWebScanHelpTests
         Environment.SetEnvironmentVariable("PATH", sPath)
     End Sub
 
-    ' With no browser running, Firefox's empty answer ends the capture in an error (the running program
-    ' reports it as unexpected) and Internet Explorer lists no page. With VELRITO_BROWSER_PAGES naming two
-    ' pages served on 127.0.0.1, Internet Explorer lists both and the ticked ones are captured as .mht
+    ' With no browser running, Firefox's empty answer captures nothing and Internet Explorer lists no
+    ' page. With VELRITO_BROWSER_PAGES naming two pages served on 127.0.0.1, Internet Explorer lists
+    ' both and the ticked ones are captured as .mht
     ' documents in the selected folder by aspNetMHT's evaluation copy; Firefox captures the first.
     <Fact>
     Public Sub WebPagesCapturedFromTheBrowsers()
@@ -189,7 +189,7 @@ Public Class EmailWebScanHelpTests
         Dim second As String = Serve("<html><head><title>Second page</title></head><body><p>Hello again</p></body></html>")
         RunProgram(Sub(f)
                        ClickNode(f, Node(f, "~ Unfiled Documents"))
-                       Assert.Throws(Of ArgumentException)(AddressOf f.btnFirefoxToMHT.PerformClick)
+                       f.btnFirefoxToMHT.PerformClick()
                        f.btnIEToMHT.PerformClick()
                        Dim tabs As IEBrowserTabSelection = CType(Member(f, "fIEBrowserTabSelection"), IEBrowserTabSelection)
                        Assert.Equal(0, tabs.lbIE.Items.Count)
