@@ -211,6 +211,24 @@ Public Class EmailWebScanHelpTests
                    End Sub)
     End Sub
 
+    ' A captured page is stored under the name of a new temporary file, which is not left behind empty.
+    <Fact>
+    Public Sub ACapturedWebPageLeavesNoEmptyTempFile()
+        Dim page As String = Serve("<html><head><title>Kept</title></head><body><p>Hello</p></body></html>")
+        RunProgram(Sub(f)
+                       ClickNode(f, Node(f, "~ Unfiled Documents"))
+                       Environment.SetEnvironmentVariable("VELRITO_BROWSER_PAGES", page & " Kept")
+                       Try
+                           f.btnFirefoxToMHT.PerformClick()
+                       Finally
+                           Environment.SetEnvironmentVariable("VELRITO_BROWSER_PAGES", Nothing)
+                       End Try
+                       Dim sName As String = Rows("SELECT file_name FROM BinaryFileInfo")
+                       Assert.StartsWith("tmp", sName)
+                       Assert.False(File.Exists(Path.Combine(Path.GetTempPath(), sName & ".tmp")))
+                   End Sub)
+    End Sub
+
     ' Scan opens the scanner form on the stand-in's one source; each format scans a page into the temp
     ' folder and imports it into the selected folder. The last page is then turned, flipped and removed.
     ' With no source listed, Scan says so.
