@@ -73,7 +73,7 @@ Partial Public Class MainForm
 
         ' This count covers the whole tree and replaces the count above. For example, 3 files
         ' here plus 2 in a subfolder gives 5.
-        intFilesToBeProcessed = Directory.GetFiles(sDirName, "*.*", SearchOption.AllDirectories).Length
+        intFilesToBeProcessed = CountReadableFiles(sDirName)
 
         WorkWithFilesInDir(iOriginalNodeID, aDir)
 
