@@ -403,22 +403,26 @@ Partial Public Class MainForm
                 NewNodeID = fHelp.InsertNewCategory(Path.GetFileName(sRootDir), NodeID)
 
             End If
-            WorkWithFilesInDir(NewNodeID, aDir)
+            ' A subfolder that cannot be read is left empty and the walk goes on.
+            Try
+                WorkWithFilesInDir(NewNodeID, aDir)
 
-            Dim sTempDir As String
-            sTempDir = aDir.FullName
-            intFilesProcessed = 0
-            'current directory
-            For Each sdir As DirectoryInfo In aDir.GetDirectories
+                Dim sTempDir As String
+                sTempDir = aDir.FullName
+                intFilesProcessed = 0
+                'current directory
+                For Each sdir As DirectoryInfo In aDir.GetDirectories
 
-                ' Cancel is checked before each subfolder. Exiting here skips DoRefresh for this
-                ' level.
-                If _CancelUpload Then
-                    Exit Sub
-                Else
-                    WorkWithDirectory(NewNodeID, sdir, sdir.FullName)
-                End If
-            Next
+                    ' Cancel is checked before each subfolder. Exiting here skips DoRefresh for this
+                    ' level.
+                    If _CancelUpload Then
+                        Exit Sub
+                    Else
+                        WorkWithDirectory(NewNodeID, sdir, sdir.FullName)
+                    End If
+                Next
+            Catch ex As UnauthorizedAccessException
+            End Try
             ' Runs once per folder level, after all of its subfolders are done.
             NlTreeView1.DoRefresh()
         End If
