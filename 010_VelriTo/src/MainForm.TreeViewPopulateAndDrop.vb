@@ -376,7 +376,7 @@ Partial Public Class MainForm
         For Each Path As String In FileDropFileNames                            'NOTE: FileDropFileNames=NEWLY DROPPED FILES & FOLDERS
             'to Add files in total files
             If IO.Directory.Exists(Path) And IO.File.Exists(Path) = False Then
-                _intTotalFilesInFolders = _intTotalFilesInFolders + IO.Directory.GetFiles(Path, "*.*", IO.SearchOption.AllDirectories).Length
+                _intTotalFilesInFolders = _intTotalFilesInFolders + CountReadableFiles(Path)
                 Continue For
             End If
         Next
