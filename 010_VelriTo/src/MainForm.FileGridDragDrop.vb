@@ -130,7 +130,7 @@ Partial Public Class MainForm
             For Each strDirectory As String In FileDropFileNames
                 ' This excludes plain files, so only real directories add their contents.
                 If IO.Directory.Exists(strDirectory) And IO.File.Exists(strDirectory) = False Then
-                    _intTotalFilesInFolders += IO.Directory.GetFiles(strDirectory, "*.*", IO.SearchOption.AllDirectories).Length
+                    _intTotalFilesInFolders += CountReadableFiles(strDirectory)
                 End If
             Next
 
