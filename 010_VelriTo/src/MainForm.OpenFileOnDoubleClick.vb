@@ -249,7 +249,7 @@ Partial Public Class MainForm
                                                 ' every ' in the name to keep the SQL literal
                                                 ' intact, and Now is written in the current
                                                 ' culture's format.
-                                                Dim _CheckOutSQL As String = "Update BinaryFileInfo Set isCheckedOut = 1, CheckedOutByID = " & _UserID & ", DateCheckedOut = '" & Now & "', CheckedOutBy = '" & Replace(_UserName, "'", "''") & "' where id = " & intPKID
+                                                Dim _CheckOutSQL As String = "Update BinaryFileInfo Set isCheckedOut = 1, CheckedOutByID = " & _UserID & ", DateCheckedOut = '" & Now.ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "', CheckedOutBy = '" & Replace(_UserName, "'", "''") & "' where id = " & intPKID
                                                 oVistaDBText.ExecuteNonQuery(_CheckOutSQL)
                                                 oProcessWaitForExit.ShellAndWait()
                                             Else
