@@ -320,7 +320,7 @@ Partial Public Class MainForm
             _websiteversion = sResponse
             ' Only a strictly higher website version raises the alert. An equal or lower version
             ' shows nothing.
-            If CDbl(_gVersion) < CDbl(_websiteversion) Then
+            If Decimal.Parse(_gVersion, CultureInfo.InvariantCulture) < Decimal.Parse(_websiteversion, CultureInfo.InvariantCulture) Then
                 NlAlert1.Items(1).TitleText = "A newer version of VelriTo 2011 is available."
                 Dim sTemp As String = "Your version is : " & _gVersion & vbNewLine & _
                     "Available version is: " & _websiteversion & vbNewLine & _
