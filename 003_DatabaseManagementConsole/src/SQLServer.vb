@@ -353,6 +353,7 @@ Public Class SQLServer : Implements IDisposable
 
                     For Each dr As DataRow In ds.Tables(0).Rows
                         strRetVal = dr.Item(0).ToString
+                        Exit For
                     Next
 
                     RaiseEvent QueryFinishedSuccessfully()
