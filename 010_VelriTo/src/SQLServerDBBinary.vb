@@ -167,9 +167,7 @@ Public Class SQLServerDBBinary
                         oFileStream.Write(ByteArr, 0, Convert.ToInt32(dtSize.Value))
                         dtOffsetCounter = (dtOffsetCounter + Convert.ToInt32(dtSize.Value))
                         dtOffset.Value = dtOffsetCounter
-                        ' Progress adds the full buffer size even for a short last chunk, so
-                        ' Progress_Size can pass the file size by less than one buffer.
-                        _progress_size = _progress_size + TextReadSize
+                        _progress_size = dtOffsetCounter
                         RaiseEvent ProgressStatusChanged()
                     Loop Until (dtOffsetCounter >= Convert.ToInt32(dtLen.Value))
                     If (Not (IsNothing(gmvDocListDataReader)) = True) Then
@@ -270,7 +268,7 @@ Public Class SQLServerDBBinary
                         ' Exceptions from ProgressStatusChanged handlers are swallowed so a
                         ' failing handler does not stop the upload.
                         Try
-                            _progress_size = _progress_size + TextReadSize
+                            _progress_size = dtOffsetCounter
                             RaiseEvent ProgressStatusChanged()
                         Catch ex As Exception
                         End Try
