@@ -260,6 +260,27 @@ Public Class SqlServerModeTests
                               End Sub)
     End Sub
 
+    ' Deleted to the recycle bin under a culture whose dates the server does not read (German), a file gets today as its
+    ' deletion date.
+    <Fact>
+    Public Sub FileDeletedUnderAnotherCultureGetsTodayAsDeletionDate()
+        Dim db As String = server.NewDocumentDatabase()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha")
+        server.RunProgram(db, Sub(f)
+                                  DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                                  ClickNode(f, Node(f, "Docs"))
+                                  SelectRow(f.GridFiles, 0)
+                                  Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+                                  Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                                  Try
+                                      f.GridFiles_DeleteSelected.PerformClick()
+                                  Finally
+                                      Threading.Thread.CurrentThread.CurrentCulture = culture
+                                  End Try
+                                  Assert.Equal(Date.Today, CDate(server.Rows(db, "SELECT date_deleted FROM BinaryFileInfo")).Date)
+                              End Sub)
+    End Sub
+
     ' A file of more than one 256 KB piece goes into the server in pieces and comes back byte for byte.
     <Fact>
     Public Sub LargeFileComesBackByteForByte()
