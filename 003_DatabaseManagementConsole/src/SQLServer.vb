@@ -189,7 +189,9 @@ Public Class SQLServer : Implements IDisposable
             Try
                 conn.Open()
             Catch ex As SqlException
+                _Errors.Add(ex.Message)
             Catch ex As Exception
+                _Errors.Add(ex.Message)
             End Try
         Else
 
@@ -219,6 +221,7 @@ Public Class SQLServer : Implements IDisposable
         Dim strRetVal As String = ""
 
         strQuery = ""
+        _Errors.Clear()
 
         strQuery = "Select " + vFieldName + " FROM " + vTableName + " WHERE " + vWhereClause + " "
         If vOrderBy.Length > 0 Then strQuery += "ORDER BY " + vOrderBy
@@ -277,6 +280,7 @@ Public Class SQLServer : Implements IDisposable
         Dim ds As DataSet = New DataSet("tabledata")
 
         strQuery = ""
+        _Errors.Clear()
         strQuery = "Select " + vFieldName + " FROM " + vTableName
         If vWhereClause.Length > 0 Then strQuery += " WHERE " + vWhereClause + " "
         If vOrderBy.Length > 0 Then strQuery += "ORDER BY " + vOrderBy
@@ -349,6 +353,7 @@ Public Class SQLServer : Implements IDisposable
 
                     For Each dr As DataRow In ds.Tables(0).Rows
                         strRetVal = dr.Item(0).ToString
+                        Exit For
                     Next
 
                     RaiseEvent QueryFinishedSuccessfully()
@@ -384,6 +389,7 @@ Public Class SQLServer : Implements IDisposable
         Dim ds As DataSet
         Dim _retDs As DataSet = Nothing
         ds = New DataSet("tabledata")
+        _Errors.Clear()
 
         Using conn As SqlConnection = New SqlConnection(_strConnection)
             Using cmd As SqlCommand = New SqlCommand(vSQL, conn)
@@ -422,6 +428,7 @@ Public Class SQLServer : Implements IDisposable
         Dim ds As DataSet
         Dim _retDs As DataSet = Nothing
         ds = New DataSet("tabledata")
+        _Errors.Clear()
 
         Using conn As OleDbConnection = New OleDbConnection(_strConnection)
             Using cmd As OleDbCommand = New OleDbCommand(vSQL, conn)
@@ -1020,6 +1027,7 @@ Public Class SQLServer : Implements IDisposable
                 Catch ex As Exception
                     _Errors.Add(ex.Message)
                 Finally
+                    If IsNothing(writer) = False Then writer.Close()
                 End Try
 
             End Using
@@ -1147,6 +1155,7 @@ Public Class SQLServer : Implements IDisposable
         Dim bytes() As Byte
         Dim reader As BinaryReader
         Dim lngBufSize As Integer
+        Dim stream As FileStream = Nothing
         Using conn As SqlConnection = New SqlConnection(_strConnection)
 
             Using cmd As SqlCommand = New SqlCommand("SET NOCOUNT ON;" & "UPDATE " & DatabaseTableName & " SET " & DatabaseImageFieldName & " = 0x0 " & "WHERE id=" & vPKID & ";" & "SELECT @Pointer=TEXTPTR(" & DatabaseImageFieldName & ")" & " FROM " & DatabaseTableName & " WHERE " & PrimaryKeyFieldName & " = " & vPKID & "", conn)
@@ -1171,7 +1180,7 @@ Public Class SQLServer : Implements IDisposable
 
                     ParamBytes = cmdWriteText.Parameters.Add("@Bytes", SqlDbType.Binary, lngBufSize)
 
-                    Dim stream As FileStream = New FileStream(SourceFilePath, FileMode.Open, FileAccess.Read)
+                    stream = New FileStream(SourceFilePath, FileMode.Open, FileAccess.Read)
 
                     reader = New BinaryReader(stream)
 
@@ -1223,6 +1232,7 @@ Public Class SQLServer : Implements IDisposable
                 Catch ex As Exception
                     _Errors.Add(ex.Message)
                 Finally
+                    If IsNothing(stream) = False Then stream.Close()
                 End Try
             End Using
         End Using
@@ -1583,6 +1593,8 @@ Public Class SQLServer : Implements IDisposable
         ParamPtr.Direction = ParameterDirection.Output
         cmdTextPtr.Parameters.Add(ParamPtr)
         cmdTextPtr.ExecuteNonQuery()
+        cmdTextPtr.Dispose()
+        conn.Dispose()
 
         'create update command with updatetext
         strSQL = "UPDATETEXT " & DatabaseTableName & "." & DatabaseImageFieldName & " ? ? ? WITH LOG ?"
@@ -1676,6 +1688,8 @@ Public Class SQLServer : Implements IDisposable
 
 
         cmdTextPtr.ExecuteNonQuery()
+        cmdTextPtr.Dispose()
+        If IsInTransaction() = False Then conn.Dispose()
 
         If ParamPtr.Value Is DBNull.Value Then
 
@@ -1878,6 +1892,8 @@ Public Class SQLServer : Implements IDisposable
                 Catch ex As SqlClient.SqlException
                     _Errors.Add(ex.Message)
 
+                Finally
+                    If IsNothing(writer) = False Then writer.Close()
                 End Try
 
 
@@ -1891,6 +1907,7 @@ Public Class SQLServer : Implements IDisposable
 
         Dim lngBufferSize As Integer
 
+        Dim stream As FileStream = Nothing
         Using conn As SqlConnection = New SqlConnection(_strConnection)
 
             Using cmd As SqlCommand = New SqlCommand("SET NOCOUNT ON;UPDATE " & DatabaseTableName & " SET " & DatabaseImageFieldName & " = 0x0 " & "WHERE " & PrimaryKeyFieldName & "=" & vPKID & ";SELECT @Pointer=TEXTPTR(" & DatabaseImageFieldName & ") FROM " & DatabaseTableName & " WHERE " & PrimaryKeyFieldName & " = " & vPKID & "", conn)
@@ -1920,7 +1937,7 @@ Public Class SQLServer : Implements IDisposable
 
                     ParamBytes = cmdWriteText.Parameters.Add("@Bytes", SqlDbType.Binary, lngBufferSize)
 
-                    Dim stream As FileStream = New FileStream(SourceFilePath, FileMode.Open, FileAccess.Read)
+                    stream = New FileStream(SourceFilePath, FileMode.Open, FileAccess.Read)
                     Dim reader As BinaryReader
                     reader = New BinaryReader(stream)
 
@@ -1973,6 +1990,8 @@ Public Class SQLServer : Implements IDisposable
 
                 Catch ex As SqlClient.SqlException
                     _Errors.Add(ex.Message)
+                Finally
+                    If IsNothing(stream) = False Then stream.Close()
                 End Try
 
             End Using

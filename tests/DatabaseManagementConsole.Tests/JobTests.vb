@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Globalization
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text.RegularExpressions
@@ -167,6 +168,22 @@ Public Class JobTests
         End Using
     End Sub
 
+    ' A user added right after an administrator was shown is saved as no administrator.
+    <Fact>
+    Public Sub UserAddedAfterAnAdministratorIsNoAdministrator()
+        Using u As User = sql.LogIn()
+            sql.Rows("MDDConnections", "Insert Into Users (windows_login, first_name, last_name, IsAdministrator) Values (@p0, @p0, @p0, 1)", "boss")
+            u.Form.btnGetUsers.PerformClick()
+            u.Form.lbExistingUsers.SelectedValue = "boss, boss"
+            Assert.True(u.Form.chkAdministrator.Checked)
+            u.Form.btnAddUser.PerformClick()
+            u.Form.txtWindowsLogin.Text = "newbie"
+            u.Form.txtLastName.Text = "newbie"
+            u.Form.btnSaveUserInfo.PerformClick()
+            Assert.Equal(False, sql.Rows("MDDConnections", "Select IsAdministrator From Users Where windows_login = @p0", "newbie").Rows(0)(0))
+        End Using
+    End Sub
+
     ' Saved again after a new user, the first user of the list stays as it was: the list bound anew loads the user it
     ' shows.
     <Fact>
@@ -206,6 +223,27 @@ Public Class JobTests
         End Using
     End Sub
 
+    ' Deleted under a culture whose dates the server does not read (German), the user gets today as its deletion date.
+    <Fact>
+    Public Sub UserDeletedUnderAnotherCultureGetsTodayAsDeletionDate()
+        Using u As User = sql.LogIn()
+            sql.Rows("MDDConnections", "Insert Into Users (windows_login, first_name, last_name) Values (@p0, @p0, @p0); Insert Into Users (windows_login, first_name, last_name) Values (@p1, @p1, @p1)", "leaver", "taker")
+            u.Form.btnGetUsers.PerformClick()
+            u.Form.lbExistingUsers.SelectedValue = "leaver, leaver"
+            u.Form.btnDeleteUser.PerformClick()
+            Dim d As DeleteUser = CType(ConsoleTests.Showing(u.Form), DeleteUser)
+            d.cboUsers.SelectedValue = "taker, taker"
+            Dim culture As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+            Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+            Try
+                d.btnDelete.PerformClick()
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
+            Assert.Equal(Date.Today, CDate(sql.Rows("MDDConnections", "Select date_deleted From Users Where windows_login = @p0", "leaver").Rows(0)(0)).Date)
+        End Using
+    End Sub
+
     ' A database ticked for a user and saved gets its UsersToConnections row; unticked and saved, the row goes.
     <Fact>
     Public Sub AccessToADatabaseIsGrantedAndRevoked()
@@ -219,6 +257,21 @@ Public Class JobTests
                 u.Form.btnSaveDatabaseAccess.PerformClick()
                 Assert.Equal(If(ticked = CheckState.Checked, 1, 0), sql.Rows("MDDConnections", "Select * From UsersToConnections Where windows_login = @p0 And connection_id = @p1", "reader", docs.Key).Rows.Count)
             Next
+        End Using
+    End Sub
+
+    ' After Add User on the users tab, the access list still follows the user chosen on the access tab.
+    <Fact>
+    Public Sub AccessListFollowsTheUserChosenAfterAddUser()
+        Using u As User = sql.LogIn()
+            Dim ids As Integer() = (From l In {"granted", "refused"} Select CInt(sql.Rows("MDDConnections", "Insert Into Users (windows_login, first_name, last_name) Values (@p0, @p0, @p0); Select SCOPE_IDENTITY()", l).Rows(0)(0))).ToArray()
+            sql.Rows("MDDConnections", "Insert Into UsersToConnections (windows_login, user_id, connection_id) Select 'granted', @p0, id From Connections Where Connection_Name = 'Docs alias'", ids(0))
+            u.Form.btnUserAccess.PerformClick()
+            u.Form.lbExistingUsers2.SelectedValue = "refused, refused"
+            u.Form.btnAddUser.PerformClick()
+            u.Form.lbExistingUsers2.SelectedValue = "granted, granted"
+            Dim docs As ELListBoxItem = u.Form.lbUserDatabaseAccess.Items.Cast(Of ELListBoxItem)().Single(Function(i) CStr(i.Value) = "Docs alias")
+            Assert.Equal(CheckState.Checked, docs.CheckState)
         End Using
     End Sub
 
@@ -264,6 +317,24 @@ Public Class JobTests
                 Assert.Equal(File.ReadAllBytes(Path.Combine(sql.Folder, name)), File.ReadAllBytes(Path.Combine(day, name)))
             Next
             Assert.ThrowsAny(Of Exception)(Sub() other.CreateCommand().ExecuteNonQuery())
+            Assert.Equal(1, sql.Rows("Docs", "Select * From DatabaseInfo").Rows.Count)
+        End Using
+    End Sub
+
+    ' A log file that cannot be copied (a copy of that name is already there) is reported, not called a complete backup.
+    <Fact>
+    Public Sub BackupWhoseLogCopyFailsSaysSo()
+        Dim folder As String = Path.Combine(sql.Folder, "logbackups")
+        Dim day As String = Path.Combine(folder, Now.Year & "_" & Now.Month & "_" & Now.Day)
+        Directory.CreateDirectory(day)
+        File.WriteAllText(Path.Combine(day, "Docs_log.ldf"), "")
+        Using u As User = sql.LogIn()
+            u.Form.btnGetAllDatabases.PerformClick()
+            u.Form.lbDatabasesForBackup.SelectedValue = "Docs"
+            u.Form.txtBackupLocation.Text = folder
+            u.Form.btnBackupDB.PerformClick()
+            Assert.Contains(u.Said, Function(m) m.StartsWith("How to fix this error: "))
+            Assert.DoesNotContain(u.Said, Function(m) m.StartsWith("Backup Complete"))
             Assert.Equal(1, sql.Rows("Docs", "Select * From DatabaseInfo").Rows.Count)
         End Using
     End Sub

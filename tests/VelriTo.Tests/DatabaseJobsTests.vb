@@ -198,6 +198,37 @@ Public Class DatabaseJobsTests
         Assert.Null(Member(f, "fDialog1"))
     End Sub
 
+    ' Dialog1 on the name of a database that exists, answered No to overwriting: that file keeps
+    ' its DBGUID and the open database stays open.
+    <Fact>
+    Public Sub NewDatabaseDeclinedOverAnExistingOneLeavesItAlone()
+        Dim sDB As String = UpgradedDatabase(), sFolder As String = NewDirectory()
+        Dim sHome As String = Path.Combine(sFolder, "Home.vdb4")
+        File.Copy(UpgradedDatabase(), sHome)
+        Dim sGuid As String = Value(sHome, "SELECT DBGUID FROM DatabaseInfo")
+        Dim f As MainForm = Start(sDB)
+        f.btnCreateNewDB.PerformClick()
+        Dim d As Dialog1 = CType(Member(f, "fDialog1"), Dialog1)
+        d.txtDatabaseFolder.Text = sFolder
+        d.txtDatabaseName.Text = "Home"
+        answer.Stop()
+        Using no As New Timer With {.Interval = 200}
+            AddHandler no.Tick, Sub()
+                                    For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(b) b.GetType().Name = "MessageBoxForm").ToList()
+                                        Messages.Add(box.Text)
+                                        box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "No").PerformClick()
+                                    Next
+                                End Sub
+            no.Start()
+            d.ElButton1.PerformClick()
+        End Using
+        answer.Start()
+        Assert.Contains("Warning!", Messages)
+        Assert.Equal(sGuid, Value(sHome, "SELECT DBGUID FROM DatabaseInfo"))
+        Assert.Equal(sDB, modConnectionString._gCN)
+        Assert.Equal(sDB, f.lblDatabaseLocation.Text)
+    End Sub
+
     ' Backup asks for a folder when none is set, keeps it in the database and copies the open
     ' file there.
     <Fact>
@@ -256,6 +287,26 @@ Public Class DatabaseJobsTests
         Assert.NotEqual(Value(sDB, "SELECT DBGUID FROM DatabaseInfo"), Value(sClone, "SELECT DBGUID FROM DatabaseInfo"))
         Assert.Equal("Projects", Value(sClone, "SELECT node_text FROM Categories WHERE parent_id = 0 ORDER BY id DESC"))
         Assert.Null(Member(f, "fCloneDB"))
+    End Sub
+
+    ' Clone onto a database that exists, its name typed with the extension, asks first and puts a
+    ' copy of the open database with its folders in its place.
+    <Fact>
+    Public Sub CloneOverAnExistingDatabaseCopiesTheOpenOne()
+        Dim sDB As String = UpgradedDatabase(), sFolder As String = NewDirectory()
+        AddFolder(sDB, "Projects")
+        Dim sClone As String = Path.Combine(sFolder, "Copy1.vdb4")
+        File.WriteAllBytes(sClone, VelriTo.My.Resources.MyDocumentsDB)
+        Dim f As MainForm = Start(sDB)
+        f.CopyDatabaseToolStripMenuItem.PerformClick()
+        Dim clone As CloneDB = CType(Member(f, "fCloneDB"), CloneDB)
+        clone.txtDatabaseFolder.Text = sFolder
+        clone.txtDatabaseName.GetTextBox().Text = "Copy1.vdb4"
+        clone.ElButton1.PerformClick()
+        Assert.Contains(Messages, Function(m) m.StartsWith("Warning!: This database already exists."))
+        Assert.Equal(sClone, Path.GetFullPath(modConnectionString._gCN.Replace("\", "/")))
+        Assert.Equal("Projects", Value(sClone, "SELECT node_text FROM Categories WHERE parent_id = 0 ORDER BY id DESC"))
+        Assert.Equal(New String() {sClone}, Directory.GetFiles(sFolder))
     End Sub
 
     ' Compact packs the open file behind Form2's progress bar, gives back the space of deleted
@@ -337,6 +388,26 @@ Public Class DatabaseJobsTests
         Assert.Equal("Secret,~ Unfiled Documents", Folders(f))
     End Sub
 
+    ' An .enc kept in a folder whose name holds ".enc" comes back beside itself and opens.
+    <Fact>
+    Public Sub EncryptedDatabaseInAFolderNamedDotEncOpens()
+        Dim sDB As String = Path.Combine(Directory.CreateDirectory(Path.Combine(NewDirectory(), "Vault.enc")).FullName, "db.vdb4")
+        File.Move(UpgradedDatabase(), sDB)
+        AddFolder(sDB, "Secret")
+        Dim routines As New EncryptionRoutines
+        routines.Initialise(routines.GenerateHash("password1"))
+        routines.TransformFile(sDB, Path.ChangeExtension(sDB, ".enc"), True)
+        File.Delete(sDB)
+        Dim f As MainForm = Start(sDB)
+        Chosen = Path.ChangeExtension(sDB, ".enc")
+        CType(Member(f, "fDatabaseNotFound"), DatabaseNotFound).btnClose.PerformClick()
+        Dim dec As frmEncrypt = CType(Member(f, "fEncrypt"), frmEncrypt)
+        dec.tbPass.Text = "password1"
+        dec.bEncrypt.PerformClick()
+        Assert.Equal(sDB, f.lblDatabaseLocation.Text)
+        Assert.Equal("Secret,~ Unfiled Documents", Folders(f))
+    End Sub
+
     ' The settings tab's size rule, PDF size and parse warning, and version control, are kept in
     ' the database and shown again at the next start.
     <Fact>
@@ -356,6 +427,32 @@ Public Class DatabaseJobsTests
         Assert.True(f.rbPreventMaxFileSize.Checked)
         Assert.Equal("20,12,True", f.TrackBar1.Value & "," & f.TrackBarPDFSize.Value & "," & f.chkWarnOnParsingFailure.Checked)
         Assert.Equal("Version Control: On", f.lblVersionControl.Text)
+    End Sub
+
+    ' A PDF size typed in its box beyond the slider's 100 is kept, and at the next start the
+    ' database still opens with its folders.
+    <Fact>
+    Public Sub APDFSizeAboveTheSlidersRangeIsKeptAndTheDatabaseOpens()
+        Dim sDB As String = UpgradedDatabase()
+        AddFolder(sDB, "Projects")
+        Dim f As MainForm = Start(sDB)
+        f.SetMaximumFileSizeToolStripMenuItem.PerformClick()
+        f.txtMaxPDFSize.Text = "150"
+        f.btnSaveExitMaxFileSize.PerformClick()
+        f.Close()
+        f = Start(sDB)
+        Assert.Equal("150,Projects,~ Unfiled Documents", f.TrackBarPDFSize.Value & "," & Folders(f))
+    End Sub
+
+    ' A click on the parse warning's box takes effect at once, before the settings are saved.
+    <Fact>
+    Public Sub AClickOnTheParseWarningBoxTakesEffectAtOnce()
+        Dim f As MainForm = Start(UpgradedDatabase())
+        f.SetMaximumFileSizeToolStripMenuItem.PerformClick()
+        For i As Integer = 1 To 2
+            ClickControl(f.chkWarnOnParsingFailure)
+            Assert.Equal(f.chkWarnOnParsingFailure.Checked, modCommon._WarnOnParseFailure)
+        Next
     End Sub
 
     ' Import Tags lists the tags of the database chosen and adds those the open one lacks.

@@ -133,6 +133,17 @@ Public Class EmailWebScanHelpTests
         Assert.Equal("Note;ann@example.org;To: Bob To; CC: Cy Copy; |Quarterly report;ann@example.org;To: Bob To; CC: Cy Copy; ", shown)
     End Sub
 
+    ' A message whose body has an apostrophe as its 250th character, where the description is cut, is stored.
+    <Fact>
+    Public Sub EmailWithAnApostropheWhereTheDescriptionEndsIsStored()
+        Dim subject As String = New String("x"c, 241) & "'s"
+        RunProgram(Sub(f)
+                       ClickNode(f, Node(f, "~ Unfiled Documents"))
+                       DropOnEmailGrid(f, {"Long.msg"}, {MakeMsg(subject)})
+                       Assert.Equal(subject, Rows("SELECT Subject FROM BinaryEmailInfo"))
+                   End Sub)
+    End Sub
+
     ' The e-mail grids' menus: open writes the message to the temp folder and hands it to xdg-open (the
     ' test's own, first in PATH, records it), export to the folder chosen, properties shows it, select all
     ' selects it, delete removes it after the confirm.
@@ -168,9 +179,9 @@ Public Class EmailWebScanHelpTests
         Environment.SetEnvironmentVariable("PATH", sPath)
     End Sub
 
-    ' With no browser running, Firefox's empty answer ends the capture in an error (the running program
-    ' reports it as unexpected) and Internet Explorer lists no page. With VELRITO_BROWSER_PAGES naming two
-    ' pages served on 127.0.0.1, Internet Explorer lists both and the ticked ones are captured as .mht
+    ' With no browser running, Firefox's empty answer captures nothing and Internet Explorer lists no
+    ' page. With VELRITO_BROWSER_PAGES naming two pages served on 127.0.0.1, Internet Explorer lists
+    ' both and the ticked ones are captured as .mht
     ' documents in the selected folder by aspNetMHT's evaluation copy; Firefox captures the first.
     <Fact>
     Public Sub WebPagesCapturedFromTheBrowsers()
@@ -178,7 +189,7 @@ Public Class EmailWebScanHelpTests
         Dim second As String = Serve("<html><head><title>Second page</title></head><body><p>Hello again</p></body></html>")
         RunProgram(Sub(f)
                        ClickNode(f, Node(f, "~ Unfiled Documents"))
-                       Assert.Throws(Of ArgumentException)(AddressOf f.btnFirefoxToMHT.PerformClick)
+                       f.btnFirefoxToMHT.PerformClick()
                        f.btnIEToMHT.PerformClick()
                        Dim tabs As IEBrowserTabSelection = CType(Member(f, "fIEBrowserTabSelection"), IEBrowserTabSelection)
                        Assert.Equal(0, tabs.lbIE.Items.Count)
@@ -197,6 +208,24 @@ Public Class EmailWebScanHelpTests
                        End Try
                        Assert.Equal("Capture me|.mht;Capture me|.mht;Second page|.mht", Rows("SELECT title, File_Ext FROM BinaryFileInfo ORDER BY title, id"))
                        Assert.StartsWith("Subject: Capture me", Encoding.UTF8.GetString(Blob("SELECT document_blob FROM BinaryFileInfo ORDER BY id DESC")))
+                   End Sub)
+    End Sub
+
+    ' A captured page is stored under the name of a new temporary file, which is not left behind empty.
+    <Fact>
+    Public Sub ACapturedWebPageLeavesNoEmptyTempFile()
+        Dim page As String = Serve("<html><head><title>Kept</title></head><body><p>Hello</p></body></html>")
+        RunProgram(Sub(f)
+                       ClickNode(f, Node(f, "~ Unfiled Documents"))
+                       Environment.SetEnvironmentVariable("VELRITO_BROWSER_PAGES", page & " Kept")
+                       Try
+                           f.btnFirefoxToMHT.PerformClick()
+                       Finally
+                           Environment.SetEnvironmentVariable("VELRITO_BROWSER_PAGES", Nothing)
+                       End Try
+                       Dim sName As String = Rows("SELECT file_name FROM BinaryFileInfo")
+                       Assert.StartsWith("tmp", sName)
+                       Assert.False(File.Exists(Path.Combine(Path.GetTempPath(), sName & ".tmp")))
                    End Sub)
     End Sub
 

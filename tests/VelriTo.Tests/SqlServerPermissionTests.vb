@@ -71,6 +71,33 @@ Public Class SqlServerPermissionTests
         RunAs(2, db, Sub(f) Assert.Equal("Shared", String.Join(",", From n As TreeNode In Tree(f).Nodes Select n.Text)))
     End Sub
 
+    ' Folder properties: Ann gives Bob a folder twice, which adds one row, and passes the folder to him with its
+    ' sub-folder and the files of both.
+    <Fact>
+    Public Sub AFolderGivenTwiceHasOneRowAndItsOwnershipPassesWithSubFoldersAndFiles()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Top", "t.txt", "t")
+        File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(sDir, "Sub")).FullName, "u.txt"), "u")
+        RunAs(1, db, Sub(f)
+                         DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                         ClickNode(f, Node(f, "Top"))
+                         f.PropertiesToolStripMenuItem.PerformClick()
+                         Dim props As FolderProperties = CType(Member(f, "fFolderProperties"), FolderProperties)
+                         For i As Integer = 1 To 2
+                             props.btnAddUsers.PerformClick()
+                             AddBob(Member(props, "fFolderPropertiesAddEditUsers"))
+                         Next
+                         Assert.Equal("Top|2", server.Rows(db, "SELECT c.node_text, a.userid FROM Category_Access a JOIN Categories c ON c.id = a.categoryid"))
+                         props.chkIncludeSubFolders.Checked = True
+                         props.chkFileOwnership.Checked = True
+                         props.cboUsers.SelectedIndex = 1
+                         props.btnChangeOwnership.PerformClick()
+                         props.btnClose2.PerformClick()
+                     End Sub)
+        Assert.Equal("Sub|2;Top|2", server.Rows(db, "SELECT node_text, added_by FROM Categories WHERE node_text IN ('Top', 'Sub') ORDER BY 1"))
+        Assert.Equal("t|2;u|2", server.Rows(db, "SELECT file_name, added_by FROM BinaryFileInfo ORDER BY 1"))
+    End Sub
+
     ' File and e-mail properties: Ann gives Bob two files and an e-mail, changes his rights on one file and the e-mail
     ' and takes the other file away; Bob's grids of the folder show what he keeps.
     <Fact>
@@ -116,6 +143,67 @@ Public Class SqlServerPermissionTests
                      End Sub)
     End Sub
 
+    ' Ann gives Bob file a, then files a and b together, and e-mail 1, then e-mail 2: each gets one row. A file whose
+    ' owner was taken away shows its properties with no owner.
+    <Fact>
+    Public Sub RightsGoToEachSelectedFileAndTheSelectedEmailAndAFileWithNoOwnerShowsItsProperties()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha", "b.txt", "beta")
+        RunAs(1, db, Sub(f)
+                         DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                         ClickNode(f, Node(f, "Docs"))
+                         For Each rows As Integer() In {({0}), ({0, 1})}
+                             SelectRow(f.GridFiles, 0)
+                             f.GridFiles.Rows(rows.Last()).Selected = True
+                             f.GridFiles_Properties.PerformClick()
+                             Dim props As FileProperties = CType(Member(f, "fFileProperties"), FileProperties)
+                             props.btnAddUsers.PerformClick()
+                             AddBob(Member(props, "fFilePropertiesAddEditUser"))
+                             props.btnClose.PerformClick()
+                         Next
+                         Assert.Equal("a|2;b|2", server.Rows(db, "SELECT f.file_name, a.UserID FROM BinaryFileInfo_Access a JOIN BinaryFileInfo f ON f.id = a.binaryfileinfo_id ORDER BY 1"))
+                         EmailWebScanHelpTests.DropOnEmailGrid(f, {"Note.msg", "Memo.msg"}, {EmailWebScanHelpTests.MakeMsg("Note"), EmailWebScanHelpTests.MakeMsg("Memo")})
+                         For i As Integer = 0 To 1
+                             f.GridEmail.ClearSelection()
+                             f.GridEmail.Rows(i).Selected = True
+                             f.EmailPropertiesAccessToolStripMenuItem.PerformClick()
+                             Dim mail As EmailProperties = CType(Member(f, "fEmailProperties"), EmailProperties)
+                             mail.btnAddUsers.PerformClick()
+                             AddBob(Member(mail, "fEmailPropertiesAddEditUser"))
+                             mail.btnClose.PerformClick()
+                         Next
+                         Assert.Equal("Memo|2;Note|2", server.Rows(db, "SELECT e.Subject, a.UserID FROM BinaryEmailInfo_Access a JOIN BinaryEmailInfo e ON e.id = a.BinaryEmailInfo_id ORDER BY 1"))
+                         server.Exec(db, "UPDATE BinaryFileInfo SET added_by = NULL")
+                         SelectRow(f.GridFiles, 0)
+                         f.GridFiles_Properties.PerformClick()
+                         Dim owned As FileProperties = CType(Member(f, "fFileProperties"), FileProperties)
+                         Assert.Equal("", owned.txtFileOwnerName.Text)
+                         Assert.False(owned.elBoxChangeOwnership.Enabled)
+                         owned.btnClose.PerformClick()
+                     End Sub)
+    End Sub
+
+    ' An e-mail of Ann's that two other users may read is listed once in her folder's and her all e-mail grids.
+    <Fact>
+    Public Sub AnEmailSharedWithTwoUsersIsListedOnceForItsOwner()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Docs")
+        RunAs(1, db, Sub(f)
+                         DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                         ClickNode(f, Node(f, "Docs"))
+                         EmailWebScanHelpTests.DropOnEmailGrid(f, {"Note.msg"}, {EmailWebScanHelpTests.MakeMsg("Note")})
+                     End Sub)
+        For Each id As Integer In {2, 3}
+            server.Exec(db, "INSERT INTO BinaryEmailInfo_Access (UserID, BinaryEmailInfo_id, canRead) VALUES (@p0, 1, 1)", id)
+        Next
+        RunAs(1, db, Sub(f)
+                         ClickNode(f, Node(f, "Docs"))
+                         For Each grid As DataGridView In {f.GridEmail, f.GridAllEmail}
+                             Assert.Equal("Note", String.Join(",", From r In grid.Rows.Cast(Of DataGridViewRow)() Select CStr(r.Cells(4).Value)))
+                         Next
+                     End Sub)
+    End Sub
+
     ' Ownership: Ann passes a file to Bob from the file grid's Change Ownership; it leaves her folder's grid and shows in
     ' Bob's. She passes an e-mail to him from its Properties.
     <Fact>
@@ -145,6 +233,26 @@ Public Class SqlServerPermissionTests
         RunAs(2, db, Sub(f)
                          ClickNode(f, Node(f, "Docs"))
                          Assert.Equal("a", Names(f.GridFiles))
+                     End Sub)
+    End Sub
+
+    ' Search: Bob's search for two texts joined by OR finds only the file of Ann's that he may read.
+    <Fact>
+    Public Sub SearchFindsOnlyTheFilesTheUserMayRead()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha", "b.txt", "beta")
+        RunAs(1, db, Sub(f) DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5)))
+        server.Exec(db, "INSERT INTO BinaryFileInfo_Access (UserID, binaryfileinfo_id, canRead) SELECT 2, id, 1 FROM BinaryFileInfo WHERE file_name = 'a'")
+        RunAs(2, db, Sub(f)
+                         f.btnSearch.PerformClick()
+                         Dim form As SearchCriterion = CType(Member(f, "fSearchCriterion"), SearchCriterion)
+                         Dim boxes As List(Of TextBox) = form.Controls.OfType(Of TextBox)().ToList()
+                         boxes(0).Text = "beta"
+                         boxes(1).Text = "alpha"
+                         form.Controls.OfType(Of ComboBox)().ToList()(1).Text = "OR"
+                         form.AcceptButton.PerformClick()
+                         If Member(f, "fSearchCriterion") IsNot Nothing Then CType(Member(form, "btnClose"), Button).PerformClick()
+                         Assert.Equal("a", Names(f.GridSearchFiles))
                      End Sub)
     End Sub
 
