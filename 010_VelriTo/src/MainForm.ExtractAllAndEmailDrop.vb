@@ -458,122 +458,122 @@ Partial Public Class MainForm
                 Dim oMessage As OutlookStorage.Message = Nothing
                 Try
 
-                If System.IO.Path.GetExtension(fileName) = ".msg" Then
-                    oMessage = New OutlookStorage.Message(fs)
-                    Dim strSubject As String
-                    Dim strBodyText As String
-                    Dim strSenderEmailAddress As String
-                    Dim strHTMLBody As String
-                    Dim sSendDate As Date
-                    Dim sToWhom As String
-                    'When saving the Outlook MAIL message, you can get the body in three
-                    'different formats:
-                    ' oMessage.BodyHtml
-                    ' oMessage.BodyRtf
-                    ' oMessage.BodyText
-                    '-I choose the BodyText which is straight text just as it was 
-                    ' written in the original eMail message (not preattached with 
-                    ' the external address and warning, if the external eMail 
-                    ' warning is set 
-
-                    strSubject = oMessage.Subject
-                    ' Body text is taken as plain text only. RTF and HTML forms are not stored.
-                    strBodyText = oMessage.BodyText
-                    strSenderEmailAddress = oMessage.From
-                    strHTMLBody = oMessage.BodyText
-                    sSendDate = oMessage.ReceivedOrSentTime
-
-
-                    sToWhom = ""
-
-                    'process the message 
-                    Dim rec As OutlookStorage.Recipient
-
-                    Dim arrTo As ArrayList
-
-                    For Each rec In oMessage.Recipients
-
-                        arrTo = New ArrayList
-
-                        arrTo.Add(rec.Type.ToString & ": " & rec.DisplayName)
-
-                        ' Each recipient adds "Type: DisplayName; ", so two recipients give "To:
-                        ' Sales; CC: Support; " with a trailing separator.
-                        sToWhom = sToWhom & rec.Type.ToString & ": " & rec.DisplayName & "; "
-
-                    Next 'recipient
-
                     If System.IO.Path.GetExtension(fileName) = ".msg" Then
-                        fileName = System.IO.Path.GetFileNameWithoutExtension(fileName)
-                        fileName = RemoveIllegalChars(fileName) & ".msg"
-                        ' The sanitised name is replaced here, so the temp file always gets a
-                        ' random name with a ".msg" extension. The original name does not reach
-                        ' AddSingleEmail, and two dropped messages with the same subject cannot
-                        ' overwrite each other in the temp folder.
-                        fileName = System.IO.Path.GetRandomFileName & ".msg"
-                        ' The file must exist in the temp folder before AddSingleEmail, which
-                        ' receives its path.
-                        oMessage.Save(_tempPath & fileName)
-                        ShowProgress(intFilesProcessed, intFilesToBeProcessed, _tempPath & fileName)
+                        oMessage = New OutlookStorage.Message(fs)
+                        Dim strSubject As String
+                        Dim strBodyText As String
+                        Dim strSenderEmailAddress As String
+                        Dim strHTMLBody As String
+                        Dim sSendDate As Date
+                        Dim sToWhom As String
+                        'When saving the Outlook MAIL message, you can get the body in three
+                        'different formats:
+                        ' oMessage.BodyHtml
+                        ' oMessage.BodyRtf
+                        ' oMessage.BodyText
+                        '-I choose the BodyText which is straight text just as it was 
+                        ' written in the original eMail message (not preattached with 
+                        ' the external address and warning, if the external eMail 
+                        ' warning is set 
 
-                        '----------CALL AddEmail()
-                        iMessageID = 0
-                        Try
-
-                            ' An existing email is matched only on subject plus send date. A match
-                            ' is skipped entirely, so it is not linked again to the currently
-                            ' selected category.
-                            iMessageID = EmailExistsInDatabase(strSubject, sSendDate)
-
-
-                        Catch ex As Exception
-
-                        End Try
-
-                        bHasAttachments = HasEmailAttachments(oMessage)
-                        ' Zero means no match was found, so the email is added as new.
-                        If iMessageID = 0 Then
-
-                            iMessageID = AddSingleEmail(_tempPath & fileName, strSubject, System.IO.Path.GetExtension(fileName), strSenderEmailAddress,
-                                                        sSendDate, sToWhom, bHasAttachments, strBodyText)
+                        strSubject = oMessage.Subject
+                        ' Body text is taken as plain text only. RTF and HTML forms are not stored.
+                        strBodyText = oMessage.BodyText
+                        strSenderEmailAddress = oMessage.From
+                        strHTMLBody = oMessage.BodyText
+                        sSendDate = oMessage.ReceivedOrSentTime
 
 
-                            ' The category link is written only when AddSingleEmail returned a
-                            ' positive id.
-                            If iMessageID > 0 Then
+                        sToWhom = ""
 
-                                Dim oDBTemp As Object = Nothing
+                        'process the message 
+                        Dim rec As OutlookStorage.Recipient
 
-                                If _SQLEdition = SQLDatabaseType.VistaDB Then
-                                    oDBTemp = New VelriTo.VistaDBSQLText
-                                    oDBTemp.ConnectionString = _gCN
-                                Else
-                                    oDBTemp = New VelriTo.SQLServer
-                                    oDBTemp.ConnectionString = _cnSQLServer
+                        Dim arrTo As ArrayList
+
+                        For Each rec In oMessage.Recipients
+
+                            arrTo = New ArrayList
+
+                            arrTo.Add(rec.Type.ToString & ": " & rec.DisplayName)
+
+                            ' Each recipient adds "Type: DisplayName; ", so two recipients give "To:
+                            ' Sales; CC: Support; " with a trailing separator.
+                            sToWhom = sToWhom & rec.Type.ToString & ": " & rec.DisplayName & "; "
+
+                        Next 'recipient
+
+                        If System.IO.Path.GetExtension(fileName) = ".msg" Then
+                            fileName = System.IO.Path.GetFileNameWithoutExtension(fileName)
+                            fileName = RemoveIllegalChars(fileName) & ".msg"
+                            ' The sanitised name is replaced here, so the temp file always gets a
+                            ' random name with a ".msg" extension. The original name does not reach
+                            ' AddSingleEmail, and two dropped messages with the same subject cannot
+                            ' overwrite each other in the temp folder.
+                            fileName = System.IO.Path.GetRandomFileName & ".msg"
+                            ' The file must exist in the temp folder before AddSingleEmail, which
+                            ' receives its path.
+                            oMessage.Save(_tempPath & fileName)
+                            ShowProgress(intFilesProcessed, intFilesToBeProcessed, _tempPath & fileName)
+
+                            '----------CALL AddEmail()
+                            iMessageID = 0
+                            Try
+
+                                ' An existing email is matched only on subject plus send date. A match
+                                ' is skipped entirely, so it is not linked again to the currently
+                                ' selected category.
+                                iMessageID = EmailExistsInDatabase(strSubject, sSendDate)
+
+
+                            Catch ex As Exception
+
+                            End Try
+
+                            bHasAttachments = HasEmailAttachments(oMessage)
+                            ' Zero means no match was found, so the email is added as new.
+                            If iMessageID = 0 Then
+
+                                iMessageID = AddSingleEmail(_tempPath & fileName, strSubject, System.IO.Path.GetExtension(fileName), strSenderEmailAddress,
+                                                            sSendDate, sToWhom, bHasAttachments, strBodyText)
+
+
+                                ' The category link is written only when AddSingleEmail returned a
+                                ' positive id.
+                                If iMessageID > 0 Then
+
+                                    Dim oDBTemp As Object = Nothing
+
+                                    If _SQLEdition = SQLDatabaseType.VistaDB Then
+                                        oDBTemp = New VelriTo.VistaDBSQLText
+                                        oDBTemp.ConnectionString = _gCN
+                                    Else
+                                        oDBTemp = New VelriTo.SQLServer
+                                        oDBTemp.ConnectionString = _cnSQLServer
+                                    End If
+                                    ' The category comes from _SelectedNodePKID. The export loop also
+                                    ' sets this field to each root node's key, so it holds whatever
+                                    ' value was assigned last.
+                                    Dim strSQL As String = "INSERT INTO EmailFilesToCategories (email_file_id, CategoryID) " &
+                                                            "Values (" & iMessageID & "," & _SelectedNodePKID & ")"
+
+                                    oDBTemp.ExecuteNonQuery(strSQL)
+
                                 End If
-                                ' The category comes from _SelectedNodePKID. The export loop also
-                                ' sets this field to each root node's key, so it holds whatever
-                                ' value was assigned last.
-                                Dim strSQL As String = "INSERT INTO EmailFilesToCategories (email_file_id, CategoryID) " &
-                                                        "Values (" & iMessageID & "," & _SelectedNodePKID & ")"
 
-                                oDBTemp.ExecuteNonQuery(strSQL)
 
                             End If
 
 
+                            '----------END CALL AddEmail()
+
                         End If
-
-
-                        '----------END CALL AddEmail()
 
                     End If
 
-                End If
-
                 Finally
-                If Not oMessage Is Nothing Then oMessage.Dispose()
-                If Not oMessage Is Nothing Then oMessage = Nothing
+                    If Not oMessage Is Nothing Then oMessage.Dispose()
+                    If Not oMessage Is Nothing Then oMessage = Nothing
                 End Try
             Next 'file name
             If Not mydata Is Nothing Then mydata = Nothing

@@ -381,45 +381,45 @@ Partial Public Class MainForm
             sFiles = Directory.GetFiles(MyFolder, "*.*")
 
             For Each sFile As String In sFiles
-              Try
+                Try
 
-                If File.Exists(sFile) Then
+                    If File.Exists(sFile) Then
 
-                    sName = FileNameWithoutExtension(sFile)
-                    sExtension = FileExtensionOnlyFromFullPath(sFile)
+                        sName = FileNameWithoutExtension(sFile)
+                        sExtension = FileExtensionOnlyFromFullPath(sFile)
 
-                    fi = New FileInfo(sFile)
-                    ' FileInfo.Length is a Long, so a file over 2,147,483,647 bytes overflows
-                    ' this Integer. The Catch below then skips this file and the loop goes
-                    ' on with the next one.
-                    iFileSize = fi.Length
-                    dtFileLastWrite = fi.LastWriteTime
+                        fi = New FileInfo(sFile)
+                        ' FileInfo.Length is a Long, so a file over 2,147,483,647 bytes overflows
+                        ' this Integer. The Catch below then skips this file and the loop goes
+                        ' on with the next one.
+                        iFileSize = fi.Length
+                        dtFileLastWrite = fi.LastWriteTime
 
-                    ' check if this file already exists in the database for this node
-                    iNodeNewAsset = FileExistsInDatabase(iNodeID, sFile, Date.MinValue)
+                        ' check if this file already exists in the database for this node
+                        iNodeNewAsset = FileExistsInDatabase(iNodeID, sFile, Date.MinValue)
 
-                    ' A result of 0 means the file is not yet stored under this node. The
-                    ' record is inserted first because the category link and the blob save are
-                    ' both keyed by its new id.
-                    If iNodeNewAsset = 0 Then
-                        iNodeNewAsset = InsertBinaryFile(sFile, Path.GetDirectoryName(sFile), sName, sExtension, iFileSize, iNodeID, dtFileLastWrite, "", "", "")
-                        AssignBinaryFileToCategory(iNodeNewAsset, iNodeID)
+                        ' A result of 0 means the file is not yet stored under this node. The
+                        ' record is inserted first because the category link and the blob save are
+                        ' both keyed by its new id.
+                        If iNodeNewAsset = 0 Then
+                            iNodeNewAsset = InsertBinaryFile(sFile, Path.GetDirectoryName(sFile), sName, sExtension, iFileSize, iNodeID, dtFileLastWrite, "", "", "")
+                            AssignBinaryFileToCategory(iNodeNewAsset, iNodeID)
 
-                        ' This branch tests _bUseSQLServer, but the writer above was chosen by
-                        ' _SQLEdition. The two flags must agree, because oBinaryDB is Nothing on the
-                        ' server path.
-                        If Not _bUseSQLServer Then
-                            oBinaryDB.SaveBLOBToDB(iNodeNewAsset, sFile)
+                            ' This branch tests _bUseSQLServer, but the writer above was chosen by
+                            ' _SQLEdition. The two flags must agree, because oBinaryDB is Nothing on the
+                            ' server path.
+                            If Not _bUseSQLServer Then
+                                oBinaryDB.SaveBLOBToDB(iNodeNewAsset, sFile)
+                            Else
+                                oSQLServerBinary.SaveBLOBToDB(iNodeNewAsset, sFile, "id", "BinaryFileInfo", "document_blob")
+                            End If
+
                         Else
-                            oSQLServerBinary.SaveBLOBToDB(iNodeNewAsset, sFile, "id", "BinaryFileInfo", "document_blob")
+                            UpdateArchiveExistingFile(iNodeID, iNodeNewAsset, sFile, dtFileLastWrite, "")
                         End If
-
-                    Else
-                        UpdateArchiveExistingFile(iNodeID, iNodeNewAsset, sFile, dtFileLastWrite, "")
                     End If
-                End If
-              Catch exFile As Exception
-              End Try
+                Catch exFile As Exception
+                End Try
             Next
 
         Catch ex As Exception

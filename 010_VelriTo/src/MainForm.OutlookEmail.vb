@@ -54,20 +54,20 @@ Partial Public Class MainForm
                 writeStream = File.Create(RemoveIllegalChars(System.IO.Path.GetFileNameWithoutExtension(Attch.Filename)) & System.IO.Path.GetExtension(Attch.Filename))
                 Try
 
-                writeStream.Write(attachmentBytes, 0, attachmentBytes.Length)
+                    writeStream.Write(attachmentBytes, 0, attachmentBytes.Length)
 
-                ' Only the base name goes through RemoveIllegalChars; the original extension is
-                ' appended unchanged.
-                Dim TempAttachmentFileName As String = Attch.Filename
+                    ' Only the base name goes through RemoveIllegalChars; the original extension is
+                    ' appended unchanged.
+                    Dim TempAttachmentFileName As String = Attch.Filename
 
-                Dim sAttachmentFileExt As String = System.IO.Path.GetExtension(TempAttachmentFileName)
-                TempAttachmentFileName = System.IO.Path.GetFileNameWithoutExtension(TempAttachmentFileName)
+                    Dim sAttachmentFileExt As String = System.IO.Path.GetExtension(TempAttachmentFileName)
+                    TempAttachmentFileName = System.IO.Path.GetFileNameWithoutExtension(TempAttachmentFileName)
 
-                TempAttachmentFileName = RemoveIllegalChars(TempAttachmentFileName) & sAttachmentFileExt
+                    TempAttachmentFileName = RemoveIllegalChars(TempAttachmentFileName) & sAttachmentFileExt
 
-                ' _tempPath is joined by plain concatenation, so it must already end with a
-                ' directory separator.
-                System.IO.File.WriteAllBytes(_tempPath & TempAttachmentFileName, Attch.Data)
+                    ' _tempPath is joined by plain concatenation, so it must already end with a
+                    ' directory separator.
+                    System.IO.File.WriteAllBytes(_tempPath & TempAttachmentFileName, Attch.Data)
 
                 Finally
                     writeStream.Close()

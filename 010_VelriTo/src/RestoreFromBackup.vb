@@ -103,26 +103,26 @@ Public Class RestoreFromBackup
 
     Private Sub btnSelect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelect.Click
         Using e2 As New OpenFileDialog
-        e2.FileName = "*.vdb4"
-        e2.Multiselect = False
-        e2.InitialDirectory = _BackupFolder
-        e2.Filter = "Document Database|*.vdb4"
-        ' Cancelling keeps the current selection.
-        If e2.ShowDialog() <> DialogResult.OK Then Exit Sub
-        If e2.FileName.Length > 0 Then
-            If modCommon.FileExtensionIsVDB(e2.FileName) = ".vdb4" Then
-                'Check for guid match
-                If CheckForGUIDMatch(e2.FileName) Then
-                    _PreviousDB = e2.FileName
-                    ' Setting Text fires TextChanged, which enables Restore.
-                    txtDBLocation.Text = _PreviousDB
-                Else
-                    MsgBox("The database signatures do not match." & vbNewLine & "The database you are attempting to restore from has no relation to the existing document database" & vbNewLine & "Please ensure that you selected to correct backup database to restore from", MsgBoxStyle.Critical, "Database Mismatch")
-                    ' Clearing the box disables Restore through TextChanged.
-                    txtDBLocation.Text = ""
+            e2.FileName = "*.vdb4"
+            e2.Multiselect = False
+            e2.InitialDirectory = _BackupFolder
+            e2.Filter = "Document Database|*.vdb4"
+            ' Cancelling keeps the current selection.
+            If e2.ShowDialog() <> DialogResult.OK Then Exit Sub
+            If e2.FileName.Length > 0 Then
+                If modCommon.FileExtensionIsVDB(e2.FileName) = ".vdb4" Then
+                    'Check for guid match
+                    If CheckForGUIDMatch(e2.FileName) Then
+                        _PreviousDB = e2.FileName
+                        ' Setting Text fires TextChanged, which enables Restore.
+                        txtDBLocation.Text = _PreviousDB
+                    Else
+                        MsgBox("The database signatures do not match." & vbNewLine & "The database you are attempting to restore from has no relation to the existing document database" & vbNewLine & "Please ensure that you selected to correct backup database to restore from", MsgBoxStyle.Critical, "Database Mismatch")
+                        ' Clearing the box disables Restore through TextChanged.
+                        txtDBLocation.Text = ""
+                    End If
                 End If
             End If
-        End If
         End Using
     End Sub
 End Class

@@ -37,32 +37,32 @@ Public Class Updates
         Try
             Using Client As WebClient = New WebClient()
 
-            sURL = modCommon.sURL
-            ' Takes the text after the last "/", e.g. "a/b/setup.msi" gives "setup.msi"; with no
-            ' "/" the whole URL is used.
-            sFileName = sURL.Substring(sURL.LastIndexOf("/") + 1)
+                sURL = modCommon.sURL
+                ' Takes the text after the last "/", e.g. "a/b/setup.msi" gives "setup.msi"; with no
+                ' "/" the whole URL is used.
+                sFileName = sURL.Substring(sURL.LastIndexOf("/") + 1)
 
-            Dim data As String = ""
-            FolderBrowserDialog1.ShowDialog()
-            data = FolderBrowserDialog1.SelectedPath
+                Dim data As String = ""
+                FolderBrowserDialog1.ShowDialog()
+                data = FolderBrowserDialog1.SelectedPath
 
-            ' With no folder chosen nothing is downloaded, but the form still closes.
-            If data.Length > 0 Then
-                lblMessage.Text = "Please wait while the update is downloaded to your computer." & vbCrLf & "Depending on your internet connection speed, this download may take a few minutes to complete." & vbCrLf & "NOTE: You will need to uninstall the previous version before you can install the newer version." & vbCrLf & "Download In Progress..."
-                ' Lets the label repaint before DownloadFile blocks the UI thread.
-                Application.DoEvents()
-                Me.Refresh()
+                ' With no folder chosen nothing is downloaded, but the form still closes.
+                If data.Length > 0 Then
+                    lblMessage.Text = "Please wait while the update is downloaded to your computer." & vbCrLf & "Depending on your internet connection speed, this download may take a few minutes to complete." & vbCrLf & "NOTE: You will need to uninstall the previous version before you can install the newer version." & vbCrLf & "Download In Progress..."
+                    ' Lets the label repaint before DownloadFile blocks the UI thread.
+                    Application.DoEvents()
+                    Me.Refresh()
 
-                lblMessage.Dock = DockStyle.Fill
-                Me.Refresh()
-                Me.SuspendLayout()
+                    lblMessage.Dock = DockStyle.Fill
+                    Me.Refresh()
+                    Me.SuspendLayout()
 
 
-                Client.DownloadFile(sURL, data & "\" & sFileName)
-                Me.ResumeLayout()
-            End If
+                    Client.DownloadFile(sURL, data & "\" & sFileName)
+                    Me.ResumeLayout()
+                End If
 
-            Me.Close()
+                Me.Close()
             End Using
 
 

@@ -527,9 +527,9 @@ Module modCommon
         If _traceIt Then Tracer()
         Try
             Dim ms As New MemoryStream(myByteArray, 0, myByteArray.Length)
-                ms.Write(myByteArray, 0, myByteArray.Length)
-                Dim bm As Image = Image.FromStream(ms, True)
-                returnImage = bm
+            ms.Write(myByteArray, 0, myByteArray.Length)
+            Dim bm As Image = Image.FromStream(ms, True)
+            returnImage = bm
 
         Catch ex As Exception
             HandledExceptionManager.EmailError = False
