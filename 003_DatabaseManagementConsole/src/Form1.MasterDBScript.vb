@@ -781,8 +781,7 @@ Partial Public Class Form1
         cmdString &= "-- Add the parameters for the stored procedure here " & vbCrLf
         cmdString &= "@ID int " & vbCrLf
         cmdString &= ", @BranchID int " & vbCrLf
-        ' As in sp_i_Departments, @DeptName has the same 150-character length as the
-        ' column.
+        ' As in sp_i_Departments, @DeptName has the same 150-character length as the column.
         cmdString &= ", @DeptName VarChar(150) " & vbCrLf
         cmdString &= "AS " & vbCrLf
         cmdString &= "BEGIN " & vbCrLf

@@ -264,8 +264,8 @@ Partial Public Class Form1
         GetDatabasesForUser()
     End Sub
     Private Sub GetDatabasesForUser()
-        ' The guard and the lookup below both use lbExistingUsers2. When the guard exits, the
-        ' list keeps its previous items.
+        ' With no saved user selected in lbExistingUsers2 nothing is looked up, and the list
+        ' keeps its previous items.
         If lbExistingUsers2.SelectedKey < 1 Then
             Exit Sub
         End If

@@ -630,9 +630,6 @@ Public Class SQLStoredProcedures
                         Me._Errors.Add(ex.Message)
                         RaiseEvent QueryFinishedWithErrors()
                     Catch ex2 As Exception
-                        ' As in the other catch blocks, a non-SQL exception here records the
-                        ' message and raises QueryFinishedWithErrors. Callers relying on the
-                        ' event see the signal for it.
                         Me._Errors.Add(ex2.Message)
                         RaiseEvent QueryFinishedWithErrors()
                     Finally
