@@ -52,9 +52,8 @@ Partial Public Class Dialog1
             SQLTEXT.ConnectionString = _cnSQLServer
         End If
 
-        ' For VistaDB this stamps whichever file CreateDatabase last set as the connection. That
-        ' is only reached when CreateDatabase wrote a new file. Only the DatabaseInfo row with id
-        ' 1 is updated.
+        ' For VistaDB this stamps the file CreateDatabase has just written and set as the
+        ' connection. Only the DatabaseInfo row with id 1 is updated.
         SQLTEXT.ExecuteNonQuery("Update DatabaseInfo Set DBGUID = '" & GUId.ToString & "' Where id = 1")
     End Sub
 

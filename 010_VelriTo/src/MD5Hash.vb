@@ -116,12 +116,12 @@ Friend Module MD5Hash
             ' The file is opened for reading only, so a read-only file can be hashed.
             Using reader As New System.IO.FileStream(Path, IO.FileMode.Open, IO.FileAccess.Read)
                 Using sr As New System.IO.StreamReader(reader)
-                    ' The text is re-encoded as ASCII, so every non-ASCII character becomes '?' before
-                    ' hashing. The stored HashData values are made this way, so it stays.
+                    ' The text is re-encoded as ASCII, so every non-ASCII character becomes '?'
+                    ' before hashing. The stored HashData values are made the same way.
                     Dim bytes1 As Byte() = enc.GetBytes(sr.ReadToEnd)
                     Dim hash As String
-                    ' Decoding the 16 hash bytes as ASCII turns each byte above 127 into '?', so the
-                    ' result is not a hex string.
+                    ' Decoding the 16 hash bytes as ASCII turns each byte above 127 into '?', so
+                    ' the result is not a hex string.
                     hash = enc.GetString(md5.ComputeHash(bytes1))
                     sr.Close()
                     reader.Close()

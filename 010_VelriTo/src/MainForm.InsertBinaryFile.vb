@@ -100,9 +100,8 @@ Partial Public Class MainForm
             SP.Direction = ParameterDirection.Input
             SP.ParamName = "@FullFileName"
             SP.SourceColumn = "title"
-            ' The default title is the name followed by the extension.
-            ' For example, "Q3's plan" and ".pdf" give "Q3's plan.pdf". This default is neither
-            ' trimmed nor cut to length.
+            ' The default title is the name followed by the extension. For example, "Q3's plan"
+            ' and ".pdf" give "Q3's plan.pdf". This default is neither trimmed nor cut to length.
             Dim sFullFileName As String = FileNameOnly & FileNameExtension
             ' A non-empty sTitle replaces the default title. It is trimmed and cut to 250
             ' characters.

@@ -268,7 +268,7 @@ Partial Public Class MainForm
 
         Finally
 
-            ' Runs on every path, including a cancelled dialog and swallowed errors, so the modal
+            ' Runs on every path, including a cancelled dialog and reported errors, so the modal
             ' box never stays open.
             ElModalBox1.Close()
 

@@ -129,8 +129,7 @@ Partial Public Class MainForm
 
     End Try
 
-    ' This sits outside the Try, so the progress form is hidden even when a step above failed
-    ' silently.
+    ' This sits outside the Try, so the progress form is hidden even when a step above failed.
     HideFormProgress()
 
   End Sub

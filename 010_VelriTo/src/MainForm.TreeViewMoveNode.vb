@@ -12,8 +12,8 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Moves the dragged category under the selected one with sp_u_MoveFilesToCategory. Any error
-    ''' from the call is shown to the user, and the tree and grids are rebuilt and the drag flag cleared
-    ''' whether or not the move happened.
+    ''' from the call is shown to the user, and the tree and grids are rebuilt and the drag flag
+    ''' cleared whether or not the move happened.
     ''' </summary>
     Private Sub fMoveNodeDialog_MoveNodeClicked() Handles fMoveNodeDialog.MoveNodeClicked
         If _traceIt Then Tracer(Nothing)
