@@ -63,8 +63,7 @@ Friend Module MD5Hash
             Dim enc As New ASCIIEncoding
             ' get the bytes from file 1
             Dim md5 As New System.Security.Cryptography.MD5CryptoServiceProvider()
-            Dim bytes1 As Byte() = myData
-            Dim hash1 As String = enc.GetString(md5.ComputeHash(bytes1))
+            Dim hash1 As String = enc.GetString(md5.ComputeHash(myData))
             Dim Match As Boolean = True
             ' get the bytes from file 2
             Dim file2 As String = ReadFile(SecondFile)
