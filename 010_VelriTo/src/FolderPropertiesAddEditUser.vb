@@ -25,7 +25,7 @@ Public Class FolderPropertiesAddEditUser
                 objData = New SQLServer
                 objData.ConnectionString = _cnMaster
 
-                Dim sUserID As String
+                Dim sAccessID As String
                 Dim sSQL As String = ""
 
                 ' With no users checked, nothing is inserted, yet DataChanged is still raised.
@@ -36,8 +36,8 @@ Public Class FolderPropertiesAddEditUser
                     objData.ConnectionString = _cnSQLServer
 
                     'Check if Folder does not exist for User
-                    sUserID = objData.DBLookUp("id", "category_access", "categoryid=" & FolderID & " AND userid=" & lbUsers.CheckedItems(i).Key.ToString, "")
-                    If sUserID = "" Then
+                    sAccessID = objData.DBLookUp("id", "category_access", "categoryid=" & FolderID & " AND userid=" & lbUsers.CheckedItems(i).Key.ToString, "")
+                    If sAccessID = "" Then
 
                         'Add Folder to User
                         sSQL = "Insert Into category_access (categoryid, userid, canRead) Values (" & FolderID & "," & lbUsers.CheckedItems(i).Key.ToString & ",1)"
