@@ -309,9 +309,9 @@ Partial Public Class FolderProperties
                 Dim aKeys() = TreeViewNode.Nodes.RecursiveKeys()
                 If chkFileOwnership.Checked = True Then
                     dt = SQLServer.GetDataSet("SELECT binary_file_id from BinaryFilesToCategories where CategoryID =" & FolderID)
-                    For Each drFolder As DataRow In dt.Tables(0).Rows
+                    For Each drFolderFile As DataRow In dt.Tables(0).Rows
                         sSQL = "Update BinaryFileInfo SET Added_By = " & cboUsers.SelectedKey.ToString & _
-                               " Where id = " & drFolder.Item("binary_file_id").ToString
+                               " Where id = " & drFolderFile.Item("binary_file_id").ToString
                         SQLServer.ExecuteNonQuery(sSQL)
                     Next
                 End If
