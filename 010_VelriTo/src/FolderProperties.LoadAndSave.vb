@@ -228,7 +228,7 @@ Partial Public Class FolderProperties
             sSQL = "Update Categories SET Node_Text = '" & Replace(Me.txtFolderTitle.Text, "'", "''") &
             "', Node_description = '" & Replace(Me.txtNodeDescription.Text, "'", "''") &
              "', added_by = " &
-            _UserID & ", Date_added = '" & Now().ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) &
+            _UserID & ", Date_added = '" & SQLDateText(Now) &
             "' Where id = " & FolderID
         Else
             sSQL = "Update Categories SET Node_Text = '" & Replace(Me.txtFolderTitle.Text, "'", "''") &

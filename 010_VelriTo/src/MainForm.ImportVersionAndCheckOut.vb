@@ -463,7 +463,7 @@ Partial Public Class MainForm
 
                         ' The lock is written before the file is extracted. If extraction fails,
                         ' the record stays checked out to this user.
-                        sSql = "Update BinaryFileInfo Set isCheckedOut = 1, CheckedOutByID = " & _UserID & ", DateCheckedOut = '" & Now.ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "', CheckedOutBy = '" & Replace(_UserName, "'", "''") & "' where id = " & oGrid.SelectedRows(i).Cells(0).Value
+                        sSql = "Update BinaryFileInfo Set isCheckedOut = 1, CheckedOutByID = " & _UserID & ", DateCheckedOut = '" & SQLDateText(Now) & "', CheckedOutBy = '" & Replace(_UserName, "'", "''") & "' where id = " & oGrid.SelectedRows(i).Cells(0).Value
                         cn.ExecuteNonQuery(sSql)
 
                         UpdateFormProgressMessage("Working...", "Extracting File", sDirectory & sFile, "File Size: " & sFileSizeMB, My.Resources.ExportingFile)

@@ -109,14 +109,14 @@ Partial Public Class MainForm
                     If _SQLEdition <> SQLDatabaseType.VistaDB And _EnterpriseVersion = True Then
                         ' Single quotes in the user name are doubled so the name stays inside its
                         ' SQL string literal, e.g. a'b becomes a''b.
-                        strSQLText = "UPDATE BinaryFileInfo SET deleted = 1, date_deleted = '" & Now().ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "', deleted_by = '" & Replace$(_UserName, "'", "''") & "' Where id = " & lngBinaryFilePK
+                        strSQLText = "UPDATE BinaryFileInfo SET deleted = 1, date_deleted = '" & SQLDateText(Now) & "', deleted_by = '" & Replace$(_UserName, "'", "''") & "' Where id = " & lngBinaryFilePK
                         oSQLServer.ExecuteNonQuery(strSQLText)
-                        strSQLText = "UPDATE BinaryFilesArchive SET deleted = 1, date_deleted = '" & Now().ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "', deleted_by = '" & Replace$(_UserName, "'", "''") & "' Where binary_file_id =" & lngBinaryFilePK
+                        strSQLText = "UPDATE BinaryFilesArchive SET deleted = 1, date_deleted = '" & SQLDateText(Now) & "', deleted_by = '" & Replace$(_UserName, "'", "''") & "' Where binary_file_id =" & lngBinaryFilePK
                         oSQLServer.ExecuteNonQuery(strSQLText)
                         ' Only this category's link row is touched. The BinaryFileInfo and
                         ' BinaryFilesArchive rows change by file id alone, whatever other
                         ' categories the file is linked to.
-                        strSQLText = "UPDATE BinaryFilesToCategories SET deleted = 1, date_deleted = '" & Now().ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "', deleted_by = '" & Replace$(_UserName, "'", "''") & "' Where binary_file_id = " & lngBinaryFilePK & " AND CategoryID = " & vSelectedNodeKey
+                        strSQLText = "UPDATE BinaryFilesToCategories SET deleted = 1, date_deleted = '" & SQLDateText(Now) & "', deleted_by = '" & Replace$(_UserName, "'", "''") & "' Where binary_file_id = " & lngBinaryFilePK & " AND CategoryID = " & vSelectedNodeKey
                         oSQLServer.ExecuteNonQuery(strSQLText)
                     Else
                         strSQLText = "DELETE FROM BinaryFileInfo Where id = " & lngBinaryFilePK

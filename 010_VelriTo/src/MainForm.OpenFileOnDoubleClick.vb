@@ -247,9 +247,8 @@ Partial Public Class MainForm
                                                 ' The record is marked before ShellAndWait, so it
                                                 ' shows as checked out while open. Replace doubles
                                                 ' every ' in the name to keep the SQL literal
-                                                ' intact, and Now is written in the current
-                                                ' culture's format.
-                                                Dim _CheckOutSQL As String = "Update BinaryFileInfo Set isCheckedOut = 1, CheckedOutByID = " & _UserID & ", DateCheckedOut = '" & Now.ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "', CheckedOutBy = '" & Replace(_UserName, "'", "''") & "' where id = " & intPKID
+                                                ' intact, and Now is written in ISO form.
+                                                Dim _CheckOutSQL As String = "Update BinaryFileInfo Set isCheckedOut = 1, CheckedOutByID = " & _UserID & ", DateCheckedOut = '" & SQLDateText(Now) & "', CheckedOutBy = '" & Replace(_UserName, "'", "''") & "' where id = " & intPKID
                                                 oVistaDBText.ExecuteNonQuery(_CheckOutSQL)
                                                 oProcessWaitForExit.ShellAndWait()
                                             Else

@@ -160,10 +160,10 @@ Partial Public Class MainForm
                         SqlQuery += ",'" & Replace(sContents, "'", "''") & "'"
                         SqlQuery += ",'" & Replace(FileName, "'", "''") & "'"
                         SqlQuery += ",'" & Replace(sFileExt, "'", "''") & "'"
-                        SqlQuery += ",'" & Now.ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
+                        SqlQuery += ",'" & SQLDateText(Now) & "'"
                         SqlQuery += "," & file_size & ""
                         SqlQuery += ",'" & Replace(sFromEmail, "'", "''") & "'"
-                        SqlQuery += ",'" & dtSentOrReceivedDate.ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
+                        SqlQuery += ",'" & SQLDateText(dtSentOrReceivedDate) & "'"
                         SqlQuery += ",'" & Replace(sRecipients, "'", "''") & "'"
                         If bAttachments Then
                             SqlQuery += ",1"

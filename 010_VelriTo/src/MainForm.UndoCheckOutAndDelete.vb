@@ -188,8 +188,8 @@ Partial Public Class MainForm
                                         ' reads in any language. Single quotes in the user name are doubled so
                                         ' the name cannot end the SQL literal, and a missing name
                                         ' is stored as empty.
-                                        db.ExecuteNonQuery("UPDATE BinaryFileInfo Set deleted = 1, date_deleted = '" & Now.ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "', deleted_by = '" & If(_UserName, "").Replace("'", "''") & "' Where ID = " & thisID)
-                                        db.ExecuteNonQuery("UPDATE BinaryFilesArchive Set deleted = 1, date_deleted = '" & Now.ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "', deleted_by = '" & If(_UserName, "").Replace("'", "''") & "' Where binary_file_id = " & thisID)
+                                        db.ExecuteNonQuery("UPDATE BinaryFileInfo Set deleted = 1, date_deleted = '" & SQLDateText(Now) & "', deleted_by = '" & If(_UserName, "").Replace("'", "''") & "' Where ID = " & thisID)
+                                        db.ExecuteNonQuery("UPDATE BinaryFilesArchive Set deleted = 1, date_deleted = '" & SQLDateText(Now) & "', deleted_by = '" & If(_UserName, "").Replace("'", "''") & "' Where binary_file_id = " & thisID)
                                         ' Access rows are removed even though the file rows are
                                         ' only marked deleted.
                                         db.ExecuteNonQuery("Delete From BinaryFileInfo_Access Where binaryfileinfo_id = " & thisID)
@@ -198,7 +198,7 @@ Partial Public Class MainForm
                                 End If
 
                             Else
-                                db.ExecuteNonQuery("UPDATE BinaryFilesArchive Set deleted = 1, date_deleted = '" & Now.ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "', deleted_by = '" & If(_UserName, "").Replace("'", "''") & "' Where ID = " & thisID)
+                                db.ExecuteNonQuery("UPDATE BinaryFilesArchive Set deleted = 1, date_deleted = '" & SQLDateText(Now) & "', deleted_by = '" & If(_UserName, "").Replace("'", "''") & "' Where ID = " & thisID)
                                 db.ExecuteNonQuery("Delete From BinaryFileInfo_Access Where binaryfileinfo_id = " & thisID)
 
                             End If

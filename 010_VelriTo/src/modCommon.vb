@@ -252,6 +252,14 @@ Module modCommon
         Return sFunc
     End Function
 
+    ''' <summary>
+    ''' A date as SQL text in ISO 8601 form, which SQL Server reads the same way whatever the
+    ''' client's regional date format, e.g. 2026-12-17T05:10:00.
+    ''' </summary>
+    Friend Function SQLDateText(ByVal Value As Date) As String
+        Return Value.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
+    End Function
+
     Public Function ComputeSoundex(ByVal Word As String, ByVal Length As Integer) As String
         'Resides in Modules/modCommon.vb
         Dim WLen As Integer
