@@ -299,38 +299,20 @@ Partial Public Class FolderProperties
             sSQL = "Update Categories SET Added_By = " & cboUsers.SelectedKey.ToString & _
                 " Where id = " & FolderID
             SQLServer.ExecuteNonQuery(sSQL)
-            Dim dt As DataSet
-            dt = Nothing
             ' File ownership is handled inside this block, so the files option only takes effect
             ' when subfolders are included too.
             If chkIncludeSubFolders.Checked = True Then
                 ' RecursiveKeys yields the keys of every node below this folder's tree node. Each
                 ' one gets the same new owner as the folder itself.
                 Dim aKeys() = TreeViewNode.Nodes.RecursiveKeys()
-                If chkFileOwnership.Checked = True Then
-                    dt = SQLServer.GetDataSet("SELECT binary_file_id from BinaryFilesToCategories where CategoryID =" & FolderID)
-                    For Each drFolderFile As DataRow In dt.Tables(0).Rows
-                        sSQL = "Update BinaryFileInfo SET Added_By = " & cboUsers.SelectedKey.ToString & _
-                               " Where id = " & drFolderFile.Item("binary_file_id").ToString
-                        SQLServer.ExecuteNonQuery(sSQL)
-                    Next
-                End If
+                If chkFileOwnership.Checked = True Then GiveFilesInFolderToSelectedUser(SQLServer, FolderID)
                 Dim key As Object
                 For Each key In aKeys
                     Dim obj As New Draterio.Windows.Forms.v1.NavigationLib.NLTreeNode
                     sSQL = "Update Categories SET Added_By = " & cboUsers.SelectedKey.ToString & _
                    " Where id = " & key
                     SQLServer.ExecuteNonQuery(sSQL)
-                    If chkFileOwnership.Checked = True Then
-                        dt = SQLServer.GetDataSet("SELECT binary_file_id from BinaryFilesToCategories where CategoryID =" & key)
-                        Dim dr As DataRow
-                        For Each dr In dt.Tables(0).Rows
-                            sSQL = "Update BinaryFileInfo SET Added_By = " & cboUsers.SelectedKey.ToString & _
-                                   " Where id = " & dr.Item("binary_file_id").ToString
-                            SQLServer.ExecuteNonQuery(sSQL)
-                        Next
-
-                    End If
+                    If chkFileOwnership.Checked = True Then GiveFilesInFolderToSelectedUser(SQLServer, key)
                 Next
             End If
 
@@ -341,6 +323,16 @@ Partial Public Class FolderProperties
             RaiseEvent NodeOwnershipChanged()
         End If
 
+    End Sub
+
+    ' Every file linked to the folder CategoryID gets the user chosen in cboUsers as its owner.
+    Private Sub GiveFilesInFolderToSelectedUser(ByVal SQLServer As Object, ByVal CategoryID As Object)
+        Dim dt As DataSet = SQLServer.GetDataSet("SELECT binary_file_id from BinaryFilesToCategories where CategoryID =" & CategoryID)
+        Dim dr As DataRow
+        For Each dr In dt.Tables(0).Rows
+            SQLServer.ExecuteNonQuery("Update BinaryFileInfo SET Added_By = " & cboUsers.SelectedKey.ToString & _
+                                      " Where id = " & dr.Item("binary_file_id").ToString)
+        Next
     End Sub
 
     Private Sub btnAddUsers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddUsers.Click
