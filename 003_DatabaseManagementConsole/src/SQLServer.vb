@@ -755,8 +755,9 @@ Public Class SQLServer : Implements IDisposable
             Using conn
                 Using cmd
 
-                    _PKID = CInt(cmd.ExecuteScalar)
-                    If _PKID > 0 Then _result = True
+                    Dim oIdentity As Object = cmd.ExecuteScalar
+                    If IsDBNull(oIdentity) Then _PKID = 0 Else _PKID = CInt(oIdentity)
+                    _result = True
 
                     RaiseEvent QueryFinishedSuccessfully()
                 End Using
