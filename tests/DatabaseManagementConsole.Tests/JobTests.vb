@@ -244,6 +244,19 @@ Public Class JobTests
         End Using
     End Sub
 
+    ' An UPDATE sent through the console's SQLServer.ExecuteQuery (on a connection of its own) makes no new key and is
+    ' reported done.
+    <Fact>
+    Public Sub UpdateThroughExecuteQueryIsReportedDone()
+        Using u As User = sql.LogIn()
+            sql.Rows("MDDConnections", "Insert Into Users (windows_login, first_name, last_name) Values (@p0, @p0, @p0)", "renamed")
+            Dim db As New SQLServer With {.ConnectionString = "Data Source=" & sql.Server & ";Initial Catalog=MDDConnections;User Id=sa;Password=" & StandIn.Password & ";Pooling=false"}
+            Assert.True(db.ExecuteQuery("Update Users Set first_name = 'Renamed' Where windows_login = 'renamed'"))
+            Assert.Equal(0, db.PKID)
+            Assert.Equal("Renamed", sql.Rows("MDDConnections", "Select first_name From Users Where windows_login = @p0", "renamed").Rows(0)(0))
+        End Using
+    End Sub
+
     ' A database ticked for a user and saved gets its UsersToConnections row; unticked and saved, the row goes.
     <Fact>
     Public Sub AccessToADatabaseIsGrantedAndRevoked()
