@@ -503,9 +503,9 @@ namespace Draterio.Windows.Forms.v1.Common
             }
             set
             {
-                // A value of LinearGradient is never stored through this setter. It returns before
+                // A value of Inherit is never stored through this setter. It returns before
                 // the field changes and before any refresh.
-                if (value == BorderPaintTypes.LinearGradient)
+                if (value == BorderPaintTypes.Inherit)
                 {
                     return;
                 }
