@@ -272,15 +272,15 @@ namespace Draterio.Windows.Forms.v1.Common
                 catch { }
 
                 // The shadow only receives its opacity once the real drop down is fully shown, so
-                // the shadow never appears ahead of the fading control. IsOpened is set only in
-                // this branch when a shadow exists.
+                // the shadow never appears ahead of the fading control. IsOpened is set in this
+                // branch, with or without a shadow.
                 if ((AnimationState == true) && (CurrentAnimationStep == 1))
                 {
                     if (MyShadowDropDown != null)
                     {
                         MyShadowDropDown.Opacity = PShadowOpacity;
-                        PIsOpened = true;
                     }
+                    PIsOpened = true;
                 }
                 else if ((AnimationState == false) && (CurrentAnimationStep == 0))
                 {
