@@ -180,6 +180,18 @@ namespace Common.Tests
             Assert.Equal(40, copy.GlowColorAlpha);
         }
 
+        [Fact]
+        public void BorderStyleKeepsAGradientPaintTypeAndItsClone()
+        {
+            Draterio.Windows.Forms.v1.Common.BorderStyle style = new Draterio.Windows.Forms.v1.Common.BorderStyle();
+            style.PaintType = BorderPaintTypes.LinearGradient;
+
+            Draterio.Windows.Forms.v1.Common.BorderStyle copy = (Draterio.Windows.Forms.v1.Common.BorderStyle)style.Clone();
+
+            Assert.Equal(BorderPaintTypes.LinearGradient, style.PaintType);
+            Assert.Equal(BorderPaintTypes.LinearGradient, copy.PaintType);
+        }
+
         class ProbeFormManager : KFormManager
         {
             public bool IsInitializing { get { return Initializing; } }
