@@ -192,6 +192,32 @@ namespace Common.Tests
             Assert.Equal(BorderPaintTypes.LinearGradient, copy.PaintType);
         }
 
+        [Fact]
+        public void DropDownFadedInWithoutShadowCountsAsOpened()
+        {
+            using (Form form = new Form())
+            {
+                form.Show();
+                KDropDownContainer container = new KDropDownContainer();
+                container.AnimationType = DropDownAnimationType.OnOpening;
+                container.ShadowType = DropDownShadowType.None;
+                Panel panel = new Panel();
+                panel.Size = new Size(60, 30);
+
+                container.ShowDropDown(panel, form.PointToScreen(new Point(10, 10)), 255);
+                for (int i = 0; i < 150 && !container.IsOpened; i++)
+                {
+                    Application.DoEvents();
+                    System.Threading.Thread.Sleep(20);
+                }
+
+                Assert.True(container.IsOpened);
+                container.CloseDropDown();
+                container.Dispose();
+                form.Close();
+            }
+        }
+
         class ProbeFormManager : KFormManager
         {
             public bool IsInitializing { get { return Initializing; } }
