@@ -222,8 +222,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
 			{
 				sb.Insert(0, "<body>");
 				sb.Append("</body>");
-				xmlText = sb.ToString();
 			}
+			xmlText = sb.ToString();
 
 			RichElement parser = new RichElement();
 			try
