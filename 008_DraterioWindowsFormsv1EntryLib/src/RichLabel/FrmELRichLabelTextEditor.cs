@@ -425,8 +425,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib.RichLabel
         {
           s.Insert(0, "<body>");
           s.Append("</body>");
-          source = s.ToString();
         }
+        source = s.ToString();
 
         RichElement elem = new RichElement();
         try
