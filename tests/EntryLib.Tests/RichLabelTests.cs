@@ -62,5 +62,35 @@ namespace EntryLib.Tests
                 Assert.True(hand);
             }
         }
+
+        [Fact]
+        public void LinkAfterALineBreakInBodyMarkupShowsOnTheSecondLine()
+        {
+            using (Form form = new Form())
+            {
+                ELRichLabel label = new ELRichLabel();
+                label.Size = new Size(200, 60);
+                label.Text = "<body>Open<br><a href='page1'>the page</a></body>";
+                string clicked = null;
+                label.LinkClick += (s, e) => clicked = e.HRef;
+                form.Controls.Add(label);
+                form.Show();
+                label.Refresh();
+                InnerRichLabel inner = label.Controls.OfType<InnerRichLabel>().Single();
+
+                Point link = Point.Empty;
+                for (int y = 0; y < inner.Height && link.IsEmpty; y += 2)
+                    for (int x = 0; x < inner.Width && link.IsEmpty; x += 2)
+                    {
+                        Input.Move(inner, new Point(x, y));
+                        if (inner.Cursor == Cursors.Hand)
+                            link = new Point(x, y);
+                    }
+                Assert.False(link.IsEmpty);
+                Assert.True(link.Y >= label.Font.Height);
+                Input.Click(inner, link);
+                Assert.Equal("page1", clicked);
+            }
+        }
     }
 }
