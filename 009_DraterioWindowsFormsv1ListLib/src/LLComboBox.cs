@@ -1578,6 +1578,7 @@ namespace Draterio.Windows.Forms.v1.ListLib {
           if (MyListBox.Visible) {
             SelectionChangedByClick = true;
             MyDropDownContainer.CloseDropDown();
+            MyDropDownActive = false;
             if (PDropDownStyle == DropDownStyles.DropDownList) {
               Select();
             }
