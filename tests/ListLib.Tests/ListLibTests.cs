@@ -188,6 +188,31 @@ namespace ListLib.Tests
             }
         }
 
+        [Fact]
+        public void ComboTakesTheItemPickedInItsDropDownWithEnter()
+        {
+            using (Form form = new Form())
+            {
+                LLComboBox combo = new LLComboBox();
+                combo.DropDownStyle = DropDownStyles.DropDownList;
+                combo.Items.Add("one");
+                combo.Items.Add("two");
+                form.Controls.Add(combo);
+                form.Show();
+                combo.SelectedIndex = 0;
+                int changes = 0;
+                combo.SelectedIndexChanged += (s, e) => changes++;
+
+                combo.ShowDropDown();
+                InnerListBox list = combo.Items[0].POwner;
+                list.SelectedIndex = 1;
+                typeof(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(list,
+                    new object[] { new KeyEventArgs(Keys.Enter) });
+                Assert.Equal(1, changes);
+                Assert.Equal("two", combo.Text);
+            }
+        }
+
         class PressableCombo : LLComboBox
         {
             public void Press(Point p) { OnMouseDown(new MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0)); }
