@@ -282,6 +282,29 @@ namespace ListLib.Tests
         }
 
         [Fact]
+        public void PrintDocumentPrintsABoundProgressCellWithoutAValue()
+        {
+            using (Form form = new Form())
+            {
+                DataTable table = new DataTable();
+                table.Columns.Add("Done", typeof(decimal));
+                table.Rows.Add(30m);
+                table.Rows.Add(DBNull.Value);
+                DataGridView grid = new DataGridView();
+                grid.AllowUserToAddRows = false;
+                grid.AutoGenerateColumns = false;
+                grid.Columns.Add(new RichDataGridViewProgressColumn { DataPropertyName = "Done" });
+                form.Controls.Add(grid);
+                grid.DataSource = table;
+                Assert.Equal(DBNull.Value, grid.Rows[1].Cells[0].Value);
+                BitmapPrintDocument document = new BitmapPrintDocument();
+                document.DataGridView = grid;
+
+                Assert.Equal(1, document.PrintPages(new Rectangle(50, 50, 600, 800)));
+            }
+        }
+
+        [Fact]
         public void GridScrolledSidewaysStillPaintsWhenItsColumnsGoAndComeBack()
         {
             DataTable table = new DataTable();
