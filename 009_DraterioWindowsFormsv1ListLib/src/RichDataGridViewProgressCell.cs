@@ -90,7 +90,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			localProgressEditingControl.Maximum = localOwningProgressColumn.ProgressMaximum;
 			localProgressEditingControl.Minimum = localOwningProgressColumn.ProgressMinimum;
 			// Convert.ToDecimal turns null into 0.
-			localProgressEditingControl.Value = Convert.ToDecimal(this.Value);
+			localProgressEditingControl.Value = Convert.ToDecimal(this.Value == DBNull.Value ? null : this.Value);
 		}
 
 		protected override void Paint(Graphics graphics, Rectangle clipBounds, Rectangle cellBounds, int rowIndex,
