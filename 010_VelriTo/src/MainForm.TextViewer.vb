@@ -120,7 +120,7 @@ Partial Public Class MainForm
                 rInfo = New IO.StreamReader(sTempName)
                 sInfo = rInfo.ReadToEnd()
                 sMime = "<html><body><table><tr><td>" & vbNewLine
-                sMime &= sInfo.ToString & vbNewLine
+                sMime &= System.Net.WebUtility.HtmlEncode(sInfo.ToString) & vbNewLine
                 sMime &= "</td></tr></table></body></html>" & vbNewLine
                 rInfo.Close()
 
