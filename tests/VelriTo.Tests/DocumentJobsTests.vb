@@ -249,6 +249,19 @@ Public Class DocumentJobsTests
                    End Sub)
     End Sub
 
+    ' A text document that holds markup shows in the viewer's page as its text, line for line.
+    <Fact>
+    Public Sub TextViewerShowsMarkupInATextDocumentAsText()
+        Dim sDir As String = NewFolder("Docs", "n.txt", "Use <b> & <script>x</script>" & vbCrLf & "line two")
+        RunProgram(Sub(f)
+                       DropOnNode(f, Node(f, "~ Unfiled Documents"), FileDrop(Path.Combine(sDir, "n.txt")))
+                       ClickNode(f, Node(f, "~ Unfiled Documents"))
+                       SelectRow(f.GridFiles, 0)
+                       f.btnDocumentViewer.PerformClick()
+                       Assert.Contains("<td>" & vbNewLine & "Use &lt;b&gt; &amp; &lt;script&gt;x&lt;/script&gt;" & vbCrLf & "line two", File.ReadAllText(modCommon._tempPath & "n.html"))
+                   End Sub)
+    End Sub
+
     ' A click on a row of the file grid (the window messages of a mouse press and release, with the
     ' pointer on the row) makes it the current row and shows its file in the detail pane, with no
     ' error box.
