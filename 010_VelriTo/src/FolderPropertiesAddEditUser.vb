@@ -108,6 +108,7 @@ Public Class FolderPropertiesAddEditUser
 
                     'Joins
                     sSQL &= "LEFT OUTER JOIN BinaryFileInfo_Access ON BinaryFileInfo.id = .BinaryFileInfo_Access.binaryfileinfo_id   " & vbNewLine
+                    sSQL &= "INNER JOIN BinaryFilesToCategories ON BinaryFileInfo.id = BinaryFilesToCategories.binary_file_id AND BinaryFilesToCategories.CategoryID IN (" & sParentID & "," & iCategoryID & ")   " & vbNewLine
 
                     'Where
                     sSQL &= "WHERE  " & vbNewLine
