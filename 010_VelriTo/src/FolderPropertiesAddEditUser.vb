@@ -152,7 +152,8 @@ Public Class FolderPropertiesAddEditUser
 
     ''' <summary>
     ''' Grants access to every category key under TreeViewNode, so TreeViewNode must be set before
-    ''' saving. Files are granted only for categories that were newly granted.
+    ''' saving. Files are granted only for categories that were newly granted, each time with the
+    ''' files of iCategoryID itself.
     ''' </summary>
     Private Sub SetPermissionsToSubNodes(iCategoryID As Integer, iUserID As Integer)
         Dim objData As Object = Nothing
@@ -189,6 +190,7 @@ Public Class FolderPropertiesAddEditUser
 
                     'Joins
                     sSQL &= "LEFT OUTER JOIN BinaryFileInfo_Access ON BinaryFileInfo.id = .BinaryFileInfo_Access.binaryfileinfo_id   " & vbNewLine
+                    sSQL &= "INNER JOIN BinaryFilesToCategories ON BinaryFileInfo.id = BinaryFilesToCategories.binary_file_id AND BinaryFilesToCategories.CategoryID IN (" & iNode & "," & iCategoryID & ")   " & vbNewLine
 
                     'Where
                     sSQL &= "WHERE  " & vbNewLine
