@@ -179,9 +179,9 @@ Partial Public Class MainForm
                                     If _SQLEdition <> SQLDatabaseType.VistaDB And _EnterpriseVersion Then
 
                                         ' Despite its name, isCheckedOut holds canCheckInOut from
-                                        ' the first access row for this file, for any user.
+                                        ' the current user's access row for this file.
                                         ' FileCheckedOutbyUser holds added_by.
-                                        Dim isCheckedOut As String = oVistaDBText.DBLookUp("canCheckInOut", "BinaryFileInfo_Access", "binaryfileinfo_id=" & intPKID, "")
+                                        Dim isCheckedOut As String = oVistaDBText.DBLookUp("canCheckInOut", "BinaryFileInfo_Access", "binaryfileinfo_id=" & intPKID & " And UserID = " & _UserID, "")
                                         Dim FileCheckedOutbyUser As String = oVistaDBText.DBLookUp("added_by", "BinaryFileInfo", "id=" & intPKID, "")
 
                                         Dim checkedOut As String = oVistaDBText.DBLookUp("isCheckedOut", "BinaryFileInfo", "id=" & intPKID, "")
