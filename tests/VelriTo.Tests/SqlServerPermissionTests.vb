@@ -336,6 +336,25 @@ Public Class SqlServerPermissionTests
         Assert.Equal("1.1|alpha two", server.Rows(db, "SELECT version, contents FROM BinaryFileInfo"))
     End Sub
 
+    ' Check-out: Bob may read a file but not check it out; another user may. Bob opens it and it is not checked out.
+    <Fact>
+    Public Sub OpeningWithoutOwnCheckOutRightDoesNotCheckOut()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha")
+        RunAs(1, db, Sub(f) DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5)))
+        server.Exec(db, "INSERT INTO BinaryFileInfo_Access (UserID, binaryfileinfo_id, canRead, canCheckInOut) VALUES (3, 1, 1, 1)")
+        server.Exec(db, "INSERT INTO BinaryFileInfo_Access (UserID, binaryfileinfo_id, canRead, canCheckInOut) VALUES (2, 1, 1, 0)")
+        server.Exec(db, "INSERT INTO Category_Access (categoryid, userid, canRead) VALUES (1, 2, 1)")
+        Messages.Clear()
+        RunAs(2, db, Sub(f)
+                         ClickNode(f, Node(f, "Docs"))
+                         SelectRow(f.GridFiles, 0)
+                         f.GridFiles_OpenSelected.PerformClick()
+                     End Sub)
+        Assert.DoesNotContain(Messages, Function(m) m.StartsWith("Check Out This File?"))
+        Assert.Equal("False|", server.Rows(db, "SELECT isCheckedOut, CheckedOutByID FROM BinaryFileInfo"))
+    End Sub
+
     ' The access log: each user who leaves the database for another has the log-off recorded in it, with its time.
     <Fact>
     Public Sub LeavingTheDatabaseRecordsEachUsersLogOff()
