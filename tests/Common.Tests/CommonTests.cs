@@ -180,6 +180,44 @@ namespace Common.Tests
             Assert.Equal(40, copy.GlowColorAlpha);
         }
 
+        [Fact]
+        public void BorderStyleKeepsAGradientPaintTypeAndItsClone()
+        {
+            Draterio.Windows.Forms.v1.Common.BorderStyle style = new Draterio.Windows.Forms.v1.Common.BorderStyle();
+            style.PaintType = BorderPaintTypes.LinearGradient;
+
+            Draterio.Windows.Forms.v1.Common.BorderStyle copy = (Draterio.Windows.Forms.v1.Common.BorderStyle)style.Clone();
+
+            Assert.Equal(BorderPaintTypes.LinearGradient, style.PaintType);
+            Assert.Equal(BorderPaintTypes.LinearGradient, copy.PaintType);
+        }
+
+        [Fact]
+        public void DropDownFadedInWithoutShadowCountsAsOpened()
+        {
+            using (Form form = new Form())
+            {
+                form.Show();
+                KDropDownContainer container = new KDropDownContainer();
+                container.AnimationType = DropDownAnimationType.OnOpening;
+                container.ShadowType = DropDownShadowType.None;
+                Panel panel = new Panel();
+                panel.Size = new Size(60, 30);
+
+                container.ShowDropDown(panel, form.PointToScreen(new Point(10, 10)), 255);
+                for (int i = 0; i < 150 && !container.IsOpened; i++)
+                {
+                    Application.DoEvents();
+                    System.Threading.Thread.Sleep(20);
+                }
+
+                Assert.True(container.IsOpened);
+                container.CloseDropDown();
+                container.Dispose();
+                form.Close();
+            }
+        }
+
         class ProbeFormManager : KFormManager
         {
             public bool IsInitializing { get { return Initializing; } }

@@ -188,6 +188,31 @@ namespace ListLib.Tests
             }
         }
 
+        [Fact]
+        public void ComboTakesTheItemPickedInItsDropDownWithEnter()
+        {
+            using (Form form = new Form())
+            {
+                LLComboBox combo = new LLComboBox();
+                combo.DropDownStyle = DropDownStyles.DropDownList;
+                combo.Items.Add("one");
+                combo.Items.Add("two");
+                form.Controls.Add(combo);
+                form.Show();
+                combo.SelectedIndex = 0;
+                int changes = 0;
+                combo.SelectedIndexChanged += (s, e) => changes++;
+
+                combo.ShowDropDown();
+                InnerListBox list = combo.Items[0].POwner;
+                list.SelectedIndex = 1;
+                typeof(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(list,
+                    new object[] { new KeyEventArgs(Keys.Enter) });
+                Assert.Equal(1, changes);
+                Assert.Equal("two", combo.Text);
+            }
+        }
+
         class PressableCombo : LLComboBox
         {
             public void Press(Point p) { OnMouseDown(new MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0)); }
@@ -253,6 +278,29 @@ namespace ListLib.Tests
                 ((NumericUpDown)grid.EditingControl).Value = 55;
                 Assert.True(grid.EndEdit());
                 Assert.Equal(55m, grid.Rows[0].Cells[0].Value);
+            }
+        }
+
+        [Fact]
+        public void PrintDocumentPrintsABoundProgressCellWithoutAValue()
+        {
+            using (Form form = new Form())
+            {
+                DataTable table = new DataTable();
+                table.Columns.Add("Done", typeof(decimal));
+                table.Rows.Add(30m);
+                table.Rows.Add(DBNull.Value);
+                DataGridView grid = new DataGridView();
+                grid.AllowUserToAddRows = false;
+                grid.AutoGenerateColumns = false;
+                grid.Columns.Add(new RichDataGridViewProgressColumn { DataPropertyName = "Done" });
+                form.Controls.Add(grid);
+                grid.DataSource = table;
+                Assert.Equal(DBNull.Value, grid.Rows[1].Cells[0].Value);
+                BitmapPrintDocument document = new BitmapPrintDocument();
+                document.DataGridView = grid;
+
+                Assert.Equal(1, document.PrintPages(new Rectangle(50, 50, 600, 800)));
             }
         }
 

@@ -98,6 +98,53 @@ Public Class SqlServerPermissionTests
         Assert.Equal("t|2;u|2", server.Rows(db, "SELECT file_name, added_by FROM BinaryFileInfo ORDER BY 1"))
     End Sub
 
+    ' Folder properties with Allow Access To All Files: Ann gives Bob the sub-folder, which gives him its parent, the
+    ' files of both, but no file of her other folder.
+    <Fact>
+    Public Sub AFolderGivenWithItsFilesGivesItsAndItsParentsFilesAndNoOtherFolders()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Top", "t.txt", "t"), sOther As String = NewFolder("Other", "o.txt", "o")
+        File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(sDir, "Sub")).FullName, "u.txt"), "u")
+        RunAs(1, db, Sub(f)
+                         DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                         DropOn(f.ElLabel1, FileDrop(sOther), New Point(5, 5))
+                         ClickNode(f, Node(f, "Sub"))
+                         f.PropertiesToolStripMenuItem.PerformClick()
+                         Dim props As FolderProperties = CType(Member(f, "fFolderProperties"), FolderProperties)
+                         props.btnAddUsers.PerformClick()
+                         Dim add As Object = Member(props, "fFolderPropertiesAddEditUsers")
+                         CType(Member(add, "chkAllowAccessToFiles"), Draterio.Windows.Forms.v1.EntryLib.ELCheckBox).Checked = True
+                         AddBob(add)
+                         props.btnClose2.PerformClick()
+                     End Sub)
+        Assert.Equal("Sub|2;Top|2", server.Rows(db, "SELECT c.node_text, a.userid FROM Category_Access a JOIN Categories c ON c.id = a.categoryid ORDER BY 1"))
+        Assert.Equal("t|2;u|2", server.Rows(db, "SELECT f.file_name, a.UserID FROM BinaryFileInfo_Access a JOIN BinaryFileInfo f ON f.id = a.binaryfileinfo_id ORDER BY 1"))
+    End Sub
+
+    ' Folder properties with sub-folders and Allow Access To All Files & Sub-Folders: Ann gives Bob a folder; he gets
+    ' its file and the sub-folder's, but no file of her other folder.
+    <Fact>
+    Public Sub AFolderGivenWithSubFoldersAndFilesGivesNoFileOfOtherFolders()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Top", "t.txt", "t"), sOther As String = NewFolder("Other", "o.txt", "o")
+        File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(sDir, "Sub")).FullName, "u.txt"), "u")
+        RunAs(1, db, Sub(f)
+                         DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                         DropOn(f.ElLabel1, FileDrop(sOther), New Point(5, 5))
+                         ClickNode(f, Node(f, "Top"))
+                         f.PropertiesToolStripMenuItem.PerformClick()
+                         Dim props As FolderProperties = CType(Member(f, "fFolderProperties"), FolderProperties)
+                         props.btnAddUsers.PerformClick()
+                         Dim add As Object = Member(props, "fFolderPropertiesAddEditUsers")
+                         CType(Member(add, "chkIncludeSubFolders"), Draterio.Windows.Forms.v1.EntryLib.ELCheckBox).Checked = True
+                         CType(Member(add, "chkAllowAccessToFiles"), Draterio.Windows.Forms.v1.EntryLib.ELCheckBox).Checked = True
+                         AddBob(add)
+                         props.btnClose2.PerformClick()
+                     End Sub)
+        Assert.Equal("Sub|2;Top|2", server.Rows(db, "SELECT c.node_text, a.userid FROM Category_Access a JOIN Categories c ON c.id = a.categoryid ORDER BY 1"))
+        Assert.Equal("t|2;u|2", server.Rows(db, "SELECT f.file_name, a.UserID FROM BinaryFileInfo_Access a JOIN BinaryFileInfo f ON f.id = a.binaryfileinfo_id ORDER BY 1"))
+    End Sub
+
     ' File and e-mail properties: Ann gives Bob two files and an e-mail, changes his rights on one file and the e-mail
     ' and takes the other file away; Bob's grids of the folder show what he keeps.
     <Fact>
@@ -287,6 +334,25 @@ Public Class SqlServerPermissionTests
                          Assert.Contains(Messages, Function(m) m.StartsWith("File Is Currently Checked-Out: The File: a.txt is currently checked out by Ray, Bob"))
                      End Sub)
         Assert.Equal("1.1|alpha two", server.Rows(db, "SELECT version, contents FROM BinaryFileInfo"))
+    End Sub
+
+    ' Check-out: Bob may read a file but not check it out; another user may. Bob opens it and it is not checked out.
+    <Fact>
+    Public Sub OpeningWithoutOwnCheckOutRightDoesNotCheckOut()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha")
+        RunAs(1, db, Sub(f) DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5)))
+        server.Exec(db, "INSERT INTO BinaryFileInfo_Access (UserID, binaryfileinfo_id, canRead, canCheckInOut) VALUES (3, 1, 1, 1)")
+        server.Exec(db, "INSERT INTO BinaryFileInfo_Access (UserID, binaryfileinfo_id, canRead, canCheckInOut) VALUES (2, 1, 1, 0)")
+        server.Exec(db, "INSERT INTO Category_Access (categoryid, userid, canRead) VALUES (1, 2, 1)")
+        Messages.Clear()
+        RunAs(2, db, Sub(f)
+                         ClickNode(f, Node(f, "Docs"))
+                         SelectRow(f.GridFiles, 0)
+                         f.GridFiles_OpenSelected.PerformClick()
+                     End Sub)
+        Assert.DoesNotContain(Messages, Function(m) m.StartsWith("Check Out This File?"))
+        Assert.Equal("False|", server.Rows(db, "SELECT isCheckedOut, CheckedOutByID FROM BinaryFileInfo"))
     End Sub
 
     ' The access log: each user who leaves the database for another has the log-off recorded in it, with its time.
