@@ -10,6 +10,19 @@ namespace EntryLib.Tests
 {
     public class RichLabelTests
     {
+        /// <summary>Moves the mouse over the label until it shows the hand cursor; the point found, or Point.Empty.</summary>
+        private static Point FindLink(InnerRichLabel inner)
+        {
+            for (int x = 0; x < inner.Width; x += 2)
+                for (int y = 0; y < inner.Height; y += 2)
+                {
+                    Input.Move(inner, new Point(x, y));
+                    if (inner.Cursor == Cursors.Hand)
+                        return new Point(x, y);
+                }
+            return Point.Empty;
+        }
+
         [Fact]
         public void LinkShowsTheHandCursorAndRaisesLinkClick()
         {
@@ -25,14 +38,7 @@ namespace EntryLib.Tests
                 label.Refresh();
                 InnerRichLabel inner = label.Controls.OfType<InnerRichLabel>().Single();
 
-                Point link = Point.Empty;
-                for (int x = 0; x < inner.Width && link.IsEmpty; x += 2)
-                    for (int y = 0; y < inner.Height && link.IsEmpty; y += 2)
-                    {
-                        Input.Move(inner, new Point(x, y));
-                        if (inner.Cursor == Cursors.Hand)
-                            link = new Point(x, y);
-                    }
+                Point link = FindLink(inner);
                 Assert.False(link.IsEmpty);
                 Input.Click(inner, link);
                 Assert.Equal("page1", clicked);
@@ -52,14 +58,7 @@ namespace EntryLib.Tests
                 label.Refresh();
                 InnerRichLabel inner = label.Controls.OfType<InnerRichLabel>().Single();
 
-                bool hand = false;
-                for (int x = 0; x < inner.Width && !hand; x += 2)
-                    for (int y = 0; y < inner.Height && !hand; y += 2)
-                    {
-                        Input.Move(inner, new Point(x, y));
-                        hand = inner.Cursor == Cursors.Hand;
-                    }
-                Assert.True(hand);
+                Assert.False(FindLink(inner).IsEmpty);
             }
         }
 
@@ -78,14 +77,7 @@ namespace EntryLib.Tests
                 label.Refresh();
                 InnerRichLabel inner = label.Controls.OfType<InnerRichLabel>().Single();
 
-                Point link = Point.Empty;
-                for (int y = 0; y < inner.Height && link.IsEmpty; y += 2)
-                    for (int x = 0; x < inner.Width && link.IsEmpty; x += 2)
-                    {
-                        Input.Move(inner, new Point(x, y));
-                        if (inner.Cursor == Cursors.Hand)
-                            link = new Point(x, y);
-                    }
+                Point link = FindLink(inner);
                 Assert.False(link.IsEmpty);
                 Assert.True(link.Y >= label.Font.Height);
                 Input.Click(inner, link);

@@ -98,45 +98,24 @@ Public Class SqlServerPermissionTests
         Assert.Equal("t|2;u|2", server.Rows(db, "SELECT file_name, added_by FROM BinaryFileInfo ORDER BY 1"))
     End Sub
 
-    ' Folder properties with Allow Access To All Files: Ann gives Bob the sub-folder, which gives him its parent, the
-    ' files of both, but no file of her other folder.
-    <Fact>
-    Public Sub AFolderGivenWithItsFilesGivesItsAndItsParentsFilesAndNoOtherFolders()
+    ' Folder properties with Allow Access To All Files: Ann gives Bob the sub-folder, which gives him its parent, or the
+    ' folder with its sub-folders. He gets the files of both folders, but no file of her other folder.
+    <Theory>
+    <InlineData("Sub", False)>
+    <InlineData("Top", True)>
+    Public Sub AFolderGivenWithItsFilesGivesNoFileOfOtherFolders(ByVal folder As String, ByVal includeSubFolders As Boolean)
         Dim db As String = NewDatabase()
         Dim sDir As String = NewFolder("Top", "t.txt", "t"), sOther As String = NewFolder("Other", "o.txt", "o")
         File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(sDir, "Sub")).FullName, "u.txt"), "u")
         RunAs(1, db, Sub(f)
                          DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
                          DropOn(f.ElLabel1, FileDrop(sOther), New Point(5, 5))
-                         ClickNode(f, Node(f, "Sub"))
+                         ClickNode(f, Node(f, folder))
                          f.PropertiesToolStripMenuItem.PerformClick()
                          Dim props As FolderProperties = CType(Member(f, "fFolderProperties"), FolderProperties)
                          props.btnAddUsers.PerformClick()
                          Dim add As Object = Member(props, "fFolderPropertiesAddEditUsers")
-                         CType(Member(add, "chkAllowAccessToFiles"), Draterio.Windows.Forms.v1.EntryLib.ELCheckBox).Checked = True
-                         AddBob(add)
-                         props.btnClose2.PerformClick()
-                     End Sub)
-        Assert.Equal("Sub|2;Top|2", server.Rows(db, "SELECT c.node_text, a.userid FROM Category_Access a JOIN Categories c ON c.id = a.categoryid ORDER BY 1"))
-        Assert.Equal("t|2;u|2", server.Rows(db, "SELECT f.file_name, a.UserID FROM BinaryFileInfo_Access a JOIN BinaryFileInfo f ON f.id = a.binaryfileinfo_id ORDER BY 1"))
-    End Sub
-
-    ' Folder properties with sub-folders and Allow Access To All Files & Sub-Folders: Ann gives Bob a folder; he gets
-    ' its file and the sub-folder's, but no file of her other folder.
-    <Fact>
-    Public Sub AFolderGivenWithSubFoldersAndFilesGivesNoFileOfOtherFolders()
-        Dim db As String = NewDatabase()
-        Dim sDir As String = NewFolder("Top", "t.txt", "t"), sOther As String = NewFolder("Other", "o.txt", "o")
-        File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(sDir, "Sub")).FullName, "u.txt"), "u")
-        RunAs(1, db, Sub(f)
-                         DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
-                         DropOn(f.ElLabel1, FileDrop(sOther), New Point(5, 5))
-                         ClickNode(f, Node(f, "Top"))
-                         f.PropertiesToolStripMenuItem.PerformClick()
-                         Dim props As FolderProperties = CType(Member(f, "fFolderProperties"), FolderProperties)
-                         props.btnAddUsers.PerformClick()
-                         Dim add As Object = Member(props, "fFolderPropertiesAddEditUsers")
-                         CType(Member(add, "chkIncludeSubFolders"), Draterio.Windows.Forms.v1.EntryLib.ELCheckBox).Checked = True
+                         CType(Member(add, "chkIncludeSubFolders"), Draterio.Windows.Forms.v1.EntryLib.ELCheckBox).Checked = includeSubFolders
                          CType(Member(add, "chkAllowAccessToFiles"), Draterio.Windows.Forms.v1.EntryLib.ELCheckBox).Checked = True
                          AddBob(add)
                          props.btnClose2.PerformClick()
