@@ -33,7 +33,7 @@ Public Class ScannerForm
 
         LoadTwainDriverListBox()
 
-        If lbTwainDevices.Items.Count > 0 Then
+        If lbTwainDevices.Items.Count > 0 And My.Settings.TWAINDevice = "" Then
             lbTwainDevices.Items(0).Selected = True
         End If
 
