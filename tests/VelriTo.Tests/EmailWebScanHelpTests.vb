@@ -231,9 +231,10 @@ Public Class EmailWebScanHelpTests
 
     ' Scan opens the scanner form on the stand-in's one source; each format scans a page into the temp
     ' folder and imports it into the selected folder. The last page is then turned, flipped and removed.
-    ' With no source listed, Scan says so.
+    ' With no source listed, Scan says so. A scanner saved before, other than the first listed, stays saved.
     <Fact>
     Public Sub ScannedPagesAreImportedIntoTheSelectedFolder()
+        VelriTo.My.MySettings.Default.TWAINDevice = "Second Scanner"
         RunProgram(Sub(f)
                        ClickNode(f, Node(f, "~ Unfiled Documents"))
                        Dim sc As ScannerForm = Nothing
@@ -242,6 +243,7 @@ Public Class EmailWebScanHelpTests
                            f.btnScan.PerformClick()
                            sc = CType(Member(f, "fScannerForm"), ScannerForm)
                            Assert.Equal("Blank Page Scanner", String.Join(",", From i In sc.lbTwainDevices.Items.Cast(Of Object)() Select CStr(i.Value)))
+                           Assert.Equal("Second Scanner", VelriTo.My.MySettings.Default.TWAINDevice)
                            sc.txtFileName.Text = "page"
                            Dim radio As Control = CType(Member(sc, opt), Control)
                            radio.GetType().GetProperty("Checked").SetValue(radio, True)
