@@ -507,7 +507,8 @@ Public Class DatabaseNotFound
 
             _SQLEdition = SQLDatabaseType.VistaDB
             RaiseEvent SetVistaDBModeMenuOptions()
-            RaiseEvent DatabaseChanged()
+            ' A browsed file raised its own event above, or goes to decryption.
+            If lbSQLDatabases.SelectedValue <> "<Browse...>" Then RaiseEvent DatabaseChanged()
 
         ElseIf rbOpenSQL.Checked = True Then
             My.Settings.DBNotFoundOption = "SQLServer"

@@ -488,8 +488,7 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' The chooser has set the connection. Releasing it also detaches the second DatabaseChanged
-    ''' that its Browse branch raises. Both load routines read the version-control setting.
+    ''' The chooser has set the connection. Both load routines read the version-control setting.
     ''' </summary>
     Private Sub fDatabaseNotFound_DatabaseChanged() Handles fDatabaseNotFound.DatabaseChanged
         If _traceIt Then Tracer(Nothing)
