@@ -98,6 +98,7 @@ Public Class VistaDB
         strSQL = "Select " & vFieldName & " FROM " & vTableName
         If CBool(vWhereClause.Length) Then strSQL &= " WHERE " & vWhereClause & " "
         If CBool(vOrderBy.Length) Then strSQL &= "ORDER BY " & vOrderBy
+        _Errors.Clear()
         Try
             Dim vb As New VistaDBConnectionStringBuilder
             vb.DataSource = ConnectionString
@@ -129,6 +130,7 @@ Public Class VistaDB
     Public Function GetDataSet(ByVal vSQL As String) As DataSet
         Dim returnDataSet As DataSet = Nothing
         Dim tempDS As New DataSet
+        _Errors.Clear()
         Try
             Dim vb As New VistaDBConnectionStringBuilder
             vb.DataSource = ConnectionString
@@ -152,6 +154,7 @@ Public Class VistaDB
         Dim returnDataTable As DataTable = Nothing
         Dim tempDS As New DataSet
         Dim tempDT As New DataTable
+        _Errors.Clear()
         Try
             Dim vb As New VistaDBConnectionStringBuilder
             vb.DataSource = ConnectionString
@@ -175,6 +178,7 @@ Public Class VistaDB
     End Function
     Public Function ExecuteQuery(ByVal vSQL As String) As Boolean
         Dim blnReturnVal As Boolean = False
+        _Errors.Clear()
         Try
             Dim vb As New VistaDBConnectionStringBuilder
             vb.DataSource = ConnectionString
@@ -365,6 +369,7 @@ Public Class VistaDB
 
     Public Function ExecuteNonQuery(ByVal vSQL As String) As Boolean
         Dim blnReturnVal As Boolean = False
+        _Errors.Clear()
         Try
             Dim vb As New VistaDBConnectionStringBuilder
             vb.DataSource = ConnectionString
