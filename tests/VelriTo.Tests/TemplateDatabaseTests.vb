@@ -72,6 +72,22 @@ Public Class TemplateDatabaseTests
         Assert.Equal("0 0 0", String.Join(" ", From t In {"BinaryFileInfo", "BinaryFilesArchive", "BinaryFilesToCategories"} Select Value(sDB, "SELECT COUNT(*) FROM " & t)))
     End Sub
 
+    ' The VistaDB helper shows a failed query's error once; the queries after it that succeed
+    ' show none.
+    <Fact>
+    Public Sub AQueryAfterAFailedOneShowsNoError()
+        Dim sDB As String = NewDatabase()
+        Dim db As New Global.VelriTo.VistaDB With {.ConnectionString = sDB}
+        Messages.Clear()
+        Using answer As Timer = AnswerMessageBoxes()
+            db.DBLookup("id", "NoSuchTable", "", "")
+            Assert.Equal("1", db.DBLookup("id", "Categories", "id = 1", ""))
+            db.ExecuteNonQuery("UPDATE Categories SET node_description = 'x' WHERE id = 1")
+            Assert.Equal(1, db.GetDataTable("SELECT id FROM Categories").Rows.Count)
+        End Using
+        Assert.Equal(1, Messages.Count)
+    End Sub
+
     ' A version stored with a point, as a machine with an English locale writes it, is read as a
     ' decimal where the decimal mark is a comma: 1.1 becomes 1.2, not 11.1.
     <Fact>
