@@ -27,6 +27,7 @@ Public Class VistaDBBinary
     Private chunkSize As Integer
     Private isOperationInProgress As Boolean
     Private m_StreamEncoding As Encoding
+    Private m_StreamDecoder As Decoder
     Private m_StreamContentsAsString As String
 #Region " Props "
     Public Property StreamEncoding() As Encoding
@@ -66,6 +67,7 @@ Public Class VistaDBBinary
         ' Any encoding set before this call is replaced with UTF-8. Text from an earlier read is
         ' discarded here.
         Me.StreamEncoding = Encoding.UTF8
+        m_StreamDecoder = Me.StreamEncoding.GetDecoder()
         Me.StreamContentsAsString = ""
         isOperationInProgress = True
         ReadStreamAsyncImpl(stream)
@@ -82,8 +84,10 @@ Public Class VistaDBBinary
         Dim stream As Stream = TryCast(ar.AsyncState, Stream)
         Dim read As Integer = stream.EndRead(ar)
         ' The text grows by one decoded chunk per callback, in read order. Each read only starts
-        ' after the previous callback, so chunks never overlap.
-        Me.StreamContentsAsString += Me.StreamEncoding.GetString(chunk, 0, read)
+        ' after the previous callback, so chunks never overlap. The decoder keeps the bytes of a
+        ' character split at a chunk's end for the next chunk; the last read flushes it.
+        Dim chars(Me.StreamEncoding.GetMaxCharCount(read)) As Char
+        Me.StreamContentsAsString += New String(chars, 0, m_StreamDecoder.GetChars(chunk, 0, read, chars, 0, read < chunkSize))
         ' A read shorter than the buffer is taken as end of stream. With chunkSize 16384, a
         ' 40000-byte stream completes after reads of 16384, 16384 and 7232. A 32768-byte stream
         ' needs a third read that returns 0 and appends nothing.
