@@ -88,6 +88,18 @@ Public Class TemplateDatabaseTests
         Assert.Equal(1, Messages.Count)
     End Sub
 
+    ' A stream read in chunks whose ends split UTF-8 characters comes back as its whole text.
+    <Fact>
+    Public Sub AStreamReadInChunksKeepsItsSplitCharacters()
+        Dim sText As String = "Grüße, €5 – naïve"
+        Dim done As New Threading.ManualResetEvent(False)
+        Dim binary As New VistaDBBinary(4)
+        AddHandler binary.ReadStreamCompleted, Sub() done.Set()
+        binary.ReadStreamAsync(New MemoryStream(Text.Encoding.UTF8.GetBytes(sText)))
+        Assert.True(done.WaitOne(10000))
+        Assert.Equal(sText, binary.StreamContentsAsString)
+    End Sub
+
     ' A version stored with a point, as a machine with an English locale writes it, is read as a
     ' decimal where the decimal mark is a comma: 1.1 becomes 1.2, not 11.1.
     <Fact>
