@@ -76,7 +76,7 @@ Partial Public Class MainForm
             End With
         End If
         ' Statements run one at a time. If one throws, files already processed keep their changes,
-        ' the remaining files are skipped, and nothing reaches the caller.
+        ' the remaining files are skipped, and the error goes on to the caller.
         Try
             strSQLText = ""
             lngRowCount = 0
@@ -131,7 +131,7 @@ Partial Public Class MainForm
                 Next
             End With
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
