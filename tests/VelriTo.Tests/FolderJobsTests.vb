@@ -76,6 +76,32 @@ Public Class FolderJobsTests
                    End Sub)
     End Sub
 
+    ' A folder deleted while its database cannot be read (its file is away until the first
+    ' message shows): the error is shown and the folder stays.
+    <Fact>
+    Public Sub AFolderDeletedWhileTheDatabaseIsAwayShowsTheErrorAndStays()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha")
+        Dim sDB As String = NewDatabase()
+        RunProgram(Sub(f)
+                       DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                       ClickNode(f, Node(f, "Docs"))
+                       f.DeleteNodeToolStripMenuItem.PerformClick()
+                       File.Move(sDB, sDB & ".away")
+                       Using back As New Timer With {.Interval = 20}
+                           AddHandler back.Tick, Sub()
+                                                     If Not Application.OpenForms.Cast(Of Form)().Any(Function(b) b.GetType().Name = "MessageBoxForm") Then Return
+                                                     back.Stop()
+                                                     File.Move(sDB & ".away", sDB)
+                                                 End Sub
+                           back.Start()
+                           Messages.Clear()
+                           CType(Member(f, "fDeleteNodeDialog"), DeleteNodeDialog).btnPack.PerformClick()
+                       End Using
+                       Assert.Contains(Messages, Function(m) m.StartsWith(": Object reference not set"))
+                       Assert.Equal("1|0|~ Unfiled Documents;2|0|Docs", Rows("SELECT id, parent_id, node_text FROM Categories"))
+                   End Sub, sDB)
+    End Sub
+
     ' Folders dropped on the top-level drop box become top-level folders with their sub-folders;
     ' a folder dropped on a folder becomes its sub-folder; files dropped on the grid go to the
     ' selected folder. The text of each kind of document is kept for the search.
