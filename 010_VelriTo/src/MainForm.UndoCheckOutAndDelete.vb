@@ -95,8 +95,8 @@ Partial Public Class MainForm
 
         If _traceIt Then Tracer(Nothing)
 
-        ' Any exception ends the whole batch and is dropped without a message. Rows handled before
-        ' it stay changed, and the grids are not refreshed.
+        ' Any exception ends the whole batch and is shown. Rows handled before it stay changed,
+        ' and the grids are not refreshed.
         Try
 
             Dim s As String = ""
@@ -253,7 +253,7 @@ Partial Public Class MainForm
 
 
         Catch ex As Exception
-
+            HandledExceptionManager.ShowDialog("DeleteSelectedFiles()", "txtHowUserAffected.Text", "txtWhatUserCanDo.Text", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, HandledExceptionManager.UserErrorDefaultButton.Default)
         End Try
     End Sub
 
