@@ -281,6 +281,23 @@ Public Class SqlServerModeTests
                               End Sub)
     End Sub
 
+    ' Files deleted after their database has gone from the server: the error is shown.
+    <Fact>
+    Public Sub FilesDeletedFromADatabaseThatIsGoneShowTheError()
+        Dim db As String = server.NewDocumentDatabase()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha")
+        server.RunProgram(db, Sub(f)
+                                  DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                                  ClickNode(f, Node(f, "Docs"))
+                                  SelectRow(f.GridFiles, 0)
+                                  Data.SqlClient.SqlConnection.ClearAllPools()
+                                  server.Exec("master", "DROP DATABASE " & db)
+                                  Messages.Clear()
+                                  f.GridFiles_DeleteSelected.PerformClick()
+                                  Assert.Contains(Messages, Function(m) m.Contains(" - DeleteSelectedFiles(): "))
+                              End Sub)
+    End Sub
+
     ' A file of more than one 256 KB piece goes into the server in pieces and comes back byte for byte.
     <Fact>
     Public Sub LargeFileComesBackByteForByte()
