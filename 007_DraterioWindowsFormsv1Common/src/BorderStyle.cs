@@ -214,13 +214,8 @@ namespace Draterio.Windows.Forms.v1.Common
                     return;
                 }
 
-            // A value of None is never stored through this setter. The current type is kept and no
-            // refresh is raised.
+            // Every other value is stored, None too, which draws no border.
             CheckType:
-                if (value == BorderTypes.None)
-                {
-                    return;
-                }
                 PBorderType = value;
                 DoRefresh();
             }
