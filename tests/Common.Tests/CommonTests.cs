@@ -193,6 +193,24 @@ namespace Common.Tests
         }
 
         [Fact]
+        public void PanelBorderSetToNoneIsNotDrawn()
+        {
+            using (ELRichPanel panel = new ELRichPanel())
+            using (Bitmap shot = new Bitmap(120, 80))
+            {
+                panel.Size = shot.Size;
+                panel.ContainerStyle.VisualStyle = ControlVisualStyles.Custom;
+                panel.ContainerStyle.BorderStyle.SolidColor = Color.Red;
+                panel.DrawToBitmap(shot, new Rectangle(Point.Empty, shot.Size));
+                Assert.Equal(Color.Red.ToArgb(), shot.GetPixel(0, 40).ToArgb());
+
+                panel.ContainerStyle.BorderStyle.BorderType = BorderTypes.None;
+                panel.DrawToBitmap(shot, new Rectangle(Point.Empty, shot.Size));
+                Assert.NotEqual(Color.Red.ToArgb(), shot.GetPixel(0, 40).ToArgb());
+            }
+        }
+
+        [Fact]
         public void DropDownFadedInWithoutShadowCountsAsOpened()
         {
             using (Form form = new Form())
