@@ -692,8 +692,6 @@ namespace Draterio.Windows.Forms.v1.Common
    // container or form stop being restyled.
    this.MyToolStripComponents.Clear();
 
-   // Without a container nothing is collected, even when a form is set, because the form scan sits
-   // inside this check.
    if (this.MyContainer != null)
    {
     foreach (object MyObject in this.MyContainer.Components)
@@ -708,23 +706,24 @@ namespace Draterio.Windows.Forms.v1.Common
       }
      }
     }
+   }
 
-    if (this.PMainContainer != null)
+   // The form is scanned also without a container, as with the parameterless constructor.
+   if (this.PMainContainer != null)
+   {
+    foreach (Control MyControl in this.PMainContainer.Controls)
     {
-     foreach (Control MyControl in this.PMainContainer.Controls)
+     if (MyControl is ToolStrip)
      {
-      if (MyControl is ToolStrip)
+      if (!this.MyToolStripComponents.Contains((ToolStrip)MyControl))
       {
-       if (!this.MyToolStripComponents.Contains((ToolStrip)MyControl))
-       {
-        this.MyToolStripComponents.Add((ToolStrip)MyControl);
-       }
+       this.MyToolStripComponents.Add((ToolStrip)MyControl);
       }
-
-      // Nested controls are scanned as well, so toolstrips inside panels or other containers
-      // receive the renderer too.
-      this.SetRecursiveToolStripControls(MyControl);
      }
+
+     // Nested controls are scanned as well, so toolstrips inside panels or other containers
+     // receive the renderer too.
+     this.SetRecursiveToolStripControls(MyControl);
     }
    }
   }
