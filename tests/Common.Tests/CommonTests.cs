@@ -47,16 +47,17 @@ namespace Common.Tests
             Assert.Equal(Color.Red.ToArgb(), other.BackgroundStyle.SolidColor.ToArgb());
         }
 
-        [Fact]
-        public void FormManagerAttachesToFormAndRendersItsToolStrips()
+        [Theory]
+        [InlineData(true)]
+        [InlineData(false)]
+        public void FormManagerAttachesToFormAndRendersItsToolStrips(bool inAContainer)
         {
             using (Form form = new Form())
             {
-                Container components = new Container();
                 MenuStrip menu = new MenuStrip();
                 menu.Items.Add("File");
                 form.Controls.Add(menu);
-                KFormManager formManager = new KFormManager(components);
+                KFormManager formManager = inAContainer ? new KFormManager(new Container()) : new KFormManager();
                 formManager.BeginInit();
                 formManager.MainContainer = form;
                 formManager.ToolStripOffice2007Scheme = Office2007Schemes.Black;
