@@ -147,6 +147,23 @@ Public Class JobTests
         End Using
     End Sub
 
+    ' Going to the document database tab copies the server name typed on the access tab and lists the databases anew.
+    <Fact>
+    Public Sub DocumentTabTakesTheServerNameAndListsTheDatabasesAgain()
+        Using u As User = sql.LogIn()
+            sql.Rows("MDDConnections", "Insert Into Connections (Connection_Name, Connection_String) Values (@p0, @p0)", "Outside alias")
+            Try
+                u.Form.txtServerName4.Text = "elsewhere"
+                u.Form.ElTab1.SelectedTabPageIndex = 0
+                u.Form.ElTab1.SelectedTabPageIndex = 1
+                Assert.Equal("elsewhere", u.Form.txtServerName2.Text)
+                Assert.Contains("Outside alias", User.Values(u.Form.lbExistingDocumentDatabases))
+            Finally
+                sql.Rows("MDDConnections", "Delete From Connections Where Connection_Name = @p0", "Outside alias")
+            End Try
+        End Using
+    End Sub
+
     ' A user added as an administrator is read back ticked; edited, its new name is saved and the box unticked.
     <Fact>
     Public Sub UserIsAddedAndEditedWithItsAdministratorBox()
