@@ -2281,10 +2281,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 		public void CloseDropDown()
 		{
 			bool myDropDownActive = this.MyDropDownActive;
-			if (myDropDownActive)
+			// MyDropDownActive is also set for context-menu drop-downs and stays set after the
+			// container closed, so only an existing container is closed.
+			if (myDropDownActive && this.MyDropDownContainer != null)
 			{
-				// MyDropDownActive is also set for context-menu drop-downs, when no container
-				// exists; this call assumes a container is present.
 				this.MyDropDownContainer.CloseDropDown();
 				base.Select();
 			}
