@@ -71,6 +71,20 @@ namespace EntryLib.Tests
         }
 
         [Fact]
+        public void DropDownButtonWithAContextMenuOpensAgainAndCloses()
+        {
+            ELEntryBoxButton button = new ELEntryBoxButton();
+            button.ButtonType = EntryBoxButtonTypes.DropDown;
+            button.DropDownContextMenuStrip = new ContextMenuStrip();
+            button.DropDownContextMenuStrip.Items.Add("One");
+            entry.ButtonStyle.Buttons.Add(button);
+            entry.ShowDropDown(button);
+            entry.ShowDropDown(button);
+            Assert.True(button.DropDownContextMenuStrip.Visible);
+            entry.CloseDropDown();
+        }
+
+        [Fact]
         public void StringEntryAppliesCasingAndRefusesInvalidCharacters()
         {
             entry.ValidationStyle.StringValidationStyle.CharacterCasing = Draterio.Windows.Forms.v1.EntryLib.CharacterCasing.Upper;
