@@ -68,6 +68,9 @@ namespace EntryLib.Tests
             Assert.Equal("123-45", box.Text);
             Assert.Equal("12345", entry.UnMaskedText);
             Assert.True(entry.IsEntryValid());
+            entry.ValidationStyle.MaskValidationStyle.Mask = "&&";
+            Input.Type(box, "x");
+            Assert.False(entry.IsEntryValid());
         }
 
         [Fact]
