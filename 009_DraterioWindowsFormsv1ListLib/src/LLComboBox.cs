@@ -482,10 +482,11 @@ namespace Draterio.Windows.Forms.v1.ListLib {
 
     /// <summary>
     /// While the drop-down is open, changes are kept inside the list, and the public event is
-    /// raised on commit instead (see MyListBox_KeyDown).
+    /// raised on commit instead (see MyListBox_KeyDown and MyListBox_Click).
     /// </summary>
     private void MyListBox_SelectedIndexChanged(object sender, EventArgs e) {
       if (!MyDropDownActive) {
+        MyLastSelectedIndex = MyListBox.SelectedIndex;
         OnUpdateSelectedItem();
         OnSelectedIndexChanged(e);
       }
@@ -1626,6 +1627,11 @@ namespace Draterio.Windows.Forms.v1.ListLib {
             MyTextBox.Select();
             MyTextBox.SelectAll();
           }
+          // The pick was suppressed while the list was open. It is raised once the click is done,
+          // unless the list raised a change of its own after the click (Mono does on mouse up).
+          BeginInvoke(new MethodInvoker(delegate {
+            if (MyListBox.SelectedIndex != MyLastSelectedIndex) MyListBox_SelectedIndexChanged(this, new EventArgs());
+          }));
           if (((PDropDownStyle == DropDownStyles.DropDownList && Focused) || (PDropDownStyle == DropDownStyles.DropDown && MyTextBox.Focused))) {
             MySelected = true;
             MyControlState = ControlStates.Selected;
