@@ -188,8 +188,11 @@ namespace ListLib.Tests
             }
         }
 
-        [Fact]
-        public void ComboTakesTheItemPickedInItsDropDownWithEnter()
+        [Theory]
+        [InlineData("OnKeyDown")]
+        [InlineData("OnClick")]
+        [InlineData("OnMouseUp")]
+        public void ComboTakesTheItemPickedInItsDropDownWithEnterOrAClick(string pick)
         {
             using (Form form = new Form())
             {
@@ -205,9 +208,17 @@ namespace ListLib.Tests
 
                 combo.ShowDropDown();
                 InnerListBox list = combo.Items[0].POwner;
-                list.SelectedIndex = 1;
-                typeof(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(list,
-                    new object[] { new KeyEventArgs(Keys.Enter) });
+                // A press and release on the item, which Mono's list answers with a change of its own
+                // after the click; else the change comes first, as a click after a press does on .NET.
+                Rectangle item = list.GetItemRectangle(1);
+                MouseEventArgs press = new MouseEventArgs(MouseButtons.Left, 1, item.X + 5, item.Y + 2, 0);
+                if (pick == "OnMouseUp")
+                    typeof(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(list, new object[] { press });
+                else
+                    list.SelectedIndex = 1;
+                typeof(Control).GetMethod(pick, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(list,
+                    new object[] { pick == "OnClick" ? EventArgs.Empty : pick == "OnMouseUp" ? press : (EventArgs)new KeyEventArgs(Keys.Enter) });
+                Application.DoEvents();
                 Assert.Equal(1, changes);
                 Assert.Equal("two", combo.Text);
             }
