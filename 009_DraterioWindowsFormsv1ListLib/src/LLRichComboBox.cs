@@ -1506,10 +1506,10 @@ namespace Draterio.Windows.Forms.v1.ListLib
                     {
                         int SelectedIndex;
                         SelectionChangedByClick = true;
-                        SelectedIndex = this.MyRichDropDown.DataGridView.CurrentRow.Index;
+                        SelectedIndex = this.MyRichDropDown.DataGridView.CurrentRow == null ? MyLastSelectedIndex : this.MyRichDropDown.DataGridView.CurrentRow.Index;
                         // SelectedIndex is assigned only when the row differs from the one at
                         // opening, which avoids raising a selection update for an unchanged
-                        // choice.
+                        // choice. With no current row (no rows) the choice is left unchanged.
                         if (SelectedIndex != MyLastSelectedIndex)
                             this.SelectedIndex = SelectedIndex;
                         this.MyDropDownContainer.CloseDropDown();
