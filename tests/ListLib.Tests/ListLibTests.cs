@@ -188,6 +188,25 @@ namespace ListLib.Tests
             }
         }
 
+        [Fact]
+        public void RichComboWithNoRowsClosesItsDropDownOnEnter()
+        {
+            using (Form form = new Form())
+            {
+                LLRichComboBox combo = new LLRichComboBox();
+                combo.Columns.Add("Name", "Name");
+                combo.DisplayColumn = combo.ValueColumn = combo.Columns[0];
+                form.Controls.Add(combo);
+                form.Show();
+
+                combo.ShowDropDown();
+                typeof(DataGridView).GetMethod("OnKeyDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(combo.DataGridView,
+                    new object[] { new KeyEventArgs(Keys.Enter) });
+                Assert.False(combo.DataGridView.Visible);
+                Assert.Equal(-1, combo.SelectedIndex);
+            }
+        }
+
         [Theory]
         [InlineData("OnKeyDown")]
         [InlineData("OnClick")]
