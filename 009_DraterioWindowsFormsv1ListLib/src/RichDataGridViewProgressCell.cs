@@ -93,6 +93,15 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			localProgressEditingControl.Value = Convert.ToDecimal(this.Value == DBNull.Value ? null : this.Value);
 		}
 
+		protected override object GetFormattedValue(object value, int rowIndex, ref DataGridViewCellStyle cellStyle,
+			System.ComponentModel.TypeConverter valueTypeConverter, System.ComponentModel.TypeConverter formattedValueTypeConverter,
+			DataGridViewDataErrorContexts context)
+		{
+			// A bound cell without a value has no decimal to show (Mono's base fails converting DBNull).
+			return (value == DBNull.Value) ? null : base.GetFormattedValue(value, rowIndex, ref cellStyle,
+				valueTypeConverter, formattedValueTypeConverter, context);
+		}
+
 		protected override void Paint(Graphics graphics, Rectangle clipBounds, Rectangle cellBounds, int rowIndex,
 			DataGridViewElementStates cellState, object value, object formattedValue, string errorText,
 			DataGridViewCellStyle cellStyle, DataGridViewAdvancedBorderStyle advancedBorderStyle,
