@@ -312,6 +312,32 @@ namespace ListLib.Tests
         }
 
         [Fact]
+        public void BoundProgressCellWithoutAValueIsShownAndEdited()
+        {
+            using (Form form = new Form())
+            {
+                DataTable table = new DataTable();
+                table.Columns.Add("Done", typeof(decimal));
+                table.Rows.Add(DBNull.Value);
+                LLRichDataGridView grid = new LLRichDataGridView();
+                grid.AllowUserToAddRows = false;
+                grid.AutoGenerateColumns = false;
+                grid.Columns.Add(new RichDataGridViewProgressColumn { DataPropertyName = "Done" });
+                form.Controls.Add(grid);
+                grid.DataSource = table;
+                form.Show();
+                Application.DoEvents();
+                grid.CurrentCell = grid.Rows[0].Cells[0];
+
+                Assert.True(grid.BeginEdit(true));
+                Assert.Equal(0m, ((NumericUpDown)grid.EditingControl).Value);
+                ((NumericUpDown)grid.EditingControl).Value = 55;
+                Assert.True(grid.EndEdit());
+                Assert.Equal(55m, table.Rows[0][0]);
+            }
+        }
+
+        [Fact]
         public void PrintDocumentPrintsABoundProgressCellWithoutAValue()
         {
             using (Form form = new Form())
