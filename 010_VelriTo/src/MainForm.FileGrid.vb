@@ -24,8 +24,9 @@ Partial Public Class MainForm
     ''' Fills GridFiles with the files of the selected category, titles its columns, selects the
     ''' first row and updates the Files tab count. Non-enterprise editions call a stored procedure,
     ''' and the enterprise edition builds its query in GetGridFilesRecords.
+    ''' A load that fails is tried once more.
     ''' </summary>
-    Friend Sub LoadGrid()
+    Friend Sub LoadGrid(Optional ByVal bRetry As Boolean = True)
         If _traceIt = True Then
             Tracer(Nothing)
         End If
@@ -185,11 +186,11 @@ Partial Public Class MainForm
                         End If
                     End If
                 Catch ex As Exception
-                    Me.LoadGrid()
+                    If bRetry Then Me.LoadGrid(False)
                 End Try
 
             Catch ex As Exception
-                Me.LoadGrid()
+                If bRetry Then Me.LoadGrid(False)
             End Try
 
             If Me.GridFiles.Rows.Count > 0 Then
