@@ -317,4 +317,24 @@ Public Class SqlServerModeTests
         Assert.Equal(data, File.ReadAllBytes(Path.Combine(out, "big.bin")))
     End Sub
 
+    ' A folder chosen after its database was deleted from the console (every query of the file grid fails) leaves the
+    ' grid empty, and the program goes on.
+    <Fact>
+    Public Sub FolderOfADeletedDatabaseShowsAnEmptyGrid()
+        Dim db As String = server.NewDocumentDatabase()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha"), sOther As String = NewFolder("Other", "b.txt", "beta")
+        server.RunProgram(db, Sub(f)
+                                  DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                                  DropOn(f.ElLabel1, FileDrop(sOther), New Point(5, 5))
+                                  ' As the console deletes it: its sessions are ended, then it is dropped.
+                                  For Each spid As String In server.Rows("master", "SELECT spid FROM master..sysprocesses WHERE dbid = DB_ID('" & db & "')").Split(";"c)
+                                      server.Exec("master", "KILL " & spid)
+                                  Next
+                                  server.Exec("master", "DROP DATABASE " & db)
+                                  ClickNode(f, Node(f, "Other"))
+                                  Assert.Equal(0, f.GridFiles.Rows.Count)
+                                  Assert.Equal("Files (0)", f.ElTab1.TabPages(0).Text)
+                              End Sub)
+    End Sub
+
 End Class
