@@ -12,6 +12,20 @@ namespace ListLib.Tests
 {
     public class ListLibTests
     {
+        // The grid on the form shows one progress column bound to a table of the values given.
+        static DataTable BindProgressColumn(Form form, DataGridView grid, params object[] values)
+        {
+            DataTable table = new DataTable();
+            table.Columns.Add("Done", typeof(decimal));
+            foreach (object value in values) table.Rows.Add(value);
+            grid.AllowUserToAddRows = false;
+            grid.AutoGenerateColumns = false;
+            grid.Columns.Add(new RichDataGridViewProgressColumn { DataPropertyName = "Done" });
+            form.Controls.Add(grid);
+            grid.DataSource = table;
+            return table;
+        }
+
         static string[] VisibleNames(DataGridView grid)
         {
             return grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow && r.Visible).Select(r => (string)r.Cells["Name"].Value).ToArray();
@@ -316,15 +330,8 @@ namespace ListLib.Tests
         {
             using (Form form = new Form())
             {
-                DataTable table = new DataTable();
-                table.Columns.Add("Done", typeof(decimal));
-                table.Rows.Add(DBNull.Value);
                 LLRichDataGridView grid = new LLRichDataGridView();
-                grid.AllowUserToAddRows = false;
-                grid.AutoGenerateColumns = false;
-                grid.Columns.Add(new RichDataGridViewProgressColumn { DataPropertyName = "Done" });
-                form.Controls.Add(grid);
-                grid.DataSource = table;
+                DataTable table = BindProgressColumn(form, grid, DBNull.Value);
                 form.Show();
                 Application.DoEvents();
                 grid.CurrentCell = grid.Rows[0].Cells[0];
@@ -342,16 +349,8 @@ namespace ListLib.Tests
         {
             using (Form form = new Form())
             {
-                DataTable table = new DataTable();
-                table.Columns.Add("Done", typeof(decimal));
-                table.Rows.Add(30m);
-                table.Rows.Add(DBNull.Value);
                 DataGridView grid = new DataGridView();
-                grid.AllowUserToAddRows = false;
-                grid.AutoGenerateColumns = false;
-                grid.Columns.Add(new RichDataGridViewProgressColumn { DataPropertyName = "Done" });
-                form.Controls.Add(grid);
-                grid.DataSource = table;
+                BindProgressColumn(form, grid, 30m, DBNull.Value);
                 Assert.Equal(DBNull.Value, grid.Rows[1].Cells[0].Value);
                 BitmapPrintDocument document = new BitmapPrintDocument();
                 document.DataGridView = grid;
