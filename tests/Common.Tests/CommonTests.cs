@@ -47,16 +47,17 @@ namespace Common.Tests
             Assert.Equal(Color.Red.ToArgb(), other.BackgroundStyle.SolidColor.ToArgb());
         }
 
-        [Fact]
-        public void FormManagerAttachesToFormAndRendersItsToolStrips()
+        [Theory]
+        [InlineData(true)]
+        [InlineData(false)]
+        public void FormManagerAttachesToFormAndRendersItsToolStrips(bool inAContainer)
         {
             using (Form form = new Form())
             {
-                Container components = new Container();
                 MenuStrip menu = new MenuStrip();
                 menu.Items.Add("File");
                 form.Controls.Add(menu);
-                KFormManager formManager = new KFormManager(components);
+                KFormManager formManager = inAContainer ? new KFormManager(new Container()) : new KFormManager();
                 formManager.BeginInit();
                 formManager.MainContainer = form;
                 formManager.ToolStripOffice2007Scheme = Office2007Schemes.Black;
@@ -190,6 +191,24 @@ namespace Common.Tests
 
             Assert.Equal(BorderPaintTypes.LinearGradient, style.PaintType);
             Assert.Equal(BorderPaintTypes.LinearGradient, copy.PaintType);
+        }
+
+        [Fact]
+        public void PanelBorderSetToNoneIsNotDrawn()
+        {
+            using (ELRichPanel panel = new ELRichPanel())
+            using (Bitmap shot = new Bitmap(120, 80))
+            {
+                panel.Size = shot.Size;
+                panel.ContainerStyle.VisualStyle = ControlVisualStyles.Custom;
+                panel.ContainerStyle.BorderStyle.SolidColor = Color.Red;
+                panel.DrawToBitmap(shot, new Rectangle(Point.Empty, shot.Size));
+                Assert.Equal(Color.Red.ToArgb(), shot.GetPixel(0, 40).ToArgb());
+
+                panel.ContainerStyle.BorderStyle.BorderType = BorderTypes.None;
+                panel.DrawToBitmap(shot, new Rectangle(Point.Empty, shot.Size));
+                Assert.NotEqual(Color.Red.ToArgb(), shot.GetPixel(0, 40).ToArgb());
+            }
         }
 
         [Fact]

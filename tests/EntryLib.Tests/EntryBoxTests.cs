@@ -68,6 +68,23 @@ namespace EntryLib.Tests
             Assert.Equal("123-45", box.Text);
             Assert.Equal("12345", entry.UnMaskedText);
             Assert.True(entry.IsEntryValid());
+            entry.ValidationStyle.MaskValidationStyle.Mask = "&&";
+            Input.Type(box, "x");
+            Assert.False(entry.IsEntryValid());
+        }
+
+        [Fact]
+        public void DropDownButtonWithAContextMenuOpensAgainAndCloses()
+        {
+            ELEntryBoxButton button = new ELEntryBoxButton();
+            button.ButtonType = EntryBoxButtonTypes.DropDown;
+            button.DropDownContextMenuStrip = new ContextMenuStrip();
+            button.DropDownContextMenuStrip.Items.Add("One");
+            entry.ButtonStyle.Buttons.Add(button);
+            entry.ShowDropDown(button);
+            entry.ShowDropDown(button);
+            Assert.True(button.DropDownContextMenuStrip.Visible);
+            entry.CloseDropDown();
         }
 
         [Fact]

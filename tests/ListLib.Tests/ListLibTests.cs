@@ -12,6 +12,20 @@ namespace ListLib.Tests
 {
     public class ListLibTests
     {
+        // The grid on the form shows one progress column bound to a table of the values given.
+        static DataTable BindProgressColumn(Form form, DataGridView grid, params object[] values)
+        {
+            DataTable table = new DataTable();
+            table.Columns.Add("Done", typeof(decimal));
+            foreach (object value in values) table.Rows.Add(value);
+            grid.AllowUserToAddRows = false;
+            grid.AutoGenerateColumns = false;
+            grid.Columns.Add(new RichDataGridViewProgressColumn { DataPropertyName = "Done" });
+            form.Controls.Add(grid);
+            grid.DataSource = table;
+            return table;
+        }
+
         static string[] VisibleNames(DataGridView grid)
         {
             return grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow && r.Visible).Select(r => (string)r.Cells["Name"].Value).ToArray();
@@ -189,7 +203,29 @@ namespace ListLib.Tests
         }
 
         [Fact]
-        public void ComboTakesTheItemPickedInItsDropDownWithEnter()
+        public void RichComboWithNoRowsClosesItsDropDownOnEnter()
+        {
+            using (Form form = new Form())
+            {
+                LLRichComboBox combo = new LLRichComboBox();
+                combo.Columns.Add("Name", "Name");
+                combo.DisplayColumn = combo.ValueColumn = combo.Columns[0];
+                form.Controls.Add(combo);
+                form.Show();
+
+                combo.ShowDropDown();
+                typeof(DataGridView).GetMethod("OnKeyDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(combo.DataGridView,
+                    new object[] { new KeyEventArgs(Keys.Enter) });
+                Assert.False(combo.DataGridView.Visible);
+                Assert.Equal(-1, combo.SelectedIndex);
+            }
+        }
+
+        [Theory]
+        [InlineData("OnKeyDown")]
+        [InlineData("OnClick")]
+        [InlineData("OnMouseUp")]
+        public void ComboTakesTheItemPickedInItsDropDownWithEnterOrAClick(string pick)
         {
             using (Form form = new Form())
             {
@@ -205,9 +241,17 @@ namespace ListLib.Tests
 
                 combo.ShowDropDown();
                 InnerListBox list = combo.Items[0].POwner;
-                list.SelectedIndex = 1;
-                typeof(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(list,
-                    new object[] { new KeyEventArgs(Keys.Enter) });
+                // A press and release on the item, which Mono's list answers with a change of its own
+                // after the click; else the change comes first, as a click after a press does on .NET.
+                Rectangle item = list.GetItemRectangle(1);
+                MouseEventArgs press = new MouseEventArgs(MouseButtons.Left, 1, item.X + 5, item.Y + 2, 0);
+                if (pick == "OnMouseUp")
+                    typeof(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(list, new object[] { press });
+                else
+                    list.SelectedIndex = 1;
+                typeof(Control).GetMethod(pick, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(list,
+                    new object[] { pick == "OnClick" ? EventArgs.Empty : pick == "OnMouseUp" ? press : (EventArgs)new KeyEventArgs(Keys.Enter) });
+                Application.DoEvents();
                 Assert.Equal(1, changes);
                 Assert.Equal("two", combo.Text);
             }
@@ -282,20 +326,31 @@ namespace ListLib.Tests
         }
 
         [Fact]
+        public void BoundProgressCellWithoutAValueIsShownAndEdited()
+        {
+            using (Form form = new Form())
+            {
+                LLRichDataGridView grid = new LLRichDataGridView();
+                DataTable table = BindProgressColumn(form, grid, DBNull.Value);
+                form.Show();
+                Application.DoEvents();
+                grid.CurrentCell = grid.Rows[0].Cells[0];
+
+                Assert.True(grid.BeginEdit(true));
+                Assert.Equal(0m, ((NumericUpDown)grid.EditingControl).Value);
+                ((NumericUpDown)grid.EditingControl).Value = 55;
+                Assert.True(grid.EndEdit());
+                Assert.Equal(55m, table.Rows[0][0]);
+            }
+        }
+
+        [Fact]
         public void PrintDocumentPrintsABoundProgressCellWithoutAValue()
         {
             using (Form form = new Form())
             {
-                DataTable table = new DataTable();
-                table.Columns.Add("Done", typeof(decimal));
-                table.Rows.Add(30m);
-                table.Rows.Add(DBNull.Value);
                 DataGridView grid = new DataGridView();
-                grid.AllowUserToAddRows = false;
-                grid.AutoGenerateColumns = false;
-                grid.Columns.Add(new RichDataGridViewProgressColumn { DataPropertyName = "Done" });
-                form.Controls.Add(grid);
-                grid.DataSource = table;
+                BindProgressColumn(form, grid, 30m, DBNull.Value);
                 Assert.Equal(DBNull.Value, grid.Rows[1].Cells[0].Value);
                 BitmapPrintDocument document = new BitmapPrintDocument();
                 document.DataGridView = grid;
