@@ -23,19 +23,26 @@ namespace EntryLib.Tests
             return Point.Empty;
         }
 
+        // A label of the given markup, shown on the form.
+        static ELRichLabel ShowLabel(Form form, string text)
+        {
+            ELRichLabel label = new ELRichLabel();
+            label.Size = new Size(200, 60);
+            label.Text = text;
+            form.Controls.Add(label);
+            form.Show();
+            label.Refresh();
+            return label;
+        }
+
         [Fact]
         public void LinkShowsTheHandCursorAndRaisesLinkClick()
         {
             using (Form form = new Form())
             {
-                ELRichLabel label = new ELRichLabel();
-                label.Size = new Size(200, 60);
-                label.Text = "<body>Open <a href='page1'>the page</a></body>";
+                ELRichLabel label = ShowLabel(form, "<body>Open <a href='page1'>the page</a></body>");
                 string clicked = null;
                 label.LinkClick += (s, e) => clicked = e.HRef;
-                form.Controls.Add(label);
-                form.Show();
-                label.Refresh();
                 InnerRichLabel inner = label.Controls.OfType<InnerRichLabel>().Single();
 
                 Point link = FindLink(inner);
@@ -50,12 +57,7 @@ namespace EntryLib.Tests
         {
             using (Form form = new Form())
             {
-                ELRichLabel label = new ELRichLabel();
-                label.Size = new Size(200, 60);
-                label.Text = "<body>Open <a href='page1' href='page1'>the page</a></body>";
-                form.Controls.Add(label);
-                form.Show();
-                label.Refresh();
+                ELRichLabel label = ShowLabel(form, "<body>Open <a href='page1' href='page1'>the page</a></body>");
                 InnerRichLabel inner = label.Controls.OfType<InnerRichLabel>().Single();
 
                 Assert.False(FindLink(inner).IsEmpty);
@@ -67,14 +69,9 @@ namespace EntryLib.Tests
         {
             using (Form form = new Form())
             {
-                ELRichLabel label = new ELRichLabel();
-                label.Size = new Size(200, 60);
-                label.Text = "<body>Open<br><a href='page1'>the page</a></body>";
+                ELRichLabel label = ShowLabel(form, "<body>Open<br><a href='page1'>the page</a></body>");
                 string clicked = null;
                 label.LinkClick += (s, e) => clicked = e.HRef;
-                form.Controls.Add(label);
-                form.Show();
-                label.Refresh();
                 InnerRichLabel inner = label.Controls.OfType<InnerRichLabel>().Single();
 
                 Point link = FindLink(inner);
