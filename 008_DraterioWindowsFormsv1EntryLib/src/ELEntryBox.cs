@@ -1429,6 +1429,7 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						}
 					}
 					this.MyDropDownActive = true;
+					this.MyDropDownButton.DropDownContextMenuStrip.Closed -= new ToolStripDropDownClosedEventHandler(this.MyDropDownContextMenuStrip_Closed);
 					this.MyDropDownButton.DropDownContextMenuStrip.Closed += new ToolStripDropDownClosedEventHandler(this.MyDropDownContextMenuStrip_Closed);
 					this.MyDropDownButton.DropDownContextMenuStrip.Show(menuLocation);
 				}

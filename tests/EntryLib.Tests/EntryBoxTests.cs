@@ -85,6 +85,12 @@ namespace EntryLib.Tests
             entry.ShowDropDown(button);
             Assert.True(button.DropDownContextMenuStrip.Visible);
             entry.CloseDropDown();
+            int closed = 0;
+            entry.DropDownClosed += (s, e) => closed++;
+            button.DropDownContextMenuStrip.Close();
+            entry.ShowDropDown(button);
+            button.DropDownContextMenuStrip.Close();
+            Assert.Equal(2, closed);
         }
 
         [Fact]
