@@ -327,6 +327,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 
                             MyRichDataGridViewProgressCell.DrawCellForeground(e.Graphics,
                                                                             MyCellRect,
+                                                                            MyCell.Value,
                                                                             true);
                         }
                         else if (MyColumn is RichDataGridViewEntryColumn)

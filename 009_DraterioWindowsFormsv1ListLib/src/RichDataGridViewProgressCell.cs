@@ -120,7 +120,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 				((DataGridView.IsCurrentCellInEditMode == true) && 
 				(DataGridView.CurrentCell != this)))
 			{
-				DrawCellForeground(graphics, cellBounds , false );
+				DrawCellForeground(graphics, cellBounds , value, false );
 			}
 		}
 		
@@ -133,7 +133,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 		/// which differ only in how the text is drawn.
 		/// </summary>
 		internal void DrawCellForeground(Graphics graphics, Rectangle cellBounds , 
-			bool printing )
+			object value, bool printing )
 		{
 			Rectangle ForegroundRectangle = Rectangle.Empty;
 			
@@ -146,7 +146,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			// Percentage of Value within the column range; e.g. Minimum 0, Maximum 200, Value 50
 			// gives 25. Equal Minimum and Maximum divide by zero, and values outside the range
 			// give results below 0 or above 100.
-			int ProgressPercentage = Convert.ToInt32((Convert.ToSingle(Convert.ToInt32(this.Value == DBNull.Value ? null : this.Value) - 
+			int ProgressPercentage = Convert.ToInt32((Convert.ToSingle(Convert.ToInt32(value == DBNull.Value ? null : value) - 
 				localColumn.ProgressMinimum)/Convert.ToSingle(localColumn.ProgressMaximum - localColumn.ProgressMinimum))*100.0F);
 			
 			// e.g. 25 percent of a 99-pixel-wide rectangle gives a 25-pixel bar.
@@ -198,12 +198,12 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			
 			// No text is drawn for null or DBNull values, even though the bar is still painted.
 			if ((localColumn.ProgressTextVisible) && 
-				(this.Value != null) && (this.Value != DBNull.Value))
+				(value != null) && (value != DBNull.Value))
 			{
 				string Text;
 				if (localColumn.PercentageAlignment == LeftRightAlignment.Left)
-					Text = "% " + this.Value.ToString();
-				else Text = this.Value.ToString() + " %";
+					Text = "% " + value.ToString();
+				else Text = value.ToString() + " %";
 				
 				// Printing uses GDI+ DrawString with its own format object; screen painting uses
 				// TextRenderer below.

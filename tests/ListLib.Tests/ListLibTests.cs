@@ -298,7 +298,7 @@ namespace ListLib.Tests
                 grid.Columns.Add(new RichDataGridViewProgressColumn());
                 grid.Rows.Add(30m);
                 form.Controls.Add(grid);
-                ((RichDataGridViewProgressCell)grid.Rows[0].Cells[0]).DrawCellForeground(g, new Rectangle(0, 0, 101, 20), false);
+                ((RichDataGridViewProgressCell)grid.Rows[0].Cells[0]).DrawCellForeground(g, new Rectangle(0, 0, 101, 20), grid.Rows[0].Cells[0].Value, false);
 
                 Color bar = bitmap.GetPixel(5, 10);
                 int filled = Enumerable.Range(0, 100).Count(x => bitmap.GetPixel(x, 10) == bar);
