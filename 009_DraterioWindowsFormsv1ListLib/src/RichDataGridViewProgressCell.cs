@@ -146,7 +146,7 @@ namespace Draterio.Windows.Forms.v1.ListLib
 			// Percentage of Value within the column range; e.g. Minimum 0, Maximum 200, Value 50
 			// gives 25. Equal Minimum and Maximum divide by zero, and values outside the range
 			// give results below 0 or above 100.
-			int ProgressPercentage = Convert.ToInt32((Convert.ToSingle(Convert.ToInt32(value == DBNull.Value ? null : value) - 
+			int ProgressPercentage = Convert.ToInt32((Convert.ToSingle(Convert.ToDecimal(value == DBNull.Value ? null : value) - 
 				localColumn.ProgressMinimum)/Convert.ToSingle(localColumn.ProgressMaximum - localColumn.ProgressMinimum))*100.0F);
 			
 			// e.g. 25 percent of a 99-pixel-wide rectangle gives a 25-pixel bar.

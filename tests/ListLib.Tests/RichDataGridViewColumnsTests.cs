@@ -88,5 +88,25 @@ namespace ListLib.Tests
                 Assert.True(ink > 10, "ink " + ink);
             }
         }
+
+        [Fact]
+        public void ProgressCellFillsItsShareOfASmallRange()
+        {
+            using (Form form = new Form())
+            using (Bitmap bitmap = new Bitmap(200, 100))
+            {
+                LLRichDataGridView grid = new LLRichDataGridView { Size = bitmap.Size, AllowUserToAddRows = false, RowHeadersVisible = false };
+                grid.Columns.Add(new RichDataGridViewProgressColumn { ProgressMaximum = 1, Width = 101 });
+                grid.Rows.Add(0.3m);
+                form.Controls.Add(grid);
+                form.Show();
+                grid.DrawToBitmap(bitmap, new Rectangle(Point.Empty, bitmap.Size));
+                Rectangle cell = grid.GetCellDisplayRectangle(0, 0, false);
+                int y = cell.Y + cell.Height / 2, filled = 0;
+                for (int x = cell.X; x < cell.Right; x++)
+                    if (bitmap.GetPixel(x, y) == bitmap.GetPixel(cell.X + 3, y)) filled++;
+                Assert.InRange(filled, 25, 35);
+            }
+        }
     }
 }
