@@ -79,7 +79,7 @@ Friend Module Jobs
         Return f
     End Function
 
-    ''' <summary>The path the next file or folder dialog returns.</summary>
+    ''' <summary>The path the next file or folder dialog returns; Nothing cancels a file dialog.</summary>
     Friend Chosen As String = ""
 
     ''' <summary>Answers every open or folder dialog with Chosen.</summary>
@@ -94,6 +94,7 @@ Friend Module Jobs
                                        Dim vfs As Object = GetType(FileDialog).GetField("vfs", Hidden).GetValue(owner)
                                        Dim reader As Threading.Thread = CType(vfs.GetType().GetField("worker", Hidden).GetValue(vfs), Threading.Thread)
                                        If reader Is Nothing OrElse reader.IsAlive Then Continue For
+                                       If Chosen Is Nothing Then f.CancelButton.PerformClick() : Continue For
                                        CType(GetType(FileDialog).GetField("fileNameComboBox", Hidden).GetValue(owner), Control).Text = Chosen
                                    Else
                                        CType(owner, FolderBrowserDialog).SelectedPath = Chosen
@@ -138,6 +139,20 @@ Public Class DatabaseJobsTests
         Assert.Null(Member(f, "fDatabaseNotFound"))
         Assert.Equal(sDB, f.lblDatabaseLocation.Text)
         Assert.Equal("~ Unfiled Documents", Folders(f))
+    End Sub
+
+    ' <Browse...> cancelled on a first start (no database saved) opens nothing and saves no path.
+    <Fact>
+    Public Sub BrowseCancelledWithNoSavedDatabaseOpensNothing()
+        VelriTo.My.MySettings.Default.ConnectionString = ""
+        Recent()
+        Dim f As MainForm = Start(Path.Combine(NewDirectory(), "gone.vdb4"))
+        Dim chooser As DatabaseNotFound = CType(Member(f, "fDatabaseNotFound"), DatabaseNotFound)
+        Chosen = Nothing
+        chooser.btnClose.PerformClick()
+        Chosen = ""
+        Assert.Same(chooser, Member(f, "fDatabaseNotFound"))
+        Assert.Equal("", VelriTo.My.MySettings.Default.ConnectionString)
     End Sub
 
     ' The Open DB button shows the chooser; browsing opens another database, which its drop-down
