@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Text
 Imports VelriTo
 Imports Xunit
 
@@ -39,6 +40,24 @@ Public Class DropAndEditTests
                        PostButton(f.GridFiles, False, pt)
                        RunUntil(Function() False, 2000)
                        Assert.Equal("a|1|alpha", Rows("SELECT file_name, version, contents FROM BinaryFileInfo"))
+                   End Sub)
+    End Sub
+
+    ' After an e-mail drag over the e-mail grid, an attachment (a FileGroupDescriptor and its
+    ' FileContents, as Outlook drags one) dropped on the file grid takes the file grid's path, not
+    ' the e-mail import's: the files tab stays selected.
+    <Fact>
+    Public Sub AnAttachmentDroppedAfterAnEmailDragStaysOnTheFilesTab()
+        RunProgram(Sub(f)
+                       ClickNode(f, Node(f, "~ Unfiled Documents"))
+                       Call1(f.GridEmail, "OnDragEnter", New DragEventArgs(New DataObject("RenPrivateMessages", New MemoryStream()), 0, 0, 0, DragDropEffects.All, DragDropEffects.None))
+                       Dim descriptor(4 + 332 - 1) As Byte
+                       descriptor(0) = 1
+                       Encoding.Default.GetBytes("a.txt").CopyTo(descriptor, 4 + 72)
+                       Dim data As New DataObject("FileGroupDescriptor", New MemoryStream(descriptor))
+                       data.SetData("FileContents", {New MemoryStream(Encoding.Default.GetBytes("alpha"))})
+                       DropOn(f.GridFiles, data, New Point(50, 50))
+                       Assert.Equal(0, f.ElTab1.SelectedTabPageIndex)
                    End Sub)
     End Sub
 
