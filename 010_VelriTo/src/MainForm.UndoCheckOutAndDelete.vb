@@ -151,9 +151,7 @@ Partial Public Class MainForm
 
                     thisID = oGrid.SelectedRows(x).Cells(0).Value
 
-                    ' This needs a tree node to be selected. With none, the exception ends the
-                    ' loop at the first row.
-                    myNode = NlTreeView1.SelectedNode.Key
+                    If Not NlTreeView1.SelectedNode Is Nothing Then myNode = NlTreeView1.SelectedNode.Key
 
                     Dim sFilename As String = db.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & thisID, "")
 

@@ -298,6 +298,25 @@ Public Class SqlServerModeTests
                               End Sub)
     End Sub
 
+    ' The user's file in a folder of another user (the tree shows no folder) is deleted from the all-files grid.
+    <Fact>
+    Public Sub FileIsDeletedFromTheAllFilesGridWithNoFolderInTheTree()
+        Dim db As String = server.NewDocumentDatabase()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha"), sOther As String = NewFolder("Other", "b.txt", "beta")
+        server.RunProgram(db, Sub(f)
+                                  DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                                  DropOn(f.ElLabel1, FileDrop(sOther), New Point(5, 5))
+                                  server.Exec(db, "UPDATE Categories SET Added_By = 2 WHERE node_text = 'Docs'")
+                                  ClickNode(f, Node(f, "Other"))
+                                  f.DeleteNodeToolStripMenuItem.PerformClick()
+                                  CType(Member(f, "fDeleteNodeDialog"), DeleteNodeDialog).btnPack.PerformClick()
+                                  Assert.Equal(0, Tree(f).Nodes.Count)
+                                  SelectRow(f.GridAllFiles, RowOf(f.GridAllFiles, "a"))
+                                  f.GridAllFiles_DeleteSelected.PerformClick()
+                                  Assert.Equal("a|True;b|True", server.Rows(db, "SELECT file_name, deleted FROM BinaryFileInfo ORDER BY 1"))
+                              End Sub)
+    End Sub
+
     ' A file of more than one 256 KB piece goes into the server in pieces and comes back byte for byte.
     <Fact>
     Public Sub LargeFileComesBackByteForByte()
