@@ -87,11 +87,11 @@ Public Class VistaDBBinary
         ' after the previous callback, so chunks never overlap. The decoder keeps the bytes of a
         ' character split at a chunk's end for the next chunk; the last read flushes it.
         Dim chars(Me.StreamEncoding.GetMaxCharCount(read)) As Char
-        Me.StreamContentsAsString += New String(chars, 0, m_StreamDecoder.GetChars(chunk, 0, read, chars, 0, read < chunkSize))
-        ' A read shorter than the buffer is taken as end of stream. With chunkSize 16384, a
-        ' 40000-byte stream completes after reads of 16384, 16384 and 7232. A 32768-byte stream
-        ' needs a third read that returns 0 and appends nothing.
-        If read < chunkSize Then
+        Me.StreamContentsAsString += New String(chars, 0, m_StreamDecoder.GetChars(chunk, 0, read, chars, 0, read = 0))
+        ' Only a read that returns 0 is the end of the stream; a network or pipe stream may return
+        ' fewer bytes than asked before its end. With chunkSize 16384, a 40000-byte stream
+        ' completes after reads of 16384, 16384, 7232 and 0.
+        If read = 0 Then
             ' The flag is cleared before the event fires, so a ReadStreamCompleted handler may
             ' start another read.
             isOperationInProgress = False

@@ -88,17 +88,29 @@ Public Class TemplateDatabaseTests
         Assert.Equal(1, Messages.Count)
     End Sub
 
-    ' A stream read in chunks whose ends split UTF-8 characters comes back as its whole text.
+    ' A stream read in chunks whose ends split UTF-8 characters, and that gives fewer bytes than
+    ' asked before its end as a pipe does, comes back as its whole text.
     <Fact>
     Public Sub AStreamReadInChunksKeepsItsSplitCharacters()
         Dim sText As String = "Grüße, €5 – naïve"
         Dim done As New Threading.ManualResetEvent(False)
         Dim binary As New VistaDBBinary(4)
         AddHandler binary.ReadStreamCompleted, Sub() done.Set()
-        binary.ReadStreamAsync(New MemoryStream(Text.Encoding.UTF8.GetBytes(sText)))
+        binary.ReadStreamAsync(New ShortReads(Text.Encoding.UTF8.GetBytes(sText)))
         Assert.True(done.WaitOne(10000))
         Assert.Equal(sText, binary.StreamContentsAsString)
     End Sub
+
+    ''' <summary>A stream that, like a pipe, gives at most three bytes a read.</summary>
+    Private Class ShortReads
+        Inherits MemoryStream
+        Public Sub New(ByVal bytes As Byte())
+            MyBase.New(bytes)
+        End Sub
+        Public Overrides Function Read(ByVal buffer As Byte(), ByVal offset As Integer, ByVal count As Integer) As Integer
+            Return MyBase.Read(buffer, offset, Math.Min(count, 3))
+        End Function
+    End Class
 
     ' A version stored with a point, as a machine with an English locale writes it, is read as a
     ' decimal where the decimal mark is a comma: 1.1 becomes 1.2, not 11.1.
