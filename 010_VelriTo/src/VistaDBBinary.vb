@@ -277,7 +277,7 @@ Public Class VistaDBBinary
         Using cnSource As New VistaDBConnection(connSrc.ConnectionString)
             'create a command object for the query
             Dim sql As String = "UPDATE " & DatabaseTableName & " SET " & DatabaseImageFieldName & " = 0x0 " & _
-                         "WHERE id=" & vPKID & _
+                         "WHERE " & PrimaryKeyFieldName & " = " & vPKID & _
                          ";SELECT @Pointer=TEXTPTR(" & DatabaseImageFieldName & ") " & _
                          "FROM " & DatabaseTableName & " " & _
                          "WHERE " & PrimaryKeyFieldName & " = " & vPKID & ""

@@ -112,6 +112,18 @@ Public Class TemplateDatabaseTests
         End Function
     End Class
 
+    ' A file written in chunks to the row of a key column other than id replaces that row's blob.
+    <Fact>
+    Public Sub AChunkedFileReplacesTheBlobOfTheGivenKey()
+        Dim sDB As String = NewDatabase()
+        Dim sFile As String = Path.Combine(NewDirectory(), "new.txt")
+        File.WriteAllText(sFile, "new")
+        RunSql(sDB, "INSERT INTO BinaryFilesArchive (binary_file_id, document_blob) VALUES (7, @p0)", Text.Encoding.UTF8.GetBytes("old content"))
+        Dim binary As New VistaDBBinary With {.ConnectionString = sDB}
+        binary.ChunkFile2SqlBlob(sFile, 7, "binary_file_id", "BinaryFilesArchive", "document_blob", 2)
+        Assert.Equal("new", Blob(RunSql(sDB, "SELECT document_blob FROM BinaryFilesArchive").Rows(0)(0)))
+    End Sub
+
     ' A version stored with a point, as a machine with an English locale writes it, is read as a
     ' decimal where the decimal mark is a comma: 1.1 becomes 1.2, not 11.1.
     <Fact>
