@@ -140,7 +140,9 @@ Public Class VistaDB
                 vda.Fill(tempDS, "tabledata")
                 returnDataSet = tempDS.Copy()
             End Using
-        Catch
+        Catch sqlEx As Exception
+            _Errors.Add(sqlEx.Message)
+            RaiseEvent QueryFinishedWithErrors()
         Finally
             VistaDBConnection.ClearAllPools()
             If _Errors.Count > 0 And bDisplayErrors = True Then
