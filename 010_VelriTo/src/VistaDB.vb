@@ -167,7 +167,9 @@ Public Class VistaDB
                 tempDT = tempDS.Tables(0)
                 returnDataTable = tempDT.Copy()
             End Using
-        Catch
+        Catch sqlEx As Exception
+            _Errors.Add(sqlEx.Message)
+            RaiseEvent QueryFinishedWithErrors()
         Finally
             VistaDBConnection.ClearAllPools()
             If _Errors.Count > 0 And bDisplayErrors = True Then

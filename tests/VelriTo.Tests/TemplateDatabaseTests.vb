@@ -112,6 +112,18 @@ Public Class TemplateDatabaseTests
         End Function
     End Class
 
+    ' A failed query of GetDataSet or GetDataTable gives Nothing and shows its error.
+    <Fact>
+    Public Sub AFailedDataSetOrTableQueryShowsItsError()
+        Dim db As New Global.VelriTo.VistaDB With {.ConnectionString = NewDatabase()}
+        Messages.Clear()
+        Using answer As Timer = AnswerMessageBoxes()
+            Assert.Null(db.GetDataSet("SELECT id FROM NoSuchTable"))
+            Assert.Null(db.GetDataTable("SELECT id FROM NoSuchTable"))
+        End Using
+        Assert.Equal(2, Messages.Count)
+    End Sub
+
     ' A file written in chunks to the row of a key column other than id replaces that row's blob.
     <Fact>
     Public Sub AChunkedFileReplacesTheBlobOfTheGivenKey()
