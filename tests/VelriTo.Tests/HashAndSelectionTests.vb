@@ -1,7 +1,7 @@
 Imports VelriTo
 Imports Xunit
 
-''' <summary>Version control of a file whose hash holds a NUL, and the folder a drop selects, each run from AppMgr.Main.</summary>
+''' <summary>Version control of a file whose hash holds a NUL, the folder a drop selects and the e-mail a search shows, each run from AppMgr.Main.</summary>
 Public Class HashAndSelectionTests
 
     ' With version control on, a file dropped again unchanged is not stored again, also when its
@@ -61,6 +61,25 @@ Public Class HashAndSelectionTests
                        CType(Member(Member(f, "fCopyOrMove"), "btnCancel"), Draterio.Windows.Forms.v1.EntryLib.ELButton).PerformClick()
                        DropOn(f.GridFiles, FileDrop(Path.Combine(sDir, "a.txt")), New Point(50, 50))
                        Assert.Equal("a|~ Unfiled Documents;n|~ Unfiled Documents", Rows("SELECT f.file_name, c.node_text FROM BinaryFileInfo f JOIN BinaryFilesToCategories b ON b.binary_file_id = f.id JOIN Categories c ON c.id = b.CategoryID WHERE c.node_text <> 'Docs' ORDER BY 1"))
+                   End Sub)
+    End Sub
+
+    ' The e-mail results of a search, chosen after a file further down the file grid was selected,
+    ' show the first e-mail found in the detail pane.
+    <Fact>
+    Public Sub TheEmailResultsShowTheFirstEmailFound()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha", "b.txt", "beta")
+        RunProgram(Sub(f)
+                       DropOnNode(f, Node(f, "~ Unfiled Documents"), FileDrop(Directory.GetFiles(sDir)))
+                       EmailWebScanHelpTests.DropOnEmailGrid(f, {"Quarterly report.msg"}, {EmailWebScanHelpTests.MakeMsg("Quarterly report")})
+                       f.btnSearch.PerformClick()
+                       CType(Member(f, "fSearchCriterion"), SearchCriterion).Controls.OfType(Of TextBox)().First().Text = "report"
+                       CType(Member(f, "fSearchCriterion"), SearchCriterion).AcceptButton.PerformClick()
+                       f.ElTab1.SelectedTabPageIndex = 0 ' Files
+                       SelectRow(f.GridFiles, 1)
+                       f.ElTab1.SelectedTabPageIndex = 4 ' Found Documents
+                       f.ElTab5.SelectedTabPageIndex = 1
+                       Assert.Equal("Quarterly report", f.txtTitle.Text)
                    End Sub)
     End Sub
 
