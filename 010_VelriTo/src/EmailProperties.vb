@@ -78,6 +78,7 @@ Public Class EmailProperties
     Private Sub LoadCurrentUserPermissions()
         ElModalBox1.Close()
         dgvUsers.DataSource = Nothing
+        dgvUsers.Rows.Clear()
 
         Dim sSQL As String = ""
 

@@ -124,8 +124,8 @@ Public Class SqlServerPermissionTests
         Assert.Equal("t|2;u|2", server.Rows(db, "SELECT f.file_name, a.UserID FROM BinaryFileInfo_Access a JOIN BinaryFileInfo f ON f.id = a.binaryfileinfo_id ORDER BY 1"))
     End Sub
 
-    ' File and e-mail properties: Ann gives Bob two files and an e-mail, changes his rights on one file and the e-mail
-    ' and takes the other file away; Bob's grids of the folder show what he keeps.
+    ' File and e-mail properties: Ann gives Bob two files and an e-mail (twice, which lists him once), changes his rights
+    ' on one file and the e-mail and takes the other file away; Bob's grids of the folder show what he keeps.
     <Fact>
     Public Sub FileAndEmailRightsAreGivenChangedAndTakenAndTheGridsFollow()
         Dim db As String = NewDatabase()
@@ -152,8 +152,11 @@ Public Class SqlServerPermissionTests
                          f.GridEmail.Rows(0).Selected = True
                          f.EmailPropertiesAccessToolStripMenuItem.PerformClick()
                          Dim mail As EmailProperties = CType(Member(f, "fEmailProperties"), EmailProperties)
-                         mail.btnAddUsers.PerformClick()
-                         AddBob(Member(mail, "fEmailPropertiesAddEditUser"))
+                         For n As Integer = 1 To 2
+                             mail.btnAddUsers.PerformClick()
+                             AddBob(Member(mail, "fEmailPropertiesAddEditUser"))
+                         Next
+                         Assert.Equal(1, mail.dgvUsers.Rows.Count)
                          Assert.Equal(True, mail.dgvUsers.Rows(0).Cells(2).FormattedValue)
                          mail.dgvUsers.Rows(0).Cells(3).Value = True
                          mail.btnSavePermissions.PerformClick()
