@@ -77,9 +77,9 @@ Partial Public Class MainForm
                 sFileName = oDBText.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & GridAllFiles.SelectedRows(0).Cells(0).Value, "")
             Else 'Then we load it from the Attachments tab and use the global _SelectedEmailAttachmentPKID variable.
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
-                    oDBBin.RetrieveBLOBFromDBasByte(_SelectedEmailAttachmentPKID, imageBytes)
+                    oDBBin.RetrieveEmailBLOBFromDBasByte(_SelectedEmailAttachmentPKID, imageBytes)
                 Else
-                    oDBBin.RetrieveBLOBFromDBasByte(_SelectedEmailAttachmentPKID, imageBytes)
+                    oDBBin.RetrieveEmailBLOBFromDBasByte(_SelectedEmailAttachmentPKID, imageBytes)
                 End If
                 sFileName = oDBText.DBLookup("File_Name + File_Ext", "BinaryEmailInfo", "id=" & _SelectedEmailAttachmentPKID, "")
             End If
