@@ -311,11 +311,9 @@ Public Class SQLServerDBBinary
         Dim ds As New DataSet
 
         Using dbConn As New SqlConnection(m_strConnection)
-            Using dbCmd As New SqlDataAdapter("Select * From BinaryFileInfo where id = " & PKID, dbConn)
+            Using dbCmd As New SqlDataAdapter("Select * From BinaryEmailInfo where id = " & PKID, dbConn)
 
                 dbConn.Open()
-                ' The DataTable name is used only for the lookup below; the rows still come from
-                ' BinaryFileInfo.
                 dbCmd.Fill(ds, "BinaryEmailInfo")
 
                 Dim dr As DataRow = ds.Tables("BinaryEmailInfo").Rows(0)

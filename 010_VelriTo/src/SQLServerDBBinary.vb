@@ -311,9 +311,9 @@ Public Class SQLServerDBBinary
     End Sub
 
     ''' <summary>
-    ''' Copies document_blob from the BinaryFileInfo row into ByteData. BinaryEmailInfo is only the
-    ''' name of the DataSet table. When no row matches, Rows(0) throws; when the column is NULL, the
-    ''' cast throws. Either way the exception propagates and the completed event is not raised.
+    ''' Copies document_blob from the BinaryEmailInfo row into ByteData. When no row matches, Rows(0)
+    ''' throws; when the column is NULL, the cast throws. Either way the exception propagates and the
+    ''' completed event is not raised.
     ''' </summary>
     Public Sub RetrieveEmailBLOBFromDBasByte(ByVal PKID As Integer, ByRef ByteData() As Byte)
 
@@ -326,7 +326,7 @@ Public Class SQLServerDBBinary
 
         MiraVioConnection = New SqlClient.SqlConnection(m_strConnection)
         Try
-            gmvDocListDA = New SqlClient.SqlDataAdapter("Select * From BinaryFileInfo where id = @id", MiraVioConnection)
+            gmvDocListDA = New SqlClient.SqlDataAdapter("Select * From BinaryEmailInfo where id = @id", MiraVioConnection)
             Try
                 gmvDocListDA.SelectCommand.Parameters.AddWithValue("@id", PKID)
                 MiraVioConnection.Open()
