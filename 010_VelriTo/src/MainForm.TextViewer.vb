@@ -75,6 +75,9 @@ Partial Public Class MainForm
                     oDBBin.RetrieveBLOBFromDBasByte(GridAllFiles.SelectedRows(0).Cells(0).Value, imageBytes)
                 End If
                 sFileName = oDBText.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & GridAllFiles.SelectedRows(0).Cells(0).Value, "")
+            ElseIf oGrid.Name = "GridTaggedFiles" Then
+                oDBBin.RetrieveBLOBFromDBasByte(GridTaggedFiles.SelectedRows(0).Cells(0).Value, imageBytes)
+                sFileName = oDBText.DBLookup("File_Name + File_Ext", "BinaryFileInfo", "id=" & GridTaggedFiles.SelectedRows(0).Cells(0).Value, "")
             Else 'Then we load it from the Attachments tab and use the global _SelectedEmailAttachmentPKID variable.
                 If _SQLEdition = SQLDatabaseType.VistaDB Then
                     oDBBin.RetrieveEmailBLOBFromDBasByte(_SelectedEmailAttachmentPKID, imageBytes)

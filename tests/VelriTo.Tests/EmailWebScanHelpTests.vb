@@ -179,6 +179,30 @@ Public Class EmailWebScanHelpTests
         Environment.SetEnvironmentVariable("PATH", sPath)
     End Sub
 
+    ' A text document picked in the tagged files grid opens in the text viewer.
+    <Fact>
+    Public Sub ATaggedTextDocumentOpensInTheViewer()
+        Dim sDir As String = NewFolder("Docs", "n.txt", "tagged words")
+        RunProgram(Sub(f)
+                       DropOnNode(f, Node(f, "~ Unfiled Documents"), FileDrop(Path.Combine(sDir, "n.txt")))
+                       ClickNode(f, Node(f, "~ Unfiled Documents"))
+                       SelectRow(f.GridFiles, 0)
+                       Call1(f.lbTags, "OnHeaderButtonClick", New Draterio.Windows.Forms.v1.Common.HeaderButtonClickEventArgs(f.lbTags.HeaderStyle.ButtonStyle.Buttons(0)))
+                       Dim editor As TagMaintenance = CType(Member(f, "fTagMainenance"), TagMaintenance)
+                       Call1(editor.lbTags, "OnHeaderButtonClick", New Draterio.Windows.Forms.v1.Common.HeaderButtonClickEventArgs(editor.lbTags.HeaderStyle.ButtonStyle.Buttons.Cast(Of Draterio.Windows.Forms.v1.Common.HeaderButton)().First(Function(b) b.Name = "btnAddNew")))
+                       editor.txtTagName.Text = "Urgent"
+                       editor.btnSaveTag.PerformClick()
+                       Dim box As Rectangle = CType(Call1(editor.lbTags.Items(0), "Bounds"), Rectangle)
+                       Call1(Member(editor.lbTags, "MyInnerListBox"), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, box.X + 8, box.Y + box.Height \ 2, 0))
+                       editor.btnClose.PerformClick()
+                       f.lbTagList.Items(0).CheckState = CheckState.Checked
+                       SelectRow(f.GridTaggedFiles, 0)
+                       Call1(f.GridTaggedFiles, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 30, 0))
+                       f.btnDocumentViewer.PerformClick()
+                       Assert.Contains("tagged words", File.ReadAllText(_tempPath & "n.html"))
+                   End Sub)
+    End Sub
+
     ' With no browser running, Firefox's empty answer captures nothing and Internet Explorer lists no
     ' page. With VELRITO_BROWSER_PAGES naming two pages served on 127.0.0.1, Internet Explorer lists
     ' both and the ticked ones are captured as .mht
