@@ -359,6 +359,7 @@ Partial Public Class MainForm
 
                 Dim sSQL As String = ""
                 Dim iCount As Integer = oGrid.SelectedRows.Count
+                Dim deleted As New List(Of DataRowView)
                 ' SelectedRows stays stable during the loop because the grids are reloaded only
                 ' once, after every selected row has been processed.
                 For i As Integer = 0 To oGrid.SelectedRows.Count - 1
@@ -377,6 +378,7 @@ Partial Public Class MainForm
                             ' deleted right after it.
                             sSQL = "Delete From BinaryEmailInfo WHERE id = " & CInt(oGrid.SelectedRows(i).Cells(1).Value)
                             oSql.ExecuteNonQuery(sSQL)
+                            deleted.Add(oGrid.SelectedRows(i).DataBoundItem)
                             'Remove File Category Links
                             sSQL = "Delete From EmailFilesToCategories Where email_file_id = " & CInt(oGrid.SelectedRows(i).Cells(1).Value)
                             oSql.ExecuteNonQuery(sSQL)
@@ -385,21 +387,27 @@ Partial Public Class MainForm
                         Dim sUserID As String = oSql.DBLookUp("added_by", "BinaryEmailInfo", "id=" & CInt(oGrid.SelectedRows(i).Cells(1).Value), "")
                         sSQL = "Delete From BinaryEmailInfo WHERE id = " & CInt(oGrid.SelectedRows(i).Cells(1).Value)
                         oSql.ExecuteNonQuery(sSQL)
+                        deleted.Add(oGrid.SelectedRows(i).DataBoundItem)
                         'Remove File Category Links
                         sSQL = "Delete From EmailFilesToCategories Where email_file_id = " & CInt(oGrid.SelectedRows(i).Cells(1).Value)
                         oSql.ExecuteNonQuery(sSQL)
                     Else
                         sSQL = "Delete From BinaryEmailInfo WHERE id = " & CInt(oGrid.SelectedRows(i).Cells(1).Value)
                         oSql.ExecuteNonQuery(sSQL)
+                        deleted.Add(oGrid.SelectedRows(i).DataBoundItem)
                         'Remove File Category Links
                         sSQL = "Delete From EmailFilesToCategories Where email_file_id = " & CInt(oGrid.SelectedRows(i).Cells(1).Value)
                         oSql.ExecuteNonQuery(sSQL)
                     End If
                 Next
-                ' All three email views are reloaded so none of them still lists a deleted record.
+                ' The folder's and the all e-mail grids are reloaded; the grid deleted from, also
+                ' the search or tagged e-mail grid, drops the deleted records.
                 LoadEmailGrid()
                 LoadBinaryFileInfo(GridEmail)
                 LoadEmailAllGrid()
+                For Each r As DataRowView In deleted
+                    r.Delete()
+                Next
             End If
 
         Catch ex As Exception

@@ -179,6 +179,23 @@ Public Class EmailWebScanHelpTests
         Environment.SetEnvironmentVariable("PATH", sPath)
     End Sub
 
+    ' An e-mail deleted from the search results by the Delete key leaves them; the other found one stays.
+    <Fact>
+    Public Sub AnEmailDeletedFromTheSearchResultsLeavesThem()
+        RunProgram(Sub(f)
+                       ClickNode(f, Node(f, "~ Unfiled Documents"))
+                       DropOnEmailGrid(f, {"Memo.msg", "Note.msg"}, {MakeMsg("Memo"), MakeMsg("Note")})
+                       f.btnSearch.PerformClick()
+                       Dim form As SearchCriterion = CType(Member(f, "fSearchCriterion"), SearchCriterion)
+                       form.Controls.OfType(Of TextBox)().First().Text = "Body of"
+                       form.AcceptButton.PerformClick()
+                       f.GridSearchEmail.ClearSelection()
+                       f.GridSearchEmail.Rows(0).Selected = True
+                       Call1(f.GridSearchEmail, "OnKeyUp", New KeyEventArgs(Keys.Delete))
+                       Assert.Equal(Rows("SELECT Subject FROM BinaryEmailInfo"), String.Join(",", From r In f.GridSearchEmail.Rows.Cast(Of DataGridViewRow)() Select CStr(r.Cells(4).Value)))
+                   End Sub)
+    End Sub
+
     ' A text document picked in the tagged files grid opens in the text viewer.
     <Fact>
     Public Sub ATaggedTextDocumentOpensInTheViewer()
