@@ -88,16 +88,52 @@ Public Class TemplateDatabaseTests
         Assert.Equal(1, Messages.Count)
     End Sub
 
-    ' A stream read in chunks whose ends split UTF-8 characters comes back as its whole text.
+    ' A stream read in chunks whose ends split UTF-8 characters, and that gives fewer bytes than
+    ' asked before its end as a pipe does, comes back as its whole text.
     <Fact>
     Public Sub AStreamReadInChunksKeepsItsSplitCharacters()
         Dim sText As String = "Grüße, €5 – naïve"
         Dim done As New Threading.ManualResetEvent(False)
         Dim binary As New VistaDBBinary(4)
         AddHandler binary.ReadStreamCompleted, Sub() done.Set()
-        binary.ReadStreamAsync(New MemoryStream(Text.Encoding.UTF8.GetBytes(sText)))
+        binary.ReadStreamAsync(New ShortReads(Text.Encoding.UTF8.GetBytes(sText)))
         Assert.True(done.WaitOne(10000))
         Assert.Equal(sText, binary.StreamContentsAsString)
+    End Sub
+
+    ''' <summary>A stream that, like a pipe, gives at most three bytes a read.</summary>
+    Private Class ShortReads
+        Inherits MemoryStream
+        Public Sub New(ByVal bytes As Byte())
+            MyBase.New(bytes)
+        End Sub
+        Public Overrides Function Read(ByVal buffer As Byte(), ByVal offset As Integer, ByVal count As Integer) As Integer
+            Return MyBase.Read(buffer, offset, Math.Min(count, 3))
+        End Function
+    End Class
+
+    ' A failed query of GetDataSet or GetDataTable gives Nothing and shows its error.
+    <Fact>
+    Public Sub AFailedDataSetOrTableQueryShowsItsError()
+        Dim db As New Global.VelriTo.VistaDB With {.ConnectionString = NewDatabase()}
+        Messages.Clear()
+        Using answer As Timer = AnswerMessageBoxes()
+            Assert.Null(db.GetDataSet("SELECT id FROM NoSuchTable"))
+            Assert.Null(db.GetDataTable("SELECT id FROM NoSuchTable"))
+        End Using
+        Assert.Equal(2, Messages.Count)
+    End Sub
+
+    ' A file written in chunks to the row of a key column other than id replaces that row's blob.
+    <Fact>
+    Public Sub AChunkedFileReplacesTheBlobOfTheGivenKey()
+        Dim sDB As String = NewDatabase()
+        Dim sFile As String = Path.Combine(NewDirectory(), "new.txt")
+        File.WriteAllText(sFile, "new")
+        RunSql(sDB, "INSERT INTO BinaryFilesArchive (binary_file_id, document_blob) VALUES (7, @p0)", Text.Encoding.UTF8.GetBytes("old content"))
+        Dim binary As New VistaDBBinary With {.ConnectionString = sDB}
+        binary.ChunkFile2SqlBlob(sFile, 7, "binary_file_id", "BinaryFilesArchive", "document_blob", 2)
+        Assert.Equal("new", Blob(RunSql(sDB, "SELECT document_blob FROM BinaryFilesArchive").Rows(0)(0)))
     End Sub
 
     ' A version stored with a point, as a machine with an English locale writes it, is read as a
