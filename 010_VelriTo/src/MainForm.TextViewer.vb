@@ -132,14 +132,12 @@ Partial Public Class MainForm
                 End If
 
                 'Change the extension to '*.html'.
-                System.IO.File.Copy(sTempName, Replace(sTempName, ".txt", ".html"), True)
+                System.IO.File.Copy(sTempName, Path.ChangeExtension(sTempName, ".html"), True)
 
                 If System.IO.File.Exists(sTempName) Then
                     System.IO.File.Delete(sTempName)
                 End If
-                ' Replace is case-sensitive and changes every ".txt" in the path, not only the
-                ' extension.
-                sTempName = Replace(sTempName, ".txt", ".html")
+                sTempName = Path.ChangeExtension(sTempName, ".html")
 
                 ' This overwrites the copied file with the HTML wrapper.
                 Dim fStream2 As IO.StreamWriter = New IO.StreamWriter(sTempName)

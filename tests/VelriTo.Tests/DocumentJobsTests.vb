@@ -262,6 +262,19 @@ Public Class DocumentJobsTests
                    End Sub)
     End Sub
 
+    ' A text-type document of another extension (XML) shows in the viewer's page too.
+    <Fact>
+    Public Sub TextViewerShowsAnXmlDocumentInItsPage()
+        Dim sDir As String = NewFolder("Docs", "n.xml", "<to>Ann</to>")
+        RunProgram(Sub(f)
+                       DropOnNode(f, Node(f, "~ Unfiled Documents"), FileDrop(Path.Combine(sDir, "n.xml")))
+                       ClickNode(f, Node(f, "~ Unfiled Documents"))
+                       SelectRow(f.GridFiles, 0)
+                       f.btnDocumentViewer.PerformClick()
+                       Assert.Contains("<td>" & vbNewLine & "&lt;to&gt;Ann&lt;/to&gt;", File.ReadAllText(modCommon._tempPath & "n.html"))
+                   End Sub)
+    End Sub
+
     ' A click on a row of the file grid (the window messages of a mouse press and release, with the
     ' pointer on the row) makes it the current row and shows its file in the detail pane, with no
     ' error box.
