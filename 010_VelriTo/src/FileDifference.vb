@@ -61,7 +61,7 @@ Public Class FileDifference
 
         ' The same path twice gives Nothing, as for identical files.
         If file1 <> file2 Then
-            ' A missing file gives Nothing, the same result as identical files.
+            ' A missing file throws, as opening it would, rather than reading as identical.
             If File.Exists(file1) AndAlso File.Exists(file2) Then
                 Using f1 As New FileStream(file1, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                     Using f2 As New FileStream(file2, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
@@ -85,7 +85,7 @@ Public Class FileDifference
                     End Using
                 End Using
             Else
-                differences = Nothing
+                Throw New FileNotFoundException("Could not find file.", If(File.Exists(file1), file2, file1))
             End If
         Else
             differences = Nothing
