@@ -196,9 +196,10 @@ Partial Public Class MainForm
             If Me.GridFiles.Rows.Count > 0 Then
                 Try
                     ' The id of the first row becomes the current document key before RowChanged
-                    ' runs, so the detail panes follow the first file.
+                    ' runs, so the detail panes follow the first file. With no row selected,
+                    ' RowChanged selects the first row itself.
                     _GridPKID = CInt(Me.GridFiles.Rows.Item(0).Cells(0).Value)
-                    Me.GridFiles.SelectedRows(0).Selected = True
+                    If Me.GridFiles.SelectedRows.Count > 0 Then Me.GridFiles.SelectedRows(0).Selected = True
                     Me.RowChanged()
                 Catch ex As Exception
 
