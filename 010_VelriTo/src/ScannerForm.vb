@@ -125,6 +125,10 @@ Public Class ScannerForm
             DynamicDotNetTwain1.IfDuplexEnabled = False
         End If
 
+        DynamicDotNetTwain1.BitDepth = 32
+        DynamicDotNetTwain1.Resolution = 600
+        DynamicDotNetTwain1.IfShowUI = chkIfShowUI.CheckState
+
         If DynamicDotNetTwain1.IfAutoFeed = True Then
             DynamicDotNetTwain1.MaxImagesInBuffer = 100
             DynamicDotNetTwain1.IfAutoFeed = True
@@ -134,10 +138,6 @@ Public Class ScannerForm
         Else
             DynamicDotNetTwain1.AcquireImage()
         End If
-
-        DynamicDotNetTwain1.BitDepth = 32
-        DynamicDotNetTwain1.Resolution = 600
-        DynamicDotNetTwain1.IfShowUI = chkIfShowUI.CheckState
 
     End Sub
 

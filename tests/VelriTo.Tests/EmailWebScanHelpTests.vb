@@ -273,12 +273,14 @@ Public Class EmailWebScanHelpTests
     ' Scan opens the scanner form on the stand-in's one source; each format scans a page into the temp
     ' folder and imports it into the selected folder. The last page is then turned, flipped and removed.
     ' With no source listed, Scan says so. A scanner saved before, other than the first listed, stays saved.
+    ' The scanner has its interface flag, bit depth and resolution when it starts scanning.
     <Fact>
     Public Sub ScannedPagesAreImportedIntoTheSelectedFolder()
         VelriTo.My.MySettings.Default.TWAINDevice = "Second Scanner"
         RunProgram(Sub(f)
                        ClickNode(f, Node(f, "~ Unfiled Documents"))
                        Dim sc As ScannerForm = Nothing
+                       Dim settings As New List(Of String)
                        Messages.Clear()
                        For Each opt As String In {"optBMP", "optJPEG", "optPNG", "optTIFF", "optPDF"}
                            f.btnScan.PerformClick()
@@ -288,9 +290,13 @@ Public Class EmailWebScanHelpTests
                            sc.txtFileName.Text = "page"
                            Dim radio As Control = CType(Member(sc, opt), Control)
                            radio.GetType().GetProperty("Checked").SetValue(radio, True)
+                           sc.chkIfShowUI.CheckState = CheckState.Checked
+                           Dim twain As Dynamsoft.DotNet.TWAIN.DynamicDotNetTwain = sc.DynamicDotNetTwain1
+                           AddHandler twain.OnPreTransfer, Sub() settings.Add(twain.IfShowUI & " " & twain.BitDepth & " " & twain.Resolution)
                            sc.btnBeginScan.PerformClick()
                            Assert.False(f.ElModalBox1.IsShowing)
                        Next
+                       Assert.Equal(Enumerable.Repeat("True 32 600", 5), settings)
                        Dim magic As String = String.Join(",", From r As DataGridViewRow In f.GridFiles.Rows Order By CStr(r.Cells(4).Value)
                                                               Select CStr(r.Cells(4).Value) & Encoding.GetEncoding(28591).GetString(Blob("SELECT document_blob FROM BinaryFileInfo WHERE id = " & CStr(r.Cells(0).Value)), 0, 2))
                        Assert.True(magic = ".bmpBM,.jpg" & ChrW(&HFF) & ChrW(&HD8) & ",.pdf%P,.png" & ChrW(&H89) & "P,.tifII", magic & " / " & Rows("SELECT title FROM BinaryFileInfo") & " / " & String.Concat(Messages))
