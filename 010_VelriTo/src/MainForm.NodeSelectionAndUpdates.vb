@@ -235,19 +235,19 @@ Partial Public Class MainForm
         Dim dCurrentVersion As Decimal
         Dim dWebsiteversion As Decimal
 
-        ' Get the version number on the web site...
-        Dim req As HttpWebRequest = CType(WebRequest.Create(sVersion), HttpWebRequest)
-        ' Get response
-        Dim resp As HttpWebResponse = CType(req.GetResponse(), HttpWebResponse)
-        ' Get response stream
-        Dim respStream As Stream = resp.GetResponseStream()
-        ' Load response stream into reader
-        Dim sr As StreamReader = New StreamReader(respStream, System.Text.Encoding.ASCII)
-        Dim sResponse As String = sr.ReadToEnd()
-        sr.Close()
-        resp.Close()
-        _websiteversion = sResponse
         Try
+            ' Get the version number on the web site...
+            Dim req As HttpWebRequest = CType(WebRequest.Create(sVersion), HttpWebRequest)
+            ' Get response
+            Dim resp As HttpWebResponse = CType(req.GetResponse(), HttpWebResponse)
+            ' Get response stream
+            Dim respStream As Stream = resp.GetResponseStream()
+            ' Load response stream into reader
+            Dim sr As StreamReader = New StreamReader(respStream, System.Text.Encoding.ASCII)
+            Dim sResponse As String = sr.ReadToEnd()
+            sr.Close()
+            resp.Close()
+            _websiteversion = sResponse
             Try
                 ' The invariant culture makes "2.1" parse the same way on machines that use a
                 ' comma as the decimal separator. Default parsing also allows the response's

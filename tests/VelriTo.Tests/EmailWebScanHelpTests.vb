@@ -318,7 +318,7 @@ Public Class EmailWebScanHelpTests
 
     ' About shows the version and the EULA; Version Information and, for a newer version on the
     ' (127.0.0.1) version file, Updates open as windows; the same version gives the up-to-date notice;
-    ' a version file that does not answer ends in an error; Help hands Help.chm to xdg-open.
+    ' a version file that does not answer ends in the Check for Updates error message; Help hands Help.chm to xdg-open.
     <Fact>
     Public Sub HelpMenuShowsAboutVersionsAndUpdates()
         Dim shown As New List(Of String)
@@ -340,7 +340,9 @@ Public Class EmailWebScanHelpTests
                        f.CheckForUpdatesToolStripMenuItem.PerformClick()
                        Assert.Equal("Your version is the most recent version.", f.NlAlert1.Items(1).DescriptionText)
                        sVersion = "http://127.0.0.1:9/CurrentVersion.txt"
-                       Assert.Throws(Of Net.WebException)(AddressOf f.CheckForUpdatesToolStripMenuItem.PerformClick)
+                       Messages.Clear()
+                       f.CheckForUpdatesToolStripMenuItem.PerformClick()
+                       Assert.Contains("System.Net.WebException", Messages.Single())
                        f.HelpToolStripMenuItem.PerformClick()
                    End Sub)
         Assert.Equal({"VersionInfo: Version Information", "Updates: A newer version than the one you currently have is available."}, shown)
