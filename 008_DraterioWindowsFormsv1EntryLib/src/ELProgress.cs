@@ -725,8 +725,8 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 
         #region PerformStep
         /// <summary>
-        /// A step past Maximum stops at Maximum. Only while animating does a step taken at Maximum
-        /// wrap back to Minimum, so the bar loops forever.
+        /// A step past Maximum stops at Maximum, and a negative step past Minimum at Minimum. Only
+        /// while animating does a step taken at Maximum wrap back to Minimum, so the bar loops forever.
         /// </summary>
         public void PerformStep()
         {
@@ -737,6 +737,10 @@ namespace Draterio.Windows.Forms.v1.EntryLib
             else if (PValue + PStep > PMaximum)
             {
                 Value = PMaximum;
+            }
+            else if (PValue + PStep < PMinimum)
+            {
+                Value = PMinimum;
             }
             else
             {

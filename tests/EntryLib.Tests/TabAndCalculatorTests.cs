@@ -93,5 +93,17 @@ namespace EntryLib.Tests
             page.Visible = true;
             Assert.True(page.Visible);
         }
+
+        [Fact]
+        public void ProgressWithANegativeStepStopsAtMinimum()
+        {
+            ELProgress progress = new ELProgress();
+            form.Controls.Add(progress);
+            form.Show();
+            progress.Value = 5;
+            progress.Step = -10;
+            progress.PerformStep();
+            Assert.Equal(0, progress.Value);
+        }
     }
 }
