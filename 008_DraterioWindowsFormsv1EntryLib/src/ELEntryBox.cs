@@ -859,8 +859,14 @@ namespace Draterio.Windows.Forms.v1.EntryLib
 						{
 							if (this.PValidationStyle.ValidationType == ValidationTypes.Numeric && !this.PValidationStyle.ReadOnly && this.PValidationStyle.NumericValidationStyle.Increment != 0f)
 							{
-								// Numeric step down applies the increment without any validation.
-								this.Value = Convert.ToDouble(this.Value) - this.PValidationStyle.NumericValidationStyle.Increment;
+								// Numeric step down. As on step up, the result is checked against the
+								// validator only when a Minimum is set, and a value that fails
+								// validation leaves Value unchanged.
+								object value = Convert.ToDouble(this.Value) - this.PValidationStyle.NumericValidationStyle.Increment;
+								if (this.PValidationStyle.NumericValidationStyle.Minimum.Trim() == string.Empty || this.PValidationStyle.NumericValidationStyle.Validate(value))
+								{
+									this.Value = value;
+								}
 							}
 						}
 						if (this.ButtonClick != null)

@@ -230,5 +230,20 @@ namespace EntryLib.Tests
                 System.Threading.Thread.CurrentThread.CurrentCulture = culture;
             }
         }
+
+        [Fact]
+        public void SpinDownStopsAtTheNumericMinimum()
+        {
+            entry.ValidationStyle.ValidationType = ValidationTypes.Numeric;
+            entry.ValidationStyle.NumericValidationStyle.Minimum = "-5";
+            ELEntryBoxButton spin = new ELEntryBoxButton();
+            spin.ButtonType = EntryBoxButtonTypes.Spin;
+            spin.VisualStyle = Draterio.Windows.Forms.v1.Common.EditorButtonVisualStyles.Button;
+            entry.ButtonStyle.Buttons.Add(spin);
+            entry.Value = -5;
+            entry.Refresh();
+            Input.Click(entry, new System.Drawing.Point(entry.Width - 8, entry.Height * 3 / 4));
+            Assert.Equal(-5, Convert.ToInt32(entry.Value));
+        }
     }
 }
