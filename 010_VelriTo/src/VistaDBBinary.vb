@@ -743,7 +743,7 @@ Public Class VistaDBBinary
                             Dim fs As FileStream
                             Dim MyData As [Byte]()
                             fs = New FileStream(sFilePathName, FileMode.OpenOrCreate, FileAccess.Read)
-                            MyData = New [Byte](fs.Length) {}
+                            MyData = New [Byte](fs.Length - 1) {}
                             fs.Read(MyData, 0, fs.Length)
                             iFileLength = fs.Length
                             fs.Close()
@@ -758,8 +758,6 @@ Public Class VistaDBBinary
                             drwRecord = DataSet1.Tables("BookFiles").Rows(0)
 
                             drwRecord("FileName") = FileNameOnlyFromFullPath(sFilePathName)
-                            ' FileSize records the true file length, while BinaryFile gets the
-                            ' one-byte-longer array.
                             drwRecord("FileSize") = iFileLength
                             drwRecord("Description") = "Modify this description"
                             drwRecord("BinaryFile") = MyData
@@ -810,11 +808,7 @@ Public Class VistaDBBinary
                             Dim data() As Byte
                             data = CType(dr("document_blob"), Byte())
                             Dim dataLength As Long
-                            ' UBound is one less than the array length, so this count writes every
-                            ' stored byte but the last. For a blob saved by SaveBLOBToDB (the file
-                            ' plus one trailing zero) that restores exactly the file's bytes: 1001
-                            ' stored, 1000 written.
-                            dataLength = UBound(data)
+                            dataLength = data.Length
 
                             ' The old file is deleted first because FileMode.CreateNew throws if
                             ' the path already exists.
@@ -875,9 +869,7 @@ Public Class VistaDBBinary
                             Dim data() As Byte
                             data = CType(dr("document_blob"), Byte())
                             Dim dataLength As Long
-                            ' Same count rule as RetrieveBLOBFromDB: all stored bytes but the last
-                            ' are written.
-                            dataLength = UBound(data)
+                            dataLength = data.Length
 
                             If IO.File.Exists(sFilePathName) Then
                                 IO.File.Delete(sFilePathName)
@@ -936,9 +928,7 @@ Public Class VistaDBBinary
                             Dim data() As Byte
                             data = CType(dr("document_blob"), Byte())
                             Dim dataLength As Long
-                            ' Same count rule as RetrieveBLOBFromDB: all stored bytes but the last
-                            ' are written.
-                            dataLength = UBound(data)
+                            dataLength = data.Length
 
                             If IO.File.Exists(sFilePathName) Then
                                 IO.File.Delete(sFilePathName)
@@ -1035,12 +1025,12 @@ Public Class VistaDBBinary
                 ' OpenOrCreate creates an empty file for a missing path, and the zero-length check
                 ' below then leaves the row unchanged.
                 fsBinary = New FileStream(sFilePathName, FileMode.OpenOrCreate, FileAccess.Read)
-                bytBinary = New [Byte](fsBinary.Length) {}
+                bytBinary = New [Byte](fsBinary.Length - 1) {}
 
                 fsBinary.Read(bytBinary, 0, fsBinary.Length)
                 iFileLength = fsBinary.Length
-                ' Empty files are never stored, so a row updated here always holds at least two
-                ' bytes (the file plus the trailing zero).
+                ' Empty files are never stored, so a row updated here always holds at least one
+                ' byte.
                 If iFileLength = 0 Then Exit Sub
 
                 cnSource.Open()
@@ -1061,8 +1051,6 @@ Public Class VistaDBBinary
                 drwRecord("file_size") = iFileLength
                 ' The upload time is the local clock at save time.
                 drwRecord("Date_Uploaded") = Now
-                ' The blob includes the extra trailing byte from the array above. file_size holds
-                ' the true file length.
                 drwRecord("document_blob") = bytBinary
                 ' 4 Update the database. Note the use of the CommandBuilder to automatically generate
                 '   the required SQL statements
@@ -1108,7 +1096,7 @@ Public Class VistaDBBinary
                 Dim sEmailHash As String
                 sEmailHash = MD5Hash.GetMD5HashForFile(sFilePathName)
                 fsBinary = New FileStream(sFilePathName, FileMode.OpenOrCreate, FileAccess.Read)
-                bytBinary = New [Byte](fsBinary.Length) {}
+                bytBinary = New [Byte](fsBinary.Length - 1) {}
 
                 fsBinary.Read(bytBinary, 0, fsBinary.Length)
                 iFileLength = fsBinary.Length
@@ -1189,8 +1177,7 @@ Public Class VistaDBBinary
                 Dim counter As Integer = 0
                 Dim iAccumulator As Integer = lngSize
                 Dim iByteValway As Integer
-                ' The loop runs from 0 to UBound inclusive, so every stored byte is written. That
-                ' is one byte more than RetrieveBLOBFromDB writes for the same row.
+                ' The loop runs from 0 to UBound inclusive, so every stored byte is written.
                 For iByteValway = counter To iAccumulator
                     brBinaryData.Write(bytBinaryData(iByteValway)) 'Write a byte
                 Next iByteValway
@@ -1228,8 +1215,7 @@ Public Class VistaDBBinary
         ' The array is the same size as the file
         bytBinaryData = CType(drwRecord("document_blob"), Byte())
 
-        ' The caller gets the stored array as it is, including the trailing byte that SaveBLOBToDB
-        ' adds.
+        ' The caller gets the stored array as it is.
         ByteData = bytBinaryData
 
         cnSource.Close()

@@ -17,9 +17,9 @@ Public Class TemplateDatabaseTests
         Return sp.GetDataTable()
     End Function
 
-    ''' <summary>A stored file's text; SaveBLOBToDB keeps one byte more than the file (a trailing zero).</summary>
+    ''' <summary>A stored file's text.</summary>
     Private Shared Function Blob(ByVal bytes As Object) As String
-        Return Text.Encoding.UTF8.GetString(CType(bytes, Byte())).TrimEnd(ChrW(0))
+        Return Text.Encoding.UTF8.GetString(CType(bytes, Byte()))
     End Function
 
     ' A database written from the template as Dialog1 does is at version 1.1; UpgradeDB takes it
@@ -134,6 +134,20 @@ Public Class TemplateDatabaseTests
         Dim binary As New VistaDBBinary With {.ConnectionString = sDB}
         binary.ChunkFile2SqlBlob(sFile, 7, "binary_file_id", "BinaryFilesArchive", "document_blob", 2)
         Assert.Equal("new", Blob(RunSql(sDB, "SELECT document_blob FROM BinaryFilesArchive").Rows(0)(0)))
+    End Sub
+
+    ' A saved file is stored as its own bytes and comes back whole.
+    <Fact>
+    Public Sub ASavedFileIsStoredAsItsBytesAndComesBackWhole()
+        Dim sDB As String = UpgradedDatabase()
+        Dim sFile As String = Path.Combine(NewDirectory(), "data.bin")
+        File.WriteAllBytes(sFile, New Byte() {1, 2, 3})
+        Dim id As Integer = VelriTo.My.MyProject.Forms.MainForm.InsertBinaryFile(sFile, Path.GetDirectoryName(sFile), "data", ".bin", 3, 1, Now, "")
+        Dim binary As New VistaDBBinary With {.ConnectionString = sDB}
+        binary.SaveBLOBToDB(id, sFile)
+        binary.RetrieveBLOBFromDB(id, sFile & ".out")
+        Dim stored As Byte() = CType(RunSql(sDB, "SELECT document_blob FROM BinaryFileInfo WHERE id = " & id).Rows(0)(0), Byte())
+        Assert.Equal("1,2,3 1,2,3", String.Join(",", stored) & " " & String.Join(",", File.ReadAllBytes(sFile & ".out")))
     End Sub
 
     ' A version stored with a point, as a machine with an English locale writes it, is read as a
