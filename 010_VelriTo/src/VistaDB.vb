@@ -319,7 +319,7 @@ Public Class VistaDB
                     vdb.Open()
                     vcomJunk.ExecuteNonQuery()
 
-                    If parmPointer.Value Is Nothing Then
+                    If IsDBNull(parmPointer.Value) OrElse IsDBNull(parmImageLength.Value) Then
                         vdb.Close()
                         Exit Sub
                     End If

@@ -187,10 +187,10 @@ Public Class VistaDBBinary
                     cnSource.Open()
                     cmdSource.ExecuteNonQuery()
 
-                    ' A missing row leaves the output pointer unset, so nothing is written. The
-                    ' destination file is not created either, because the FileStream is opened
+                    ' A missing row or a null blob leaves the outputs null, so nothing is written.
+                    ' The destination file is not created either, because the FileStream is opened
                     ' later.
-                    If PointerParam.Value Is Nothing Then
+                    If IsDBNull(PointerParam.Value) OrElse IsDBNull(LengthParam.Value) Then
                         cnSource.Close()
                         Exit Sub ' no data
                     End If

@@ -136,6 +136,21 @@ Public Class TemplateDatabaseTests
         Assert.Equal("new", Blob(RunSql(sDB, "SELECT document_blob FROM BinaryFilesArchive").Rows(0)(0)))
     End Sub
 
+    ' A blob read in chunks from a row that has none, or from no row, writes no file.
+    <Fact>
+    Public Sub AChunkedReadOfARowWithoutABlobWritesNoFile()
+        Dim sDB As String = NewDatabase()
+        RunSql(sDB, "INSERT INTO BinaryFilesArchive (binary_file_id) VALUES (7)")
+        Dim sFile As String = Path.Combine(NewDirectory(), "out.bin")
+        Dim db As New Global.VelriTo.VistaDB With {.ConnectionString = sDB}
+        Dim binary As New VistaDBBinary With {.ConnectionString = sDB}
+        For Each id As Integer In {7, 8}
+            db.SqlChunkBlob2File(sFile, id, "binary_file_id", "BinaryFilesArchive", "document_blob", 100)
+            binary.SqlChunkBlob2File(sFile, id, "binary_file_id", "BinaryFilesArchive", "document_blob", 100)
+        Next
+        Assert.False(File.Exists(sFile))
+    End Sub
+
     ' A saved file is stored as its own bytes and comes back whole.
     <Fact>
     Public Sub ASavedFileIsStoredAsItsBytesAndComesBackWhole()
