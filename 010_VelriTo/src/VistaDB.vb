@@ -388,9 +388,8 @@ Public Class VistaDB
                             _RecordsAffected = vcom.ExecuteNonQuery
                             If RecordsAffected > 0 Then
                                 blnReturnVal = True
-                            Else
-                                RaiseEvent QueryFinishedSuccessfully()
                             End If
+                            RaiseEvent QueryFinishedSuccessfully()
                         Catch odbcEx As VistaDBException
                             _Errors.Add(odbcEx.Message)
                             RaiseEvent QueryFinishedWithErrors()

@@ -88,6 +88,16 @@ Public Class TemplateDatabaseTests
         Assert.Equal(1, Messages.Count)
     End Sub
 
+    ' An update that changes a row raises the VistaDB helper's success event.
+    <Fact>
+    Public Sub AnUpdateThatChangesARowRaisesTheSuccessEvent()
+        Dim db As New Global.VelriTo.VistaDB With {.ConnectionString = NewDatabase()}
+        Dim nRaised As Integer = 0
+        AddHandler db.QueryFinishedSuccessfully, Sub() nRaised += 1
+        Assert.True(db.ExecuteNonQuery("UPDATE Categories SET node_description = 'x' WHERE id = 1"))
+        Assert.Equal(1, nRaised)
+    End Sub
+
     ' A stream read in chunks whose ends split UTF-8 characters, and that gives fewer bytes than
     ' asked before its end as a pipe does, comes back as its whole text.
     <Fact>
