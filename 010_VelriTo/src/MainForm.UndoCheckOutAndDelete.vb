@@ -162,8 +162,10 @@ Partial Public Class MainForm
                     If Not _SQLEdition = SQLDatabaseType.VistaDB Then
 
 
-                        AddedBy = db.DBLookUp("added_by", "BinaryFileInfo", "id = " & thisID, "")
-                        Dim canDelete As String = db.DBLookUp("canDelete", "BinaryFileInfo_Access", "binaryfileinfo_id=" & thisID & " And UserID = " & _UserID, "")
+                        ' An archive row's id is not a file id: its file decides who may delete it.
+                        Dim fileID As Integer = If(ArchiveGrid, CInt(db.DBLookUp("binary_file_id", "BinaryFilesArchive", "id = " & thisID, "")), thisID)
+                        AddedBy = db.DBLookUp("added_by", "BinaryFileInfo", "id = " & fileID, "")
+                        Dim canDelete As String = db.DBLookUp("canDelete", "BinaryFileInfo_Access", "binaryfileinfo_id=" & fileID & " And UserID = " & _UserID, "")
 
                         ' A missing access row comes back as an empty string. It is treated like
                         ' any value other than "True": no delete permission.

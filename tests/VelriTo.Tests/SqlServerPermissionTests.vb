@@ -337,6 +337,29 @@ Public Class SqlServerPermissionTests
         Assert.Equal("False|", server.Rows(db, "SELECT isCheckedOut, CheckedOutByID FROM BinaryFileInfo"))
     End Sub
 
+    ' Archive grid: Ann deletes the archived copy of her file b, whose archive id is the id of file a, Bob's. Her right
+    ' is read from b, so the copy is marked deleted.
+    <Fact>
+    Public Sub AnArchivedCopyIsDeletedByItsFilesOwner()
+        Dim db As String = NewDatabase()
+        Dim sDir As String = NewFolder("Docs", "a.txt", "alpha"), b As String = Path.Combine(NewFolder("Other", "b.txt", "beta"), "b.txt")
+        RunAs(1, db, Sub(f)
+                         DropOn(f.ElLabel1, FileDrop(sDir), New Point(5, 5))
+                         DropOnNode(f, Node(f, "Docs"), FileDrop(b))
+                         File.WriteAllText(b, "beta two")
+                         DropOnNode(f, Node(f, "Docs"), FileDrop(b))
+                         Assert.Equal("1|a;2|b", server.Rows(db, "SELECT id, file_name FROM BinaryFileInfo ORDER BY id"))
+                         Assert.Equal("1|2", server.Rows(db, "SELECT id, binary_file_id FROM BinaryFilesArchive"))
+                         server.Exec(db, "UPDATE BinaryFileInfo SET added_by = 2 WHERE id = 1")
+                         ClickNode(f, Node(f, "Docs"))
+                         SelectRow(f.GridFiles, f.GridFiles.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(3).Value) = "b").Index)
+                         f.ElTab2.SelectedTabPageIndex = 1
+                         SelectRow(f.GridArchive, 0)
+                         f.ArchiveGridDeleteSelectedFiles.PerformClick()
+                     End Sub)
+        Assert.Equal("True", server.Rows(db, "SELECT deleted FROM BinaryFilesArchive"))
+    End Sub
+
     ' The access log: each user who leaves the database for another has the log-off recorded in it, with its time.
     <Fact>
     Public Sub LeavingTheDatabaseRecordsEachUsersLogOff()
