@@ -319,7 +319,7 @@ Public Class VistaDB
                     vdb.Open()
                     vcomJunk.ExecuteNonQuery()
 
-                    If parmPointer.Value Is Nothing Then
+                    If IsDBNull(parmPointer.Value) OrElse IsDBNull(parmImageLength.Value) Then
                         vdb.Close()
                         Exit Sub
                     End If
@@ -388,9 +388,8 @@ Public Class VistaDB
                             _RecordsAffected = vcom.ExecuteNonQuery
                             If RecordsAffected > 0 Then
                                 blnReturnVal = True
-                            Else
-                                RaiseEvent QueryFinishedSuccessfully()
                             End If
+                            RaiseEvent QueryFinishedSuccessfully()
                         Catch odbcEx As VistaDBException
                             _Errors.Add(odbcEx.Message)
                             RaiseEvent QueryFinishedWithErrors()

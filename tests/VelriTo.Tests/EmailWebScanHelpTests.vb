@@ -273,12 +273,14 @@ Public Class EmailWebScanHelpTests
     ' Scan opens the scanner form on the stand-in's one source; each format scans a page into the temp
     ' folder and imports it into the selected folder. The last page is then turned, flipped and removed.
     ' With no source listed, Scan says so. A scanner saved before, other than the first listed, stays saved.
+    ' The scanner has its interface flag, bit depth and resolution when it starts scanning.
     <Fact>
     Public Sub ScannedPagesAreImportedIntoTheSelectedFolder()
         VelriTo.My.MySettings.Default.TWAINDevice = "Second Scanner"
         RunProgram(Sub(f)
                        ClickNode(f, Node(f, "~ Unfiled Documents"))
                        Dim sc As ScannerForm = Nothing
+                       Dim settings As New List(Of String)
                        Messages.Clear()
                        For Each opt As String In {"optBMP", "optJPEG", "optPNG", "optTIFF", "optPDF"}
                            f.btnScan.PerformClick()
@@ -288,9 +290,13 @@ Public Class EmailWebScanHelpTests
                            sc.txtFileName.Text = "page"
                            Dim radio As Control = CType(Member(sc, opt), Control)
                            radio.GetType().GetProperty("Checked").SetValue(radio, True)
+                           sc.chkIfShowUI.CheckState = CheckState.Checked
+                           Dim twain As Dynamsoft.DotNet.TWAIN.DynamicDotNetTwain = sc.DynamicDotNetTwain1
+                           AddHandler twain.OnPreTransfer, Sub() settings.Add(twain.IfShowUI & " " & twain.BitDepth & " " & twain.Resolution)
                            sc.btnBeginScan.PerformClick()
                            Assert.False(f.ElModalBox1.IsShowing)
                        Next
+                       Assert.Equal(Enumerable.Repeat("True 32 600", 5), settings)
                        Dim magic As String = String.Join(",", From r As DataGridViewRow In f.GridFiles.Rows Order By CStr(r.Cells(4).Value)
                                                               Select CStr(r.Cells(4).Value) & Encoding.GetEncoding(28591).GetString(Blob("SELECT document_blob FROM BinaryFileInfo WHERE id = " & CStr(r.Cells(0).Value)), 0, 2))
                        Assert.True(magic = ".bmpBM,.jpg" & ChrW(&HFF) & ChrW(&HD8) & ",.pdf%P,.png" & ChrW(&H89) & "P,.tifII", magic & " / " & Rows("SELECT title FROM BinaryFileInfo") & " / " & String.Concat(Messages))
@@ -312,7 +318,7 @@ Public Class EmailWebScanHelpTests
 
     ' About shows the version and the EULA; Version Information and, for a newer version on the
     ' (127.0.0.1) version file, Updates open as windows; the same version gives the up-to-date notice;
-    ' a version file that does not answer ends in an error; Help hands Help.chm to xdg-open.
+    ' a version file that does not answer ends in the Check for Updates error message; Help hands Help.chm to xdg-open.
     <Fact>
     Public Sub HelpMenuShowsAboutVersionsAndUpdates()
         Dim shown As New List(Of String)
@@ -334,7 +340,9 @@ Public Class EmailWebScanHelpTests
                        f.CheckForUpdatesToolStripMenuItem.PerformClick()
                        Assert.Equal("Your version is the most recent version.", f.NlAlert1.Items(1).DescriptionText)
                        sVersion = "http://127.0.0.1:9/CurrentVersion.txt"
-                       Assert.Throws(Of Net.WebException)(AddressOf f.CheckForUpdatesToolStripMenuItem.PerformClick)
+                       Messages.Clear()
+                       f.CheckForUpdatesToolStripMenuItem.PerformClick()
+                       Assert.Contains("System.Net.WebException", Messages.Single())
                        f.HelpToolStripMenuItem.PerformClick()
                    End Sub)
         Assert.Equal({"VersionInfo: Version Information", "Updates: A newer version than the one you currently have is available."}, shown)
