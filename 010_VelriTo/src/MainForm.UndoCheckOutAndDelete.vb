@@ -162,8 +162,9 @@ Partial Public Class MainForm
                     If Not _SQLEdition = SQLDatabaseType.VistaDB Then
 
 
-                        ' An archive row's id is not a file id: its file decides who may delete it.
-                        Dim fileID As Integer = If(ArchiveGrid, CInt(db.DBLookUp("binary_file_id", "BinaryFilesArchive", "id = " & thisID, "")), thisID)
+                        ' An archive row's id is not a file id: its file, the one the archive grid was
+                        ' loaded for (LoadArchiveGrid), decides who may delete it.
+                        Dim fileID As Integer = If(ArchiveGrid, CInt(_SelectedPKIDS.Item(0)), thisID)
                         AddedBy = db.DBLookUp("added_by", "BinaryFileInfo", "id = " & fileID, "")
                         Dim canDelete As String = db.DBLookUp("canDelete", "BinaryFileInfo_Access", "binaryfileinfo_id=" & fileID & " And UserID = " & _UserID, "")
 
